@@ -1,0 +1,141 @@
+using System;
+
+using TalvaTia.Fig;
+using TalvaTia.SYS;
+
+namespace TalvaTia.DXF
+{
+    /// <summary>
+    /// Arc read from DXF group codes; SetAngle uses the centre and radius read so far, so codes 10,
+    /// 20 and 40 must arrive before 50 and 51.
+    /// </summary>
+    public class ClsDxfArc : ClsFig
+    {
+        /// <summary>
+        /// Holds the extrusion direction from codes 210 to 230; only its z is read, in GetArc.
+        /// </summary>
+        private ClsXYZ pp = new ClsXYZ();
+
+        public ClsXYZ Cp = new ClsXYZ();
+        public ClsXYZ Sp = new ClsXYZ();
+        public ClsXYZ Ep = new ClsXYZ();
+
+        public double rr = 0;
+
+        // new 
+        public ClsDxfArc()
+        {
+            Init();
+        }
+
+        // Initialize
+        public void Init()
+        {
+            Em.Init();
+            Em.FigType = 300;    // arc
+            Cp.Init();
+            Sp.Init();
+            Ep.Init();
+            rr = 0;
+        }
+
+        // Set Dxf Class
+        public void Set(ClsDxfArc obj)
+        {
+            Em.Set(obj.Em);
+            Cp.Set(obj.Cp);
+            Sp.Set(obj.Sp);
+            Ep.Set(obj.Ep);
+            rr = obj.rr;
+        }
+
+        // Set Dxf Data
+        public void DxfSet(int no, string str, double Scale)
+        {
+            // CHECK DATA
+            int tf = 0;
+            switch (no) {
+            case 5: break;		// OBJECT ID
+            case 100: break;		// STANDARD CLASS MARKER
+            case 1000: break;	// X DATA
+            case 1001: break;	// Extended Data Section
+            case 1002: break;	// X data App block
+            case 1003: tf = 1; break;	// X data Layer name
+            case 1004: tf = 1; break;	// X data Byte block
+            case 1005: break;	// X data Database handle
+            case 330: break;	// SOFT-POINTER ID/HANDLE to owner
+            default: tf = 1; break;
+            }
+            // SET DATA
+            if (tf > 0) {
+                // Scale multiplies every value, including angles, so a Scale other than 1 also
+                // changes the start and end angles.
+                double val = ClsValue.StrToDouble(str) * Scale;
+                switch (no) {
+                case 10: Cp.x = val; break;     // Center Point X
+                case 20: Cp.y = val; break;     // Center Point Y
+                case 30: Cp.z = val; break;     // Center Point Z
+                case 40: rr = val; break;      // Radius
+                // Degrees to radians, e.g. 90 becomes pi/2; the end point is fixed now, so a later
+                // radius or centre does not move it.
+                case 50: Sp = SetAngle(val * Math.PI / 180); break; // Start Angle
+                case 51: Ep = SetAngle(val * Math.PI / 180); break; // End Angle
+                case 210: pp.x = val; break;        // Extend data x
+                case 220: pp.y = val; break;
+                case 230: pp.z = val; break;
+                }
+            }
+        }
+
+        // Set Angle
+        public ClsXYZ SetAngle(double th)
+        {
+            ClsXYZ p = new ClsXYZ();
+            p.x = Cp.x + rr * Math.Cos(th);
+            p.y = Cp.y + rr * Math.Sin(th);
+            return p;
+        }
+        //------------------------------------------
+        // Get ClsArc
+        public ClsArc GetArc()
+        {
+            if (rr > 0) {
+                ClsArc p = new ClsArc();
+                // The result shares these point objects with this arc, so the mirror below also
+                // changes this arc's own Cp, Sp and Ep.
+                p.Em = this.Em;
+                p.Cp = this.Cp;
+                p.Sp = this.Sp;
+                p.Ep = this.Ep;
+                p.rr = this.rr;
+                // A z extrusion of -1 flips x about zero; start and end swap so the arc keeps its
+                // direction, e.g. Cp.x 2 and Sp.x 5 become -2 and -5.
+                if (pp.z == -1) {  // mirror
+                    double w = Sp.x - Cp.x;
+                    Sp.x = -Cp.x - w;
+                    w = Ep.x - Cp.x;
+                    Ep.x = -Cp.x - w;
+                    Cp.x = -Cp.x;
+                    p.Cp = Cp;
+                    p.Sp = Ep;
+                    p.Ep = Sp;
+                } // end of mirror
+                return p;
+            } else {
+                // A zero or negative radius gives null, which GetVectorFig still adds to its list.
+                return null;
+            }
+        }
+
+        // Affine
+        public void Affine(ClsAffine dat)
+        {
+            Sp = Sp.Affine(dat);
+            Ep = Ep.Affine(dat);
+            Cp = Cp.Affine(dat);
+            // The radius is taken again from the moved points, so a non-uniform scale leaves the
+            // end point off the circle.
+            rr = Cp.Distance3D(Sp);
+        }
+    }
+}

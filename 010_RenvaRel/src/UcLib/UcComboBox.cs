@@ -1,0 +1,241 @@
+using System;
+using System.Windows.Forms;
+
+namespace RenvaRel.UcLib
+{
+    /// <summary>
+    /// UcComboBox：コントロールです
+    /// </summary>
+	public partial class UcComboBox : UserControl
+	{
+        #region コンストラクタ
+		/// <summary>
+        /// UcComboBox：コンストラクタ
+		/// </summary>
+		public UcComboBox()
+		{
+			InitializeComponent();
+		}
+		#endregion
+
+		#region 初期化 Set
+		/// <summary>
+		/// 初期化 Set
+		/// </summary>
+		/// <param name="strA"></param>
+		/// <param name="strList"></param>
+		public void Set(string strA, System.Collections.ArrayList strList)
+		{
+			// The label box only shows this caption and is read-only.
+			tbLabel.Text = strA;
+
+			// Old items are cleared first. Each entry must be a string or the foreach cast throws
+			// InvalidCastException. An empty list keeps the current text, and so keeps tbNo too.
+			cbBox.Items.Clear();
+
+			//ListBox 部にストリングリストデータを設定
+			foreach (string s in strList)
+			{
+				cbBox.Items.Add(s);
+			}
+			//最初の項目の表示
+			if (strList.Count > 0)
+				cbBox.Text = (string)strList[0];
+		}
+
+        /// <summary>
+        /// 初期化 Set
+        /// </summary>
+        /// <param name="strA"></param>
+        public void SetData(string strA)
+        {
+            cbBox.Text = strA;
+        }
+
+        /// <summary>
+        /// フォントサイズ　Set
+        /// </summary>
+        /// <param name="size"></param>
+        public void SetFont(float size)
+        {
+            // The drop-down and the number box share one Font instance. The label keeps its
+            // designer font.
+            System.Drawing.Font font = new System.Drawing.Font(cbBox.Font.FontFamily, size);
+            cbBox.Font = font;
+            tbNo.Font = font;
+        }
+		#endregion
+
+		#region データ取得
+		/// <summary>
+        /// データ取得　 Get()
+		/// </summary>
+		/// <returns></returns>
+		public string GetData()
+		{
+			return cbBox.Text;
+		}
+
+        /// <summary>
+        /// データ取得　 GetB
+        /// </summary>
+        /// <returns></returns>
+        public string GetDataB()
+        {
+            // Text must contain ':'. The part after the first ':' is returned, so "12:abc" gives
+            // "abc" and "1:a:b" gives "a".
+            string[] sa = cbBox.Text.Split(':');
+            return sa[1];
+        }
+		#endregion
+        #region			//
+        /// <summary>
+        /// 番号を取り出し
+        /// </summary>
+        /// <returns></returns>
+        private void SetNo()
+        {
+            // Split always returns at least one element, so sa[0] is safe to read. Text with no
+            // ':' goes whole into tbNo, and empty text clears it.
+            string[] sa = cbBox.Text.Split(':');
+            tbNo.Text = sa[0];
+        }
+
+        /// <summary>
+        /// ベッド番号でドロップダウンの表示を設定
+        /// </summary>
+        /// <param name="str"></param>
+        private void SetCbBox(string str)
+        {
+            // The first match in list order is taken, so "1" selects "12:x" when it comes before
+            // "1:y". An empty str matches the first item; with no match the text stays.
+            int max = cbBox.Items.Count;
+            for (int i = 0; i < max; i++)
+            {
+                string s = cbBox.Items[i].ToString();
+                if (s.StartsWith(str))
+                {
+                    cbBox.Text = s;
+                    return;
+                }
+            }
+        }
+        #endregion
+        #region	チェック状態の変更 CheckedChanged
+        /// <summary>
+        /// チェック状態の変更 CheckedChanged
+        /// </summary>
+        public event EventHandler<System.EventArgs> CheckedChanged; 
+
+        /// <summary>
+        /// チェック状態が変更されるときに発生するイベントです
+        /// </summary>
+        [System.ComponentModel.Description("チェック状態が変更されるときに発生するイベントです")]
+        protected virtual void OnCheckedChanged(System.EventArgs e)
+        {
+            // Local copy so a handler removed after the null check cannot make the call fail.
+            EventHandler<System.EventArgs> ev = CheckedChanged;
+            if (ev != null)
+            {
+              ev(this, e);
+            }
+        }
+        #endregion
+        #region	コントロール関係取得： Enter、Leave、KeyPress、SelectedIndexChanged
+        /// <summary>
+        /// NOの取得のEnter
+        /// </summary>
+        /// <param name="sender"></param>
+        /// <param name="e"></param>
+        private void tbNo_Enter(object sender, System.EventArgs e)
+        {
+            tbNo.BackColor = System.Drawing.Color.Pink;
+        }
+
+        /// <summary>
+        /// NOの取得のLeave
+        /// </summary>
+        /// <param name="sender"></param>
+        /// <param name="e"></param>
+        private void tbNo_Leave(object sender, System.EventArgs e)
+        {
+            tbNo.BackColor = System.Drawing.Color.White;
+        }
+
+        /// <summary>
+        /// NOの取得のKeyPress
+        /// </summary>
+        /// <param name="sender"></param>
+        /// <param name="e"></param>
+        private void tbNo_KeyPress(object sender, KeyPressEventArgs e)
+        {
+            // Enter here only selects the entry and does not raise CheckedChanged. Setting
+            // cbBox.Text fires TextChanged, which puts the item's full number back into tbNo, so a
+            // typed "1" may become "12".
+            if (e.KeyChar == '\r')
+            {
+                string y = tbNo.Text;
+                SetCbBox(y);
+            }
+        }
+
+        /// <summary>
+        /// 操作者の取得のEnter
+        /// </summary>
+        /// <param name="sender"></param>
+        /// <param name="e"></param>
+        private void cbBox_Enter(object sender, System.EventArgs e)
+        {
+            cbBox.BackColor = System.Drawing.Color.Pink;
+        }
+
+        /// <summary>
+        /// 操作者の取得のLeave
+        /// </summary>
+        /// <param name="sender"></param>
+        /// <param name="e"></param>
+        private void cbBox_Leave(object sender, System.EventArgs e)
+        {
+            cbBox.BackColor = System.Drawing.Color.White;
+        }
+
+        /// <summary>
+        /// 操作者の取得のKeyPress
+        /// </summary>
+        /// <param name="sender"></param>
+        /// <param name="e"></param>
+        private void cbBox_KeyPress(object sender, KeyPressEventArgs e)
+        {
+            // tbNo is brought up to date before CheckedChanged is raised.
+            if (e.KeyChar == '\r')
+            {
+                SetNo();
+                OnCheckedChanged(System.EventArgs.Empty);
+            }
+
+        }
+
+        /// <summary>
+        /// 操作者の取得のTextChanged
+        /// </summary>
+        /// <param name="sender"></param>
+        /// <param name="e"></param>
+        private void cbBox_TextChanged(object sender, System.EventArgs e)
+        {
+            // Keeps tbNo matching the text after any change, whether typed, picked, or set by Set,
+            // SetData or SetCbBox.
+            SetNo();
+        }
+
+        /// <summary>
+        /// 操作者の取得のSelectedIndexChanged
+        /// </summary>
+        /// <param name="sender"></param>
+        /// <param name="e"></param>
+        private void cbBox_SelectedIndexChanged(object sender, System.EventArgs e)
+        {
+        }
+		#endregion
+
+	}
+}

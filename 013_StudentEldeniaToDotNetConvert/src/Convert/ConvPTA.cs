@@ -1,0 +1,44 @@
+using StudentEldeniaToDotNetConvert.Cls;
+using StudentEldeniaToDotNetConvert.Lib;
+using System;
+using System.Linq;
+using System.Text;
+
+namespace StudentEldeniaToDotNetConvert.Convert
+{
+    /// <summary>
+    /// Converts PTA place records. The code is numeric and the place and flag are copied as text.
+    /// </summary>
+    public class ConvPTA : AbstractConvert
+    {
+        public ConvPTA(ClsParameter param) : base(param)
+        {
+
+        }
+
+        protected override void CreateColumn()
+        {
+            columns = new string[] {
+                "番号",
+                "場所",
+                "Flag"
+            };
+        }
+
+        protected override string CreateSQL(string[] line, int index = 0)
+        {
+            StringBuilder build = new StringBuilder();
+            build.Append("Insert into " + _param.TableName + " ( ");
+            build.Append("  Code ");
+            build.Append(" ,Place ");
+            build.Append(" ,Flag ");
+            build.Append("    )Values( ");
+            build.Append(ClsCommon.StrToInt(line[0]));
+            build.Append("," + ClsDbSql.SqlEescape(line[1]));
+            build.Append("," + ClsDbSql.SqlEescape(line[2]));
+            build.Append(")");
+
+            return build.ToString();
+        }
+    }
+}
