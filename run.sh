@@ -5,9 +5,11 @@ set -euo pipefail
 root=$(cd "$(dirname "$0")" && pwd)
 part=${1:?usage: ./run.sh <Part> [args]}
 shift
-proj=$(ls "$root"/0*/"$part".csproj "$root"/0*/src/"$part".vbproj "$root"/0*/example/"$part".csproj 2>/dev/null | head -n 1)
+shopt -s nullglob
+projs=("$root"/0*/"$part".csproj "$root"/0*/src/"$part".vbproj "$root"/0*/example/"$part".csproj)
+proj=${projs[0]:-}
 [ -n "$proj" ] || { echo "no project named $part" >&2; exit 2; }
-dotnet build "$proj" -nologo -v q >&2
+dotnet build "$proj" -nologo -v q -clp:NoSummary >&2
 out=$(dirname "$proj")/bin/Debug/net48
 export MONO_IOMAP=all
 export PATH="$root/stubs/bin:$PATH"
