@@ -11,7 +11,7 @@ proj=${projs[0]:-}
 [ -n "$proj" ] || { echo "no project named $part" >&2; exit 2; }
 dotnet build "$proj" -nologo -v q -clp:NoSummary >&2
 out=$(dirname "$proj")/bin/Debug/net48
-export MONO_IOMAP=all
+export MONO_IOMAP=${MONO_IOMAP-all}
 export PATH="$root/stubs/bin:$PATH"
 cd "${RUN_DIR:-$out}"
 exec mono "$out/$part.exe" "$@"
