@@ -2,10 +2,8 @@ using System;
 
 using System.Collections;
 
-using TalvaTia.Message;
 using TalvaTia.ClsFile;
 using TalvaTia.ClsStr;
-using TalvaTia.ClsArray;
 using TalvaTia.SYS;
 
 using TalvaTia.SET;

@@ -6,7 +6,6 @@ using System.IO;
 
 using TalvaTia.SYS;
 using TalvaTia.ClsFile;
-using TalvaTia.Message;
 
 namespace TalvaTia.BackUp
 {

@@ -5,7 +5,6 @@ using System.Diagnostics;
 using System.Windows.Forms;
 
 using TalvaTia.SYS;
-using TalvaTia.RTE;
 using TalvaTia.ClsStr;
 using TalvaTia.Fig;
 using TalvaTia.FigList;

@@ -2,7 +2,6 @@ using System;
 using System.Collections;
 
 using TalvaTia.SYS;
-using TalvaTia.RTE;
 using TalvaTia.Fig;
 using TalvaTia.FigList;
 using TalvaTia.SET;

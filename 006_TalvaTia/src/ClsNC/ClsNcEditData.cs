@@ -1,9 +1,7 @@
 using System;
 using System.Windows.Forms;
-using CommonGlobal;
 using TalvaTia.SYS;
 using TalvaTia.SET;
-using TalvaTia.Cls2D.Set;
 using TalvaTia.Fig;
 
 namespace TalvaTia.ClsNC

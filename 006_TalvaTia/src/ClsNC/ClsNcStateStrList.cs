@@ -1,7 +1,6 @@
 using System.Collections;
 using TalvaTia.SET;
 using TalvaTia.Fig;
-using CommonGlobal;
 using TalvaTia.SYS;
 using System.IO;  //DirectoryInfo,FileInfo
 using System.Windows.Forms;

@@ -1,16 +1,9 @@
 using System;
-using CommonGlobal;
 using System.Windows.Forms;
 using TalvaTia.SYS;
 using TalvaTia.SET;
-using TalvaTia.Cls2D.Set;
 using TalvaTia.ClsNC;
 using TalvaTia.Fig;
-using TalvaTia.Drw;
-using TalvaTia.Drw.FC.Model;
-using TalvaTia.ManSet;
-using TalvaTia.ClsNC.Model;
-using WJNC;
 using System.IO;  //DirectoryInfo,FileInfo
 using System.Collections;
 namespace TalvaTia.ClsStr

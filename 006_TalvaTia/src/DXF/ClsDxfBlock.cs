@@ -2,7 +2,6 @@ using System.Collections;
 
 using TalvaTia.Fig;
 using TalvaTia.FigList;
-using TalvaTia.FigA;
 using TalvaTia.SYS;
 
 namespace TalvaTia.DXF

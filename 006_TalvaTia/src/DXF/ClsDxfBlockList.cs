@@ -2,7 +2,6 @@ using System;
 using System.Collections;
 
 using TalvaTia.Fig;
-using TalvaTia.FigA;
 using TalvaTia.FigList;
 using TalvaTia.SYS;
 

@@ -1,7 +1,6 @@
 using System;
 
 using TalvaTia.SYS;
-using TalvaTia.MDL;
 using TalvaTia.ClsStr;
 
 

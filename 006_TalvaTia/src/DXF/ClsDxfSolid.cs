@@ -21,7 +21,7 @@ namespace TalvaTia.DXF
         public void Init()
         {
             Em.Init();
-            Em.FigType = clsTypeElm.Line;
+            Em.FigType = ClsElmType.Fig_LINE;
 
             Sp.Init();
             Ep.Init();

@@ -35,7 +35,7 @@ namespace TalvaTia.DXF
         public void Init()
         {
             Em.Init();
-            Em.FigType = clsTypeElm.Line;
+            Em.FigType = ClsElmType.Fig_LINE;
             xsc = 0;ysc = 0;zsc = 0;
             xec = 0;yec = 0;zec = 0;
             vs = 0;

@@ -45,7 +45,7 @@ namespace TalvaTia.DXF
         public void Init()
         {
             Em.Init();
-            Em.FigType = clsTypeElm.Text;
+            Em.FigType = ClsElmType.Fig_TEXT;
             Sp.Init();
         }
         public void Set(ClsDxfText obj)

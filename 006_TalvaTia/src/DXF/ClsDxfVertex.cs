@@ -29,7 +29,7 @@ namespace TalvaTia.DXF
         public void Init()
         {
             Em.Init();
-            Em.FigType = clsTypeElm.Point;
+            Em.FigType = ClsElmType.Fig_POINT;
             Sp.Init();
             // sw and ew are not reset here and keep their previous values.
             fk = 0;
@@ -38,7 +38,7 @@ namespace TalvaTia.DXF
         {
             // Em is shared with the source vertex, so setting FigType here changes the source too.
             this.Em = Dat.Em;
-            this.Em.FigType = clsTypeElm.Point;
+            this.Em.FigType = ClsElmType.Fig_POINT;
             this.Sp.Set(Dat.Sp);
             this.fk = Dat.fk;
             this.sw = Dat.sw;

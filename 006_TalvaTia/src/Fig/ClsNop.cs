@@ -1,7 +1,6 @@
 using System;
 using System.Collections;
 using TalvaTia.SET;
-using TalvaTia.LIB;
 
 namespace TalvaTia.Fig
 {

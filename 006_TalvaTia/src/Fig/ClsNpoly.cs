@@ -2,7 +2,6 @@ using System;
 using TalvaTia.Fig;
 using TalvaTia.SYS;
 using TalvaTia.SET;
-using TalvaTia.LST;
 using TalvaTia.FigList;
 
 namespace TalvaTia.Fig

@@ -1,15 +1,12 @@
 using System;
 using System.Collections;
 using System.Collections.Generic;
-using TalvaTia.IGS;
 using TalvaTia.Fig;
 using System.IO;
 using TalvaTia.SYS;
 using TalvaTia.SET;
-using TalvaTia.PRT;
 using System.Windows.Forms;
 using System.Drawing;
-using TalvaTia.LST;
 using TalvaTia.DXF;
 
 namespace TalvaTia.Fig

@@ -1,4 +1,3 @@
-using TalvaTia.BezierControl;
 using TalvaTia.Fig;
 using TalvaTia.SET;
 using System;

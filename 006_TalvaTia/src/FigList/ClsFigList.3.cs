@@ -11,24 +11,6 @@ using TalvaTia.ClsNC.WjFlow;
 namespace TalvaTia.FigList
 {
 	public partial class ClsFigList : System.Collections.ArrayList {
-        public const int SRCH_TEXT = 1 << 4;        // テキスト
-        public const int SRCH_DIM = 1 << 5;         // 寸法
-        public const int SRCH_LEED = 1 << 6;        // 指引線
-
-		#region データ定義
-        public int CtPoint = 0;             // 点図形数
-        public int CtLine = 0;              // 線図形数
-        public int CtArc = 0;               // 円弧図形数
-        public int CtNcDt = 0;              // NCデータ数
-        public int CtText = 0;              // テキスト数
-        public int CtDim = 0;               // 寸法数
-        public int CtLeed = 0;              // 指引線数
-
-        /// <summary>
-        /// The deletion state of this list as a whole is kept here.
-        /// </summary>
-        public ClsElm Em = new ClsElm();      // 削除情報を持っている。
-		#endregion
 
 		#region クロス候補図形からクロスポイントを探して図形編集(エッジから探すバージョン)
 

@@ -6,13 +6,11 @@ using System.IO;
 using System.Linq;
 using System.Windows.Forms;
 using TalvaTia.Chinretsu;
-using TalvaTia.Commons;
 using TalvaTia.Dim;
 using TalvaTia.DXF;
 using TalvaTia.Fig;
 using TalvaTia.NC;
 using TalvaTia.SET;
-using TalvaTia.SQL;
 using TalvaTia.SYS;
 using TalvaTia.ClsNC.WjFlow;
 //

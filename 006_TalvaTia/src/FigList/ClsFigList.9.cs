@@ -3,7 +3,6 @@ using TalvaTia.Offset;
 using TalvaTia.Fig;
 using TalvaTia.SYS;
 using TalvaTia.SET;
-using TalvaTia.Color;
 using TalvaTia.Chinretsu;
 
 namespace TalvaTia.FigList

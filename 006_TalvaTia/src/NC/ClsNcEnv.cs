@@ -3,9 +3,6 @@ using System.Collections;
 using System.Collections.Generic;
 using System.Windows.Forms;
 using TalvaTia.SYS;
-using TalvaTia.MATH;
-using TalvaTia.CAD;
-using TalvaTia.HFP;
 
 namespace TalvaTia.NC
 {

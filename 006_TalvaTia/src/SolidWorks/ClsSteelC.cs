@@ -4,7 +4,6 @@ using TalvaTia.Fig;
 using TalvaTia.FigList;
 using TalvaTia.SYS;
 
-using Graph = TalvaTia.Graph.ClsGraph;
 using Math = TalvaTia.SYS.ClsMath;
 using SYS = TalvaTia.SYS.ClsSystem;
 using Value = TalvaTia.SYS.ClsValue;

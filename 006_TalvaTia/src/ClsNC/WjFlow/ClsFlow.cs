@@ -4,8 +4,6 @@ using TalvaTia.SET;
 using TalvaTia.ClsNC;
 
 
-using CommonGlobal;
-using TalvaTia.Cls2D;
 using TalvaTia.SYS;
 
 

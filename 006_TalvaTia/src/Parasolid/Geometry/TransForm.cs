@@ -1,7 +1,5 @@
 using System;
-using TalvaTia.Parasolid.Loop;
 using TalvaTia.Fig;
-using TalvaTia.Parasolid.BRepTopology;
 using TalvaTia.Parasolid.SchemaDefinition;
 using TalvaTia.SYS;
 namespace TalvaTia.Parasolid.Geometry

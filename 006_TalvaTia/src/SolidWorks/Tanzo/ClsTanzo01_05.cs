@@ -1,7 +1,5 @@
 using TalvaTia.Fig;
-using TalvaTia.Str;
 using TalvaTia.FigList;
-using TalvaTia.Dms;
 
 namespace TalvaTia.SolidWorks.Tanzo
 {
