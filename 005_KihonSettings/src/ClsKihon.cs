@@ -1,8 +1,8 @@
 using System;
 using System.Data.SQLite;
-using KihonSettings.Ini;
+using Converter.Ini;
 using System.Windows.Forms;
-using KihonSettings.Lib;
+using PrjStudent.Lib;
 
 namespace KihonSettings
 {
