@@ -1,7 +1,6 @@
 using Microsoft.VisualBasic;
 using PrjStudent.Ctl;
 using PrjStudent.DB;
-using RenvaRelB;
 using System;
 using System.ComponentModel;
 using System.Data;

@@ -1,7 +1,7 @@
 using System;
 using System.Windows.Forms;
 using System.Collections;
-using RenvaRel.SYS;
+using TalvaTia.SYS;
 
 namespace PrjStudent.Lib
 {

@@ -5,7 +5,7 @@ using System.IO;
 using System.Windows.Forms;
 using System.Data.SQLite;
 using PrjStudent.Ini;
-using RenvaRel.SYS;
+using TalvaTia.SYS;
 
 namespace PrjStudent.Lib
 {

@@ -5,7 +5,6 @@ using System.Windows.Forms;
 using System.Data.SQLite;
 
 using PrjStudent.DB;
-using PrjStudent.DB.Def;
 
 namespace PrjStudent.Lib
 {

@@ -3,8 +3,6 @@ using System.Data;
 using System.Globalization;
 using System.Linq;
 using System.Windows.Forms;
-using QsDbSql;
-using QsUtility;
 using System.Data.SQLite;
 
 

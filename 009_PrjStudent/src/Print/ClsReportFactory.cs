@@ -1,5 +1,4 @@
 using System;
-using RenvaRelB;
 
 namespace PrjStudent.Print
 {

@@ -6,7 +6,6 @@ using System.Data.SQLite;//**2014/10/11
 using System.Data.SqlTypes;//**DiscountCase
 using System.IO; //**Directories
 using PrjStudent.Lib;
-using RenvaRelB;  //**ClsSqlDB.vb
 
 namespace PrjStudent.Print
 {

@@ -6,7 +6,6 @@ using System.Data.SQLite;
 
 using System.Windows.Forms;
 
-using PrjStudent.Properties;
 
 namespace PrjStudent.Print
 {

@@ -1,5 +1,3 @@
-using CASTCommon;
-using RenvaRelB;
 using System;
 using System.Data;
 using System.Windows.Forms;

@@ -5,7 +5,6 @@ using PrjStudent.Ini;
 using System.Data;
 using PrjStudent.Print;
 using PrjStudent.Print.Sotugyo;
-using RenvaRelB.ClassEx;
 using System.Data.SQLite;
 using System.ComponentModel;
 using System.Drawing;

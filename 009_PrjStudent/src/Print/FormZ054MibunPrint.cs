@@ -15,7 +15,6 @@ using jp.co.systembase.report.renderer;
 using jp.co.systembase.report.renderer.gdi;
 using jp.co.systembase.report.renderer.gdi.imageloader;
 using jp.co.systembase.json;
-using RenvaRelB;
 using System.Data.SQLite;
 
 #endregion

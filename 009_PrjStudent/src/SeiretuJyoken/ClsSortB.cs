@@ -1,6 +1,6 @@
 namespace PrjStudent.SeiretuJyoken
 {
-    using RenvaRel.SYS;
+    using TalvaTia.SYS;
     using System.Windows;
     using System.Windows.Forms;
     using System;

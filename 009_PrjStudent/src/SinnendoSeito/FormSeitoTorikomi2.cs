@@ -5,8 +5,6 @@ using System.IO;
 using System.Windows.Forms;
 using PrjStudent.Ctl;
 using PrjStudent.Lib;
-using QsUtil.QsJbaLib;
-using QsUtil.QsMessageLib;
 using PrjStudent.Ini;
 using System.Text;
 

@@ -3,7 +3,6 @@ using System.ComponentModel;
 using System.Data;
 using System.Windows.Forms;
 using PrjStudent.Ctl;
-using RenvaRelB;
 
 namespace PrjStudent.SinnendoSeito {
     public partial class FormGakkaSel : Form {

@@ -2,7 +2,6 @@ using System;
 using System.ComponentModel;
 using System.Drawing;
 using System.Windows.Forms;
-using RenvaRelB;
 using PrjStudent.Lib;
 using jp.co.systembase.report;
 using jp.co.systembase.report.data;

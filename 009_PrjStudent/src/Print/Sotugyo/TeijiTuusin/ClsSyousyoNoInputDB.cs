@@ -2,7 +2,6 @@ using System;
 using System.Data;
 using System.Data.SQLite;
 using PrjStudent.DB;
-using RenvaRelB;
 
 namespace PrjStudent.Print.Sotugyo.TeijiTuusin
 {

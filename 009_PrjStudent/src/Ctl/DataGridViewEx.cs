@@ -1,0 +1,6 @@
+namespace PrjStudent.Ctl
+{
+    internal class DataGridViewEx : Converter.Ctl.DataGridViewEx
+    {
+    }
+}

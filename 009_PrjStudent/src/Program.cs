@@ -1,0 +1,76 @@
+using System;
+using System.Data.SQLite;
+using System.IO;
+using System.Windows.Forms;
+using System.Xml.Serialization;
+using PrjStudent.Ini;
+
+namespace PrjStudent
+{
+    internal static class Program
+    {
+        /// <summary>
+        /// Sp.config（exe と同じフォルダ）から DB の場所を読み、無い DB は同梱のスキーマで作り、
+        /// 学校の基本情報を読んでメインメニューを開く。
+        /// </summary>
+        [STAThread]
+        private static void Main()
+        {
+            Application.EnableVisualStyles();
+            Application.SetCompatibleTextRenderingDefault(false);
+
+            ClsIniSettings appSettings = IniLoad(Path.Combine(Application.StartupPath, "Sp.config"));
+            if (appSettings == null)
+            {
+                MessageBox.Show("Sp.config が読めません。", "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error);
+                return;
+            }
+            StaticDB.DBPathName = appSettings.GetDataSource();
+            StaticDB.KihonDBPathName = appSettings.GetKihonDataSource();
+            StaticDB.DBSotugyouPathName = appSettings.GetSotugyouDataSource();
+
+            CreateDB(StaticDB.DBPathName, "student.sql");
+            CreateDB(StaticDB.KihonDBPathName, "kihon.sql");
+
+            ClsKihonDB kihonDB = new ClsKihonDB();
+            kihonDB.GetDBKihonData();
+            kihonDB.GetDBSeitKihonData();
+
+            Application.Run(new Main.FormMain(appSettings));
+        }
+
+        public static ClsIniSettings IniLoad(string fileName)
+        {
+            if (!File.Exists(fileName))
+            {
+                return null;
+            }
+            using (FileStream fileStream = new FileStream(fileName, FileMode.Open, FileAccess.Read))
+            {
+                return (ClsIniSettings)new XmlSerializer(typeof(ClsIniSettings)).Deserialize(fileStream);
+            }
+        }
+
+        /// <summary>
+        /// DB ファイルが無ければ作り、スキーマ（exe と同じフォルダの .sql）を流す
+        /// </summary>
+        public static void CreateDB(string dbPathName, string schemaFileName)
+        {
+            if (string.IsNullOrEmpty(dbPathName) || File.Exists(dbPathName))
+            {
+                return;
+            }
+            string dir = Path.GetDirectoryName(dbPathName);
+            if (!string.IsNullOrEmpty(dir))
+            {
+                Directory.CreateDirectory(dir);
+            }
+            using (SQLiteConnection cn = new SQLiteConnection("Data Source=" + dbPathName))
+            using (SQLiteCommand cmd = new SQLiteCommand(File.ReadAllText(Path.Combine(Application.StartupPath, schemaFileName)), cn))
+            {
+                cn.Open();
+                cmd.ExecuteNonQuery();
+            }
+        }
+    }
+}

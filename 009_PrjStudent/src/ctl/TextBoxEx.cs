@@ -1,0 +1,8 @@
+using System.Windows.Forms;
+
+namespace PrjStudent.ctl
+{
+    public class TextBoxEx : TextBox
+    {
+    }
+}
