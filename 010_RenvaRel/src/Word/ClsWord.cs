@@ -4,8 +4,6 @@ using System.Windows;
 using System.Globalization;
 
 using TalvaTia.SYS;
-using TalvaTia.STR;
-using TalvaTia.XLS;
 
 
 namespace RenvaRel.Word

@@ -3,7 +3,6 @@ using System.Windows;
 using System.Windows.Forms;
 
 using TalvaTia.SYS;
-using TalvaTia.STR;
 
 
 namespace RenvaRel.YMD

@@ -2,7 +2,6 @@ using System;
 using System.Windows;
 using System.Windows.Forms;
 
-using TalvaTia.STR;
 using TalvaTia.SYS;
 
 
