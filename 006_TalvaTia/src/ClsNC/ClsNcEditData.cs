@@ -427,7 +427,7 @@ namespace TalvaTia.ClsNC
                     pos = pos.meterToMM();
                 }
 
-                if (obj.GetType().ToString() == "TalvaTia.ClsNC.ClsNop")
+                if (obj.GetType().ToString() == "TalvaTia.Fig.ClsNop")
                 {
                     ClsNop WwObj;
                     WwObj = (ClsNop)(obj);
@@ -466,7 +466,7 @@ namespace TalvaTia.ClsNC
                     pos = pos.meterToMM();
                 }
 
-                if (obj.GetType().ToString() == "TalvaTia.ClsNC.ClsNop")
+                if (obj.GetType().ToString() == "TalvaTia.Fig.ClsNop")
                 {
                     ClsNop WwObj = (ClsNop)(obj);
                     pos.Set(WwObj.Sp);
@@ -503,7 +503,7 @@ namespace TalvaTia.ClsNC
                 }
 
                 // A ClsNop has only a start point, so its end position is Sp.
-                if (obj.GetType().ToString() == "TalvaTia.ClsNC.ClsNop")
+                if (obj.GetType().ToString() == "TalvaTia.Fig.ClsNop")
                 {
                     ClsNop WwObj = (ClsNop)(obj);
                     pos.Set(WwObj.Sp);

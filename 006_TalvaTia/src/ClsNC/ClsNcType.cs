@@ -8,7 +8,7 @@ namespace TalvaTia.ClsNC
     {
         public const string strGLine = "TalvaTia.ClsNC.ClsGLine";
         public const string strGArc = "TalvaTia.ClsNC.ClsGArc";
-        public const string strGNop = "TalvaTia.ClsNC.ClsNop";
+        public const string strGNop = "TalvaTia.Fig.ClsNop";
         public const string strNop = "TalvaTia.Cls2D.ClsNop";
 
     }

@@ -24,44 +24,44 @@ namespace TalvaTia.DXF
 			ClsFigList fList = new ClsFigList();
 			
 			foreach(Object f in this) {
-				if(f.GetType().ToString() == "TalvaTia.ClsDXF.ClsDxfPoint") {
+				if(f.GetType().ToString() == "TalvaTia.DXF.ClsDxfPoint") {
 					ClsDxfPoint point = (ClsDxfPoint)f;
 					fList.Add(point.GetPoint());
 				}
-				else if(f.GetType().ToString() == "TalvaTia.ClsDXF.ClsDxfLine") {
+				else if(f.GetType().ToString() == "TalvaTia.DXF.ClsDxfLine") {
 					ClsDxfLine Line = (ClsDxfLine)f;
 					fList.Add(Line.GetLine());
 				}
-				else if(f.GetType().ToString() == "TalvaTia.ClsDXF.ClsDxfArc") {
+				else if(f.GetType().ToString() == "TalvaTia.DXF.ClsDxfArc") {
 					ClsDxfArc Arc = (ClsDxfArc)f;
 					fList.Add(Arc.GetArc());
 				}
-				else if(f.GetType().ToString() == "TalvaTia.ClsDXF.ClsDxfLwPolyLine") {
+				else if(f.GetType().ToString() == "TalvaTia.DXF.ClsDxfLwPolyLine") {
 					ClsDxfLwPolyLine LwPoly = (ClsDxfLwPolyLine)f;
 					fList.AddList(LwPoly.GetVectorFig());
 				}
-				else if(f.GetType().ToString() == "TalvaTia.ClsDXF.ClsDxfPolyLine") {
+				else if(f.GetType().ToString() == "TalvaTia.DXF.ClsDxfPolyLine") {
 					ClsDxfPolyLine Poly = (ClsDxfPolyLine)f;
 					fList.AddList(Poly.Add());
 				}
-				else if(f.GetType().ToString() == "TalvaTia.ClsDXF.ClsDxfSolid") {
+				else if(f.GetType().ToString() == "TalvaTia.DXF.ClsDxfSolid") {
 					ClsDxfSolid Sol = (ClsDxfSolid)f;
 					fList.AddList(Sol.GetSolid());
 				}
 
-				else if(f.GetType().ToString() == "TalvaTia.ClsDXF.ClsDxfSpline") {
+				else if(f.GetType().ToString() == "TalvaTia.DXF.ClsDxfSpline") {
 					ClsDxfSpline Sp = (ClsDxfSpline)f;
 					fList.AddList(Sp.GetVectorFigA(0));
 				}
-				else if(f.GetType().ToString() == "TalvaTia.ClsDXF.ClsDxfText") {
+				else if(f.GetType().ToString() == "TalvaTia.DXF.ClsDxfText") {
 					ClsDxfText Sp = (ClsDxfText)f;
 					fList.Add(Sp.GetText());
 				}
-				else if(f.GetType().ToString() == "TalvaTia.ClsDXF.ClsDxfMtext") {
+				else if(f.GetType().ToString() == "TalvaTia.DXF.ClsDxfMtext") {
 					ClsDxfMtext Sp = (ClsDxfMtext)f;
 					fList.Add(Sp.GetText());
 				}
-				else if(f.GetType().ToString() == "TalvaTia.ClsDXF.ClsDxfVertex") {
+				else if(f.GetType().ToString() == "TalvaTia.DXF.ClsDxfVertex") {
 					ClsDxfVertex Sp = (ClsDxfVertex)f;
 				}
 				
@@ -84,53 +84,53 @@ namespace TalvaTia.DXF
 			affine.SetPararell(dDat.Sp);
 			ClsDxfList newList = new ClsDxfList();
 			foreach(Object f in this) {
-				if(f.GetType().ToString() == "TalvaTia.ClsDXF.ClsDxfPoint") {
+				if(f.GetType().ToString() == "TalvaTia.DXF.ClsDxfPoint") {
 					ClsDxfPoint point = (ClsDxfPoint)f;
 					point.Affine(affine);
 					newList.Add(point);
 				}
-				else if(f.GetType().ToString() == "TalvaTia.ClsDXF.ClsDxfLine") {
+				else if(f.GetType().ToString() == "TalvaTia.DXF.ClsDxfLine") {
 					ClsDxfLine Line = (ClsDxfLine)f;
 					Line.Affine(affine);
 					newList.Add(Line);
 				}
-				else if(f.GetType().ToString() == "TalvaTia.ClsDXF.ClsDxfArc") {
+				else if(f.GetType().ToString() == "TalvaTia.DXF.ClsDxfArc") {
 					ClsDxfArc Arc = (ClsDxfArc)f;
 					Arc.Affine(affine);
 					newList.Add(Arc);
 				}
-				else if(f.GetType().ToString() == "TalvaTia.ClsDXF.ClsDxfLwPolyLine") {
+				else if(f.GetType().ToString() == "TalvaTia.DXF.ClsDxfLwPolyLine") {
 					ClsDxfLwPolyLine LwPoly = (ClsDxfLwPolyLine)f;
 					LwPoly.Affine(affine);
 					newList.Add(LwPoly);
 				}
-				else if(f.GetType().ToString() == "TalvaTia.ClsDXF.ClsDxfPolyLine") {
+				else if(f.GetType().ToString() == "TalvaTia.DXF.ClsDxfPolyLine") {
 					ClsDxfPolyLine Poly = (ClsDxfPolyLine)f;
 					@Poly.Affine(affine);
 					newList.Add(Poly);
 				}
-				else if(f.GetType().ToString() == "TalvaTia.ClsDXF.ClsDxfSolid") {
+				else if(f.GetType().ToString() == "TalvaTia.DXF.ClsDxfSolid") {
 					ClsDxfSolid Sol = (ClsDxfSolid)f;
 					@Sol.Affine(affine);
 					newList.Add(Sol);
 				}
 
-				else if(f.GetType().ToString() == "TalvaTia.ClsDXF.ClsDxfSpline") {
+				else if(f.GetType().ToString() == "TalvaTia.DXF.ClsDxfSpline") {
 					ClsDxfSpline Spl = (ClsDxfSpline)f;
 					@Spl.Affine(affine);
 					newList.Add(Spl);
 				}
-				else if(f.GetType().ToString() == "TalvaTia.ClsDXF.ClsDxfText") {
+				else if(f.GetType().ToString() == "TalvaTia.DXF.ClsDxfText") {
 					ClsDxfText Txt = (ClsDxfText)f;
 					@Txt.Affine(affine);
 					newList.Add(Txt);
 				}
-				else if(f.GetType().ToString() == "TalvaTia.ClsDXF.ClsDxfMtext") {
+				else if(f.GetType().ToString() == "TalvaTia.DXF.ClsDxfMtext") {
 					ClsDxfMtext Mtext = (ClsDxfMtext)f;
 					@Mtext.Affine(affine);
 					newList.Add(Mtext);
 				}
-				else if(f.GetType().ToString() == "TalvaTia.ClsDXF.ClsDxfVertex") {
+				else if(f.GetType().ToString() == "TalvaTia.DXF.ClsDxfVertex") {
 					// Vertex entries are transformed but left out of the returned list.
 					ClsDxfVertex Vertex = (ClsDxfVertex)f;
 					Vertex.Affine(affine);
@@ -154,73 +154,73 @@ namespace TalvaTia.DXF
 		/// </summary>
 		public void Set(ClsDxfList dList) { //2013/12/9
 			foreach(Object f in dList) {
-				if(f.GetType().ToString() == "TalvaTia.ClsDXF.ClsDxfPoint") {
+				if(f.GetType().ToString() == "TalvaTia.DXF.ClsDxfPoint") {
 					ClsDxfPoint point = (ClsDxfPoint)f;
 					ClsDxfPoint newPoint = new ClsDxfPoint();
 					newPoint.Set(point);
 					Add(newPoint);
 				}
-				else if(f.GetType().ToString() == "TalvaTia.ClsDXF.ClsDxfLine") {
+				else if(f.GetType().ToString() == "TalvaTia.DXF.ClsDxfLine") {
 					ClsDxfLine Line = (ClsDxfLine)f;
 					ClsDxfLine newLine = new ClsDxfLine();
 					newLine.Set(Line);
 					Add(newLine);
 				}
-				else if(f.GetType().ToString() == "TalvaTia.ClsDXF.ClsDxfArc") {
+				else if(f.GetType().ToString() == "TalvaTia.DXF.ClsDxfArc") {
 					ClsDxfArc Arc = (ClsDxfArc)f;
 					ClsDxfArc newArc = new ClsDxfArc();
 					newArc.Set(Arc);
 					Add(newArc);
 				}
-				else if(f.GetType().ToString() == "TalvaTia.ClsDXF.ClsDxfLwPolyLine") {
+				else if(f.GetType().ToString() == "TalvaTia.DXF.ClsDxfLwPolyLine") {
 					ClsDxfLwPolyLine LwPoly = (ClsDxfLwPolyLine)f;
 					ClsDxfLwPolyLine newLwPoly = new ClsDxfLwPolyLine();
 					newLwPoly.Set(LwPoly);
 					Add(newLwPoly);
 				}
-				else if(f.GetType().ToString() == "TalvaTia.ClsDXF.ClsDxfPolyLine") {
+				else if(f.GetType().ToString() == "TalvaTia.DXF.ClsDxfPolyLine") {
 					ClsDxfPolyLine Poly = (ClsDxfPolyLine)f;
 					ClsDxfPolyLine newPoly = new ClsDxfPolyLine();
 					newPoly.Set(Poly);
 					Add(newPoly);
 				}
-				else if(f.GetType().ToString() == "TalvaTia.ClsDXF.ClsDxfSolid") {
+				else if(f.GetType().ToString() == "TalvaTia.DXF.ClsDxfSolid") {
 					ClsDxfSolid Sol = (ClsDxfSolid)f;
 					ClsDxfSolid newSol = new ClsDxfSolid();
 					newSol.Set(Sol);
 					Add(newSol);
 				}
-				else if(f.GetType().ToString() == "TalvaTia.ClsDXF.ClsDxfSpline") {
+				else if(f.GetType().ToString() == "TalvaTia.DXF.ClsDxfSpline") {
 					ClsDxfSpline Spl = (ClsDxfSpline)f;
 					ClsDxfSpline newSpl = new ClsDxfSpline();
 					newSpl.Set(Spl);
 					Add(newSpl);
 				}
-				else if(f.GetType().ToString() == "TalvaTia.ClsDXF.ClsDxfText") {
+				else if(f.GetType().ToString() == "TalvaTia.DXF.ClsDxfText") {
 					ClsDxfText Txt = (ClsDxfText)f;
 					ClsDxfText newTxt = new ClsDxfText();
 					newTxt.Set(Txt);
 					Add(newTxt);
 				}
-				else if(f.GetType().ToString() == "TalvaTia.ClsDXF.ClsDxfMtext") {
+				else if(f.GetType().ToString() == "TalvaTia.DXF.ClsDxfMtext") {
 					ClsDxfMtext Mtext = (ClsDxfMtext)f;
 					ClsDxfMtext newMtext = new ClsDxfMtext();
 					newMtext.Set(Mtext);
 					Add(newMtext);
 				}
-				else if(f.GetType().ToString() == "TalvaTia.ClsDXF.ClsDxfVertex") {
+				else if(f.GetType().ToString() == "TalvaTia.DXF.ClsDxfVertex") {
 					ClsDxfVertex Vertex = (ClsDxfVertex)f;
 					ClsDxfVertex newVertex = new ClsDxfVertex();
 					newVertex.Set(Vertex);
 					Add(newVertex);
 				}
-				else if(f.GetType().ToString() == "TalvaTia.ClsDXF.ClsDxfInsert") {
+				else if(f.GetType().ToString() == "TalvaTia.DXF.ClsDxfInsert") {
 					ClsDxfInsert Ins = (ClsDxfInsert)f;
 					ClsDxfInsert newIns = new ClsDxfInsert();
 					newIns.Set(Ins);
 					Add(newIns);
 				}
-				else if(f.GetType().ToString() == "TalvaTia.ClsDXF.ClsDxfBlock") {
+				else if(f.GetType().ToString() == "TalvaTia.DXF.ClsDxfBlock") {
 					ClsDxfBlock Block = (ClsDxfBlock)f;
 					ClsDxfBlock newBlock = new ClsDxfBlock();
 					newBlock.Set(Block);
@@ -236,7 +236,7 @@ namespace TalvaTia.DXF
 		public ClsDxfBlock GetBlockData() { //2013/12/9
 			ClsDxfBlock dBlock = new ClsDxfBlock();
 			foreach(Object dObj in this) {
-				if(dObj.GetType().ToString() == "TalvaTia.ClsDXF.ClsDxfBlock") {
+				if(dObj.GetType().ToString() == "TalvaTia.DXF.ClsDxfBlock") {
 					ClsDxfBlock tDat = (ClsDxfBlock)dObj;
 					
 					dBlock.Set(tDat);
@@ -262,7 +262,7 @@ namespace TalvaTia.DXF
             for (int i = 0; i < fCnt; i++)
             {
 				Object dObj = this[i];
-				if(dObj.GetType().ToString() == "TalvaTia.ClsDXF.ClsDxfDimension") {
+				if(dObj.GetType().ToString() == "TalvaTia.DXF.ClsDxfDimension") {
 					ClsDxfDimension DimName = (ClsDxfDimension)dObj;
 					string AA = "Dimension ," + DimName.Name+"," +  i.ToString();
 					strList.Add(AA);

@@ -86,12 +86,12 @@ namespace TalvaTia.DXF
             {
                 // The element type is matched by its full type name string. Entries matching
                 // neither name are skipped without any error.
-                if (Obj.GetType().ToString() == "TalvaTia.ClsDXF.ClsDxfVertex")
+                if (Obj.GetType().ToString() == "TalvaTia.DXF.ClsDxfVertex")
                 {
                     ClsDxfVertex Vtx = (ClsDxfVertex)Obj;
                     VertexArray.Add(Vtx.Sp);
                 }
-                else if (Obj.GetType().ToString() == "TalvaTia.Cls2D.ClsXYZ")
+                else if (Obj.GetType().ToString() == "TalvaTia.Fig.ClsXYZ")
                 {
                     ClsXYZ Vtx = (ClsXYZ)Obj;
                     ClsDxfVertex v = new ClsDxfVertex();

@@ -631,7 +631,7 @@ public partial class ClsFigList : ArrayList
                     this.Add(Obj);
                 }
             }
-            else if (Obj.GetType().ToString() == "TalvaTia.Cls3D.ClsTriAngle")
+            else if (Obj.GetType().ToString() == "TalvaTia.Fig.ClsTriAngle")
             {
                 // Triangles and cubes are added without any selection check.
                 this.Add(Obj);
@@ -692,7 +692,7 @@ public partial class ClsFigList : ArrayList
             {
                 ClsArc a = (ClsArc)Obj;
             }
-            else if (Obj.GetType().ToString() == "TalvaTia.Cls3D.ClsTriAngle")
+            else if (Obj.GetType().ToString() == "TalvaTia.Fig.ClsTriAngle")
             {
                 ClsTriAngle l = (ClsTriAngle)Obj;
             }

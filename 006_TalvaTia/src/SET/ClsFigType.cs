@@ -15,7 +15,7 @@ namespace TalvaTia.SET
         public const string strClsXYZ = "TalvaTia.Fig.ClsXYZ";
         public const string strClsSquare = "TalvaTia.Fig.ClsSquare";
         public const string strClsNop = "TalvaTia.Fig.ClsNop";
-        public const string strClsCube = "TalvaTia.Fig.ClsCube";
+        public const string strClsCube = "TalvaTia.Fig3D.ClsCube";
         public const string strClsFigList = "TalvaTia.FigList.ClsFigList";
         public const string strClsNcData = "TalvaTia.NC.ClsNcData";
         public const string strClsDim = "TalvaTia.Dim.ClsDimension";

@@ -254,7 +254,7 @@ namespace TalvaTia.SolidWorks {
             foreach(Object o in this) {
                 // Matches on the full type-name string, so only entries whose runtime type has
                 // exactly this name are converted.
-                if(o.GetType().ToString() == "TalvaTia.ClsSW.ClsObjectList") {
+                if(o.GetType().ToString() == "TalvaTia.SolidWorks.ClsObjectList") {
                     ClsObjectList pp = (ClsObjectList)o;
                     ClsXYZ sp = (ClsXYZ)pp[0];
                     ClsXYZ ep = (ClsXYZ)pp[1];
