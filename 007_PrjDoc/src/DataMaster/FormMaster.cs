@@ -84,11 +84,6 @@ namespace PrjDoc.DataMaster
         {
             switch (dBName)
             {
-                case DBName.Category:
-                case DBName.Unit:
-                case DBName.Case:
-                    ID = "ID";
-                    break;
                 default:
                     ID = "ID";
                     break;

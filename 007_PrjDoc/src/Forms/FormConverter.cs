@@ -401,7 +401,7 @@ namespace PrjDoc.Forms
         private void DataCopy2()
         {
             // 既存テーブルをクリア
-            _ = ClsDB.ExecuteNonQuery(new List<string>() {
+            ClsDB.ExecuteNonQuery(new List<string>() {
                 "DELETE FROM 大分類;",
                 "DELETE FROM 中分類;",
                 "DELETE FROM 小分類;"

@@ -2,7 +2,6 @@ using PrjDoc.Common;
 using PrjDoc.Csv;
 using PrjDoc.CSV;
 using PrjDoc.DB;
-using PrjDoc.Properties;
 using System;
 using System.Collections.Generic;
 using System.Data;
@@ -610,6 +609,10 @@ namespace PrjDoc.Forms
                     Max = t;
                 }
             }
+            else
+            {
+                Max = int.MaxValue;
+            }
 
             await Task.Run(() =>
             {
@@ -702,7 +705,7 @@ namespace PrjDoc.Forms
                 {
                     maxValue = int.MaxValue;
                 }
-                if (minValue < maxValue)
+                if (minValue <= maxValue)
                 {
                     FilterStr += $" And (文書番号 >= {minValue} And 文書番号 <= {maxValue})";
                 }
@@ -710,9 +713,9 @@ namespace PrjDoc.Forms
 
             lock (LockObject)
             {
-                if (NoList.Count > 0)
+                if (NoList.Count > 0 || JyoukenList.Count > 0)
                 {
-                    FilterStr += $" And 文書番号 IN({string.Join(",", this.NoList)})";
+                    FilterStr += $" And 文書番号 IN({string.Join(",", this.NoList.DefaultIfEmpty(-1))})";
                 }
             }
 

@@ -1,6 +1,5 @@
 using PrjDoc.DataMaster;
 using PrjDoc.DB;
-using PrjDoc.Properties;
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
