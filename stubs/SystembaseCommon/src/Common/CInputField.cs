@@ -57,6 +57,8 @@ namespace systembase.common
     {
         public CInputSchema Schema;
         public DataTable SelectTable;
+        /// <summary>Where the field stands in the Tab order of its record; 0 keeps the layout's order.</summary>
+        public int TabOrder;
         private IInputProvider _inputProvider;
 
         protected CInputFieldProviderBase(CInputSchema schema) : base(schema.Caption)
@@ -389,7 +391,7 @@ namespace systembase.common
         {
             protected abstract CInputFieldProviderBase GetInputFieldProvider(CInputSchema schema);
 
-            public CInputFieldDesc AddField(CInputSchema schema, UTable.CGrid.CRegion layout)
+            public CInputFieldDesc AddField(CInputSchema schema, UTable.CGrid.CRegion layout = null)
             {
                 CInputFieldDesc desc = new CInputFieldDesc(GetInputFieldProvider(schema), layout);
                 AddFieldDesc(desc);

@@ -75,7 +75,7 @@ namespace systembase.common.SCM
             return new CInputSchema { ControlType = MEnum.EControlType.NUMBER, Precision = precision, Scale = scale, NotNull = notNull, AllowNegative = allowNegative, Comma = comma, ImeMode = ImeMode.Disable, HAlign = UTable.EHAlign.RIGHT };
         }
 
-        public static CInputSchema Bool(object defaultValue)
+        public static CInputSchema Bool(object defaultValue = null)
         {
             return new CInputSchema { ControlType = MEnum.EControlType.CHECK, DefaultValue = defaultValue };
         }

@@ -24,6 +24,21 @@ namespace systembase.common
         public enum EComboDisplayRule { ALL, VALUE, CAPTION }
     }
 
+    /// <summary>An item of a combo box list: what it shows and the value it stands for.</summary>
+    public class ComboItem
+    {
+        public string Caption { get; set; }
+        public object Value { get; set; }
+
+        public ComboItem(string caption, object value)
+        {
+            Caption = caption;
+            Value = value;
+        }
+
+        public override string ToString() => Caption;
+    }
+
     [Microsoft.VisualBasic.CompilerServices.StandardModule]
     public static class CommonModule
     {
@@ -49,6 +64,8 @@ namespace systembase.common.FrameworkSettings
     {
         /// <summary>Alt+Enter puts a line break into a multi-line input.</summary>
         public static bool NewLineByAltEnter;
+        /// <summary>A multi-line input is edited in a dialog.</summary>
+        public static bool MultiLineEditDialog;
         public static MEnum.EDropDownValidateMode DropDownValidateMode = MEnum.EDropDownValidateMode.ALL;
     }
 }

@@ -315,6 +315,12 @@ namespace systembase.table
             return r;
         }
 
+        public void Set(int row, int col)
+        {
+            _row = row;
+            _col = col;
+        }
+
         public CLayoutBuilder Br()
         {
             _row++;

@@ -243,6 +243,7 @@ namespace systembase.table
         {
             CancelEdit();
             _focusField = null;
+            CaptionRecord = null;
             Content = new CContent(this, null);
             HeaderContent = new CContent(this, null);
             FooterContent = new CContent(this, null);
@@ -256,17 +257,60 @@ namespace systembase.table
             Render();
         }
 
+        /// <summary>The header record that CreateCaption made.</summary>
+        public CRecord CaptionRecord;
+
+        /// <summary>The key of the caption field above the field of the given key.</summary>
+        public static object CaptionKey(object key) => new CCaptionKey(key);
+
+        private sealed class CCaptionKey
+        {
+            private readonly object _key;
+            public CCaptionKey(object key) { _key = key; }
+            public override bool Equals(object obj) => obj is CCaptionKey k && Equals(k._key, _key);
+            public override int GetHashCode() => _key == null ? 0 : _key.GetHashCode();
+        }
+
         /// <summary>Puts one header record with a caption field above each field of the content's records.</summary>
         public void CreateCaption()
         {
             if (Content.RecordProvider == null) return;
-            CRecord header = HeaderContent.AddRecord();
-            foreach (CFieldDesc d in Content.RecordProvider.FieldDescs)
+            CaptionRecord = HeaderContent.AddRecord();
+            List<CFieldDesc> descs = Content.RecordProvider.FieldDescs;
+            foreach (CFieldDesc d in descs)
             {
-                if (d.Layout == null) continue;
-                string caption = d.Provider.Caption ?? "";
-                header.AddField(d.Key, new CCaptionFieldProvider(caption), d.Layout);
+                if (d.Layout == null || !d.CreateCaption) continue;
+                if (descs.Exists(o => o.MergeCaption != null && Equals(o.MergeCaption, d.Key))) continue;
+                CGrid.CRegion l = d.Layout;
+                CFieldDesc merged = d.MergeCaption == null ? null : descs.Find(o => Equals(o.Key, d.MergeCaption));
+                if (merged != null && merged.Layout != null)
+                {
+                    int right = Math.Max(l.RightCol, merged.Layout.RightCol);
+                    l = new CGrid.CRegion(l.Row, Math.Min(l.Col, merged.Layout.Col), l.Rows, right - Math.Min(l.Col, merged.Layout.Col) + 1);
+                }
+                CaptionRecord.AddField(CaptionKey(d.Key), new CCaptionFieldProvider(d.Provider.Caption ?? ""), l);
             }
+        }
+
+        /// <summary>Ends the edit in progress and keeps its value.</summary>
+        public void LeaveEdit()
+        {
+            FinishEdit();
+        }
+
+        public void UpdateLayout()
+        {
+            RenderCache.Build();
+        }
+
+        public void SetVScrollValue(int value)
+        {
+            VScrollBar.Value = Math.Max(0, Math.Min(value, Math.Max(VScrollBar.Maximum - VScrollBar.LargeChange + 1, 0)));
+        }
+
+        public void SetHScrollValue(int value)
+        {
+            HScrollBar.Value = Math.Max(0, Math.Min(value, Math.Max(HScrollBar.Maximum - HScrollBar.LargeChange + 1, 0)));
         }
 
         public void SetAutoNumber(object key)
@@ -312,6 +356,16 @@ namespace systembase.table
         {
             CRenderCache.CFieldCache fc = RenderCache.FindField(field);
             if (fc == null) return;
+            if (Setting.VScrollToEdge)
+            {
+                CRecord r = field.Record;
+                while (r != null && r.Content.Level() > Setting.VScrollToEdgeLevel) r = r.Content.ParentRecord;
+                if (r != null && r.Content.Level() == Setting.VScrollToEdgeLevel)
+                {
+                    SetVScrollValue(r.LayoutCache.Top);
+                    return;
+                }
+            }
             int headerHeight = RenderCache.HeaderHeight;
             if (fc.Rect.Top < headerHeight)
                 VScrollBar.Value = Math.Max(VScrollBar.Value - (headerHeight - fc.Rect.Top), 0);

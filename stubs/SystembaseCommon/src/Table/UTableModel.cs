@@ -80,6 +80,11 @@ namespace systembase.table
                 Table.Render();
             }
 
+            public void MoveRecord(int fromIndex, int toIndex)
+            {
+                MoveRecord(Records[fromIndex], toIndex);
+            }
+
             public void MoveRecord(CRecord record, int index)
             {
                 Records.Remove(record);
@@ -97,6 +102,7 @@ namespace systembase.table
             public CContent Child;
             public CSizes Rows = new CSizes();
             public CLayoutCache LayoutCache = new CLayoutCache();
+            public CSetting Setting = new CSetting();
             public object Tag;
 
             public CRecord(CContent content)
@@ -132,6 +138,15 @@ namespace systembase.table
             {
                 Child = new CContent(Content.Table, this);
                 return Child;
+            }
+
+            public void RemoveChild()
+            {
+                if (Child != null && Table.FocusField != null)
+                    for (CContent c = Table.FocusField.Content; c != null; c = c.ParentRecord?.Content)
+                        if (c == Child) { Table.FocusField = null; break; }
+                Child = null;
+                Table.Render();
             }
 
             /// <summary>Height in grid rows of this record's layout.</summary>
@@ -251,6 +266,8 @@ namespace systembase.table
                 Table().FocusField = this;
             }
 
+            public bool Focused => Record != null && Table().FocusField == this;
+
             public void Visualize()
             {
                 for (CContent c = Content; c != null; c = c.ParentRecord?.Content)
@@ -261,7 +278,7 @@ namespace systembase.table
 
             public CDynamicSetting DynamicSetting()
             {
-                return Setting.Merged(Desc.Setting, Content.Setting, Table().Setting);
+                return Setting.Merged(Desc.Setting, Record.Setting, Content.Setting, Table().Setting);
             }
 
             public bool Editable()
@@ -318,6 +335,9 @@ namespace systembase.table
             public EAllow UserColResizable;
             public bool VScrollBarAlways;
             public bool HScrollBarHide;
+            /// <summary>On a focus, the record of this nesting level that holds the field is scrolled to the top.</summary>
+            public bool VScrollToEdge;
+            public int VScrollToEdgeLevel;
 
             public CSetting() : base(null) { }
         }
