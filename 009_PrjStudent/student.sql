@@ -10,14 +10,14 @@ CREATE TABLE IF NOT EXISTS SeitoDaicyo (
     SyusyokuSingakuSaki TEXT, SyosyoNo INTEGER, NewClass TEXT, Tannin TEXT, MeihyoHead TEXT, NenKumi TEXT,
     KumiNo TEXT, No TEXT, Flag TEXT, Dot TEXT, Gengo2 TEXT, GakkaCD TEXT, ClassCD TEXT, SexCD TEXT, SogyoKo TEXT,
     SeirekiBirthDay TEXT, SeirekiSotugyoYear TEXT, SeirekiNyugakuNen TEXT, TentaiYMDSeireki TEXT,
-    TentaiNendoSeireki TEXT, OldName TEXT, SotugyouKubun TEXT, SotugyouKubunCD TEXT
+    TentaiNendoSeireki TEXT, SotugyouKubunCD TEXT, SotugyouKubun TEXT, OldName TEXT
 );
 CREATE TABLE IF NOT EXISTS Sotugyo (
     SeitoCode TEXT, GakusekiNo TEXT, SotugyoWareki TEXT, SotugyoYMD TEXT, SotugyoNendoWa TEXT, SotugyoNendo TEXT,
     SyosyoNo INTEGER, Gakka TEXT, Gakunen TEXT, Class TEXT, SyussekiNo INTEGER, Name TEXT, Namekana TEXT, Sex TEXT,
     BirthdayWareki TEXT, Birthday TEXT, PostNo TEXT, RenrakuSaki TEXT, Tel TEXT, SyusyokuSingakuSaki TEXT,
     OldName TEXT, Flag TEXT, Sotugyoko TEXT, Seq INTEGER, SotugyoYMDSeireki TEXT, BirthdaySeireki TEXT,
-    SotugyoNendoSeireki TEXT, Katei TEXT
+    SotugyoNendoSeireki TEXT, Katei TEXT, e_Gakka TEXT
 );
 CREATE TABLE IF NOT EXISTS TaigakuKyugaku (
     NendoKubun INTEGER, SeiriNo INTEGER, Kubun TEXT, UketukeWareki TEXT, UketukeYMD TEXT, SeitoCode TEXT,
@@ -34,10 +34,10 @@ CREATE TABLE IF NOT EXISTS TennyuTensyutu (
     SeirekiKyoka TEXT, SeirekiIdo TEXT, NendoWareki TEXT, NendoSeireki TEXT
 );
 CREATE TABLE IF NOT EXISTS TentaiDaicyo (
-    Seq INTEGER, SeitoCode TEXT, GasekiNo TEXT, Gakka TEXT, Gakunen TEXT, Class TEXT, Name TEXT, NameKana TEXT,
+    SeitoCode TEXT, GasekiNo TEXT, Gakka TEXT, Gakunen TEXT, Class TEXT, Name TEXT, NameKana TEXT,
     Sex TEXT, BirthdayWareki TEXT, Birthday TEXT, ZaigakuCD TEXT, ParentName TEXT, PostNo TEXT,
     ParentAddress TEXT, Tel TEXT, Tekiyo TEXT, TentaiWareki TEXT, TentaiYMD TEXT, TentaiNendoWareki TEXT,
-    TentaiNendo TEXT, Flag TEXT, TentaiSeireki TEXT, TentaiNendoSeireki TEXT, BirthdaySeireki TEXT
+    TentaiNendo TEXT, Flag TEXT, TentaiSeireki TEXT, TentaiNendoSeireki TEXT, BirthdaySeireki TEXT, Seq INTEGER
 );
 CREATE TABLE IF NOT EXISTS Ryugaku (
     SeitoCode TEXT, GakusekiNo TEXT, Gakka TEXT, Gakunen TEXT, Class TEXT, IndexNo TEXT, SyussekiNo TEXT,
@@ -56,7 +56,7 @@ CREATE TABLE IF NOT EXISTS Narabikae (
     Gakka9 TEXT, Gakka10 TEXT
 );
 CREATE TABLE IF NOT EXISTS ClassMaster (ID TEXT PRIMARY KEY, Class TEXT);
-CREATE TABLE IF NOT EXISTS Class (ID TEXT PRIMARY KEY, Class TEXT);
+CREATE TABLE IF NOT EXISTS Class (Gakunen TEXT, Class TEXT, SakuinNo TEXT, Tannin TEXT, FukuTannin TEXT);
 CREATE TABLE IF NOT EXISTS Gakka (Code TEXT PRIMARY KEY, Name TEXT, Flag TEXT, e_Gakka TEXT);
 CREATE TABLE IF NOT EXISTS Gengo (Name TEXT, NameAlfa TEXT, StaSeirekiYear INTEGER);
 CREATE TABLE IF NOT EXISTS PTA (Code TEXT PRIMARY KEY, Place TEXT, Flag TEXT);

@@ -66,7 +66,7 @@ namespace PrjStudent
                 Directory.CreateDirectory(dir);
             }
             using (SQLiteConnection cn = new SQLiteConnection("Data Source=" + dbPathName))
-            using (SQLiteCommand cmd = new SQLiteCommand(File.ReadAllText(Path.Combine(Application.StartupPath, schemaFileName)), cn))
+            using (SQLiteCommand cmd = new SQLiteCommand(File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, schemaFileName)), cn))
             {
                 cn.Open();
                 cmd.ExecuteNonQuery();

@@ -6,8 +6,8 @@ namespace PrjStudent.DB
     public enum DBName
     {
         基本情報,
+        Class,
         Class別名,
-        ClassMaster,
         学科,
         管理,
         並び替え,

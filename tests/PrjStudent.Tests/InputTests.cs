@@ -1,0 +1,108 @@
+using System.Data;
+using System.Linq;
+using PrjStudent.DB;
+using PrjStudent.InputSotugyo;
+using PrjStudent.Lib;
+using PrjStudent.MasterToroku;
+using Xunit;
+
+namespace PrjStudent.Tests
+{
+    /// <summary>
+    /// The input screens' saves: movements, graduates, the graduate grid and the class master.
+    /// </summary>
+    public class InputTests
+    {
+        [Fact]
+        public void Withdrawal_IsNumberedWithinItsYear_AndGetsItsWesternYear()
+        {
+            TestDB.Create();
+            string Save(string nendo, string name)
+            {
+                var tbl = new ClsTblTaiKyuGaku { PpConStr = TestDB.ConnectionString(), Pp01Nendo = nendo, Pp24NendoWareki = "令和", Pp02SeiriNo = "", Pp03Kubun = "退学", Pp07Name = name,
+                    Pp04UketukeWar = "令和", Pp04Uketukebi = "08/05/01", Pp14KyuugakuFrWar = "", Pp15KyuugakuToWa = "", Pp16KyokaWar = "", Pp17IdoWar = "" };
+                tbl.DataUpdate();
+                return tbl.Pp02SeiriNo;
+            }
+            Assert.Equal("1", Save("08", "山田"));
+            Assert.Equal("2", Save("08", "田中"));
+            Assert.Equal("1", Save("07", "佐藤"));
+
+            DataTable rows = TestDB.Query("SELECT * FROM TaigakuKyugaku WHERE NendoKubun = 8 ORDER BY SeiriNo");
+            Assert.Equal(new[] { "山田", "田中" }, rows.Rows.Cast<DataRow>().Select(r => r["Name"].ToString()));
+            Assert.Equal("2026", rows.Rows[0]["NendoSeireki"]);
+        }
+
+        [Fact]
+        public void Transfer_IsNumberedWithinItsYear()
+        {
+            TestDB.Create();
+            string Save(string name)
+            {
+                var tbl = new ClsTblTennyusyutu { PpConStr = TestDB.ConnectionString(), Pp01Nendo = "08", Pp23NendoWareki = "令和", Pp02SeiriNo = "", Pp03Kubun = "転入", Pp07Name = name,
+                    Pp04UketukeWareki = "令和", Pp04Uketukebi = "08/05/01", Pp15KyokaWareki = "", Pp16IdoWareki = "" };
+                tbl.DataUpdate();
+                return tbl.Pp02SeiriNo;
+            }
+            Assert.Equal("1", Save("山田"));
+            Assert.Equal("2", Save("田中"));
+            Assert.Equal(2, TestDB.Query("SELECT * FROM TennyuTensyutu WHERE NendoWareki = '令和'").Rows.Count);
+        }
+
+        [Fact]
+        public void Graduate_IsSavedUnderTheNextSeq()
+        {
+            TestDB.Create();
+            TestDB.Execute("INSERT INTO Sotugyo (Seq, SeitoCode, Name) VALUES (5, '0001', '山田')");
+            var tbl = new ClsTblSotugyo { PpConStr = TestDB.ConnectionString(), Pp01SeitoCode = "0002", Pp10Name = "田中", Pp21Seq = "0",
+                Pp03SotugyoWareki = "令和", Pp03SotugyoYMD = "08/03/01", Pp13BirthdayWareki = "平成", Pp13Birthday = "20/04/02" };
+
+            Assert.Equal("6", tbl.DataUpdate());
+            DataRow row = TestDB.Query("SELECT * FROM Sotugyo WHERE Seq = 6").Rows[0];
+            Assert.Equal("田中", row["Name"]);
+            Assert.Equal("2026/03/01", row["SotugyoYMDSeireki"]);
+            Assert.Equal("2025", row["SotugyoNendoSeireki"]);
+        }
+
+        [Fact]
+        public void GraduateGrid_InsertsUpdatesAndDeletesRows()
+        {
+            TestDB.Create();
+            TestDB.Execute("INSERT INTO Sotugyo (Seq, SeitoCode, Name, SyosyoNo) VALUES (1, '0001', '山田', 10), (2, '0002', '田中', 11)");
+            DataTable table = ClsDB.SelectDB(DBName.卒業台帳, "SeitoCode ASC");
+            table.Rows[0]["Name"] = "山田花子";
+            table.Rows[1].Delete();
+            DataRow added = table.NewRow();
+            added["SeitoCode"] = "0003";
+            added["Name"] = "佐藤";
+            added["SyosyoNo"] = 12;
+            added["Seq"] = 3;
+            table.Rows.Add(added);
+
+            Assert.True(ClsSotugyou2DB.DB_Proc(DBName.卒業台帳, table));
+
+            DataTable rows = TestDB.Query("SELECT SeitoCode, Name, SyosyoNo FROM Sotugyo ORDER BY SeitoCode");
+            Assert.Equal(new[] { "0001 山田花子 10", "0003 佐藤 12" }, rows.Rows.Cast<DataRow>().Select(r => $"{r[0]} {r[1]} {r[2]}"));
+        }
+
+        [Fact]
+        public void ClassMaster_SavesAddedChangedAndDeletedClasses()
+        {
+            TestDB.Create();
+            var db = new ClsClassMasterDB("");
+            db.ClassMasterChk();
+            DataTable table = db.SelectDB();
+            table.Rows.Add("1", "一組");
+            table.Rows.Add("2", "二組");
+            Assert.True(db.DB_Update(table.GetChanges()));
+            table.AcceptChanges();
+            table.Rows[0]["Class"] = "いち組";
+            table.Rows[1].Delete();
+            Assert.True(db.DB_Update(table.GetChanges()));
+
+            DataTable rows = db.SelectDB();
+            Assert.Single(rows.Rows);
+            Assert.Equal("いち組", rows.Rows[0]["Class"]);
+        }
+    }
+}
