@@ -67,6 +67,7 @@ namespace RenvaRel.UcLib
             this.tbNo.TabIndex = 4;
             this.tbNo.Enter += new System.EventHandler(this.tbNo_Enter);
             this.tbNo.KeyPress += new System.Windows.Forms.KeyPressEventHandler(this.tbNo_KeyPress);
+            this.tbNo.Leave += new System.EventHandler(this.tbNo_Leave);
             // 
             // tbLabel
             // 
