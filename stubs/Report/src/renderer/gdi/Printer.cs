@@ -3,25 +3,45 @@
 // loaders) and prints them through a PrintDocument.
 using System;
 using System.Collections.Generic;
-using System.Data;
 using System.Drawing;
+using System.Drawing.Imaging;
 using System.Drawing.Printing;
 using System.Linq;
+using System.Windows.Forms;
+using jp.co.systembase.report.component;
 using jp.co.systembase.report.renderer.gdi.imageloader;
 
 namespace jp.co.systembase.report.renderer.gdi
 {
     public class Printer
     {
+        /// <summary>Where and how faintly the designer shows an image behind the page.</summary>
+        public class PreviewBackgroundSettingClass
+        {
+            public float Alpha = 0.5f;
+            public float Scale = 1f;
+            public decimal X, Y;
+        }
+
         public ReportPages Pages { get; }
+        public GdiRendererSetting Setting { get; }
         public Dictionary<string, IGdiImageLoader> ImageLoaderMap { get; } = new Dictionary<string, IGdiImageLoader>();
         public PrintDocument PrintDocument { get; } = new PrintDocument();
+        public PrintDialog PrintDialog { get; } = new PrintDialog();
+        public int CurrentPageCount { get; set; }
+        public Image PreviewBackgroundImage { get; set; }
+        public PreviewBackgroundSettingClass PreviewBackgroundSetting { get; set; } = new PreviewBackgroundSettingClass();
 
         int printingPage;
 
-        public Printer(ReportPages pages)
+        public Printer(ReportPages pages) : this(pages, new GdiRendererSetting()) { }
+
+        public Printer(ReportPages pages, GdiRendererSetting setting)
         {
             Pages = pages;
+            Setting = setting;
+            PrintDialog.Document = PrintDocument;
+            PrintDialog.AllowSomePages = true;
             PrintDocument.BeginPrint += (s, e) => printingPage = 0;
             PrintDocument.PrintPage += (s, e) =>
             {
@@ -29,6 +49,37 @@ namespace jp.co.systembase.report.renderer.gdi
                 printingPage++;
                 e.HasMorePages = printingPage < Pages.Count;
             };
+        }
+
+        /// <summary>The page as an A4 image at 96 dpi.</summary>
+        public Image GetImage(int index)
+        {
+            var bmp = new Bitmap(794, 1123);
+            using (var g = Graphics.FromImage(bmp))
+            {
+                g.Clear(Color.White);
+                if (PreviewBackgroundImage != null)
+                    DrawBackgroundImage(g, PreviewBackgroundImage, PreviewBackgroundSetting, Pages.Report.Design.PaperDesign);
+                RenderPage(g, Pages[index], new Rectangle(40, 40, 714, 1043));
+            }
+            return bmp;
+        }
+
+        /// <summary>Draws the image at the setting's place (in the paper's unit), scaled and faded.</summary>
+        public static void DrawBackgroundImage(Graphics g, Image image, PreviewBackgroundSettingClass setting, PaperDesign paperDesign)
+        {
+            if (image == null) return;
+            var cm = new ColorMatrix { Matrix33 = Math.Max(0f, Math.Min(1f, setting.Alpha)) };
+            using (var ia = new ImageAttributes())
+            {
+                ia.SetColorMatrix(cm);
+                var x = (float)ReportUtil.ToPoint(paperDesign.ScaleUnit, setting.X);
+                var y = (float)ReportUtil.ToPoint(paperDesign.ScaleUnit, setting.Y);
+                var w = image.Width * setting.Scale;
+                var h = image.Height * setting.Scale;
+                g.DrawImage(image, new[] { new PointF(x, y), new PointF(x + w, y), new PointF(x, y + h) },
+                    new RectangleF(0, 0, image.Width, image.Height), GraphicsUnit.Pixel, ia);
+            }
         }
 
         /// <summary>Image elements of the design: (loader key, field that holds the image's key).</summary>
@@ -44,6 +95,16 @@ namespace jp.co.systembase.report.renderer.gdi
             if (list.Count == 0)
                 foreach (var k in ImageLoaderMap.Keys) list.Add(new KeyValuePair<string, string>(k, null));
             return list;
+        }
+
+        /// <summary>The lines of text that a page shows, for the other renderers.</summary>
+        public static List<string[]> PageTable(ReportPage page)
+        {
+            var t = new List<string[]>();
+            var fields = page.Pages.FieldNames;
+            t.Add(fields.ToArray());
+            foreach (var r in page.Rows) t.Add(fields.Select(f => Format(page.Pages.GetValue(r, f))).ToArray());
+            return t;
         }
 
         public void RenderPage(Graphics g, ReportPage page, Rectangle bounds)
@@ -74,17 +135,15 @@ namespace jp.co.systembase.report.renderer.gdi
                     g.DrawString(fields[c], font, Brushes.DimGray, new RectangleF(bounds.Left + c * colW, y, colW, lineH));
                 y += lineH;
                 g.DrawLine(Pens.Gray, bounds.Left, y, bounds.Right, y);
-                for (int r = 0; r < page.Rows.Count; r++)
+                foreach (var row in page.Rows)
                 {
-                    var row = page.Rows[r];
                     float rowH = images.Count > 0 ? Math.Max(lineH, imgW) : lineH;
                     for (int c = 0; c < fields.Count; c++)
-                        g.DrawString(Format(row.Table.Columns.Contains(fields[c]) ? row[fields[c]] : null), font, Brushes.Black,
+                        g.DrawString(Format(Pages.GetValue(row, fields[c])), font, Brushes.Black,
                             new RectangleF(bounds.Left + c * colW, y, colW, rowH));
                     for (int i = 0; i < images.Count; i++)
                     {
-                        object key = images[i].Value != null && row.Table.Columns.Contains(images[i].Value)
-                            ? row[images[i].Value] : (object)(page.FirstRow + r);
+                        object key = images[i].Value != null ? Pages.GetValue(row, images[i].Value) : row;
                         var img = ImageLoaderMap[images[i].Key].GetImage(key);
                         if (img != null) g.DrawImage(img, bounds.Left + fields.Count * colW + i * imgW, y, imgW, imgW);
                     }
@@ -95,7 +154,7 @@ namespace jp.co.systembase.report.renderer.gdi
             }
         }
 
-        static string Format(object v)
+        public static string Format(object v)
         {
             if (v == null || v is DBNull) return "";
             if (v is DateTime d) return d.ToString("yyyy/MM/dd");
