@@ -37,7 +37,7 @@ CREATE TABLE IF NOT EXISTS TentaiDaicyo (
     SeitoCode TEXT, GasekiNo TEXT, Gakka TEXT, Gakunen TEXT, Class TEXT, Name TEXT, NameKana TEXT,
     Sex TEXT, BirthdayWareki TEXT, Birthday TEXT, ZaigakuCD TEXT, ParentName TEXT, PostNo TEXT,
     ParentAddress TEXT, Tel TEXT, Tekiyo TEXT, TentaiWareki TEXT, TentaiYMD TEXT, TentaiNendoWareki TEXT,
-    TentaiNendo TEXT, Flag TEXT, TentaiSeireki TEXT, TentaiNendoSeireki TEXT, BirthdaySeireki TEXT, Seq INTEGER
+    TentaiNendo TEXT, Flag TEXT, TentaiSeireki TEXT, TentaiNendoSeireki TEXT, BirthdaySeireki TEXT, Seq INTEGER PRIMARY KEY
 );
 CREATE TABLE IF NOT EXISTS Ryugaku (
     SeitoCode TEXT, GakusekiNo TEXT, Gakka TEXT, Gakunen TEXT, Class TEXT, IndexNo TEXT, SyussekiNo TEXT,

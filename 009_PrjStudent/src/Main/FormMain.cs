@@ -27,7 +27,7 @@ namespace PrjStudent.Main
             Controls.Add(panel);
 
             AddButton("生徒異動（退学・休学・留学・復学）", () => new InputSeitoIdo.FormSeitoIdo1 { PpGengo = ClsUtility.GetTodayGengo(), PpNendo = DateTime.Today.ToNendoString() }.ShowDialog());
-            AddInputButtons();
+            AddButton("生徒異動（転入・転出）", () => new InputSeitoIdo.FormSeitoIdo2 { PpGengo = ClsUtility.GetTodayGengo(), PpNendo = DateTime.Today.ToNendoString() }.ShowDialog());
             AddButton("卒業生入力", () => new InputSotugyo.FormSotugyo().ShowDialog());
             AddButton("卒業台帳", () => new InputSotugyo.FormSotugyou2(DBName.卒業台帳).ShowDialog());
             if (StaticDB.DBSotugyouPathName != null)
@@ -48,8 +48,6 @@ namespace PrjStudent.Main
             AddPrintButtons();
             AddButton("終了", Close);
         }
-
-        partial void AddInputButtons();
 
         partial void AddPrintButtons();
 
