@@ -224,6 +224,7 @@ namespace StudentEldeniaToDotNetConvert
                 }
 
                 //学生情報を再計算する
+                calc.Pp01Tbl = ReadTable(parameter.TableName);
                 if (parameter.Index == 0) calc.DataUpdateSeito(2);
                 if (parameter.Index == 5) calc.DataUpdateSotugyo(2);
                 if (parameter.Index == 6) calc.DataUpdateTentaiDaicyo(2);
@@ -267,6 +268,18 @@ namespace StudentEldeniaToDotNetConvert
                 var errorLogPath = ClsLog.WriteTraceLog(strAll, null);
 
                 LogDisplay(errorLogPath);
+            }
+        }
+
+        //再計算する台帳を読み込む
+        private DataTable ReadTable(string tableName)
+        {
+            using (var conn = new System.Data.SQLite.SQLiteConnection("Data Source=" + ClsStaticDB.StaticDB))
+            {
+                var db = new ClsDbSql("select * from " + tableName);
+                db.pConn = conn;
+                db.read();
+                return db.pTable;
             }
         }
 

@@ -72,6 +72,7 @@ namespace StudentEldeniaToDotNetConvert
             this.CmdCancel.Text = "キャンセル";
             this.CmdCancel.UseVisualStyleBackColor = true;
             this.CmdCancel.UseWaitCursor = true;
+            this.CmdCancel.Click += new System.EventHandler(this.CmdCancel_Click);
             // 
             // FrmProgress
             // 

@@ -1,3 +1,4 @@
+using System;
 using System.Windows.Forms;
 
 namespace StudentEldeniaToDotNetConvert
@@ -11,6 +12,28 @@ namespace StudentEldeniaToDotNetConvert
         public FrmProgress()
         {
             InitializeComponent();
+        }
+
+        /// <summary>
+        /// キャンセルボタンが押されたか
+        /// </summary>
+        public bool Canceled { get; private set; }
+
+        /// <summary>
+        /// 処理済み件数（バーと件数表示を進める）
+        /// </summary>
+        public int Value
+        {
+            set
+            {
+                ProgressBar.Value = Math.Min(Math.Max(value, ProgressBar.Minimum), ProgressBar.Maximum);
+                lblCnt.Text = value + "/" + ProgressBar.Maximum;
+            }
+        }
+
+        private void CmdCancel_Click(object sender, EventArgs e)
+        {
+            Canceled = true;
         }
     }
 }
