@@ -390,21 +390,77 @@ namespace systembase.table
                 CDynamicSetting s = fc.Field.DynamicSetting();
                 bool focused = fc.Field == _focusField;
                 fc.Field.Desc.Provider.Render(g, fc.Field, s, fc.Rect, focused);
+                if (SelectRange != null && SelectRange.Selected.Contains(fc.Field))
+                    using (Brush b = new SolidBrush(Color.FromArgb(60, Color.RoyalBlue))) g.FillRectangle(b, fc.Rect);
             }
         }
 
         // ---- mouse and keys ----
+        private CRecord _dragRecord;
+        private CField _rangeAnchor;
+
         protected override void OnMouseDown(MouseEventArgs e)
         {
             Focus();
             CRenderCache.CFieldCache fc = RenderCache.FindAt(e.Location);
-            if (fc != null && fc.Field.Focusable())
+            if (SelectRange != null) { SelectRange = null; Invalidate(); }
+            if (fc != null && e.Button == MouseButtons.Left && fc.Field.Desc.Provider is CCaptionFieldProvider cp && cp.Draggable
+                && fc.Field.Content != HeaderContent && fc.Field.Content != FooterContent)
+            {
+                // a draggable caption moves its record within its content
+                if (FinishEdit() && RaiseRecordDragStarting(fc.Field.Record))
+                {
+                    _dragRecord = fc.Field.Record;
+                    Cursor = Cursors.SizeNS;
+                }
+            }
+            else if (fc != null && fc.Field.Focusable())
             {
                 MoveFocusField(fc.Field);
                 if (e.Button == MouseButtons.Left && _focusField == fc.Field)
+                {
                     fc.Field.Desc.Provider.MouseDown(fc.Field, e);
+                    if (Setting.UserRangeSelectable) _rangeAnchor = fc.Field;
+                }
             }
             base.OnMouseDown(e);
+        }
+
+        protected override void OnMouseMove(MouseEventArgs e)
+        {
+            if (_rangeAnchor != null && e.Button == MouseButtons.Left)
+            {
+                CRenderCache.CFieldCache fc = RenderCache.FindAt(e.Location);
+                CRenderCache.CFieldCache anchor = RenderCache.FindField(_rangeAnchor);
+                if (fc != null && anchor != null && fc.Field != _rangeAnchor && fc.Field.Content == _rangeAnchor.Content)
+                {
+                    Rectangle r = Rectangle.Union(anchor.Rect, fc.Rect);
+                    CRange range = new CRange();
+                    foreach (CRenderCache.CFieldCache c in RenderCache.ContentFields)
+                        if (c.Field.Content == _rangeAnchor.Content && c.Field.Focusable() && r.Contains(c.Rect)) range.Selected.Add(c.Field);
+                    SelectRange = range;
+                    Invalidate();
+                }
+            }
+            base.OnMouseMove(e);
+        }
+
+        protected override void OnMouseUp(MouseEventArgs e)
+        {
+            if (_dragRecord != null)
+            {
+                CRecord record = _dragRecord;
+                _dragRecord = null;
+                Cursor = Cursors.Default;
+                CRenderCache.CFieldCache fc = RenderCache.FindAt(e.Location);
+                if (fc != null && fc.Field.Record != record && fc.Field.Record.Content == record.Content)
+                {
+                    record.Content.MoveRecord(record, fc.Field.Record.Index());
+                    RaiseRecordDragFinished(record);
+                }
+            }
+            _rangeAnchor = null;
+            base.OnMouseUp(e);
         }
 
         protected override void OnMouseDoubleClick(MouseEventArgs e)
