@@ -11,7 +11,6 @@ Imports NPOI.XSSF.UserModel
 Public Class ImportXlsx
     Private Const TWIPS_PER_POINT As Decimal = 20D
     Private Const POINTS_PER_INCH As Double = 72
-    Private Const DEFAULT_FONT_SIZE As Double = 11
 
     ''' <summary>
     ''' A border line between two positions on one grid line, in twips.
@@ -171,9 +170,7 @@ Public Class ImportXlsx
 
         Dim font As IFont = style.GetFont(wb)
         Dim fontDesc As New Hashtable
-        If font.FontHeightInPoints <> DEFAULT_FONT_SIZE Then
-            fontDesc("size") = CDec(font.FontHeightInPoints)
-        End If
+        fontDesc("size") = CDec(font.FontHeightInPoints)
         If font.IsBold Then
             fontDesc("bold") = True
         End If
@@ -183,9 +180,7 @@ Public Class ImportXlsx
         If font.Underline <> FontUnderlineType.None Then
             fontDesc("underline") = True
         End If
-        If fontDesc.Count > 0 Then
-            element("font") = fontDesc
-        End If
+        element("font") = fontDesc
         Return element
     End Function
 
