@@ -109,11 +109,13 @@ namespace systembase.common
             if (IsCheck()) Activate(field);
         }
 
-        public override void Activate(UTable.CField field)
+        public override bool Activate(UTable.CField field)
         {
-            if (!IsCheck() || !field.Editable()) return;
+            if (!IsCheck()) return false;
+            if (!field.Editable()) return true;
             field.Value = !(field.Value is bool b && b);
             field.Validate();
+            return true;
         }
 
         public override string FormatValue(object value, UTable.CField field)

@@ -61,8 +61,7 @@ namespace systembase.table
                 case Keys.F2:
                     return table.StartEdit();
                 case Keys.Space:
-                    table.FocusField.Desc.Provider.Activate(table.FocusField);
-                    return true;
+                    return table.FocusField.Desc.Provider.Activate(table.FocusField);
                 case Keys.Delete:
                     table.FocusField.Clear();
                     return true;

@@ -117,7 +117,7 @@ namespace systembase.table
         public virtual void MouseDown(UTable.CField field, MouseEventArgs e) { }
 
         /// <summary>The space key on a focused field: buttons click, checks toggle.</summary>
-        public virtual void Activate(UTable.CField field) { }
+        public virtual bool Activate(UTable.CField field) => false;
 
         public void Render(Graphics g, UTable.CField field, UTable.CDynamicSetting s, Rectangle rect, bool focused)
         {
@@ -202,9 +202,10 @@ namespace systembase.table
 
         public override void MouseDown(UTable.CField field, MouseEventArgs e) => Activate(field);
 
-        public override void Activate(UTable.CField field)
+        public override bool Activate(UTable.CField field)
         {
             if (field.Editable()) field.RaiseButtonClick();
+            return true;
         }
 
         protected override void renderBackground(Graphics g, UTable.CField field, UTable.CDynamicSetting s, Rectangle rect, bool focused)
@@ -238,11 +239,12 @@ namespace systembase.table
 
         public override void MouseDown(UTable.CField field, MouseEventArgs e) => Activate(field);
 
-        public override void Activate(UTable.CField field)
+        public override bool Activate(UTable.CField field)
         {
-            if (!field.Editable()) return;
+            if (!field.Editable()) return true;
             field.Value = !IsChecked(field.Value);
             field.Validate();
+            return true;
         }
 
         private static bool IsChecked(object v) => v is bool b ? b : v != null && "True".Equals(v.ToString(), StringComparison.OrdinalIgnoreCase);
@@ -263,10 +265,11 @@ namespace systembase.table
 
         public override void MouseDown(UTable.CField field, MouseEventArgs e) => Activate(field);
 
-        public override void Activate(UTable.CField field)
+        public override bool Activate(UTable.CField field)
         {
             UTable.CContent child = field.Record.Child;
             if (child != null) child.Visible = !child.Visible;
+            return true;
         }
 
         protected override void renderForeground(Graphics g, UTable.CField field, UTable.CDynamicSetting s, Rectangle rect, bool alter)

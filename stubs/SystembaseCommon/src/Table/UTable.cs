@@ -128,6 +128,7 @@ namespace systembase.table
             CRenderCache.CFieldCache fc = RenderCache.FindField(f);
             if (fc == null) { Editor = null; return false; }
             c.Bounds = fc.Rect;
+            if (c is TextBox t && t.Multiline) c.Height = Math.Max(c.Height, DefaultGridSize.Row * 4);
             editor.Initialize(f, f.Value);
             if (firstChar.HasValue) editor.InputChar(firstChar.Value);
             editor.ValueChanged += (s, e) => EditorValueChanged?.Invoke(f);
@@ -494,7 +495,11 @@ namespace systembase.table
 
         protected override void OnKeyDown(KeyEventArgs e)
         {
-            if (KeyboardOperation.ProcessKeyDown(e.KeyData, this)) e.Handled = true;
+            if (Editor == null && KeyboardOperation.ProcessKeyDown(e.KeyData, this))
+            {
+                e.Handled = true;
+                e.SuppressKeyPress = true;
+            }
             base.OnKeyDown(e);
         }
 

@@ -258,7 +258,9 @@ namespace systembase.table
 
             public void Clear()
             {
-                if (Editable()) Value = null;
+                if (!Editable() || Value == null) return;
+                Value = null;
+                Validate();
             }
 
             public void Focus()
