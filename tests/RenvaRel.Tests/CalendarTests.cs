@@ -37,7 +37,10 @@ namespace RenvaRel.Tests
         {
             string template = Template();
             Calendar cal = new Calendar();
-            cal.cList.SetA("0,月,朝会\r\n2,水,委員会\r\n3,祝日,憲法記念日\r\n");
+            cal.cList.SetA("0,月,朝会\r\n3,祝日,憲法記念日\r\n");
+            ClsSetWeek week = new ClsSetWeek();
+            week.Init();
+            cal.cList.Set(week.GetData("第2週"), "水", "委員会");
             cal.mList.Set(5, 5, "こどもの日");
             cal.mList.Set(6, 1, "衣替え");
 
