@@ -12,7 +12,7 @@ namespace PrjStudent.Main
     /// <summary>
     /// メインメニュー：ほかに呼び出し元のない画面と処理を開く
     /// </summary>
-    public partial class FormMain : Form
+    public class FormMain : Form
     {
         public ClsIniSettings _appSettings { get; private set; }
 
@@ -22,7 +22,7 @@ namespace PrjStudent.Main
         {
             _appSettings = appSettings;
             Text = "生徒管理 " + ClsGlobalVar._schoolName;
-            ClientSize = new Size(960, 640);
+            ClientSize = new Size(960, 700);
             StartPosition = FormStartPosition.CenterScreen;
             Controls.Add(panel);
 
@@ -45,15 +45,29 @@ namespace PrjStudent.Main
                 AddButton("卒業生DBリストア（生徒→共有）", ClsSotugyouDB.Sotugyou_DB_Restore);
             }
             AddButton("DBバックアップ", DBBackup);
-            AddPrintButtons();
+            AddButton("卒業関係", () => new FormPrintSotugyoMenu().ShowDialog());
+            AddButton("通学証明書", () => new Print.FormZ010TugakuPrint().ShowDialog());
+            AddButton("在学証明書", () => new Print.FormZ020ZaigakuPrint().ShowDialog());
+            AddButton("卒業証明書（全員）", () => new Print.FormZ032SotugyoPrint().ShowDialog());
+            AddButton("卒業証明書（クラス別）", () => new Print.FormZ033SotugyoPrint().ShowDialog());
+            AddButton("卒業見込証明書", () => new Print.FormZ043MikomiPrint().ShowDialog());
+            AddButton("身分証明書", () => new Print.FormZ054MibunPrint().ShowDialog());
+            AddButton("卒業証明書（英文）", () => new Print.FormZ071EnglishPrint().ShowDialog());
+            AddButton("学級編成表", () => new Print.FormM010ClassPrint().ShowDialog());
+            AddButton("身分証明書発行台帳", () => new Print.FormM030MiDaicyoPrint().ShowDialog());
+            AddButton("クラス名票", () => new Print.FormSelectMH().ShowDialog());
+            AddButton("異動者一覧（転入・転出）", () => new Print.FormM061IdoPrint().ShowDialog());
+            AddButton("異動者一覧（退学・休学）", () => new Print.FormM062IdoPrint().ShowDialog());
+            AddButton("卒業生 卒業証明書", () => new Print.Sotugyosei.FormSg010SyoumeiPrint().ShowDialog());
+            AddButton("卒業生名簿", () => new Print.Sotugyosei.FormSg021MeiboPrint().ShowDialog());
+            AddButton("卒業生 宛名", () => new Print.Sotugyosei.FormSg031Atena().ShowDialog());
+            AddButton("卒業生 卒業証明書（英文）", () => new Print.Sotugyosei.FormSg040EnglishPrint().ShowDialog());
             AddButton("終了", Close);
         }
 
-        partial void AddPrintButtons();
-
         private void AddButton(string text, Action action)
         {
-            Button button = new Button { Text = text, Size = new Size(300, 36), Font = new Font("MS UI Gothic", 11F) };
+            Button button = new Button { Text = text, Size = new Size(290, 32), Font = new Font("MS UI Gothic", 11F) };
             button.Click += (s, e) => action();
             panel.Controls.Add(button);
         }

@@ -190,7 +190,7 @@ namespace PrjStudent.Print
                 IReport iReport = factory.CreateReportInstance(this._printData.ReportNo);
 
                 jp.co.systembase.report.ReportSetting setting = new jp.co.systembase.report.ReportSetting();
-                setting.Logger = new PrjStudent.MyReportLogger();
+                setting.Logger = new PrjStudent.Print.MyReportLogger();
                 jp.co.systembase.report.Report frmReport = new jp.co.systembase.report.Report(
                                         jp.co.systembase.json.Json.Read(iReport.GetReportPathName()), setting
                                     );

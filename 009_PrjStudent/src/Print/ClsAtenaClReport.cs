@@ -1,0 +1,24 @@
+using System.IO;
+using System.Windows.Forms;
+using jp.co.systembase.report;
+
+namespace PrjStudent.Print
+{
+    /// <summary>
+    /// 宛名（生徒用、帳票 28）
+    /// </summary>
+    class ClsAtenaClReport : IReport
+    {
+        public string _reportPathName { get; set; }
+        public string GetReportPathName()
+        {
+            return Path.Combine(Application.StartupPath, _reportPathName);
+        }
+        public Report Report { get; set; }
+        public Report GetReport() { return Report; }
+        public void CreateGlobalScopeAdd(ClsPrintData printData)
+        {
+            Report.GlobalScope.Add("G_name", printData.G_name);
+        }
+    }
+}

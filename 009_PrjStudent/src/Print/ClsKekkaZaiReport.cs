@@ -1,0 +1,24 @@
+using System.IO;
+using System.Windows.Forms;
+using jp.co.systembase.report;
+
+namespace PrjStudent.Print
+{
+    /// <summary>
+    /// 欠課時上限登録の欠課時表（帳票 41）
+    /// </summary>
+    class ClsKekkaZaiReport : IReport
+    {
+        public string _reportPathName { get; set; }
+        public string GetReportPathName()
+        {
+            return Path.Combine(Application.StartupPath, _reportPathName);
+        }
+        public Report Report { get; set; }
+        public Report GetReport() { return Report; }
+        public void CreateGlobalScopeAdd(ClsPrintData printData)
+        {
+            Report.GlobalScope.Add("Nen", printData.Nendo);
+        }
+    }
+}
