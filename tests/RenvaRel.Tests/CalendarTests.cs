@@ -78,6 +78,22 @@ namespace RenvaRel.Tests
         }
 
         [Fact]
+        public void SixthWeekRowGetsItsNotes()
+        {
+            // 2024/06/01 is a Saturday, so the 30th, a Sunday, stands in a sixth week row.
+            Calendar cal = new Calendar();
+            cal.cList.Set(0, "日", "当番");
+            cal.mList.Set(6, 30, "締切");
+            Assert.Equal(0, cal.MakeCalendar("2024/06", Template()));
+            using (FileStream fs = File.OpenRead(Path.Combine(dir, "202406.xlsx")))
+            {
+                ISheet sheet = new XSSFWorkbook(fs).GetSheetAt(0);
+                Assert.Equal(30.0, Cell(sheet, 20, 2));
+                Assert.Equal("当番\n締切", Cell(sheet, 21, 2));
+            }
+        }
+
+        [Fact]
         public void BadMonthOrMissingTemplateIsRefused()
         {
             Calendar cal = new Calendar();

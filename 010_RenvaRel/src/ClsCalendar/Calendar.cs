@@ -157,8 +157,7 @@ namespace RenvaRel.ClsCalendar
                     // 毎週を入力
                     nx = ws.GetNo(cd.strWeek) + 2;
                     ny = 5;
-                    // Only 5 week rows are checked, so days written to a sixth row get no notes.
-                    for (int n = 0; n < 5; n++)
+                    for (int n = 0; n < 6; n++)
                     {
                         int iCellNo = GetCellNo(wSheetA, ny,nx);
                         // A blank cell reads as 0, so blank days before the 1st or after the month
@@ -179,7 +178,7 @@ namespace RenvaRel.ClsCalendar
                         nx = 2;
                         ny = 5;
                         // 祭日・祝日
-                        for (int i = 0; i < 5; i++)
+                        for (int i = 0; i < 6; i++)
                         {
                             for (int j = 0; j < 7; j++)
                             {
@@ -201,7 +200,7 @@ namespace RenvaRel.ClsCalendar
                         // n counts only weeks where that weekday has a date, so No 1 means the
                         // first such weekday of the month, not the first grid row.
                         int n = 0;
-                        for (int i = 0; i < 5; i++)
+                        for (int i = 0; i < 6; i++)
                         {
                             int iCellNo = GetCellNo(wSheetA, ny, nx);
                             if (iCellNo > 0) n++;
@@ -218,7 +217,7 @@ namespace RenvaRel.ClsCalendar
             // 当月の記念日を記入
             nx = 2;
             ny = 5;
-            for (int i = 0; i < 5; i++)
+            for (int i = 0; i < 6; i++)
             {
                 for (int j = 0; j < 7; j++)
                 {
