@@ -1208,7 +1208,6 @@ namespace TalvaTia.NC
             }
 
             tmpStr += NcStr;
-            GCode = 1;
             return tmpStr;
         }
         // cTh : 角度　　 th : ﾃｰﾊﾟｰ角度
