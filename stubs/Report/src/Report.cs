@@ -20,7 +20,8 @@ namespace jp.co.systembase.report
         public enum EScaleUnit { POINT, MM, INCH, PIXCEL, LINE, CHR }
         public enum EDirection { VERTICAL, HORIZONTAL }
         public enum EEvalContext { ANY, CONTENT, PAGE }
-        public enum ECrosstabPartType { CAPTION, VDETAIL, HDETAIL, DETAIL, VSUMMARY, HSUMMARY, SUMMARY }
+        /// <summary>The part of a crosstab a group is ("crosstab"); DETAIL is the crosstab as a whole ("root").</summary>
+        public enum ECrosstabPartType { NONE, ROOT, CAPTION, VDETAIL, HDETAIL, SUMMARY, DETAIL = ROOT }
 
         /// <summary>Behaviour switches of former versions, set from the designer's settings.</summary>
         public static class Compatibility
@@ -32,7 +33,7 @@ namespace jp.co.systembase.report
 
         public ReportDesign Design { get; private set; }
         public IReportCustomizer Customizer { get; }
-        public Dictionary<string, object> GlobalScope { get; } = new Dictionary<string, object>(StringComparer.Ordinal);
+        public Dictionary<string, object> GlobalScope { get; set; } = new Dictionary<string, object>(StringComparer.Ordinal);
         public IReportDataSource DataSource { get; private set; }
         public IGroupDataProvider GroupDataProvider { get; private set; }
         public bool InDesigner { get; set; }
@@ -155,6 +156,7 @@ namespace jp.co.systembase.report
         public ReportPages Pages { get; }
         public Report Report { get; }
         public GroupRange Range { get; }
+        public Dictionary<string, object> PageScope { get; set; } = new Dictionary<string, object>();
         public int Index { get; }
         /// <summary>Position of the page's first record among all records.</summary>
         public int FirstRow { get; }

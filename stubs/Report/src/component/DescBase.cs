@@ -7,7 +7,7 @@ namespace jp.co.systembase.report.component
 {
     public abstract class DescWrapper
     {
-        public Hashtable Desc { get; protected set; }
+        public Hashtable Desc { get; set; }
 
         protected DescWrapper(Hashtable desc) { Desc = desc ?? new Hashtable(); }
 

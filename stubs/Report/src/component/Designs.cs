@@ -8,25 +8,54 @@ namespace jp.co.systembase.report.component
     public class GroupDesign : DescWrapper
     {
         public ReportDesign ReportDesign { get; }
-        public ContentDesign ParentContentDesign { get; }
-        public GroupLayoutDesign Layout { get; }
-        public List<ContentDesign> ContentDesigns { get; } = new List<ContentDesign>();
+        public ContentDesign ParentContentDesign { get; set; }
+        public GroupLayoutDesign Layout { get; private set; }
+        public List<ContentDesign> ContentDesigns { get; set; } = new List<ContentDesign>();
 
         public GroupDesign(Hashtable desc, ReportDesign reportDesign, ContentDesign parentContentDesign) : base(desc)
         {
             ReportDesign = reportDesign;
             ParentContentDesign = parentContentDesign;
-            Layout = new GroupLayoutDesign(Child("layout"));
+            LoadDesc();
             if (Desc["contents"] is ArrayList contents)
                 foreach (var c in contents)
                     if (c is Hashtable h) ContentDesigns.Add(new ContentDesign(h, this, null));
         }
 
+        /// <summary>Reads the group's own settings again after its desc changed; the contents stay.</summary>
+        public void LoadDesc() => Layout = new GroupLayoutDesign(Child("layout"));
+
         public string Id => Desc["id"] as string;
+        public Hashtable CustomFields => Desc["custom_fields"] as Hashtable;
+        public List<string> Keys => Strings(Desc["keys"]);
+        public List<string> SortKeys => Strings(Desc["sort_keys"]);
+        public GroupSplitStringDesign SplitString => Desc["split_string"] is Hashtable h ? new GroupSplitStringDesign(h) : null;
+
+        static List<string> Strings(object o)
+        {
+            if (!(o is ArrayList a)) return null;
+            var l = new List<string>();
+            foreach (var x in a) l.Add(System.Convert.ToString(x));
+            return l;
+        }
         public bool Detail => B("detail");
         public bool Blank => B("blank");
         public bool PageBreak => B("page_break");
-        public bool Crosstab => Desc["crosstab"] != null;
+        public Report.ECrosstabPartType CrosstabPartType
+        {
+            get
+            {
+                switch (Desc["crosstab"] as string)
+                {
+                    case "root": return Report.ECrosstabPartType.ROOT;
+                    case "caption": return Report.ECrosstabPartType.CAPTION;
+                    case "vdetail": return Report.ECrosstabPartType.VDETAIL;
+                    case "hdetail": return Report.ECrosstabPartType.HDETAIL;
+                    case "summary": return Report.ECrosstabPartType.SUMMARY;
+                    default: return Report.ECrosstabPartType.NONE;
+                }
+            }
+        }
 
         public IEnumerable<GroupDesign> AllGroupDesigns()
         {
@@ -42,39 +71,51 @@ namespace jp.co.systembase.report.component
             return ContentDesigns.Count > 0 ? ContentDesigns[0] : null;
         }
 
-        public int GetIndex() => ParentContentDesign == null ? 0 : 0;
     }
 
     public class ContentDesign : DescWrapper
     {
-        public GroupDesign ParentGroupDesign { get; }
+        /// <summary>The group that holds the content (for a sub-content, its base content's group).</summary>
+        public GroupDesign ParentGroupDesign { get; set; }
         /// <summary>For a sub-content, the content it stands in; else Nothing.</summary>
-        public ContentDesign BaseContentDesign { get; }
-        public GroupDesign GroupDesign { get; }
-        public ContentSizeDesign Size { get; }
-        public SubContentLayoutDesign Layout { get; }
-        public List<ContentDesign> SubContentDesigns { get; }
+        public ContentDesign BaseContentDesign { get; set; }
+        public GroupDesign GroupDesign { get; set; }
+        public ContentSizeDesign Size { get; private set; }
+        public SubContentLayoutDesign Layout { get; private set; }
+        /// <summary>The sub-contents ("sub"), or Nothing when there are none.</summary>
+        public List<ContentDesign> SubContentDesigns { get; set; }
 
         public ContentDesign(Hashtable desc) : this(desc, null, null) { }
+
+        public ContentDesign(Hashtable desc, GroupDesign parentGroupDesign) : this(desc, parentGroupDesign, null) { }
 
         public ContentDesign(Hashtable desc, GroupDesign parentGroupDesign, ContentDesign baseContentDesign) : base(desc)
         {
             ParentGroupDesign = parentGroupDesign;
             BaseContentDesign = baseContentDesign;
-            Size = new ContentSizeDesign(Child("size"));
-            Layout = new SubContentLayoutDesign(Child("layout"));
+            LoadDesc();
             if (Desc["group"] is Hashtable g)
                 GroupDesign = new GroupDesign(g, parentGroupDesign?.ReportDesign ?? baseContentDesign?.GetReportDesign(), this);
-            if (Desc["contents"] is ArrayList subs)
+            if (Desc["sub"] is ArrayList subs)
             {
                 SubContentDesigns = new List<ContentDesign>();
                 foreach (var s in subs)
-                    if (s is Hashtable h) SubContentDesigns.Add(new ContentDesign(h, null, this));
+                    if (s is Hashtable h) SubContentDesigns.Add(new ContentDesign(h, parentGroupDesign, this));
             }
+        }
+
+        /// <summary>Reads the content's own settings again after its desc changed; the group and sub-contents stay.</summary>
+        public void LoadDesc()
+        {
+            Size = new ContentSizeDesign(Child("size"));
+            Layout = new SubContentLayoutDesign(Child("layout"));
         }
 
         public string Id => Desc["id"] as string;
         public string Caption => Desc["caption"] as string;
+        public Hashtable Variables => Desc["variables"] as Hashtable;
+        public string ExistenceCond => Desc["existence_cond"] as string;
+        public string VisibilityCond => Desc["visibility_cond"] as string;
         public bool Background => B("background");
         public bool AggregateSrc => B("aggregate_src");
 
@@ -96,6 +137,9 @@ namespace jp.co.systembase.report.component
     public class ElementDesign : DescWrapper
     {
         public ElementDesign(Hashtable desc) : base(desc) { }
+
+        /// <summary>The element's desc as the content's element list holds it.</summary>
+        public Hashtable Base => Desc;
 
         public Region GetRegion(Region contentRegion) => new ElementLayoutDesign(Child("layout")).GetRegion(contentRegion);
     }
@@ -212,6 +256,15 @@ namespace jp.co.systembase.report.component
             r.MaxRight = r.Right;
             return r;
         }
+    }
+
+    /// <summary>"split_string" of a group: the field "key" that receives each line of the text "exp".</summary>
+    public class GroupSplitStringDesign : DescWrapper
+    {
+        public GroupSplitStringDesign(Hashtable desc) : base(desc) { }
+        public string Key => Desc["key"] as string;
+        public string Exp => Desc["exp"] as string;
+        public decimal Width => D("width");
     }
 
     public class GroupLocateDesign : DescWrapper

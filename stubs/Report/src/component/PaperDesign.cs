@@ -41,18 +41,28 @@ namespace jp.co.systembase.report.component
         /// <summary>The paper's size in the scale unit, turned for landscape.</summary>
         public PaperSizeDesign GetActualSize()
         {
-            decimal w, h;
-            if (Sizes.TryGetValue(Type.ToLower(), out var mm))
+            var s = Size;
+            return Landscape ? new PaperSizeDesign(s.Height, s.Width) : s;
+        }
+
+        /// <summary>The paper's size in the scale unit, upright.</summary>
+        public PaperSizeDesign Size
+        {
+            get
             {
-                w = ReportUtil.PointTo(ScaleUnit, ReportUtil.ToPoint(Report.EScaleUnit.MM, mm[0]));
-                h = ReportUtil.PointTo(ScaleUnit, ReportUtil.ToPoint(Report.EScaleUnit.MM, mm[1]));
+                decimal w, h;
+                if (Sizes.TryGetValue(Type.ToLower(), out var mm))
+                {
+                    w = ReportUtil.PointTo(ScaleUnit, ReportUtil.ToPoint(Report.EScaleUnit.MM, mm[0]));
+                    h = ReportUtil.PointTo(ScaleUnit, ReportUtil.ToPoint(Report.EScaleUnit.MM, mm[1]));
+                }
+                else
+                {
+                    w = D("width", ReportUtil.PointTo(ScaleUnit, 595m));
+                    h = D("height", ReportUtil.PointTo(ScaleUnit, 842m));
+                }
+                return new PaperSizeDesign(w, h);
             }
-            else
-            {
-                w = D("width", ReportUtil.PointTo(ScaleUnit, 595m));
-                h = D("height", ReportUtil.PointTo(ScaleUnit, 842m));
-            }
-            return Landscape ? new PaperSizeDesign(h, w) : new PaperSizeDesign(w, h);
         }
 
         /// <summary>The printable region, from the margin's top left, in the scale unit.</summary>

@@ -26,6 +26,21 @@ namespace jp.co.systembase.report.renderer.gdi
             type != null && ElementRendererMap.TryGetValue(type, out var r) ? r : DummyElementRenderer;
     }
 
+    public static class GdiRenderUtil
+    {
+        /// <summary>A colour by name ("red") or "#rrggbb"; Color.Empty for none or an unknown one.</summary>
+        public static Color GetColor(string v)
+        {
+            if (string.IsNullOrEmpty(v)) return Color.Empty;
+            try
+            {
+                var c = v.StartsWith("#") ? ColorTranslator.FromHtml(v) : Color.FromName(v);
+                return c.IsKnownColor || v.StartsWith("#") ? c : Color.Empty;
+            }
+            catch (Exception) { return Color.Empty; }
+        }
+    }
+
     public class RenderingEnv
     {
         public Graphics Graphics { get; }
