@@ -90,5 +90,14 @@ namespace Converter
                 EnableDoubleBuffering(control);
             }
         }
+
+        //ダブルバッファを行うように設定する（コレクション）
+        public static void EnableDoubleBuffering(System.Collections.Generic.IEnumerable<Control> controls)
+        {
+            foreach (Control control in controls)
+            {
+                EnableDoubleBuffering(control);
+            }
+        }
     }
 }

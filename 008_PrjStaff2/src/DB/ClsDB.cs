@@ -34,16 +34,16 @@ namespace PrjStaff2.DB
             DBName_Str[(int)DBName.扶養台帳] = $"HuyouDaityou";
             DBName_Str[(int)DBName.扶養台帳CSV] = $"HuyouDaityou";
             DBName_Str[(int)DBName.在学] = $"Zaigaku";
-            DBName_Str[(int)DBName.扶養手当非患者扶養] = $"Hikansan";
-            DBName_Str[(int)DBName.自動車手当額] = $"Jidouteategaku";
-            DBName_Str[(int)DBName.通勤手当台帳] = $"TuukinDaityou";
+            DBName_Str[(int)DBName.日換算] = $"Hikansan";
+            DBName_Str[(int)DBName.児童手当額] = $"Jidouteategaku";
+            DBName_Str[(int)DBName.通勤台帳] = $"TuukinDaityou";
             DBName_Str[(int)DBName.通勤] = $"Tuukin";
-            DBName_Str[(int)DBName.定期券発行区分] = $"Teikiken";
-            DBName_Str[(int)DBName.繰越] = $"Kurikoshi";
+            DBName_Str[(int)DBName.定期券] = $"Teikiken";
+            DBName_Str[(int)DBName.繰越台帳] = $"Kurikoshi";
             DBName_Str[(int)DBName.新規採用年休] = $"ShinkiNenkyuu";
             DBName_Str[(int)DBName.決裁者] = $"Kessaisya";
-            DBName_Str[(int)DBName.自動車手当] = $"Jidouteate";
-            DBName_Str[(int)DBName.郵便番号] = $"Post_Address";
+            DBName_Str[(int)DBName.児童手当] = $"Jidouteate";
+            DBName_Str[(int)DBName.住所録] = $"Post_Address";
             DBName_Str[(int)DBName.学校種別] = $"SchoolType";
         }
 

@@ -4,7 +4,6 @@ using System.Windows.Forms;
 using System.Data.SQLite;
 using PrjStaff2.Ini;
 using PrjStaff2.DB;
-using PrjStaff2.Hoken;
 
 namespace PrjStaff2.Jidouteate
 {

@@ -1,11 +1,9 @@
 using System;
 using System.Collections.Generic;
 using System.Data;
-using PrjStaff2.Hensei;
 using System.Data.SQLite;
 using System.Windows.Forms;
 using PrjStaff2.DB;
-using PrjStaff2.Hoken;
 
 namespace PrjStaff2.Jidouteate
 {

@@ -3,9 +3,6 @@ using System.Collections.Generic;
 using System.Data;
 using System.Linq;
 using System.Windows.Forms;
-using MyLibrary;
-using MyLibrary.Forms;
-using PrjStaff2.Properties;
 
 namespace PrjStaff2.Jidouteate
 {

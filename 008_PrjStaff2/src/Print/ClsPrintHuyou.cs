@@ -5,7 +5,6 @@ using jp.co.systembase.report.data;
 using System.IO;
 using jp.co.systembase.json;
 using jp.co.systembase.report.renderer.gdi;
-using jp.co.systembase.report.datasources;
 
 namespace PrjStaff2.Print
 {

@@ -1,7 +1,6 @@
 using jp.co.systembase.json;
 using jp.co.systembase.report;
 using jp.co.systembase.report.data;
-using jp.co.systembase.report.datasources;
 using jp.co.systembase.report.renderer.gdi;
 using System.Data;
 using System.IO;

@@ -21,6 +21,11 @@ namespace PrjStaff2.SyokuinDaityou
             InitializeComponent();
         }
 
+        /// <summary>
+        /// 選んだ住所の行（右の一覧をダブルクリックして決める）
+        /// </summary>
+        public DataRow SelectedRow => (bindingSource3.Current as DataRowView)?.Row;
+
         private void FormPostInfo_Load(object sender, EventArgs e)
         {
             Dgv_Ini();
@@ -31,6 +36,7 @@ namespace PrjStaff2.SyokuinDaityou
                 new EventHandler(BindingSource_PositionChanged);
             bindingSource2.PositionChanged +=
                 new EventHandler(BindingSource2_PositionChanged);
+            dataGridViewEx3.CellDoubleClick += (s, ev) => { if (ev.RowIndex >= 0) DialogResult = DialogResult.OK; };
         }
 
         /// <summary>

@@ -3,9 +3,6 @@ using System.Data;
 using System.Data.SQLite;
 using System.Windows.Forms;
 
-using EventCustomer = PrjStaff2.Models.EventCustomer;
-using Branch = PrjStaff2.Models.Branch;
-using Role = PrjStaff2.Models.SignInClient.ClsRightRole;
 
 namespace PrjStaff2.TenkinTaisyoku
 {
