@@ -1,0 +1,141 @@
+using System;
+using System.Collections;
+using System.Drawing;
+using TalvaTia.Fig;
+using TalvaTia.FigList;
+using TalvaTia.SET;
+using TalvaTia.SYS;
+using Xunit;
+
+namespace TalvaTia.Tests
+{
+    /// <summary>Figures and figure lists: crossings, tangents, offsets, transforms, bounds, save/load, drawing.</summary>
+    public class GeometryTests
+    {
+        static ClsXYZ P(double x, double y) { return new ClsXYZ(x, y, 0); }
+
+        internal static ClsFigList Plate()
+        {
+            // 100 x 50 with a half circle of radius 25 on the top right half.
+            ClsFigList fl = new ClsFigList();
+            fl.Add(new ClsLine(P(0, 0), P(100, 0)));
+            fl.Add(new ClsLine(P(100, 0), P(100, 50)));
+            fl.Add(new ClsArc(P(75, 50), 25, P(100, 50), P(50, 50)));
+            fl.Add(new ClsLine(P(50, 50), P(0, 50)));
+            fl.Add(new ClsLine(P(0, 50), P(0, 0)));
+            return fl;
+        }
+
+        [Fact]
+        public void LinesCrossAndParallelLinesDoNot()
+        {
+            ClsCrossPoints c = new ClsLine(P(0, 0), P(10, 10)).crsll(new ClsLine(P(0, 10), P(10, 0)));
+            Assert.Equal(1, c.cf);
+            Assert.Equal(5, c.pa.x, 6);
+            Assert.Equal(5, c.pa.y, 6);
+            Assert.Equal(0, new ClsLine(P(0, 0), P(10, 0)).crsll(new ClsLine(P(0, 1), P(10, 1))).cf);
+        }
+
+        [Fact]
+        public void LineCrossesCircleTwiceAndTouchesOnce()
+        {
+            ClsArc circle = new ClsArc(P(0, 0), 5);
+            ClsCrossPoints two = new ClsLine(P(-10, 3), P(10, 3)).crslr(circle);
+            Assert.Equal(2, two.cf);
+            Assert.Equal(4, Math.Abs(two.pa.x), 6);
+            Assert.Equal(-two.pa.x, two.pb.x, 6);
+            ClsCrossPoints rr = circle.crsrr(P(8, 0), 3);
+            Assert.True(rr.cf >= 1);
+            Assert.Equal(5, rr.pa.x, 6);
+        }
+
+        [Fact]
+        public void PointOnArcIsFoundAtItsEnds()
+        {
+            ClsArc arc = new ClsArc(P(0, 0), 10, P(10, 0), P(0, 10));
+            Assert.Equal((int)ClsFig.e_OnLine.Edge1, arc.chkOnline(P(10, 0), 0.001));
+            Assert.Equal((int)ClsFig.e_OnLine.Edge2, arc.chkOnline(P(0, 10), 0.001));
+            Assert.Equal((int)ClsFig.e_On.In, arc.ChkInOut(P(1, 1)));
+        }
+
+        [Fact]
+        public void OffsetMovesALineSideways()
+        {
+            ClsLine l = new ClsLine(P(0, 0), P(10, 0)).offSet(2);
+            Assert.Equal(2, l.Sp.y, 6);
+            Assert.Equal(2, l.Ep.y, 6);
+            Assert.Equal(10, l.Length(), 6);
+        }
+
+        [Fact]
+        public void AffineRotatesAndMoves()
+        {
+            ClsAffine af = new ClsAffine();
+            af.SetRotateZ(Math.PI / 2);
+            ClsLine l = new ClsLine(P(0, 0), P(10, 0)).Affine(af);
+            Assert.Equal(0, l.Ep.x, 6);
+            Assert.Equal(10, l.Ep.y, 6);
+        }
+
+        [Fact]
+        public void BoundsOfAListCoverItsArcs()
+        {
+            ClsMaxMin mm = Plate().GetMaxMin();
+            Assert.Equal(0, mm.Min.x, 6);
+            Assert.Equal(100, mm.Max.x, 6);
+            Assert.Equal(75, mm.Max.y, 6);
+            ClsMaxMin other = new ClsMaxMin();
+            other.ChkMaxMin(P(200, 200), P(300, 300));
+            Assert.Equal(0, mm.Chk(other));
+            other.ChkMaxMin(P(90, 10), P(300, 300));
+            Assert.Equal(1, mm.Chk(other));
+        }
+
+        [Fact]
+        public void SearchFindsTheNearestFigureOfTheAskedKind()
+        {
+            ClsFigList found = Plate().SearchNearestFig(ClsFigType.en_Line, P(50, 1), 2);
+            Assert.Single(found);
+            Assert.Equal(0, ((ClsLine)found[0]).Sp.y, 6);
+            Assert.Empty(Plate().SearchNearestFig(ClsFigType.en_Circle, P(50, 1), 2));
+        }
+
+        [Fact]
+        public void TextSaveAndLoadKeepTheFigures()
+        {
+            // Load skips the item line and the line after it.
+            ArrayList lines = new ArrayList { "0", "plate" };
+            lines.AddRange(Plate().Save());
+            ClsFigList back = new ClsFigList();
+            back.Load(0, lines);
+            Assert.Equal(5, back.Count);
+            Assert.IsType<ClsArc>(back[2]);
+            Assert.Equal(25, ((ClsArc)back[2]).rr, 6);
+        }
+
+        [Fact]
+        public void DrawPaintsTheVisibleLayersOnly()
+        {
+            using (Bitmap bmp = new Bitmap(200, 200))
+            {
+                ClsSetData csd = new ClsSetData();
+                csd.Dp = P(10, 150);
+                ClsLayer layer = new ClsLayer();
+                using (Graphics g = Graphics.FromImage(bmp))
+                {
+                    g.Clear(Color.Black);
+                    Plate().Draw(g, csd, layer);
+                }
+                Assert.NotEqual(Color.Black.ToArgb(), bmp.GetPixel(60, 150).ToArgb());
+
+                layer.Disp[0] = false;
+                using (Graphics g = Graphics.FromImage(bmp))
+                {
+                    g.Clear(Color.Black);
+                    Plate().Draw(g, csd, layer);
+                }
+                Assert.Equal(Color.Black.ToArgb(), bmp.GetPixel(60, 150).ToArgb());
+            }
+        }
+    }
+}
