@@ -10,7 +10,7 @@ using System.Net.Configuration;
 using System.Windows.Forms;
 using StaffEldeniaToDotNetConvert.Cls;
 using StaffEldeniaToDotNetConvert.Convert;
-using StaffEldeniaToDotNetConvert.Ini;
+using StudentEldeniaToDotNetConvert.Ini;
 using StaffEldeniaToDotNetConvert.Lib;
 
 namespace StaffEldeniaToDotNetConvert

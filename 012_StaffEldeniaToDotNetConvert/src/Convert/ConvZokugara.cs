@@ -1,4 +1,4 @@
-using RenvaRel.SYS;
+using TalvaTia.SYS;
 using StaffEldeniaToDotNetConvert.Lib;
 using System;
 using System.Linq;
