@@ -123,18 +123,18 @@ namespace TalvaTia.Tests
                 ClsLayer layer = new ClsLayer();
                 using (Graphics g = Graphics.FromImage(bmp))
                 {
-                    g.Clear(Color.Black);
+                    g.Clear(Color.White);
                     Plate().Draw(g, csd, layer);
                 }
-                Assert.NotEqual(Color.Black.ToArgb(), bmp.GetPixel(60, 150).ToArgb());
+                Assert.NotEqual(Color.White.ToArgb(), bmp.GetPixel(60, 150).ToArgb());
 
                 layer.Disp[0] = false;
                 using (Graphics g = Graphics.FromImage(bmp))
                 {
-                    g.Clear(Color.Black);
+                    g.Clear(Color.White);
                     Plate().Draw(g, csd, layer);
                 }
-                Assert.Equal(Color.Black.ToArgb(), bmp.GetPixel(60, 150).ToArgb());
+                Assert.Equal(Color.White.ToArgb(), bmp.GetPixel(60, 150).ToArgb());
             }
         }
     }

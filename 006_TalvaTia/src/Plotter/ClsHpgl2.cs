@@ -37,7 +37,7 @@ namespace TalvaTia.Plotter
                 {
                     ClsLine Ln = (ClsLine)obj22;
                     string s = HpNewPen(Ln.Em.FigColor);
-                    string n = HpLineType(Ln.Em.FigType, 5);
+                    string n = HpLineType(Ln.Em.LineType, 5);
                     string str3 = Ln.Hpgl2(Scl, Org);
                     list.Add(s);
                     list.Add(n);
@@ -48,7 +48,7 @@ namespace TalvaTia.Plotter
                 {
                     ClsArc Ac = (ClsArc)obj22;
                     string str4 = HpNewPen(Ac.Em.FigColor);
-                    string str5 = HpLineType(Ac.Em.FigType, 5);
+                    string str5 = HpLineType(Ac.Em.LineType, 5);
                     string str6 = Ac.Hpgl2(Scl, Org);
                     list.Add(str4);
                     list.Add(str5);
@@ -59,7 +59,7 @@ namespace TalvaTia.Plotter
                 {
                     ClsPoint Pt = (ClsPoint)obj22;
                     string str7 = HpNewPen(Pt.Em.FigColor);
-                    string str8 = HpLineType(Pt.Em.FigType, 5);
+                    string str8 = HpLineType(Pt.Em.LineType, 5);
                     string str9 = Pt.Hpgl2(Scl, Org);
                     list.Add(str7);
                     list.Add(str8);
@@ -119,7 +119,7 @@ namespace TalvaTia.Plotter
                     if (CLayer.ChkLayer(cPt.Em.Layer))
                     {
                         string str4 = HpNewPen(Col);
-                        string str5 = HpLineType(cPt.Em.FigType, 5);
+                        string str5 = HpLineType(cPt.Em.LineType, 5);
                         string str6 = cPt.Hpgl2(Scl, Org);
                         list.Add(str4);
                         list.Add(str5);
@@ -134,7 +134,7 @@ namespace TalvaTia.Plotter
                     if (CLayer.ChkLayer(cLn.Em.Layer))
                     {
                         string str7 = HpNewPen(Col);
-                        string str8 = HpLineType(cLn.Em.FigType, 5);
+                        string str8 = HpLineType(cLn.Em.LineType, 5);
                         string str9 = cLn.Hpgl2(Scl, Org);
                         list.Add(str7);
                         list.Add(str8);
@@ -149,7 +149,7 @@ namespace TalvaTia.Plotter
                     if (CLayer.ChkLayer(cAc.Em.Layer))
                     {
                         string str10 = HpNewPen(Col);
-                        string str11 = HpLineType(cAc.Em.FigType, 5);
+                        string str11 = HpLineType(cAc.Em.LineType, 5);
                         string str12 = cAc.Hpgl2(Scl, Org);
                         list.Add(str10);
                         list.Add(str11);
@@ -182,7 +182,7 @@ namespace TalvaTia.Plotter
                     if (CLayer.ChkLayer(cTxt.Em.Layer))
                     {
                         string str17 = HpNewPen(Col);
-                        string str18 = HpLineType(cTxt.Em.FigType, 5);
+                        string str18 = HpLineType(cTxt.Em.LineType, 5);
                         string str19 = cTxt.Hpgl2(Scl, Org);
                         list.Add(str17);
                         list.Add(str18);
@@ -197,7 +197,7 @@ namespace TalvaTia.Plotter
                     if (CLayer.ChkLayer(cTxt2.Em.Layer))
                     {
                         string str20 = HpNewPen(Col);
-                        string str21 = HpLineType(cTxt2.Em.FigType, 5);
+                        string str21 = HpLineType(cTxt2.Em.LineType, 5);
                         string str22 = cTxt2.Hpgl2(Scl, Org);
                         list.Add(str20);
                         list.Add(str21);

@@ -19,9 +19,9 @@ namespace TalvaTia.SET
         public double ZoomScale = 1.0;              // 表示倍率
         public double srchl = 5.0;                  // 検索範囲(画面)
         public int SwScale = 0;                     // 1:用紙縮尺で表示
-        public int BackCol = ClsColor.LColor_BLACK; // 下地色
+        public int BackCol = ClsColor.BackColor;   // 下地色
         public int Layer = 0;
-        public int LineCol = ClsColor.LColor_WHITE;
+        public int LineCol = ClsColor.LineColor;
         public int LineType = 0;
         public int LineWidth = 1;
 
@@ -41,9 +41,9 @@ namespace TalvaTia.SET
             ZoomScale = 1.0;
             srchl = 5.0;
             SwScale = 0;
-            BackCol = ClsColor.LColor_BLACK;
+            BackCol = ClsColor.BackColor;
             Layer = 0;
-            LineCol = ClsColor.LColor_WHITE;
+            LineCol = ClsColor.LineColor;
             LineType = 0;
             LineWidth = 1;
         }

@@ -1,0 +1,142 @@
+using System;
+using System.Collections;
+using System.IO;
+using TalvaTia.DXF;
+using TalvaTia.Fig;
+using TalvaTia.FigList;
+using TalvaTia.IGES;
+using TalvaTia.NC;
+using TalvaTia.Plotter;
+using TalvaTia.SYS;
+using Xunit;
+
+namespace TalvaTia.Tests
+{
+    /// <summary>DXF, IGES, ASC text, HP-GL/2 and NC programs made from figures.</summary>
+    public class FileFormatTests : IDisposable
+    {
+        readonly string dir = Path.Combine(Path.GetTempPath(), "talvatia-" + Guid.NewGuid().ToString("N"));
+        readonly string oldDir = Environment.CurrentDirectory;
+
+        public FileFormatTests()
+        {
+            Directory.CreateDirectory(dir);
+            Environment.CurrentDirectory = dir;   // the DXF reader leaves Tmp.TXT in the working folder
+        }
+
+        public void Dispose()
+        {
+            Environment.CurrentDirectory = oldDir;
+            Directory.Delete(dir, true);
+        }
+
+        ArrayList SavedDxf()
+        {
+            string file = Path.Combine(dir, "plate.dxf");
+            GeometryTests.Plate().DxfSave(file);
+            return ClsSystem.GetStringData(0, file);
+        }
+
+        [Fact]
+        public void DxfWrittenByTheLibraryReadsBackAsTheSameFigures()
+        {
+            ClsFigList back = new ClsDXF().GetDxfData(1, 0, SavedDxf());
+            Assert.Equal(5, back.Count);
+            ClsArc arc = Assert.IsType<ClsArc>(back[2]);
+            Assert.Equal(75, arc.Cp.x, 6);
+            Assert.Equal(25, arc.rr, 6);
+            Assert.Equal(75, back.GetMaxMin().Max.y, 6);
+        }
+
+        [Fact]
+        public void DxfEntityListConvertsToFigures()
+        {
+            ClsDxfList entities = new ClsDXF().GetDxfData2(1, 0, SavedDxf());
+            ClsFigList figs = entities.GetVectorFig();
+            Assert.Equal(4, figs.Count(typeof(ClsLine)));
+            Assert.Equal(1, figs.Count(typeof(ClsArc)));
+        }
+
+        static string Iges(string data, char section, int no, int back)
+        {
+            string left = back > 0 ? (data.PadRight(64) + back.ToString().PadLeft(8)) : data.PadRight(72);
+            return left + section + no.ToString().PadLeft(7);
+        }
+
+        [Fact]
+        public void IgesLinesAndArcsBecomeFigures()
+        {
+            ArrayList lines = new ArrayList
+            {
+                Iges("plate", 'S', 1, 0),
+                Iges("110,0.,0.,0.,100.,0.,0.;", 'P', 1, 1),
+                Iges("100,0.,75.,50.,100.,50.,50.,50.;", 'P', 2, 3),
+            };
+            ClsIgesDataList list = new ClsIgesDataList();
+            list.Set(lines);
+            ClsIgesDataLists sections = new ClsIgesDataLists();
+            sections.Divide(list);
+            ClsFigList figs = sections.ppList.Analyze();
+            ClsLine line = Assert.IsType<ClsLine>(figs[0]);
+            Assert.Equal(100, line.Ep.x, 6);
+            ClsArc arc = Assert.IsType<ClsArc>(figs[1]);
+            Assert.Equal(25, arc.rr, 6);
+        }
+
+        [Fact]
+        public void AscTextAndCsvPointsBecomeFigures()
+        {
+            ClsFigList text = new TalvaTia.AscText.ClsAscText().GetAscTextData(GeometryTests.Plate().Save());
+            Assert.Equal(5, text.Count);
+
+            TalvaTia.ClsASC.ClsAsc asc = new TalvaTia.ClsASC.ClsAsc();
+            ClsFigList points = asc.GetCsvPoint(new ArrayList { "1,0,0,0", "2,10,0,0", "3,,,", "4,10,5,0" });
+            Assert.Equal(3, points.Count);
+            ClsFigList joined = asc.MakeLine(points);
+            Assert.Equal(2, joined.Count);
+            Assert.Equal(5, ((ClsLine)joined[1]).Ep.y, 6);
+        }
+
+        [Fact]
+        public void HpglPlotsEachLineAndArcWithItsPen()
+        {
+            ArrayList hp = new ClsHpgl2().PlotOut(GeometryTests.Plate());
+            Assert.Equal(15, hp.Count);
+            Assert.StartsWith("SP", (string)hp[0]);
+            Assert.Equal("LT;\n", hp[1]);   // solid lines stay solid
+            Assert.Contains("PD", (string)hp[2]);
+        }
+
+        [Fact]
+        public void NcProgramOfAPlateCutsItsContourWithModalCodes()
+        {
+            File.Copy(Path.Combine(oldDir, "NcData.INI"), Path.Combine(dir, "NcData.INI"));
+            File.Copy(Path.Combine(oldDir, "WIRE.PAA"), Path.Combine(dir, "WIRE.PAA"));
+            ClsNcEnv env = new ClsNcEnv();
+            env.Load("");
+            ClsNcMake make = new ClsNcMake();
+            make.NcData.NcDef.Set(env.NcDef);
+            make.NcData.NcDef.strNcFlnm = "plate";
+            ArrayList tmps = make.NcData.NcOut2DF(1, "", GeometryTests.Plate(), new ClsFigList());
+            make.NcMake(0, 0, ClsNcMake.DmgOff, tmps, env, 11, new ClsXYZ());
+
+            string[] nc = File.ReadAllLines(Path.Combine(dir, "PLATE.NC"));
+            Assert.Equal("%", nc[0].Trim('\uFEFF'));
+            Assert.Equal("(plate)", nc[1]);
+            // A cut after the rapid approach must say G01, then later moves stay modal.
+            Assert.Equal(new[] { "G01Y50.", "X50.", "G02X100.I25.", "G01Y0.", "X0." },
+                new[] { nc[5], nc[6], nc[7], nc[8], nc[9] });
+            Assert.Equal("M02", nc[nc.Length - 2]);
+        }
+    }
+
+    static class FigListCount
+    {
+        public static int Count(this ClsFigList list, Type t)
+        {
+            int n = 0;
+            foreach (object o in list) if (o.GetType() == t) n++;
+            return n;
+        }
+    }
+}
