@@ -46,11 +46,11 @@ namespace RenvaRel.YMD
             return year == 0 ? "" : (year + GetWagoYear(nn)).ToString();
         }
 
-        //元号・年・月日の欄から yyyy/MM/dd に
+        //元号・年・月日の欄から yyyyMMdd に（数値の欄に入る）
         public string GetWagoToSeireki(string strWago, string strYear, string strMonthDay)
         {
             if (string.IsNullOrEmpty(strYear) || string.IsNullOrEmpty(strMonthDay)) return "";
-            return GetSeireki(strWago + strYear + "/" + strMonthDay);
+            return GetSeireki(strWago + strYear + "/" + strMonthDay).Replace("/", "");
         }
     }
 }
