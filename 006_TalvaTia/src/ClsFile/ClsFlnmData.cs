@@ -217,7 +217,7 @@ namespace TalvaTia.ClsFile
             for (int ii = count - 1; ii > 0; ii--)
             {
                 char chr = Flnm[ii];
-                if(chr == '\\')
+                if(chr == '\\' || chr == Path.DirectorySeparatorChar)
                 {
                     strA = Flnm.Substring(0, ii + 1);
                     break;
