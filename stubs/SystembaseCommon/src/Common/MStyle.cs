@@ -16,7 +16,12 @@ namespace systembase.common.Style
 
         public static void Load(string path)
         {
-            _styles = Json.MJson.MakeHash(path) ?? new Hashtable();
+            Load(Json.MJson.MakeHash(path));
+        }
+
+        public static void Load(Hashtable styles)
+        {
+            _styles = styles ?? new Hashtable();
         }
 
         private static Color GetColor(Hashtable h, string key)
