@@ -1,5 +1,5 @@
 Imports System.Drawing.Drawing2D
-Imports jp.co.teltarix.report.component
+Imports jp.co.systembase.report.component
 
 ''' <summary>
 ''' Add Sub Content Designer

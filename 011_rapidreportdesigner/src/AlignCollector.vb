@@ -1,4 +1,4 @@
-Imports jp.co.teltarix.report.component
+Imports jp.co.systembase.report.component
 ''' <summary>
 ''' Collects the edge offsets of every element in the scanned layout relative to a dragged region,
 ''' so that a drag distance can be snapped to line up with another element's edge.

@@ -1,7 +1,7 @@
-Imports teltarix.table.UTable
+Imports systembase.table.UTable
 
 Public Class CImageButtonFieldProvider
-    Inherits teltarix.table.CButtonFieldProvider
+    Inherits systembase.table.CButtonFieldProvider
     Private imageFieldKey As String
 
     Public Sub New(ByVal key As String)
@@ -9,7 +9,7 @@ Public Class CImageButtonFieldProvider
         Me.imageFieldKey = key
     End Sub
 
-    Public Overrides Sub FieldInitialize(ByVal field As teltarix.table.UTable.CField)
+    Public Overrides Sub FieldInitialize(ByVal field As systembase.table.UTable.CField)
         'ボタンをクリックした場合のイベントハンドラを設定する
         AddHandler field.ButtonClick, AddressOf _ImageButtonClick
 
@@ -38,7 +38,7 @@ Public Class CImageButtonFieldProvider
                         stream.Read(bin, 0, stream.Length)
                         ' The field keeps the picture as Base64 text, and the decoded Bitmap is
                         ' committed separately under the same key.
-                        DirectCast(field.Record.Fields(Me.imageFieldKey), teltarix.common.CInputField).Value = Convert.ToBase64String(bin)
+                        DirectCast(field.Record.Fields(Me.imageFieldKey), systembase.common.CInputField).Value = Convert.ToBase64String(bin)
                         properties.CommitImage(Me.imageFieldKey, New Bitmap(New System.IO.MemoryStream(bin, 0, bin.Length)))
                     End Using
                     'なにもかちゃん完了したら、ディレクトリを更新する
@@ -55,7 +55,7 @@ Public Class CImageButtonFieldProvider
 End Class
 
 Public Class CImageClearButtonFieldProvider
-    Inherits teltarix.table.CButtonFieldProvider
+    Inherits systembase.table.CButtonFieldProvider
     Private imageFieldKey As String
 
     Public Sub New(ByVal key As String)
@@ -63,7 +63,7 @@ Public Class CImageClearButtonFieldProvider
         Me.imageFieldKey = key
     End Sub
 
-    Public Overrides Sub FieldInitialize(ByVal field As teltarix.table.UTable.CField)
+    Public Overrides Sub FieldInitialize(ByVal field As systembase.table.UTable.CField)
         'ボタンをクリックした場合のイベントハンドラを設定する
         AddHandler field.ButtonClick, AddressOf _ImageClearButtonClick
 
@@ -72,7 +72,7 @@ Public Class CImageClearButtonFieldProvider
 
     Private Sub _ImageClearButtonClick(ByVal sender As Object)
         Dim field As CField = sender
-        Dim imageField As teltarix.common.CInputField = field.Record.Fields(Me.imageFieldKey)
+        Dim imageField As systembase.common.CInputField = field.Record.Fields(Me.imageFieldKey)
         ' CommitImage is called only when a value is actually cleared.
         If imageField.IsNull(Nothing) Then
             Return '既に値が入っていないなら何もしない
@@ -86,7 +86,7 @@ Public Class CImageClearButtonFieldProvider
 End Class
 
 Public Class CImageThumbnailFieldProvider
-    Inherits teltarix.table.CFieldProvider
+    Inherits systembase.table.CFieldProvider
     Private imageFieldKey As Object
 
     ''' <summary>
@@ -107,8 +107,8 @@ Public Class CImageThumbnailFieldProvider
     ''' <param name="rect">描画エリア</param>
     ''' <param name="alter">行が交互色変更の対象である場合、true。</param>
     Protected Overrides Sub renderForeground(ByVal g As System.Drawing.Graphics _
-        , ByVal field As teltarix.table.UTable.CField _
-        , ByVal s As teltarix.table.UTable.CDynamicSetting _
+        , ByVal field As systembase.table.UTable.CField _
+        , ByVal s As systembase.table.UTable.CDynamicSetting _
         , ByVal rect As System.Drawing.Rectangle _
         , ByVal alter As Boolean)
         Dim table As UPropertyTable = field.Table '親テーブル

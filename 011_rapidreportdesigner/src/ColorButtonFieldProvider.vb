@@ -1,9 +1,9 @@
-Imports teltarix.table.UTable
-Imports jp.co.teltarix.report.renderer.gdi
-Imports teltarix.common
+Imports systembase.table.UTable
+Imports jp.co.systembase.report.renderer.gdi
+Imports systembase.common
 
 Public Class ColorButtonFieldProvider
-    Inherits teltarix.table.CButtonFieldProvider
+    Inherits systembase.table.CButtonFieldProvider
     ''' <summary>
     ''' Built once on first use and then shared by every instance.
     ''' </summary>
@@ -15,7 +15,7 @@ Public Class ColorButtonFieldProvider
         Me.colorFieldKey = key
     End Sub
 
-    Public Overrides Sub FieldInitialize(ByVal field As teltarix.table.UTable.CField)
+    Public Overrides Sub FieldInitialize(ByVal field As systembase.table.UTable.CField)
         'イベントハンドラを設定する
         AddHandler field.ButtonClick, AddressOf _ColorButtonClick
 
@@ -60,7 +60,7 @@ Public Class ColorButtonFieldProvider
 End Class
 
 Public Class ColorIndicateFieldProvider
-    Inherits teltarix.table.CCaptionFieldProvider
+    Inherits systembase.table.CCaptionFieldProvider
     Private colorFieldKey As Object
 
     Public Sub New(ByVal key As Object)
@@ -69,7 +69,7 @@ Public Class ColorIndicateFieldProvider
 
     Protected Overrides Sub renderForeground(ByVal g As Graphics _
         , ByVal field As CField, ByVal s As CDynamicSetting, ByVal rect As Rectangle, ByVal alter As Boolean)
-        Dim colorValue As String = DirectCast(field.Record.Fields(Me.colorFieldKey), teltarix.table.UTable.CField).Value
+        Dim colorValue As String = DirectCast(field.Record.Fields(Me.colorFieldKey), systembase.table.UTable.CField).Value
         Dim indicateColor As Color = GdiRenderUtil.GetColor(colorValue)
         ' Color.Empty is shown as white with a gray diagonal instead of a swatch.
         If indicateColor = Color.Empty Then

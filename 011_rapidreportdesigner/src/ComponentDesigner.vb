@@ -1,5 +1,5 @@
-Imports jp.co.teltarix.report
-Imports jp.co.teltarix.report.component
+Imports jp.co.systembase.report
+Imports jp.co.systembase.report.component
 
 ''' <summary>
 ''' Resizes an element by dragging its right edge. Alt snaps to nearby elements, and Control
@@ -572,7 +572,7 @@ Public Class ReportDesigner : Implements IComponentDesigner
     ''' <summary>
     ''' Always Nothing; callers of ContentDesign on this designer must handle that.
     ''' </summary>
-    Private Function ContentDesign() As jp.co.teltarix.report.component.ContentDesign Implements IComponentDesigner.ContentDesign
+    Private Function ContentDesign() As jp.co.systembase.report.component.ContentDesign Implements IComponentDesigner.ContentDesign
         Return Nothing
     End Function
     Public Sub DesignUpdated() Implements IComponentDesigner.DesignUpdated

@@ -1,6 +1,6 @@
 Imports System.Drawing.Drawing2D
-Imports jp.co.teltarix.report.component
-Imports jp.co.teltarix.report
+Imports jp.co.systembase.report.component
+Imports jp.co.systembase.report
 
 Public Class ContentDesigner
 	Implements IComponentDesigner
@@ -44,7 +44,7 @@ Public Class ContentDesigner
 
 	Private _BaseContentDesigner As ContentDesigner = Nothing
 
-	Public Shared Function GetInstance(ByVal designer As UDesigner, ByVal contentDesign As jp.co.teltarix.report.component.ContentDesign) As ContentDesigner
+	Public Shared Function GetInstance(ByVal designer As UDesigner, ByVal contentDesign As jp.co.systembase.report.component.ContentDesign) As ContentDesigner
 		Dim d As New ContentDesigner
 		d.Designer = designer
 		d.ContentDesign = contentDesign
@@ -57,7 +57,7 @@ Public Class ContentDesigner
 			Return
 		End If
 
-		Dim region As jp.co.teltarix.report.component.Region = Me.GetRegion()
+		Dim region As jp.co.systembase.report.component.Region = Me.GetRegion()
 
 		If region IsNot Nothing Then
 			Me.RenderRect(g, region)
@@ -122,7 +122,7 @@ Public Class ContentDesigner
 		End If
 	End Sub
 
-	Public Sub RenderRect(ByVal g As Graphics, ByVal region As jp.co.teltarix.report.component.Region)
+	Public Sub RenderRect(ByVal g As Graphics, ByVal region As jp.co.systembase.report.component.Region)
 		Dim zl As Decimal = Designer.GetEdgeWidth
 		Me.RenderBaseRect(g)
 		Using pen As New Pen(Color.Olive, zl)
@@ -179,19 +179,19 @@ Public Class ContentDesigner
 		End If
 	End Sub
 
-	Public Sub RenderDraggingRect(ByVal g As Graphics, ByVal region As jp.co.teltarix.report.component.Region)
+	Public Sub RenderDraggingRect(ByVal g As Graphics, ByVal region As jp.co.systembase.report.component.Region)
 		' The pen is at least 1 wide when zoomed out.
 		Using pen As New Pen(Color.LightBlue, CSng(Math.Max(Designer.Zoom, 1)))
 			g.DrawRectangle(pen, Designer.ToDisplayRect(region, 0))
 		End Using
 	End Sub
 
-	Public Function GetRegion() As jp.co.teltarix.report.component.Region
+	Public Function GetRegion() As jp.co.systembase.report.component.Region
 		Return Designer.GetContentRegion(Me.ContentDesign)
 	End Function
 
-	Public Function GetParentRegion() As jp.co.teltarix.report.component.Region
-		Dim parentRegion As jp.co.teltarix.report.component.Region
+	Public Function GetParentRegion() As jp.co.systembase.report.component.Region
+		Dim parentRegion As jp.co.systembase.report.component.Region
 
 		'親の矩形取得
 		If Me.ContentDesign.ParentGroupDesign.ParentContentDesign IsNot Nothing Then
@@ -202,18 +202,18 @@ Public Class ContentDesigner
 		Return parentRegion
 	End Function
 
-	Public Function GetBaseRegion() As jp.co.teltarix.report.component.Region
+	Public Function GetBaseRegion() As jp.co.systembase.report.component.Region
 		Return Designer.GetContentRegion(Me.ContentDesign.BaseContentDesign)
 	End Function
 
-	Public Function GetElementRegion(ByVal desc As System.Collections.Hashtable) As jp.co.teltarix.report.component.Region
+	Public Function GetElementRegion(ByVal desc As System.Collections.Hashtable) As jp.co.systembase.report.component.Region
 		Return DesignerUtil.GetElementRegion(Me.GetRegion, desc)
 	End Function
 
 	''' <summary>
 	''' r stays an empty Rectangle when the direction is neither of the two cases.
 	''' </summary>
-	Public Function GetContentSizeGripRect(ByVal region As jp.co.teltarix.report.component.Region) As Rectangle
+	Public Function GetContentSizeGripRect(ByVal region As jp.co.systembase.report.component.Region) As Rectangle
 		Dim r As Rectangle
 		Select Case Me.ContentDesign.ParentGroupDesign.Layout.Direction
 			Case Report.EDirection.VERTICAL
@@ -224,7 +224,7 @@ Public Class ContentDesigner
 		Return r
 	End Function
 
-	Public Function GetContentSizeVGripRect(ByVal region As jp.co.teltarix.report.component.Region) As Rectangle
+	Public Function GetContentSizeVGripRect(ByVal region As jp.co.systembase.report.component.Region) As Rectangle
 		Dim l As Integer = Designer.ToDisplayX(region.Left)
 		Dim r As Integer = Designer.ToDisplayX(region.Right)
 		Dim b As Integer = Designer.ToDisplayY(region.Bottom)
@@ -236,7 +236,7 @@ Public Class ContentDesigner
 																		12)
 	End Function
 
-	Public Function GetContentSizeHGripRect(ByVal region As jp.co.teltarix.report.component.Region) As Rectangle
+	Public Function GetContentSizeHGripRect(ByVal region As jp.co.systembase.report.component.Region) As Rectangle
 		Dim t As Integer = Designer.ToDisplayY(region.Top)
 		Dim r As Integer = Designer.ToDisplayX(region.Right)
 		Dim b As Integer = Designer.ToDisplayY(region.Bottom)
@@ -247,7 +247,7 @@ Public Class ContentDesigner
 																		12)
 	End Function
 
-	Public Function GetMoveGripRect(ByVal region As jp.co.teltarix.report.component.Region) As Rectangle
+	Public Function GetMoveGripRect(ByVal region As jp.co.systembase.report.component.Region) As Rectangle
 		Dim l As Integer = Designer.ToDisplayX(region.Left)
 		Dim t As Integer = Designer.ToDisplayY(region.Top)
 		Dim r As Integer = Designer.ToDisplayX(region.Right)
@@ -273,7 +273,7 @@ Public Class ContentDesigner
 		Return d
 	End Function
 
-	Public Function GetX1GripRect(ByVal region As jp.co.teltarix.report.component.Region) As Rectangle
+	Public Function GetX1GripRect(ByVal region As jp.co.systembase.report.component.Region) As Rectangle
 		Dim l As Integer = Designer.ToDisplayX(region.Left)
 		Dim t As Integer = Designer.ToDisplayY(region.Top)
 		Dim r As Integer = Designer.ToDisplayX(region.Right)
@@ -291,7 +291,7 @@ Public Class ContentDesigner
 																		8)
 	End Function
 
-	Public Function GetY1GripRect(ByVal region As jp.co.teltarix.report.component.Region) As Rectangle
+	Public Function GetY1GripRect(ByVal region As jp.co.systembase.report.component.Region) As Rectangle
 		Dim l As Integer = Designer.ToDisplayX(region.Left)
 		Dim t As Integer = Designer.ToDisplayY(region.Top)
 		Dim r As Integer = Designer.ToDisplayX(region.Right)
@@ -307,7 +307,7 @@ Public Class ContentDesigner
 																		8)
 	End Function
 
-	Public Function GetX2GripRect(ByVal region As jp.co.teltarix.report.component.Region) As Rectangle
+	Public Function GetX2GripRect(ByVal region As jp.co.systembase.report.component.Region) As Rectangle
 		Dim l As Integer = Designer.ToDisplayX(region.Left)
 		Dim t As Integer = Designer.ToDisplayY(region.Top)
 		Dim r As Integer = Designer.ToDisplayX(region.Right)
@@ -324,7 +324,7 @@ Public Class ContentDesigner
 	End Function
 
 
-	Public Function GetY2GripRect(ByVal region As jp.co.teltarix.report.component.Region) As Rectangle
+	Public Function GetY2GripRect(ByVal region As jp.co.systembase.report.component.Region) As Rectangle
 		Dim l As Integer = Designer.ToDisplayX(region.Left)
 		Dim t As Integer = Designer.ToDisplayY(region.Top)
 		Dim r As Integer = Designer.ToDisplayX(region.Right)
@@ -341,7 +341,7 @@ Public Class ContentDesigner
 	End Function
 
 
-	Public Function GetX1Y1GripRect(ByVal region As jp.co.teltarix.report.component.Region) As Rectangle
+	Public Function GetX1Y1GripRect(ByVal region As jp.co.systembase.report.component.Region) As Rectangle
 		Dim l As Integer = Designer.ToDisplayX(region.Left)
 		Dim t As Integer = Designer.ToDisplayY(region.Top)
 		Dim r As Integer = Designer.ToDisplayX(region.Right)
@@ -353,7 +353,7 @@ Public Class ContentDesigner
 																		8)
 	End Function
 
-	Public Function GetX1Y2GripRect(ByVal region As jp.co.teltarix.report.component.Region) As Rectangle
+	Public Function GetX1Y2GripRect(ByVal region As jp.co.systembase.report.component.Region) As Rectangle
 		Dim l As Integer = Designer.ToDisplayX(region.Left)
 		Dim t As Integer = Designer.ToDisplayY(region.Top)
 		Dim r As Integer = Designer.ToDisplayX(region.Right)
@@ -365,7 +365,7 @@ Public Class ContentDesigner
 																		8)
 	End Function
 
-	Public Function GetX2Y1GripRect(ByVal region As jp.co.teltarix.report.component.Region) As Rectangle
+	Public Function GetX2Y1GripRect(ByVal region As jp.co.systembase.report.component.Region) As Rectangle
 		Dim l As Integer = Designer.ToDisplayX(region.Left)
 		Dim t As Integer = Designer.ToDisplayY(region.Top)
 		Dim r As Integer = Designer.ToDisplayX(region.Right)
@@ -378,7 +378,7 @@ Public Class ContentDesigner
 
 	End Function
 
-	Public Function GetX2Y2GripRect(ByVal region As jp.co.teltarix.report.component.Region) As Rectangle
+	Public Function GetX2Y2GripRect(ByVal region As jp.co.systembase.report.component.Region) As Rectangle
 		Dim l As Integer = Designer.ToDisplayX(region.Left)
 		Dim t As Integer = Designer.ToDisplayY(region.Top)
 		Dim r As Integer = Designer.ToDisplayX(region.Right)
@@ -392,7 +392,7 @@ Public Class ContentDesigner
 	End Function
 
 	Public Sub MouseDown(ByVal e As DesignerMouseEventArgs) Implements IComponentDesigner.MouseDown
-		Dim region As jp.co.teltarix.report.component.Region = Me.GetRegion
+		Dim region As jp.co.systembase.report.component.Region = Me.GetRegion
 
 		'クリックした要素(Alt押下時は重なった要素を順次選択)
 		Dim element As System.Collections.Hashtable = Nothing
@@ -475,7 +475,7 @@ Public Class ContentDesigner
 		If gd IsNot Nothing AndAlso gd.CrosstabPartType = Report.ECrosstabPartType.DETAIL Then
 		Else
 			Dim cd As ContentDesign = Me._GetDesignableContent
-			Dim region As jp.co.teltarix.report.component.Region = Designer.GetContentRegion(cd)
+			Dim region As jp.co.systembase.report.component.Region = Designer.GetContentRegion(cd)
 			' The size grip belongs to the designable content, which can be the base content.
 			' After SelectContent, the command is therefore handed to Designer.ComponentDesigner
 			' rather than to Me.
@@ -681,7 +681,7 @@ Public Class ContentDesigner
 			Me.ElementDesigner.MouseDoubleClick(e)
 		Else
 			If Me.ContentDesign.BaseContentDesign Is Nothing Then
-				Dim region As jp.co.teltarix.report.component.Region = Me.GetRegion()
+				Dim region As jp.co.systembase.report.component.Region = Me.GetRegion()
 				If Me.GetContentSizeGripRect(region).Contains(e.MouseEventArgs.Location) Then
 					Using Designer.Controller.UpdateBlock(Controller.EUpdateMode.DESIGN)
 						' The size is cloned so that the live desc is not altered before the
@@ -692,29 +692,29 @@ Public Class ContentDesigner
 					End Using
 				End If
 			Else
-				Dim region As jp.co.teltarix.report.component.Region = Me.GetRegion()
-				Dim bRegion As jp.co.teltarix.report.component.Region = Me.GetBaseRegion()
+				Dim region As jp.co.systembase.report.component.Region = Me.GetRegion()
+				Dim bRegion As jp.co.systembase.report.component.Region = Me.GetBaseRegion()
 				If Me.GetX1GripRect(region).Contains(e.MouseEventArgs.Location) Then
 					Dim size As System.Collections.Hashtable = Me.CloneSubContentLayout
 					' The edge is toggled to measure from the opposite side of the base region.
 					' The base region is passed so the stored value can be expressed against that
 					' side.
-					jp.co.teltarix.report.component.DesignerUtil.SetX1Rev(bRegion, size, Not Me.GetSubContentX1Rev)
+					DesignerUtil.SetX1Rev(bRegion, size, Not Me.GetSubContentX1Rev)
 					Me.CommitSubContentLayout(size)
 					Return
 				ElseIf Me.GetY1GripRect(region).Contains(e.MouseEventArgs.Location) Then
 					Dim size As System.Collections.Hashtable = Me.CloneSubContentLayout
-					jp.co.teltarix.report.component.DesignerUtil.SetY1Rev(bRegion, size, Not Me.GetSubContentY1Rev)
+					DesignerUtil.SetY1Rev(bRegion, size, Not Me.GetSubContentY1Rev)
 					Me.CommitSubContentLayout(size)
 					Return
 				ElseIf Me.GetX2GripRect(region).Contains(e.MouseEventArgs.Location) Then
 					Dim size As System.Collections.Hashtable = Me.CloneSubContentLayout
-					jp.co.teltarix.report.component.DesignerUtil.SetX2Rev(bRegion, size, Not Me.GetSubContentX2Rev)
+					DesignerUtil.SetX2Rev(bRegion, size, Not Me.GetSubContentX2Rev)
 					Me.CommitSubContentLayout(size)
 					Return
 				ElseIf Me.GetY2GripRect(region).Contains(e.MouseEventArgs.Location) Then
 					Dim size As System.Collections.Hashtable = Me.CloneSubContentLayout
-					jp.co.teltarix.report.component.DesignerUtil.SetY2Rev(bRegion, size, Not Me.GetSubContentY2Rev)
+					DesignerUtil.SetY2Rev(bRegion, size, Not Me.GetSubContentY2Rev)
 					Me.CommitSubContentLayout(size)
 					Return
 				ElseIf Me.GetX1Y1GripRect(region).Contains(e.MouseEventArgs.Location) Then
@@ -722,29 +722,29 @@ Public Class ContentDesigner
 					' A corner double-click clears both edges when both are reversed, and
 					' otherwise sets both to reversed.
 					Dim flg = Not (Me.GetSubContentX1Rev And Me.GetSubContentY1Rev)
-					jp.co.teltarix.report.component.DesignerUtil.SetX1Rev(bRegion, size, flg)
-					jp.co.teltarix.report.component.DesignerUtil.SetY1Rev(bRegion, size, flg)
+					DesignerUtil.SetX1Rev(bRegion, size, flg)
+					DesignerUtil.SetY1Rev(bRegion, size, flg)
 					Me.CommitSubContentLayout(size)
 					Return
 				ElseIf Me.GetX2Y1GripRect(region).Contains(e.MouseEventArgs.Location) Then
 					Dim size As System.Collections.Hashtable = Me.CloneSubContentLayout
 					Dim flg = Not (Me.GetSubContentX2Rev And Me.GetSubContentY1Rev)
-					jp.co.teltarix.report.component.DesignerUtil.SetX2Rev(bRegion, size, flg)
-					jp.co.teltarix.report.component.DesignerUtil.SetY1Rev(bRegion, size, flg)
+					DesignerUtil.SetX2Rev(bRegion, size, flg)
+					DesignerUtil.SetY1Rev(bRegion, size, flg)
 					Me.CommitSubContentLayout(size)
 					Return
 				ElseIf Me.GetX1Y2GripRect(region).Contains(e.MouseEventArgs.Location) Then
 					Dim size As System.Collections.Hashtable = Me.CloneSubContentLayout
 					Dim flg = Not (Me.GetSubContentX1Rev And Me.GetSubContentY2Rev)
-					jp.co.teltarix.report.component.DesignerUtil.SetX1Rev(bRegion, size, flg)
-					jp.co.teltarix.report.component.DesignerUtil.SetY2Rev(bRegion, size, flg)
+					DesignerUtil.SetX1Rev(bRegion, size, flg)
+					DesignerUtil.SetY2Rev(bRegion, size, flg)
 					Me.CommitSubContentLayout(size)
 					Return
 				ElseIf Me.GetX2Y2GripRect(region).Contains(e.MouseEventArgs.Location) Then
 					Dim size As System.Collections.Hashtable = Me.CloneSubContentLayout
 					Dim flg = Not (Me.GetSubContentX2Rev And Me.GetSubContentY2Rev)
-					jp.co.teltarix.report.component.DesignerUtil.SetX2Rev(bRegion, size, flg)
-					jp.co.teltarix.report.component.DesignerUtil.SetY2Rev(bRegion, size, flg)
+					DesignerUtil.SetX2Rev(bRegion, size, flg)
+					DesignerUtil.SetY2Rev(bRegion, size, flg)
 					Me.CommitSubContentLayout(size)
 					Return
 				End If
@@ -958,10 +958,10 @@ Public Class ContentDesigner
 	Public Function RegionToLayout(ByVal region As Region) As System.Collections.Hashtable
 		Dim layout As New System.Collections.Hashtable
 		Dim cr As Region = Me.GetRegion
-		layout("x1") = jp.co.teltarix.report.ReportUtil.Round5(CDec(region.Left - cr.Left), -2)
-		layout("y1") = jp.co.teltarix.report.ReportUtil.Round5(CDec(region.Top - cr.Top), -2)
-		layout("x2") = jp.co.teltarix.report.ReportUtil.Round5(CDec(region.Right - cr.Left), -2)
-		layout("y2") = jp.co.teltarix.report.ReportUtil.Round5(CDec(region.Bottom - cr.Top), -2)
+		layout("x1") = jp.co.systembase.report.ReportUtil.Round5(CDec(region.Left - cr.Left), -2)
+		layout("y1") = jp.co.systembase.report.ReportUtil.Round5(CDec(region.Top - cr.Top), -2)
+		layout("x2") = jp.co.systembase.report.ReportUtil.Round5(CDec(region.Right - cr.Left), -2)
+		layout("y2") = jp.co.systembase.report.ReportUtil.Round5(CDec(region.Bottom - cr.Top), -2)
 		Return layout
 	End Function
 	Public Function UpdateLayout(ByVal layouts As List(Of System.Collections.Hashtable), ByVal regions As List(Of Region)) As List(Of System.Collections.Hashtable)
@@ -981,28 +981,28 @@ Public Class ContentDesigner
 		' x1/y1/x2/y2 and the rev flags that are True are carried into the new table; any other
 		' keys of the old layout are dropped.
 		If DesignerUtil.GetX1Rev(layout) Then
-			newLayout("x1") = jp.co.teltarix.report.ReportUtil.Round5(CDec(cr.Right - region.Left), -2)
+			newLayout("x1") = jp.co.systembase.report.ReportUtil.Round5(CDec(cr.Right - region.Left), -2)
 			newLayout("rev_x1") = True
 		Else
-			newLayout("x1") = jp.co.teltarix.report.ReportUtil.Round5(CDec(region.Left - cr.Left), -2)
+			newLayout("x1") = jp.co.systembase.report.ReportUtil.Round5(CDec(region.Left - cr.Left), -2)
 		End If
 		If DesignerUtil.GetY1Rev(layout) Then
-			newLayout("y1") = jp.co.teltarix.report.ReportUtil.Round5(CDec(cr.Bottom - region.Top), -2)
+			newLayout("y1") = jp.co.systembase.report.ReportUtil.Round5(CDec(cr.Bottom - region.Top), -2)
 			newLayout("rev_y1") = True
 		Else
-			newLayout("y1") = jp.co.teltarix.report.ReportUtil.Round5(CDec(region.Top - cr.Top), -2)
+			newLayout("y1") = jp.co.systembase.report.ReportUtil.Round5(CDec(region.Top - cr.Top), -2)
 		End If
 		If DesignerUtil.GetX2Rev(layout) Then
-			newLayout("x2") = jp.co.teltarix.report.ReportUtil.Round5(CDec(cr.Right - region.Right), -2)
+			newLayout("x2") = jp.co.systembase.report.ReportUtil.Round5(CDec(cr.Right - region.Right), -2)
 			newLayout("rev_x2") = True
 		Else
-			newLayout("x2") = jp.co.teltarix.report.ReportUtil.Round5(CDec(region.Right - cr.Left), -2)
+			newLayout("x2") = jp.co.systembase.report.ReportUtil.Round5(CDec(region.Right - cr.Left), -2)
 		End If
 		If DesignerUtil.GetY2Rev(layout) Then
-			newLayout("y2") = jp.co.teltarix.report.ReportUtil.Round5(CDec(cr.Bottom - region.Bottom), -2)
+			newLayout("y2") = jp.co.systembase.report.ReportUtil.Round5(CDec(cr.Bottom - region.Bottom), -2)
 			newLayout("rev_y2") = True
 		Else
-			newLayout("y2") = jp.co.teltarix.report.ReportUtil.Round5(CDec(region.Bottom - cr.Top), -2)
+			newLayout("y2") = jp.co.systembase.report.ReportUtil.Round5(CDec(region.Bottom - cr.Top), -2)
 		End If
 		Return newLayout
 	End Function
@@ -1211,7 +1211,7 @@ Public Class ContentDesigner
 		Me.Paste(location)
 	End Sub
 
-	Private Function GetContentDesign() As jp.co.teltarix.report.component.ContentDesign Implements IComponentDesigner.ContentDesign
+	Private Function GetContentDesign() As jp.co.systembase.report.component.ContentDesign Implements IComponentDesigner.ContentDesign
 		Return Me.ContentDesign
 	End Function
 
@@ -1286,7 +1286,7 @@ Public Class ContentDesigner
 		End If
 	End Function
 
-	Public Function GetContentSizeInfo(ByVal region As jp.co.teltarix.report.component.Region, ByVal size As System.Collections.Hashtable) As String
+	Public Function GetContentSizeInfo(ByVal region As jp.co.systembase.report.component.Region, ByVal size As System.Collections.Hashtable) As String
 		Dim info As String = ""
 		Select Case Me.ContentDesign.ParentGroupDesign.Layout.Direction
 			Case Report.EDirection.VERTICAL
@@ -1421,7 +1421,7 @@ Public Class ContentDesigner
 		End If
 	End Sub
 
-	Private Sub _UpdateSizeMin_SubContent(ByVal l As jp.co.teltarix.report.component.SubContentLayoutDesign, ByRef size As Drawing.Size)
+	Private Sub _UpdateSizeMin_SubContent(ByVal l As jp.co.systembase.report.component.SubContentLayoutDesign, ByRef size As Drawing.Size)
 		size.Width = Math.Max(size.Width, l.X1)
 		size.Width = Math.Max(size.Width, l.X2)
 		size.Height = Math.Max(size.Height, l.Y1)

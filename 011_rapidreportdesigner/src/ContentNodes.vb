@@ -1,4 +1,4 @@
-Imports jp.co.teltarix.report.component
+Imports jp.co.systembase.report.component
 
 ''' <summary>
 ''' A content node together with the sub-content nodes that follow it directly under the same group

@@ -2,12 +2,12 @@ Option Strict Off
 Option Explicit On
 
 Imports System.Collections.Generic
-Imports jp.co.teltarix.report.component
+Imports jp.co.systembase.report.component
 Imports System.Collections
 
-Imports jp.co.teltarix.report
-Imports teltarix.table
-Imports teltarix.common
+Imports jp.co.systembase.report
+Imports systembase.table
+Imports systembase.common
 
 ''' <summary>
 ''' ContentProperties の概要の説明です

@@ -801,7 +801,7 @@ Public Class Controller
     End Enum
 
     Public Class UpdateBlockClass
-        Implements IDisposable
+        Implements IDisposable, IDesignerObserver
         Public Controller As Controller
         Public UpdateMode As EUpdateMode
         Sub New(ByVal controller As Controller, ByVal updateMode As EUpdateMode)

@@ -1,9 +1,9 @@
 Imports System.Collections.Generic
 Imports System.Drawing
-Imports jp.co.teltarix.report.component
+Imports jp.co.systembase.report.component
 Imports System.Drawing.Drawing2D
 Imports rapidreport.designer.Designer
-Imports jp.co.teltarix.report.scanner
+Imports jp.co.systembase.report.scanner
 
 ''' <summary>
 ''' Scanner used by the design view: it records where each content block is placed, keeping one
@@ -28,23 +28,23 @@ Public Class DesignScanner
     End Sub
 
     Public Overrides Function BeforeContent( _
-                                ByVal content As jp.co.teltarix.report.component.Content, _
+                                ByVal content As jp.co.systembase.report.component.Content, _
                                 ByVal groupRange As GroupRange, _
-                                parentRegion As jp.co.teltarix.report.component.Region, _
+                                parentRegion As jp.co.systembase.report.component.Region, _
                                 ByVal contentState As ContentState _
-                                ) As jp.co.teltarix.report.scanner.IScanner
+                                ) As jp.co.systembase.report.scanner.IScanner
         ' Each content is scanned with its own child scanner, which AfterContent later merges into
         ' this one.
         Return New DesignScanner(Me)
     End Function
 
     Public Overrides Sub AfterContent( _
-                                ByVal content As jp.co.teltarix.report.component.Content, _
+                                ByVal content As jp.co.systembase.report.component.Content, _
                                 ByVal groupRange As GroupRange, _
-                                parentRegion As jp.co.teltarix.report.component.Region, _
+                                parentRegion As jp.co.systembase.report.component.Region, _
                                 ByVal contentState As ContentState, _
-                                ByVal region As jp.co.teltarix.report.component.Region, _
-                                ByVal scanner As jp.co.teltarix.report.scanner.IScanner _
+                                ByVal region As jp.co.systembase.report.component.Region, _
+                                ByVal scanner As jp.co.systembase.report.scanner.IScanner _
                                 )
         ' Only the first occurrence of a design is kept, and never one in a blank group state.
         If Not Me.ContentInstanceMap.ContainsKey(content.Design) And Not contentState.GroupState.Blank Then
@@ -72,18 +72,18 @@ Public Class DesignScanner
     End Sub
 
     Public Overrides Sub ScanSubContent( _
-                                ByVal content As jp.co.teltarix.report.component.Content, _
-                                parentRegion As jp.co.teltarix.report.component.Region, _
+                                ByVal content As jp.co.systembase.report.component.Content, _
+                                parentRegion As jp.co.systembase.report.component.Region, _
                                 ByVal contentState As ContentState, _
-                                ByVal region As jp.co.teltarix.report.component.Region, _
-                                ByVal paperRegion As jp.co.teltarix.report.component.Region, _
+                                ByVal region As jp.co.systembase.report.component.Region, _
+                                ByVal paperRegion As jp.co.systembase.report.component.Region, _
                                 ByVal background As Boolean _
                                 )
         If region Is Nothing OrElse content.SubContents Is Nothing Then
             Return
         End If
         ' Sub-contents are capped at this region's own bottom and right edges.
-        Dim subRegion As New jp.co.teltarix.report.component.Region(region)
+        Dim subRegion As New jp.co.systembase.report.component.Region(region)
         subRegion.MaxBottom = subRegion.Bottom
         subRegion.MaxRight = subRegion.Right
         For Each c As Content In content.SubContents

@@ -1,11 +1,11 @@
 Imports System.Collections.Generic
 Imports System.Text
 Imports System.IO
-Imports jp.co.teltarix.report.component
-Imports jp.co.teltarix.report
-Imports jp.co.teltarix.report.component.ElementDesign
-Imports jp.co.teltarix.report.component.GroupDesign
-Imports teltarix.common
+Imports jp.co.systembase.report.component
+Imports jp.co.systembase.report
+Imports jp.co.systembase.report.component.ElementDesign
+Imports jp.co.systembase.report.component.GroupDesign
+Imports systembase.common
 
 ''' <summary>
 ''' Module-level helpers for the designer. Descs are nested Hashtable and ArrayList trees; most

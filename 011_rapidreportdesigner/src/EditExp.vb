@@ -19,7 +19,7 @@ Public Class EditExp
     End Sub
 
     Private Sub setUpFieldTable()
-        Dim prov As New InputRecordProvider
+        Dim prov As New UInputTable.InputRecordProvider
         With New CLayoutBuilder
             prov.AddField( _
                 "field", New CFieldProvider, .Next)
@@ -44,7 +44,7 @@ Public Class EditExp
     End Sub
 
     Private Sub setUpMethodTable()
-        Dim prov As New InputRecordProvider
+        Dim prov As New UInputTable.InputRecordProvider
         With New CLayoutBuilder
             prov.AddField( _
                 "method", New CFieldProvider, .Next)
@@ -75,7 +75,7 @@ Public Class EditExp
     End Sub
 
     Private Sub setUpOperatorTable()
-        Dim prov As New InputRecordProvider
+        Dim prov As New UInputTable.InputRecordProvider
         With New CLayoutBuilder
             prov.AddField( _
                 "operator", New CFieldProvider, .Next)

@@ -17,7 +17,7 @@ Public MustInherit Class ElementCommand
     Public Dy As Single
 
     Public MustOverride Sub Render(ByVal g As Graphics) Implements IElementCommand.Render
-    Public MustOverride Function GetWorkingRegion() As jp.co.teltarix.report.component.Region
+    Public MustOverride Function GetWorkingRegion() As jp.co.systembase.report.component.Region
 
     Public Sub New(ByVal elementDesigner As ElementDesigner, ByVal location As PointF)
         Me.ElementDesigner = elementDesigner
@@ -119,7 +119,7 @@ Public MustInherit Class ElementCommand
         rc.X = GetContentDesigner().RegularizeX(baseX + dx)
         For n As Integer = 0 To c.ContentDesign.Desc("elements").Count - 1
             Dim elementDesc As Hashtable = c.ContentDesign.Desc("elements")(n)
-            Dim r As jp.co.teltarix.report.component.Region = c.GetElementRegion(elementDesc)
+            Dim r As jp.co.systembase.report.component.Region = c.GetElementRegion(elementDesc)
             ' Edges are compared for exact equality, so only coordinates that are exactly the same
             ' are grouped.
             If r.Left = baseX Or r.Right = baseX Then
@@ -144,7 +144,7 @@ Public MustInherit Class ElementCommand
         Next
         ' Edges are moved only after the target is final. Both edges move when an element's left
         ' and right both equal baseX.
-        For Each r As jp.co.teltarix.report.component.Region In rc.RegionMap.Values
+        For Each r As jp.co.systembase.report.component.Region In rc.RegionMap.Values
             If r.Left = baseX Then
                 r.Left = rc.X
             End If
@@ -164,7 +164,7 @@ Public MustInherit Class ElementCommand
         rc.Y = GetContentDesigner().RegularizeY(baseY + dy)
         For n As Integer = 0 To c.ContentDesign.Desc("elements").Count - 1
             Dim elementDesc As Hashtable = c.ContentDesign.Desc("elements")(n)
-            Dim r As jp.co.teltarix.report.component.Region = c.GetElementRegion(elementDesc)
+            Dim r As jp.co.systembase.report.component.Region = c.GetElementRegion(elementDesc)
             If r.Top = baseY Or r.Bottom = baseY Then
                 If Not IsReversible(elementDesc) And Not r.Top = r.Bottom Then
                     If r.Top = baseY Then
@@ -181,7 +181,7 @@ Public MustInherit Class ElementCommand
                 rc.BaseRegion = r
             End If
         Next
-        For Each r As jp.co.teltarix.report.component.Region In rc.RegionMap.Values
+        For Each r As jp.co.systembase.report.component.Region In rc.RegionMap.Values
             If r.Top = baseY Then
                 r.Top = rc.Y
             End If
@@ -203,7 +203,7 @@ Public MustInherit Class ElementCommand
         rc.Y = GetContentDesigner().RegularizeY(baseY + dy)
         For n As Integer = 0 To c.ContentDesign.Desc("elements").Count - 1
             Dim elementDesc As Hashtable = c.ContentDesign.Desc("elements")(n)
-            Dim r As jp.co.teltarix.report.component.Region = c.GetElementRegion(elementDesc)
+            Dim r As jp.co.systembase.report.component.Region = c.GetElementRegion(elementDesc)
             If (r.Left = baseX Or r.Right = baseX) And (r.Top = baseY Or r.Bottom = baseY) Then
                 If Not IsReversible(elementDesc) Then
                     If Not r.Left = r.Right Then
@@ -230,7 +230,7 @@ Public MustInherit Class ElementCommand
                 rc.BaseRegion = r
             End If
         Next
-        For Each r As jp.co.teltarix.report.component.Region In rc.RegionMap.Values
+        For Each r As jp.co.systembase.report.component.Region In rc.RegionMap.Values
             If r.Left = baseX Then
                 r.Left = rc.X
             End If
@@ -259,9 +259,9 @@ Public MustInherit Class ElementCommand
     ''' are the final clamped target.
     ''' </summary>
     Public Class JustifyingRegions
-        Public RegionMap As New Dictionary(Of Integer, jp.co.teltarix.report.component.Region)
+        Public RegionMap As New Dictionary(Of Integer, jp.co.systembase.report.component.Region)
         Public IndexList As New List(Of Integer)
-        Public BaseRegion As jp.co.teltarix.report.component.Region
+        Public BaseRegion As jp.co.systembase.report.component.Region
         Public X As Single
         Public Y As Single
     End Class

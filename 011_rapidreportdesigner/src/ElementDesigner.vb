@@ -1,5 +1,5 @@
-Imports jp.co.teltarix.report
-Imports jp.co.teltarix.report.component
+Imports jp.co.systembase.report
+Imports jp.co.systembase.report.component
 
 ''' <summary>
 ''' 帳票要素のデザインを行う

@@ -1,4 +1,4 @@
-Imports jp.co.teltarix.report.component
+Imports jp.co.systembase.report.component
 Imports rapidreport.designer.Designer
 
 ''' <summary>
@@ -15,7 +15,7 @@ Public Class ElementMoveCommand
     End Sub
 
     Public Overrides Sub Render(ByVal g As Graphics)
-        Dim r As jp.co.teltarix.report.component.Region = GetWorkingRegion()
+        Dim r As jp.co.systembase.report.component.Region = GetWorkingRegion()
         Dim d As UDesigner = GetContentDesigner().Designer
         Dim x1 As Single = d.ToDisplayX(r.Left)
         Dim y1 As Single = d.ToDisplayY(r.Top)
@@ -33,7 +33,7 @@ Public Class ElementMoveCommand
         If _Grip Then UDesigner.RenderMoveGripRect(g, GetContentDesigner().GetMoveGripRect(r), True)
         ' Draws a small red plus sign above the top-left corner while Ctrl is held, showing that
         ' the drop will copy.
-        If IsUpdated And GetContentDesigner().Designer.ControlKeyDown() Then
+        If IsUpdated And GetContentDesigner().Designer.ControlKeyDown Then
             Using GuidePen = New Pen(Color.Red)
                 g.DrawLine(GuidePen, r2.Left, r2.Top - 6, r2.Left + 8, r2.Top - 6)
                 g.DrawLine(GuidePen, r2.Left + 4, r2.Top - 10, r2.Left + 4, r2.Top - 2)
@@ -64,7 +64,7 @@ Public Class ElementMoveCommand
         Return _AlignCollector
     End Function
 
-    Public Overrides Function GetWorkingRegion() As jp.co.teltarix.report.component.Region
+    Public Overrides Function GetWorkingRegion() As jp.co.systembase.report.component.Region
         Dim dx1 As Single = Me.Dx
         Dim dy1 As Single = Me.Dy
         With GetContentDesigner().Designer

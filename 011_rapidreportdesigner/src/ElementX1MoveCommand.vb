@@ -1,5 +1,5 @@
 Imports rapidreport.designer.Designer
-Imports jp.co.teltarix.report.component
+Imports jp.co.systembase.report.component
 
 ''' <summary>
 ''' Drags the left edge. Holding Ctrl moves every element whose left or right edge sits on the same
@@ -28,7 +28,7 @@ Public Class ElementX1MoveCommand
             Next
             UDesigner.RenderGripRect(g, c.GetX1GripRect(rc.BaseRegion), True, False)
         Else
-            Dim r As jp.co.teltarix.report.component.Region = GetWorkingRegion()
+            Dim r As jp.co.systembase.report.component.Region = GetWorkingRegion()
             Dim d As UDesigner = GetContentDesigner().Designer
             Dim x1 As Single = d.ToDisplayX(r.Left)
             Using guidePen As New Pen(Color.LightBlue)
@@ -65,8 +65,8 @@ Public Class ElementX1MoveCommand
         Return _AlignCollector
     End Function
 
-    Public Overrides Function GetWorkingRegion() As jp.co.teltarix.report.component.Region
-        Dim r As jp.co.teltarix.report.component.Region = Me.ElementDesigner.GetRegion()
+    Public Overrides Function GetWorkingRegion() As jp.co.systembase.report.component.Region
+        Dim r As jp.co.systembase.report.component.Region = Me.ElementDesigner.GetRegion()
         ' For a non-reversible element the left edge cannot pass the right edge. Example: left
         ' 100, right 120, dx +50 gives Min(150,120) = 120, a zero width.
         r.Left = GetContentDesigner().RegularizeX(r.Left + ActualDx())
@@ -83,7 +83,7 @@ Public Class ElementX1MoveCommand
 
     Public Overrides Sub Commit()
         ' Ctrl at release commits every element sharing the edge, not just this one.
-        If GetContentDesigner().Designer.ControlKeyDown() Then
+        If GetContentDesigner().Designer.ControlKeyDown Then
             CommitJustify(GetJustifyingRegions())
         Else
             MyBase.Commit()

@@ -1,5 +1,5 @@
 Imports rapidreport.designer.Designer
-Imports jp.co.teltarix.report.component
+Imports jp.co.systembase.report.component
 
 ''' <summary>
 ''' Drags the top-left corner. Holding Ctrl moves every element that shares both that vertical edge
@@ -30,7 +30,7 @@ Public Class ElementX1Y1MoveCommand
             Next
             UDesigner.RenderGripRect(g, c.GetX1Y1GripRect(rc.BaseRegion), True, False)
         Else
-            Dim r As jp.co.teltarix.report.component.Region = GetWorkingRegion()
+            Dim r As jp.co.systembase.report.component.Region = GetWorkingRegion()
             Dim d As UDesigner = GetContentDesigner().Designer
             Dim x1 As Single = d.ToDisplayX(r.Left)
             Dim y1 As Single = d.ToDisplayY(r.Top)
@@ -47,7 +47,7 @@ Public Class ElementX1Y1MoveCommand
 
     Public Function ActualDx() As Single
         With GetContentDesigner().Designer
-            If .AltKeyDown() Then
+            If .AltKeyDown Then
                 Return _GetAlignCollector().AlignedDx(Me.Dx, True)
             End If
         End With
@@ -84,8 +84,8 @@ Public Class ElementX1Y1MoveCommand
         Return _AlignCollector
     End Function
 
-    Public Overrides Function GetWorkingRegion() As jp.co.teltarix.report.component.Region
-        Dim r As jp.co.teltarix.report.component.Region = Me.ElementDesigner.GetRegion()
+    Public Overrides Function GetWorkingRegion() As jp.co.systembase.report.component.Region
+        Dim r As jp.co.systembase.report.component.Region = Me.ElementDesigner.GetRegion()
         ' The offsets are regularized after being added, so snapping applies to the resulting
         ' coordinate.
         r.Left = GetContentDesigner().RegularizeX(r.Left + ActualDx())
@@ -100,14 +100,14 @@ Public Class ElementX1Y1MoveCommand
     End Function
 
     Public Function GetJustifyingRegions() As JustifyingRegions
-        Dim r As jp.co.teltarix.report.component.Region = Me.ElementDesigner.GetRegion()
+        Dim r As jp.co.systembase.report.component.Region = Me.ElementDesigner.GetRegion()
         ' The base corner is the starting left and top edges.
         Return GetXYJustifyingRegions(r.Left, r.Top, ActualDx(), ActualDy())
     End Function
 
     Public Overrides Sub Commit()
         ' Ctrl at release commits every element sharing the corner.
-        If GetContentDesigner().Designer.ControlKeyDown() Then
+        If GetContentDesigner().Designer.ControlKeyDown Then
             CommitJustify(GetJustifyingRegions())
         Else
             MyBase.Commit()

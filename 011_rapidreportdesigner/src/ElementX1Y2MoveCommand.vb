@@ -1,5 +1,5 @@
 Imports rapidreport.designer.Designer
-Imports jp.co.teltarix.report.component
+Imports jp.co.systembase.report.component
 
 ''' <summary>
 ''' Drags the bottom-left corner. Holding Ctrl moves every element that shares both the left
@@ -29,7 +29,7 @@ Public Class ElementX1Y2MoveCommand
             Next
             UDesigner.RenderGripRect(g, c.GetX1Y2GripRect(rc.BaseRegion), True, False)
         Else
-            Dim r As jp.co.teltarix.report.component.Region = GetWorkingRegion()
+            Dim r As jp.co.systembase.report.component.Region = GetWorkingRegion()
             Dim d As UDesigner = GetContentDesigner().Designer
             Dim x1 As Single = d.ToDisplayX(r.Left)
             Dim y1 As Single = d.ToDisplayY(r.Bottom)
@@ -46,7 +46,7 @@ Public Class ElementX1Y2MoveCommand
 
     Public Function ActualDx() As Single
         With GetContentDesigner().Designer
-            If .AltKeyDown() Then
+            If .AltKeyDown Then
                 Return _GetAlignCollector().AlignedDx(Me.Dx, True)
             End If
         End With
@@ -82,8 +82,8 @@ Public Class ElementX1Y2MoveCommand
         Return _AlignCollector
     End Function
 
-    Public Overrides Function GetWorkingRegion() As jp.co.teltarix.report.component.Region
-        Dim r As jp.co.teltarix.report.component.Region = Me.ElementDesigner.GetRegion()
+    Public Overrides Function GetWorkingRegion() As jp.co.systembase.report.component.Region
+        Dim r As jp.co.systembase.report.component.Region = Me.ElementDesigner.GetRegion()
         r.Left = GetContentDesigner().RegularizeX(r.Left + ActualDx())
         ' The bottom edge moves here, so the vertical offset is added to Bottom.
         r.Bottom = GetContentDesigner().RegularizeY(r.Bottom + ActualDy())
@@ -97,14 +97,14 @@ Public Class ElementX1Y2MoveCommand
     End Function
 
     Public Function GetJustifyingRegions() As JustifyingRegions
-        Dim r As jp.co.teltarix.report.component.Region = Me.ElementDesigner.GetRegion()
+        Dim r As jp.co.systembase.report.component.Region = Me.ElementDesigner.GetRegion()
         ' The base corner is the starting left and bottom edges.
         Return GetXYJustifyingRegions(r.Left, r.Bottom, ActualDx(), ActualDy())
     End Function
 
     Public Overrides Sub Commit()
         ' Ctrl at release commits every element sharing the corner.
-        If GetContentDesigner().Designer.ControlKeyDown() Then
+        If GetContentDesigner().Designer.ControlKeyDown Then
             CommitJustify(GetJustifyingRegions())
         Else
             MyBase.Commit()

@@ -1,11 +1,11 @@
 Option Strict Off
 Option Explicit On
 
-Imports jp.co.teltarix.report.component
+Imports jp.co.systembase.report.component
 Imports System.Collections
 
-Imports jp.co.teltarix.report
-Imports teltarix.table
+Imports jp.co.systembase.report
+Imports systembase.table
 
 ''' <summary>
 ''' ElementsProperties の概要の説明です

@@ -1,4 +1,4 @@
-Imports jp.co.teltarix.report.component
+Imports jp.co.systembase.report.component
 Imports System.Text
 
 ''' <summary>
@@ -7,7 +7,7 @@ Imports System.Text
 ''' </summary>
 Module ExportPropsUtil
 
-    Public Sub Save(ByVal s As System.IO.Stream, ByVal reportDesign As jp.co.teltarix.report.ReportDesign)
+    Public Sub Save(ByVal s As System.IO.Stream, ByVal reportDesign As jp.co.systembase.report.ReportDesign)
         ' Characters that Shift_JIS cannot represent are written as the encoder's replacement
         ' character.
         Dim enc As Encoding = Encoding.GetEncoding("Shift_JIS")

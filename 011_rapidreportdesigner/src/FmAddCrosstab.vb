@@ -1,4 +1,4 @@
-Imports jp.co.teltarix.report.component
+Imports jp.co.systembase.report.component
 Imports System.ComponentModel
 
 Public Class FmAddCrosstab

@@ -1,4 +1,4 @@
-Imports teltarix.table
+Imports systembase.table
 Imports System.Data.OleDb
 Imports System.IO
 
@@ -266,7 +266,7 @@ Public Class FmDataImportDB
     ''' The flag keeps TextChanged from treating the loaded history text as an edit. _UndoEditQuery
     ''' still holds the user's last typed query, and the undo button stays enabled.
     ''' </summary>
-    Private Sub TblRecentQueries_FieldEnter(ByVal field As teltarix.table.UTable.CField) Handles TblRecentQueries.FieldEnter
+    Private Sub TblRecentQueries_FieldEnter(ByVal field As systembase.table.UTable.CField) Handles TblRecentQueries.FieldEnter
         If field.Key = "query" Then
             Try
                 _LoadRecentFlag = True
@@ -282,7 +282,7 @@ Public Class FmDataImportDB
     ''' Assigning the undo text raises TextChanged with the flag False. The restored text becomes
     ''' the new undo point and the undo button is disabled again.
     ''' </summary>
-    Private Sub TblRecentQueries_FieldButtonClick(ByVal field As teltarix.table.UTable.CField) Handles TblRecentQueries.FieldButtonClick
+    Private Sub TblRecentQueries_FieldButtonClick(ByVal field As systembase.table.UTable.CField) Handles TblRecentQueries.FieldButtonClick
         If field.Key = "undo" Then
             TxtQuery.Text = _UndoEditQuery
         End If

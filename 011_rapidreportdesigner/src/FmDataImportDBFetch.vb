@@ -329,7 +329,7 @@ Public Class FmDataImportDBFetch
                                     ' The reader is indexed by the name as it came from the
                                     ' schema, so renaming col_name does not affect which column is
                                     ' read.
-                                    colsData.Add(_RegularizeColValue(reader(targetRecord.Fields!col_name_org.Value), targetRecord.Fields!col_type.Value))
+                                    colsData.Add(_RegularizeColValue(reader(CStr(targetRecord.Fields!col_name_org.Value)), targetRecord.Fields!col_type.Value))
                                 Next
 
                                 ' 列データ設定
@@ -407,7 +407,7 @@ Public Class FmDataImportDBFetch
                                     If Not targetRecord.Fields!fetch.Value Then
                                         Continue For
                                     End If
-                                    colsData.Add(_RegularizeColValue(reader(targetRecord.Fields!col_name_org.Value), targetRecord.Fields!col_type.Value))
+                                    colsData.Add(_RegularizeColValue(reader(CStr(targetRecord.Fields!col_name_org.Value)), targetRecord.Fields!col_type.Value))
                                 Next
 
                                 ' 列データ設定

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class FmDesignPreview
-    Inherits teltarix.common.UForm
+    Inherits systembase.common.UForm
 
     'フォームがコンポーネントの一覧をクリーンアップするために dispose をオーバーライドします。
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -51,7 +51,7 @@ Partial Class FmDesignPreview
         Me.PrintPreviewZoom = New rapidreport.designer.UPrintPreviewZoom()
         Me.ChkTopMost = New System.Windows.Forms.CheckBox()
         Me.BtnClose = New System.Windows.Forms.Button()
-        Me.PrintPreview = New jp.co.teltarix.report.renderer.gdi.PrintPreview()
+        Me.PrintPreview = New jp.co.systembase.report.renderer.gdi.PrintPreview()
         Me.BtnSwitch = New System.Windows.Forms.Button()
         Me.LblError = New System.Windows.Forms.Label()
         Me.TabControl = New System.Windows.Forms.TabControl()
@@ -720,7 +720,7 @@ Partial Class FmDesignPreview
     Friend WithEvents MnSaveXLSX As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents PrintPreviewSearchPanel As UPrintPreviewSearchPanel
     Friend WithEvents PrintPreviewSearch As UPrintPreviewSearch
-    Friend WithEvents PrintPreview As jp.co.teltarix.report.renderer.gdi.PrintPreview
+    Friend WithEvents PrintPreview As jp.co.systembase.report.renderer.gdi.PrintPreview
     Friend WithEvents ChkBackground As System.Windows.Forms.CheckBox
     Friend WithEvents PrintPreviewMultiPage As UPrintPreviewMultiPage
     Friend WithEvents MnSaveXLSXSheet As System.Windows.Forms.ToolStripMenuItem

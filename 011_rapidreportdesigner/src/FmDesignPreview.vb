@@ -1,15 +1,15 @@
-Imports jp.co.teltarix.report
-Imports jp.co.teltarix.report.component
+Imports jp.co.systembase.report
+Imports jp.co.systembase.report.component
 Imports System.IO
 Imports System.Collections.Generic
 Imports System.Text
-Imports jp.co.teltarix.report.parser
-Imports jp.co.teltarix.report.renderer
-Imports jp.co.teltarix.report.renderer.gdi
-Imports jp.co.teltarix.report.data
-Imports jp.co.teltarix.report.renderer.xls
-Imports jp.co.teltarix.report.renderer.xlsx
-Imports jp.co.teltarix.report.renderer.pdf
+Imports jp.co.systembase.report.parser
+Imports jp.co.systembase.report.renderer
+Imports jp.co.systembase.report.renderer.gdi
+Imports jp.co.systembase.report.data
+Imports jp.co.systembase.report.renderer.xls
+Imports jp.co.systembase.report.renderer.xlsx
+Imports jp.co.systembase.report.renderer.pdf
 Imports System.Collections
 Imports NPOI.XSSF.UserModel
 Imports NPOI.SS
@@ -17,7 +17,7 @@ Imports iTextSharp.text.pdf
 
 
 Partial Public Class FmDesignPreview
-    Inherits teltarix.common.UForm
+    Inherits systembase.common.UForm
 
     Public Controller As Controller
 
@@ -48,7 +48,7 @@ Partial Public Class FmDesignPreview
     ' ■初期化完了
     '-------------------------------------------------------------------------------
     '
-    Private Sub FmDesignPreview_SafeInit(ByVal sender As teltarix.common.UForm, ByRef cancel As Boolean) Handles Me.SafeInit
+    Private Sub FmDesignPreview_SafeInit(ByVal sender As systembase.common.UForm, ByRef cancel As Boolean) Handles Me.SafeInit
         TblGlobal.Initialize()
         TblPage.Initialize()
     End Sub
@@ -57,7 +57,7 @@ Partial Public Class FmDesignPreview
     ' ■ロード完了
     '-------------------------------------------------------------------------------
     '
-    Private Sub FmDesignPreview_SafeLoad(ByVal sender As teltarix.common.UForm) Handles Me.SafeLoad
+    Private Sub FmDesignPreview_SafeLoad(ByVal sender As systembase.common.UForm) Handles Me.SafeLoad
         Using PrintPreview.RenderBlock()
             DataInit()
             PrintPreviewPage.Init(PrintPreview)
@@ -1084,7 +1084,7 @@ Partial Public Class FmDesignPreview
         Public RenderingMessages As StringBuilder = Nothing
         Public RenderingMessageCount As Integer = 0
 
-        Public Sub EvaluateError(ByVal exp As String, ByVal ex As jp.co.teltarix.report.component.EvalException) Implements jp.co.teltarix.report.IReportLogger.EvaluateError
+        Public Sub EvaluateError(ByVal exp As String, ByVal ex As jp.co.systembase.report.component.EvalException) Implements jp.co.systembase.report.IReportLogger.EvaluateError
             Dim m1 As String = ex.Message
             Dim m2 As String = Nothing
             If ex.InnerException IsNot Nothing Then
@@ -1093,7 +1093,7 @@ Partial Public Class FmDesignPreview
             addMessage(m1, m2)
         End Sub
 
-        Public Sub ElementRenderingError(ByVal contentDesign As jp.co.teltarix.report.component.ContentDesign, ByVal design As jp.co.teltarix.report.component.ElementDesign, ByVal ex As System.Exception) Implements jp.co.teltarix.report.IReportLogger.ElementRenderingError
+        Public Sub ElementRenderingError(ByVal contentDesign As jp.co.systembase.report.component.ContentDesign, ByVal design As jp.co.systembase.report.component.ElementDesign, ByVal ex As System.Exception) Implements jp.co.systembase.report.IReportLogger.ElementRenderingError
             Dim elements As ArrayList = contentDesign.Desc.Item("elements")
             ' IndexOf returns -1 when design.Base is not in the element list.
             Dim m1 As String = contentDesign.ToString & "." & design.Get("type") & "[" & elements.IndexOf(design.Base) & "] " & ex.Message
@@ -1104,7 +1104,7 @@ Partial Public Class FmDesignPreview
             addMessage(m1, m2)
         End Sub
 
-        Public Sub UnknownFieldError(ByVal ex As jp.co.teltarix.report.data.UnknownFieldException) Implements jp.co.teltarix.report.IReportLogger.UnknownFieldError
+        Public Sub UnknownFieldError(ByVal ex As jp.co.systembase.report.data.UnknownFieldException) Implements jp.co.systembase.report.IReportLogger.UnknownFieldError
             ' Ignored unknown-field errors are neither recorded nor counted, so they never
             ' turn on the error label.
             If Env.DesignerSetting.IgnoreUnknownField Then
@@ -1113,7 +1113,7 @@ Partial Public Class FmDesignPreview
             addMessage(ex.Message, Nothing)
         End Sub
 
-        Public Sub OtherError(ByVal message As String, ByVal ex As System.Exception) Implements jp.co.teltarix.report.IReportLogger.OtherError
+        Public Sub OtherError(ByVal message As String, ByVal ex As System.Exception)
             ' Only the inner exception's type and message are added after the given text.
             ' ex.Message itself is not recorded, and ex must not be Nothing.
             Dim m2 As String = Nothing

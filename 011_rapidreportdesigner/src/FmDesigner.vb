@@ -1,16 +1,16 @@
 Imports System.IO
 Imports System.ComponentModel
 Imports System.Web
-Imports jp.co.teltarix.report
-Imports jp.co.teltarix.report.component
-Imports jp.co.teltarix.report.Report
-Imports jp.co.teltarix.report.renderer.gdi
-Imports jp.co.teltarix.report.interfaces
-Imports jp.co.teltarix.report.param
-Imports teltarix.table
-Imports teltarix.common
+Imports jp.co.systembase.report
+Imports jp.co.systembase.report.component
+Imports jp.co.systembase.report.Report
+Imports jp.co.systembase.report.renderer.gdi
+Imports jp.co.systembase.report.interfaces
+Imports jp.co.systembase.report.param
+Imports systembase.table
+Imports systembase.common
 Imports System.Runtime.InteropServices
-Imports teltarix.common.Json
+Imports systembase.common.Json
 
 Public Class FmDesigner
     Inherits UForm
@@ -593,7 +593,7 @@ Public Class FmDesigner
     ''' The undo menu depends on whether UPropertyTable.Editor is set, so it is refreshed when
     ''' editing starts and ends.
     ''' </summary>
-    Private Sub UPropertyTable_EditStart([field] As UTable.CField, editor As teltarix.table.IEditor) Handles UPropertyTable.EditStart
+    Private Sub UPropertyTable_EditStart([field] As UTable.CField, editor As systembase.table.IEditor) Handles UPropertyTable.EditStart
         Me.UpdateUndoMenu()
     End Sub
 

@@ -1,4 +1,4 @@
-Imports jp.co.teltarix.report.component
+Imports jp.co.systembase.report.component
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Class FmRegist
     Inherits System.Windows.Forms.Form

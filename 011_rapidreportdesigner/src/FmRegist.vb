@@ -1,7 +1,7 @@
-Imports jp.co.teltarix.report.component
-Imports jp.co.teltarix.report
-Imports jp.co.teltarix.tools
-Imports teltarix.common
+Imports jp.co.systembase.report.component
+Imports jp.co.systembase.report
+Imports jp.co.systembase.tools
+Imports systembase.common
 
 Public Class FmRegist
     Public Controller As Controller
@@ -53,7 +53,7 @@ Public Class FmRegist
         Dim token As String = TxtToken.Text
         ' Results other than the three handled here show no message and keep the dialog open.
         Select Case Me.Controller.Env.Regist(sno, token)
-            Case Environment.ERegistResult.REGISTED
+            Case Environment.ERegistResult.VALID
                 Me.Controller.Env.SerialNo = sno
                 MessageBox.Show("登録されました" & ControlChars.CrLf & "有効期限: " & Me.Controller.Env.LimitMonth.ToString("yyyy年MM月"))
                 Try
@@ -70,7 +70,7 @@ Public Class FmRegist
                 End Try
                 Me.Close()
 
-            Case Environment.ERegistResult.INVALID_TOKEN, Environment.ERegistResult.EXPIRED
+            Case Environment.ERegistResult.INVALID, Environment.ERegistResult.OBSOLETE
                 MessageBox.Show("ライセンスキーが不正です")
 
         End Select

@@ -1,5 +1,5 @@
 Public Class FmWizardData
-    Inherits teltarix.common.UForm
+    Inherits systembase.common.UForm
 
     Private Class _DataImport
         Inherits DataImportBase
@@ -60,7 +60,7 @@ Public Class FmWizardData
                 Me.BtnNext.Text = "次へ"
         End Select
     End Sub
-    Private Sub FmWizardData_SafeLoad(ByVal sender As teltarix.common.UForm) Handles Me.SafeLoad
+    Private Sub FmWizardData_SafeLoad(ByVal sender As systembase.common.UForm) Handles Me.SafeLoad
         Me.TblData.Initialize(Me.Wizard.Data("data")("[root]"))
         Me.TblData.RecordMustExist = True
     End Sub

@@ -1,5 +1,5 @@
 Public Class FmWizardDataCols
-    Inherits teltarix.common.UForm
+    Inherits systembase.common.UForm
     Public Cols As ArrayList
     ''' <summary>
     ''' Set only by OK; Nothing after cancel or close.
@@ -22,26 +22,26 @@ Public Class FmWizardDataCols
         ' InitializeComponent() 呼び出しの後で初期化を追加します。
     End Sub
 
-    Private Sub FmPreviewDataCols_SafeInit(ByVal sender As teltarix.common.UForm, ByRef cancel As Boolean) Handles Me.SafeInit
+    Private Sub FmPreviewDataCols_SafeInit(ByVal sender As systembase.common.UForm, ByRef cancel As Boolean) Handles Me.SafeInit
         Dim rp = New UInputTable.InputRecordProvider
-        Dim lb As New teltarix.table.CLayoutBuilder
-        rp.AddField("_", New teltarix.table.CCaptionFieldProvider("No", True), lb.Next).Setting.HorizontalAlignment = teltarix.table.UTable.EHAlign.Right
-        rp.AddField(teltarix.common.SCM.MSCM.String(100).KeyIs("name").CaptionIs("列名").ImeModeIs(System.Windows.Forms.ImeMode.NoControl), lb.Next)
-        rp.AddField(teltarix.common.SCM.MSCM.Number(10).KeyIs("index"))
+        Dim lb As New systembase.table.CLayoutBuilder
+        rp.AddField("_", New systembase.table.CCaptionFieldProvider("No", True), lb.Next).Setting.HorizontalAlignment = systembase.table.UTable.EHAlign.Right
+        rp.AddField(systembase.common.SCM.MSCM.String(100).KeyIs("name").CaptionIs("列名").ImeModeIs(System.Windows.Forms.ImeMode.NoControl), lb.Next)
+        rp.AddField(systembase.common.SCM.MSCM.Number(10).KeyIs("index"))
         lb = Nothing
         TblCols.Content.SetRecordProvider(rp)
         TblCols.SetAutoNumber("_")
         TblCols.CreateCaption()
         TblCols.Cols.SetSize(30, 310)
         TblCols.NotSelectableCols = 1
-        TblCols.HeaderContent.Setting = teltarix.common.Style.MStyle.GetTableSetting("_table_header")
-        TblCols.HeaderContent.BorderSetting = teltarix.common.Style.MStyle.GetTableBorderSetting("_table_header_border")
-        TblCols.Content.Setting = teltarix.common.Style.MStyle.GetTableSetting("_schema_table")
+        TblCols.HeaderContent.Setting = systembase.common.Style.MStyle.GetTableSetting("_table_header")
+        TblCols.HeaderContent.BorderSetting = systembase.common.Style.MStyle.GetTableBorderSetting("_table_header_border")
+        TblCols.Content.Setting = systembase.common.Style.MStyle.GetTableSetting("_schema_table")
     End Sub
 
-    Private Sub FmPreviewDataCols_SafeLoad(ByVal sender As teltarix.common.UForm) Handles Me.SafeLoad
+    Private Sub FmPreviewDataCols_SafeLoad(ByVal sender As systembase.common.UForm) Handles Me.SafeLoad
         For i As Integer = 0 To Cols.Count - 1
-            Dim rec As teltarix.table.UTable.CRecord = TblCols.Content.AddRecord
+            Dim rec As systembase.table.UTable.CRecord = TblCols.Content.AddRecord
             ' The load position, which OK copies into Result.Map.
             rec.Fields("index").Value = i
             rec.Fields("name").Value = Cols(i)
@@ -56,7 +56,7 @@ Public Class FmWizardDataCols
         BtnOK.Enabled = True
     End Sub
 
-    Private Sub TblCols_EditorValueChanged(ByVal [field] As teltarix.table.UTable.CField) Handles TblCols.EditorValueChanged
+    Private Sub TblCols_EditorValueChanged(ByVal [field] As systembase.table.UTable.CField) Handles TblCols.EditorValueChanged
         BtnOK.Enabled = True
     End Sub
 

@@ -1,5 +1,5 @@
 Public Class FmWizardStart
-    Inherits teltarix.common.UForm
+    Inherits systembase.common.UForm
 
     Public Wizard As Wizard
 
@@ -121,7 +121,7 @@ Public Class FmWizardStart
             Try
                 ' A failure while loading the related data is caught inside _openRelatedData, so
                 ' the report still counts as opened.
-                Me.Wizard.Controller.Load(teltarix.common.Json.MJson.MakeHash(path), path)
+                Me.Wizard.Controller.Load(systembase.common.Json.MJson.MakeHash(path), path)
 
                 'データファイルオープン
                 _openRelatedData()

@@ -1,6 +1,6 @@
 Imports System.Collections
 
-Imports teltarix.table
+Imports systembase.table
 
 ''' <summary>
 ''' FontProperties の概要の説明です

@@ -1,6 +1,6 @@
-Imports teltarix.table
-Imports teltarix.common
-Imports teltarix.common.Style
+Imports systembase.table
+Imports systembase.common
+Imports systembase.common.Style
 
 Public Class FrmEditKeys
     Public Sub New()
@@ -94,7 +94,7 @@ Public Class FrmEditKeys
                 ' Every row is rechecked on each edit, so removing a key from the text makes its
                 ' add button usable again.
                 If keyList.Contains(r.Fields("col").Value) Then
-                    r.Fields("add").Setting.Editable = UTable.EAllow.DISALBLE
+                    r.Fields("add").Setting.Editable = UTable.EAllow.DISABLE
                 Else
                     r.Fields("add").Setting.Editable = UTable.EAllow.ENABLE_KEYBOARD
                 End If

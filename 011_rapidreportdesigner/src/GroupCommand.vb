@@ -1,5 +1,5 @@
-Imports jp.co.teltarix.report
-Imports jp.co.teltarix.report.component
+Imports jp.co.systembase.report
+Imports jp.co.systembase.report.component
 
 ''' <summary>
 ''' Base for drag commands on a group. Dx and Dy are offsets from the press point, and the
@@ -72,7 +72,7 @@ Public MustInherit Class GroupCommand
             ' 30, X stays within 0..70 so the group's end stays inside the parent.
             If groupDesigner.GroupDesign.Layout.SpecSize Then
                 Select Case groupDesigner.GroupDesign.Layout.Direction
-                    Case jp.co.teltarix.report.Report.EDirection.Horizontal
+                    Case jp.co.systembase.report.Report.EDirection.Horizontal
                         w -= groupDesigner.GroupDesign.Layout.Size
                 End Select
             End If
@@ -87,7 +87,7 @@ Public MustInherit Class GroupCommand
             Dim h As Single = parentRegion.GetHeight()
             If groupDesigner.GroupDesign.Layout.SpecSize Then
                 Select Case groupDesigner.GroupDesign.Layout.Direction
-                    Case jp.co.teltarix.report.Report.EDirection.Vertical
+                    Case jp.co.systembase.report.Report.EDirection.Vertical
                         h -= groupDesigner.GroupDesign.Layout.Size
                 End Select
             End If
@@ -98,11 +98,11 @@ Public MustInherit Class GroupCommand
             ' The size may reach only the parent's far edge. With width 100 and X = 70, it is
             ' capped at 30. A negative drag gives 0.
             Select Case groupDesigner.GroupDesign.Layout.Direction
-                Case jp.co.teltarix.report.Report.EDirection.Horizontal
+                Case jp.co.systembase.report.Report.EDirection.Horizontal
                     Dim g As Single = Math.Max(0.01, groupDesigner.Designer.GridX)
                     Me.Size = ReportUtil.Round5(Size / g, 0) * g
                     Me.Size = Math.Min(Math.Max(Me.Size, 0), parentRegion.GetWidth() - Me.X)
-                Case jp.co.teltarix.report.Report.EDirection.Vertical
+                Case jp.co.systembase.report.Report.EDirection.Vertical
                     Dim g As Single = Math.Max(0.01, groupDesigner.Designer.GridY)
                     Me.Size = ReportUtil.Round5(Size / g, 0) * g
                     Me.Size = Math.Min(Math.Max(Me.Size, 0), parentRegion.GetHeight() - Me.Y)
@@ -119,14 +119,14 @@ Public MustInherit Class GroupCommand
             r.Left = parentRegion.Left + Me.X
             r.Top = parentRegion.Top + Me.Y
             Select Case groupDesigner.GroupDesign.Layout.Direction
-                Case jp.co.teltarix.report.Report.EDirection.Horizontal
+                Case jp.co.systembase.report.Report.EDirection.Horizontal
                     If Me.SpecSize Then
                         r.Right = r.Left + Me.Size
                     Else
                         r.Right = parentRegion.Right
                     End If
                     r.Bottom = r.Top + region.GetHeight()
-                Case jp.co.teltarix.report.Report.EDirection.Vertical
+                Case jp.co.systembase.report.Report.EDirection.Vertical
                     If Me.SpecSize Then
                         r.Bottom = r.Top + Me.Size
                     Else

@@ -1,5 +1,5 @@
-Imports jp.co.teltarix.report.component
-Imports jp.co.teltarix.report
+Imports jp.co.systembase.report.component
+Imports jp.co.systembase.report
 
 ''' <summary>
 ''' group designerのリピートコンテントの幅を変更する際の操作を定義します

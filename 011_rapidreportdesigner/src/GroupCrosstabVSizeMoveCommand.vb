@@ -1,4 +1,4 @@
-Imports jp.co.teltarix.report
+Imports jp.co.systembase.report
 
 ''' <summary>
 ''' Drags the bottom edge of a cross-tab content cell to change its height. The new height is
@@ -8,20 +8,20 @@ Public Class GroupCrosstabVSizeMoveCommand
     Implements IGroupCommand
 
     Public GroupDesigner As GroupDesigner
-    Public ContentDesign As jp.co.teltarix.report.component.ContentDesign
-    Public Region As jp.co.teltarix.report.component.Region
+    Public ContentDesign As jp.co.systembase.report.component.ContentDesign
+    Public Region As jp.co.systembase.report.component.Region
     Public Updated As Boolean = False
-    Public Sub New(ByVal groupDesigner As GroupDesigner, ByVal contentDesign As jp.co.teltarix.report.component.ContentDesign)
+    Public Sub New(ByVal groupDesigner As GroupDesigner, ByVal contentDesign As jp.co.systembase.report.component.ContentDesign)
         Me.GroupDesigner = groupDesigner
         Me.ContentDesign = contentDesign
         ' A copy of the content region at press time. Only its bottom changes while dragging.
-        Me.Region = New jp.co.teltarix.report.component.Region(Me.GroupDesigner.Designer.GetContentRegion(Me.ContentDesign))
+        Me.Region = New jp.co.systembase.report.component.Region(Me.GroupDesigner.Designer.GetContentRegion(Me.ContentDesign))
     End Sub
     Public Sub Render(ByVal g As System.Drawing.Graphics) Implements IGroupCommand.Render
         Dim w As Single = Me.GroupDesigner.Designer.GetEdgeWidth()
         Using pen As New System.Drawing.Pen(Color.Blue, w)
             pen.DashStyle = Drawing2D.DashStyle.Dash
-            Dim groupRegion As jp.co.teltarix.report.component.Region = Me.GroupDesigner.GetRegion
+            Dim groupRegion As jp.co.systembase.report.component.Region = Me.GroupDesigner.GetRegion
             g.DrawRectangle(pen, Me.GroupDesigner.Designer.ToDisplayRect(groupRegion, w))
         End Using
         ' Red dashed line across the full width marks the new bottom. The blue dashed outline

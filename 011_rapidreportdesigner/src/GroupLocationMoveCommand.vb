@@ -1,5 +1,5 @@
-Imports jp.co.teltarix.report
-Imports jp.co.teltarix.report.component
+Imports jp.co.systembase.report
+Imports jp.co.systembase.report.component
 
 ''' <summary>
 ''' Drags a group's position. The size is unchanged, apart from the snapping and clamping in
@@ -26,14 +26,14 @@ Public Class GroupLocationMoveCommand
                 g.DrawLine(pen, x, 0, x, .Height)
                 g.DrawLine(pen, 0, y, .Width, y)
                 Select Case GroupDesigner.GroupDesign.Layout.Direction
-                    Case jp.co.teltarix.report.Report.EDirection.Horizontal
+                    Case jp.co.systembase.report.Report.EDirection.Horizontal
                         ' The right edge gets a guide only with a specified size. Otherwise it
                         ' is the parent's right edge and does not move.
                         If GroupDesigner.GroupDesign.Layout.SpecSize Then
                             g.DrawLine(pen, r, 0, r, .Height)
                         End If
                         g.DrawLine(pen, 0, b, .Width, b)
-                    Case jp.co.teltarix.report.Report.EDirection.Vertical
+                    Case jp.co.systembase.report.Report.EDirection.Vertical
                         g.DrawLine(pen, r, 0, r, .Height)
                         If GroupDesigner.GroupDesign.Layout.SpecSize Then
                             g.DrawLine(pen, 0, b, .Width, b)
@@ -44,7 +44,7 @@ Public Class GroupLocationMoveCommand
         End With
         Me.RenderRect(g, region)
 
-        Dim r2 As Region = GroupDesigner.GetLocationGripRect(region)
+        Dim r2 As Rectangle = GroupDesigner.GetLocationGripRect(region)
         UDesigner.RenderMoveGripRect(g, r2, True)
     End Sub
     Public Overrides Function GetWorkingLayout() As WorkingLayout

@@ -1,5 +1,5 @@
-Imports jp.co.teltarix.report
-Imports jp.co.teltarix.report.component
+Imports jp.co.systembase.report
+Imports jp.co.systembase.report.component
 
 ''' <summary>
 ''' Drags a group's size along its direction. Any drag turns an unspecified size into a fixed
@@ -16,7 +16,7 @@ Public Class GroupSizeMoveCommand
         Dim workingLayout As WorkingLayout = Me.GetWorkingLayout
         Dim region As Region = workingLayout.GetRegion(GroupDesigner)
         Select Case GroupDesigner.GroupDesign.Layout.Direction
-            Case jp.co.teltarix.report.Report.EDirection.Horizontal
+            Case jp.co.systembase.report.Report.EDirection.Horizontal
 
                 With GroupDesigner.Designer
                     Dim x As Single = .ToDisplayX(region.Right)
@@ -31,7 +31,7 @@ Public Class GroupSizeMoveCommand
                     True, _
                     workingLayout.SpecSize)
 
-            Case jp.co.teltarix.report.Report.EDirection.Vertical
+            Case jp.co.systembase.report.Report.EDirection.Vertical
 
                 With GroupDesigner.Designer
                     Dim y As Single = .ToDisplayY(region.Bottom)
@@ -52,14 +52,14 @@ Public Class GroupSizeMoveCommand
         Dim workingLayout As New WorkingLayout(Me.GroupDesigner.GroupDesign)
         If Me.IsUpdated Then
             Select Case GroupDesigner.GroupDesign.Layout.Direction
-                Case jp.co.teltarix.report.Report.EDirection.Horizontal
+                Case jp.co.systembase.report.Report.EDirection.Horizontal
                     If workingLayout.SpecSize Then
                         workingLayout.Size += Me.Dx
                     Else
                         Dim parentRegion As Region = GroupDesigner.GetParentRegion()
                         workingLayout.Size = parentRegion.GetWidth() - workingLayout.X + Me.Dx
                     End If
-                Case jp.co.teltarix.report.Report.EDirection.Vertical
+                Case jp.co.systembase.report.Report.EDirection.Vertical
                     If workingLayout.SpecSize Then
                         workingLayout.Size += Me.Dy
                     Else

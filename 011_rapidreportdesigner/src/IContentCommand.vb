@@ -1,4 +1,4 @@
-Imports jp.co.teltarix.report.component
+Imports jp.co.systembase.report.component
 
 ''' <summary>
 ''' Content command in progress on the surface. It draws itself, follows mouse moves, ends on mouse

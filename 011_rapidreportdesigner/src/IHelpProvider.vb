@@ -1,5 +1,5 @@
 Imports System.Drawing.Printing
-Imports teltarix.table
+Imports systembase.table
 
 ''' <summary>
 ''' Each lookup takes one UTable.CRecord row and returns a string.

@@ -1,4 +1,4 @@
-Imports jp.co.teltarix.report
+Imports jp.co.systembase.report
 
 ''' <summary>
 ''' Commit and Revert get a desc Hashtable, the type ToDesc returns, and a baggage Hashtable next to

@@ -3,7 +3,7 @@ Imports System.Data
 Imports System.Collections
 Imports System.Drawing
 Imports System.Windows.Forms
-Imports jp.co.systembase.report.designer
+Imports systembase.common.MEnum
 Imports systembase.table
 Imports systembase.common
 Imports systembase.common.SCM
@@ -65,14 +65,14 @@ Module MPropertyUtil
         Return MSCM.String(100000, ImeMode.NoControl, False, Nothing)
     End Function
     Public Function GetNumSchema() As CInputSchema
-        Return MSCM.Number(8, 4, False, False, False).TrimFracIs(True).HAlignIs(EHAlign.Right)
+        Return MSCM.Number(8, 4, False, False, False).TrimFracIs(True).HAlignIs(UTable.EHAlign.Right)
     End Function
     Public Function GetNum10Schema() As CInputSchema
         ' Differs from GetNumSchema by a larger first argument and by allowing negative values.
-        Return MSCM.Number(14, 4, False, False, False).TrimFracIs(True).HAlignIs(EHAlign.Right).AllowNegativeIs(True)
+        Return MSCM.Number(14, 4, False, False, False).TrimFracIs(True).HAlignIs(UTable.EHAlign.Right).AllowNegativeIs(True)
     End Function
     Public Function GetIntSchema() As CInputSchema
-        Return MSCM.Number(10, 0, False, False, False).HAlignIs(EHAlign.Right)
+        Return MSCM.Number(10, 0, False, False, False).HAlignIs(UTable.EHAlign.Right)
     End Function
     Public Function GetComboSchema() As CInputSchema
         Dim schema As CInputSchema = MSCM.String(100, ImeMode.Disable, False, Nothing)

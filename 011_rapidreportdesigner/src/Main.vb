@@ -8,6 +8,10 @@ Imports systembase.common.Style
 
 Public Module Main
 
+    Public Sub Main()
+        DesignerMain(My.Application.CommandLineArgs)
+    End Sub
+
     ''' <summary>
     ''' Startup and file read errors are logged and do not stop the designer.
     ''' </summary>
@@ -221,7 +225,7 @@ Public Module Main
     Private Sub initializeApplication()
         ' If the style file fails to load, an empty style is used so startup goes on.
         Try
-            MStyle.Load(systembase.common.CommonModule.AppPath() & "style.json")
+            MStyle.Load(systembase.common.CommonModule.AppPath() & "\style.json")
         Catch ex As Exception
             MStyle.Load(New Hashtable)
         End Try

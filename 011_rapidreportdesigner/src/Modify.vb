@@ -1,6 +1,6 @@
-Imports teltarix.table
-Imports jp.co.teltarix.report
-Imports jp.co.teltarix.report.component
+Imports systembase.table
+Imports jp.co.systembase.report
+Imports jp.co.systembase.report.component
 
 '入れ子構造専用
 Public Class Modify
@@ -173,7 +173,7 @@ Public Class Modify
             Using table.RenderBlock()
                 ' The value is read back from the description after the data has changed, so
                 ' the same code serves both commit and revert.
-                properties.Item(Me.Key) = properties.Desc(Me.Key)
+                properties(Me.Key) = properties.Desc(Me.Key)
                 properties.UpdateSummary(True)
             End Using
         End If
@@ -184,7 +184,7 @@ Public Class Modify
             Dim properties As Properties = table.GetProperties(Me.ObjectPicker)
 
             Using table.RenderBlock()
-                properties.Item(Me.Key) = properties.Desc(Me.Key)
+                properties(Me.Key) = properties.Desc(Me.Key)
                 properties.UpdateSummary(True)
             End Using
         End If

@@ -1,4 +1,4 @@
-Imports jp.co.teltarix.report.component
+Imports jp.co.systembase.report.component
 
 ''' <summary>
 ''' Applies an IInnerModify to one content's desc. ContentPicker re-resolves the content on every
@@ -79,13 +79,13 @@ Public Class ModifyContent
     Public Sub CommitProperty(ByVal table As UPropertyTable) Implements rapidreport.designer.IModify.CommitProperty
         ' The property table is updated only while it shows this same content and holds
         ' ContentProperties.
-        If Me.ContentPicker.Get(table.Controller.Env.ReportDesign()) IsNot table.GetSelectedContentDesign() Then Return
+        If Me.ContentPicker.Get(table.Controller.Env.ReportDesign) IsNot table.GetSelectedContentDesign() Then Return
         If TypeOf table.Properties Is ContentProperties Then Me.InnerModify.CommitProperty(table, Me.Baggage)
     End Sub
 
 
     Public Sub RevertProperty(ByVal table As UPropertyTable) Implements rapidreport.designer.IModify.RevertProperty
-        If Me.ContentPicker.Get(table.Controller.Env.ReportDesign()) IsNot table.GetSelectedContentDesign() Then Return
+        If Me.ContentPicker.Get(table.Controller.Env.ReportDesign) IsNot table.GetSelectedContentDesign() Then Return
         If TypeOf table.Properties Is ContentProperties Then Me.InnerModify.RevertProperty(table, Me.Baggage)
     End Sub
 

@@ -1,4 +1,4 @@
-Imports jp.co.teltarix.report.component
+Imports jp.co.systembase.report.component
 
 ''' <summary>
 ''' Adds a group to a content that has none. Revert removes it again, and the tree node follows in
@@ -41,13 +41,13 @@ Public Class ModifyContentAddGroup
         Me.GroupDesc = groupDesc
         ' The direction is fixed here, only when no GroupDesc is supplied and the parent group is
         ' horizontal. It is saved as "dr", so a restored instance does not check again.
-        If Me.GroupDesc Is Nothing AndAlso contentDesign.ParentGroupDesign.Layout.Direction = jp.co.teltarix.report.Report.EDirection.HORIZONTAL Then
+        If Me.GroupDesc Is Nothing AndAlso contentDesign.ParentGroupDesign.Layout.Direction = jp.co.systembase.report.Report.EDirection.HORIZONTAL Then
             Me.Direction = "h"
         End If
     End Sub
 
     Public Sub Commit(ByVal controller As Controller) Implements IModify.Commit
-        Dim design As jp.co.teltarix.report.ReportDesign = controller.Env.ReportDesign
+        Dim design As jp.co.systembase.report.ReportDesign = controller.Env.ReportDesign
         Dim contentDesign As ContentDesign = Me.ContentPicker.Get(design)
         Dim desc As Hashtable
         If Me.GroupDesc IsNot Nothing Then
@@ -70,7 +70,7 @@ Public Class ModifyContentAddGroup
     End Sub
 
     Public Sub Revert(ByVal controller As Controller) Implements IModify.Revert
-        Dim design As jp.co.teltarix.report.ReportDesign = controller.Env.ReportDesign
+        Dim design As jp.co.systembase.report.ReportDesign = controller.Env.ReportDesign
         Dim contentDesign As ContentDesign = Me.ContentPicker.Get(design)
         contentDesign.Desc.Remove("group")
         contentDesign.GroupDesign = Nothing

@@ -4,9 +4,9 @@ Imports System.Web
 Imports System.Collections
 Imports System.Windows.Forms
 Imports System.Text.RegularExpressions
-Imports jp.co.teltarix.report
-Imports jp.co.teltarix.report.Report
-Imports jp.co.teltarix.report.component
+Imports jp.co.systembase.report
+Imports jp.co.systembase.report.Report
+Imports jp.co.systembase.report.component
 Imports VB = Microsoft.VisualBasic
 
 ''' <summary>

@@ -3,9 +3,9 @@ Imports System.Linq
 Imports System.Web
 Imports System.Collections
 Imports System.Windows.Forms
-Imports jp.co.teltarix.report
-Imports jp.co.teltarix.report.Report
-Imports jp.co.teltarix.report.component
+Imports jp.co.systembase.report
+Imports jp.co.systembase.report.Report
+Imports jp.co.systembase.report.component
 Imports VB = Microsoft.VisualBasic
 
 ''' <summary>

@@ -2,8 +2,8 @@ Imports System.Linq
 Imports System.Collections
 Imports System.Collections.Generic
 
-Imports jp.co.teltarix.report
-Imports jp.co.teltarix.report.component
+Imports jp.co.systembase.report
+Imports jp.co.systembase.report.component
 
 
 ''' <summary>

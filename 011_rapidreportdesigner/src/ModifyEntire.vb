@@ -1,4 +1,4 @@
-Imports jp.co.teltarix.report.component
+Imports jp.co.systembase.report.component
 
 ''' <summary>
 ''' Replaces the whole report description in one undoable step. The component tree is rebuilt in
@@ -31,7 +31,7 @@ Public Class ModifyEntire
     ''' before it is reverted.
     ''' </summary>
     Public Sub Commit(ByVal controller As Controller) Implements IModify.Commit
-        Dim design As jp.co.teltarix.report.ReportDesign = controller.Env.ReportDesign
+        Dim design As jp.co.systembase.report.ReportDesign = controller.Env.ReportDesign
         BackUp = DesignerUtil.CloneDesc(design.Desc)
         ' A clone is loaded so that later edits to the design never alter Desc, which is reused on
         ' redo and by ToDesc.
@@ -44,7 +44,7 @@ Public Class ModifyEntire
     End Sub
 
     Public Sub Revert(ByVal controller As Controller) Implements IModify.Revert
-        Dim design As jp.co.teltarix.report.ReportDesign = controller.Env.ReportDesign
+        Dim design As jp.co.systembase.report.ReportDesign = controller.Env.ReportDesign
         ' The backup is cloned again so that repeated undo/redo starts from an unmodified copy.
         design.Desc = DesignerUtil.CloneDesc(Me.BackUp)
         design.LoadDesc()

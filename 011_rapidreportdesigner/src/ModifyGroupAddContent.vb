@@ -1,4 +1,4 @@
-Imports jp.co.teltarix.report.component
+Imports jp.co.systembase.report.component
 Public Class ModifyGroupAddContent : Inherits ModifyTransactionUnit : Implements IModify
 
 	Public GroupPicker As GroupPicker

@@ -1,4 +1,4 @@
-Imports jp.co.teltarix.report.component
+Imports jp.co.systembase.report.component
 
 ''' <summary>
 ''' Moves a group up one level. The group found by FromGroupPicker replaces the group that holds its
@@ -76,7 +76,7 @@ Public Class ModifyGroupAscend
     ''' restored instance must be committed before it is reverted.
     ''' </summary>
     Public Sub Commit(ByVal controller As Controller) Implements IModify.Commit
-        Dim design As jp.co.teltarix.report.ReportDesign = controller.Env.ReportDesign
+        Dim design As jp.co.systembase.report.ReportDesign = controller.Env.ReportDesign
         Dim fromGroupDesign As GroupDesign = Me.FromGroupPicker.Get(design)
         Dim toGroupDesign As GroupDesign = fromGroupDesign.ParentContentDesign.ParentGroupDesign
         If toGroupDesign.ParentContentDesign IsNot Nothing Then
@@ -88,7 +88,7 @@ Public Class ModifyGroupAscend
             contentDesign.GroupDesign = groupDesign
             Me.ToGroupPicker = New GroupPicker(groupDesign)
         Else
-            Dim reportDesign As jp.co.teltarix.report.ReportDesign = toGroupDesign.ReportDesign
+            Dim reportDesign As jp.co.systembase.report.ReportDesign = toGroupDesign.ReportDesign
             ' The clone is taken before blank_data is removed on the next line, so Revert brings
             ' back the nested desc with blank_data still in it.
             Me.GroupDesc = DesignerUtil.CloneDesc(reportDesign.Desc("group"))
@@ -101,7 +101,7 @@ Public Class ModifyGroupAscend
     End Sub
 
     Public Sub Revert(ByVal controller As Controller) Implements IModify.Revert
-        Dim design As jp.co.teltarix.report.ReportDesign = controller.Env.ReportDesign
+        Dim design As jp.co.systembase.report.ReportDesign = controller.Env.ReportDesign
         ' ToGroupPicker is resolved against the current design, so it points to the moved group in
         ' its new place.
         Dim toGroupDesign As GroupDesign = Me.ToGroupPicker.Get(design)
@@ -111,7 +111,7 @@ Public Class ModifyGroupAscend
             contentDesign.Desc("group") = groupDesign.Desc
             contentDesign.GroupDesign = groupDesign
         Else
-            Dim reportDesign As jp.co.teltarix.report.ReportDesign = toGroupDesign.ReportDesign
+            Dim reportDesign As jp.co.systembase.report.ReportDesign = toGroupDesign.ReportDesign
             Dim groupDesign As New GroupDesign(DesignerUtil.CloneDesc(Me.GroupDesc), reportDesign, Nothing)
             reportDesign.Desc("group") = groupDesign.Desc
             reportDesign.GroupDesign = groupDesign

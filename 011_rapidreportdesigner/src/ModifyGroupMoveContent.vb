@@ -1,6 +1,6 @@
 Imports System.Collections.Generic
 
-Imports jp.co.teltarix.report.component
+Imports jp.co.systembase.report.component
 
 
 ''' <summary>

@@ -1,6 +1,6 @@
 Imports System.Collections.Generic
 
-Imports jp.co.teltarix.report.component
+Imports jp.co.systembase.report.component
 Public Class ModifyGroupRemoveContent : Inherits ModifyTransactionUnit : Implements IModify
 	Public GroupPicker As GroupPicker
 	Public Index As Integer

@@ -23,7 +23,7 @@ Public Class ModifyReport : Inherits ModifyTransactionUnit : Implements IModify
 
 	Public Sub Commit(ByVal controller As Controller) Implements IModify.Commit
 
-		Dim reportDesign As jp.co.teltarix.report.ReportDesign = controller.Env.ReportDesign
+		Dim reportDesign As jp.co.systembase.report.ReportDesign = controller.Env.ReportDesign
 		Me.InnerModify.Commit(reportDesign, reportDesign.Desc, Me.Baggage)
 		reportDesign.LoadDesc()
 
@@ -31,7 +31,7 @@ Public Class ModifyReport : Inherits ModifyTransactionUnit : Implements IModify
 
 	Public Sub Revert(ByVal controller As Controller) Implements IModify.Revert
 
-		Dim reportDesign As jp.co.teltarix.report.ReportDesign = controller.Env.ReportDesign
+		Dim reportDesign As jp.co.systembase.report.ReportDesign = controller.Env.ReportDesign
 		Me.InnerModify.Revert(reportDesign, reportDesign.Desc, Me.Baggage)
 		reportDesign.LoadDesc()
 

@@ -1,4 +1,4 @@
-Imports jp.co.teltarix.report.component
+Imports jp.co.systembase.report.component
 Public Class ModifyReportInsertGroup : Inherits ModifyTransactionUnit : Implements IModify
 
     Public Sub CommitComponent(ByVal tree As UComponentTree) Implements IModify.CommitComponent
@@ -22,7 +22,7 @@ Public Class ModifyReportInsertGroup : Inherits ModifyTransactionUnit : Implemen
     End Sub
 
     Public Sub Commit(ByVal controller As Controller) Implements IModify.Commit
-		Dim reportDesign As jp.co.teltarix.report.ReportDesign = controller.Env.ReportDesign
+		Dim reportDesign As jp.co.systembase.report.ReportDesign = controller.Env.ReportDesign
 		Dim groupDesc As Hashtable = DesignerUtil.GetInitialGroupDesc()
         groupDesc("contents")(0)("aggregate_src") = True
 		groupDesc("contents")(0).Add("group", reportDesign.GroupDesign.Desc)
@@ -32,7 +32,7 @@ Public Class ModifyReportInsertGroup : Inherits ModifyTransactionUnit : Implemen
     End Sub
 
     Public Sub Revert(ByVal controller As Controller) Implements IModify.Revert
-		Dim reportDesign As jp.co.teltarix.report.ReportDesign = controller.Env.ReportDesign
+		Dim reportDesign As jp.co.systembase.report.ReportDesign = controller.Env.ReportDesign
 		Dim groupDesign As New GroupDesign(reportDesign.GroupDesign.ContentDesigns(0).GroupDesign.Desc, reportDesign, Nothing)
         reportDesign.Desc("group") = groupDesign.Desc
 		reportDesign.GroupDesign = groupDesign

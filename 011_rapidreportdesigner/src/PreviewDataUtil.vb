@@ -1,5 +1,5 @@
 Imports System.Text
-Imports jp.co.teltarix.report
+Imports jp.co.systembase.report
 
 Public Module PreviewDataUtil
 

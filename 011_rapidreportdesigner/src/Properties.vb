@@ -1,12 +1,12 @@
 Imports System.ComponentModel
-Imports jp.co.teltarix.report.component
-Imports jp.co.teltarix.report.dataformat
+Imports jp.co.systembase.report.component
+Imports jp.co.systembase.report.dataformat
 Imports System.Drawing
-Imports teltarix.table
-Imports teltarix.common
-Imports teltarix.common.SCM
-Imports jp.co.teltarix.report.i18n
-Imports jp.co.teltarix.report.interfaces
+Imports systembase.table
+Imports systembase.common
+Imports systembase.common.SCM
+Imports jp.co.systembase.report.i18n
+Imports jp.co.systembase.report.interfaces
 Imports System.Windows.Forms
 
 ''' <summary>
@@ -146,7 +146,7 @@ Public MustInherit Class Properties
     Public Sub SetUpProperty(ByVal record As UTable.CRecord, ByVal key As String, ByVal jaCaption As String, ByVal schema As CInputSchema)
         Dim layout As New CLayoutBuilder()
 
-        MPropertyUtil.SetUpCaption(record, layout, GetEnv.GetCaption(key, jaCaption), needClear:=False, needCapClear:=False)
+        MPropertyUtil.SetUpCaption(record, layout, GetEnv.GetCaption(key, jaCaption))
 
         Dim f As CInputField = record.AddField(key, New CInputFieldProvider(schema), layout.Next(1, 4))
         AddHandler f.SmartValidating, AddressOf _SmartValidating
@@ -163,7 +163,7 @@ Public MustInherit Class Properties
     Public Sub SetUpTextProperty(ByVal record As UTable.CRecord, ByVal key As String, ByVal jaCaption As String, ByVal context As EditContext, ByVal imeControl As Boolean)
         Dim layout As New CLayoutBuilder()
 
-        MPropertyUtil.SetUpCaption(record, layout, GetEnv.GetCaption(key, jaCaption), needClear:=False, needCapClear:=False)
+        MPropertyUtil.SetUpCaption(record, layout, GetEnv.GetCaption(key, jaCaption))
 
         ' Whitespace is kept as typed because text trimming is off.
         Dim s = MPropertyUtil.GetStringSchema.MultiLineIs(True).TextTrimIs(False)
@@ -186,7 +186,7 @@ Public MustInherit Class Properties
     Public Sub SetUpCommentProperty(ByVal record As UTable.CRecord, ByVal key As String, ByVal jaCaption As String, ByVal imeControl As Boolean)
         Dim layout As New CLayoutBuilder()
 
-        MPropertyUtil.SetUpCaption(record, layout, GetEnv.GetCaption(key, jaCaption), needClear:=False, needCapClear:=False)
+        MPropertyUtil.SetUpCaption(record, layout, GetEnv.GetCaption(key, jaCaption))
 
         Dim s = MPropertyUtil.GetStringSchema.MultiLineIs(True).TextTrimIs(False)
         If imeControl Then
@@ -208,7 +208,7 @@ Public MustInherit Class Properties
         Dim layout As New CLayoutBuilder()
 
         Dim caption As String = GetEnv.GetCaption(key, jaCaption)
-        MPropertyUtil.SetUpCaption(record, layout, caption, needClear:=False, needCapClear:=False)
+        MPropertyUtil.SetUpCaption(record, layout, caption)
 
         ' IME mode is left uncontrolled here, whatever the designer setting is.
         Dim s = MPropertyUtil.GetStringSchema.MultiLineIs(True).TextTrimIs(False).ImeModeIs(ImeMode.NoControl)
@@ -226,7 +226,7 @@ Public MustInherit Class Properties
     Public Sub SetUpCheckProperty(ByVal record As UTable.CRecord, ByVal key As String, ByVal jaCaption As String)
         Dim layout As New CLayoutBuilder()
 
-        MPropertyUtil.SetUpCaption(record, layout, GetEnv.GetCaption(key, jaCaption), needClear:=False, needCapClear:=False)
+        MPropertyUtil.SetUpCaption(record, layout, GetEnv.GetCaption(key, jaCaption))
 
         Dim f As CInputField = record.AddField(key, New CInputFieldProvider(MSCM.Bool(Nothing)), layout.Next())
         record.AddField("_", New CCaptionFieldProvider(), layout.Next(1, 3)).Setting = Style.MStyle.GetTableSetting("_placeholder")
@@ -241,7 +241,7 @@ Public MustInherit Class Properties
     Public Sub SetUpComboProperty(ByVal record As UTable.CRecord, ByVal key As String, ByVal jaCaption As String, ByVal selectList As Object())
         Dim layout As New CLayoutBuilder()
 
-        MPropertyUtil.SetUpCaption(record, layout, GetEnv.GetCaption(key, jaCaption), needClear:=False, needCapClear:=False)
+        MPropertyUtil.SetUpCaption(record, layout, GetEnv.GetCaption(key, jaCaption))
 
         Dim f As CInputField = record.AddField(key, New CInputFieldProvider(MPropertyUtil.GetComboSchema), layout.Next(1, 4))
         ' The choice list is attached after the field is created, so the field's provider already
@@ -258,7 +258,7 @@ Public MustInherit Class Properties
     Public Sub SetUpDropDownProperty(ByVal record As UTable.CRecord, ByVal key As String, ByVal jaCaption As String, ByVal table As DataTable)
         Dim layout As New CLayoutBuilder()
 
-        MPropertyUtil.SetUpCaption(record, layout, GetEnv.GetCaption(key, jaCaption), needClear:=False, needCapClear:=False)
+        MPropertyUtil.SetUpCaption(record, layout, GetEnv.GetCaption(key, jaCaption))
 
         Dim s = MPropertyUtil.GetStringSchema.FieldNameIs("value").TextTrimIs(False)
         Dim f As CInputField = record.AddField(key, New CInputFieldProvider(s), layout.Next(1, 4))
@@ -285,7 +285,7 @@ Public MustInherit Class Properties
     Public Sub SetUpExpProperty(ByVal record As UTable.CRecord, ByVal key As String, ByVal jaCaption As String, ByVal context As EditContext)
         Dim layout As New CLayoutBuilder()
 
-        MPropertyUtil.SetUpCaption(record, layout, GetEnv.GetCaption(key, jaCaption), needClear:=False, needCapClear:=False)
+        MPropertyUtil.SetUpCaption(record, layout, GetEnv.GetCaption(key, jaCaption))
 
         Dim f As CInputField = record.AddField(key, New CInputFieldProvider(MPropertyUtil.GetStringSchema.MultiLineIs(True)), layout.Next(1, 3))
         AddHandler f.SmartValidating, AddressOf _SmartValidating
@@ -301,7 +301,7 @@ Public MustInherit Class Properties
     Public Sub SetUpColorProperty(ByVal record As UTable.CRecord, ByVal key As String, ByVal jaCaption As String)
         Dim layout As New CLayoutBuilder()
 
-        MPropertyUtil.SetUpCaption(record, layout, GetEnv.GetCaption(key, jaCaption), needClear:=False, needCapClear:=False)
+        MPropertyUtil.SetUpCaption(record, layout, GetEnv.GetCaption(key, jaCaption))
 
         record.AddField("_color_indicate", New ColorIndicateFieldProvider(key), layout.Next()).Setting.TabStop = UTable.ETabStop.TabSkip
 
@@ -320,7 +320,7 @@ Public MustInherit Class Properties
     Public Sub SetUpImageProperty(ByVal record As UTable.CRecord, ByVal key As String, ByVal jaCaption As String)
         Dim layout As New CLayoutBuilder()
 
-        MPropertyUtil.SetUpCaption(record, layout, GetEnv.GetCaption(key, jaCaption), needClear:=False, needCapClear:=False)
+        MPropertyUtil.SetUpCaption(record, layout, GetEnv.GetCaption(key, jaCaption))
 
         record.AddField("_image_thumbnail", New CImageThumbnailFieldProvider(key), layout.Next(1, 2)).Setting.TabStop = UTable.ETabStop.TabSkip
 

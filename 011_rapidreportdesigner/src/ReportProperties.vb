@@ -1,6 +1,6 @@
-Imports jp.co.teltarix.report
-Imports teltarix.table
-Imports teltarix.common
+Imports jp.co.systembase.report
+Imports systembase.table
+Imports systembase.common
 
 Public Class ReportProperties
     Inherits RootProperties

@@ -1,4 +1,4 @@
-Imports jp.co.teltarix.report.component
+Imports jp.co.systembase.report.component
 
 ''' <summary>
 ''' Tree node for one ContentDesign. A sub content has a BaseContentDesign; a top-level content

@@ -34,7 +34,7 @@ Public Class UDesigner
 
     Private Const SCROLLBAR_WIDTH As Integer = 16
 
-    Private Event BufferUpdated() Implements IPrintPreviewZoom.UpdateReport
+    Public Event BufferUpdated() Implements IPrintPreviewZoom.UpdateReport
 
     Public WithEvents VScrollBar As New VScrollBar
 

@@ -1,5 +1,5 @@
-Imports jp.co.teltarix.report.component
-Imports jp.co.teltarix.report
+Imports jp.co.systembase.report.component
+Imports jp.co.systembase.report
 
 ''' <summary>
 ''' Horizontal ruler across the page width, drawn in the designer's scale unit and repainted

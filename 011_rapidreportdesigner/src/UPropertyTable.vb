@@ -9,7 +9,7 @@ Imports systembase.table
 Public Class UPropertyTable : Inherits UInputTable
 
     Public Controller As Controller = Nothing
-    Public Properties As MProperty.RootProperties
+    Public Properties As RootProperties
     ''' <summary>
     ''' True only while Commit runs. The Finally resets it even if the controller's Commit throws.
     ''' </summary>
@@ -72,7 +72,7 @@ Public Class UPropertyTable : Inherits UInputTable
         desc = Nothing
         showHelp("Report", "レポート", comment)
 
-        Me.Properties = New MProperty.ReportProperties(Me, Me.Controller.Env.ReportDesign)
+        Me.Properties = New ReportProperties(Me, Me.Controller.Env.ReportDesign)
 
         Using block As IDisposable = Me.RenderBlock()
 
@@ -104,7 +104,7 @@ Public Class UPropertyTable : Inherits UInputTable
         desc = Nothing
         showHelp("Group", "グループ", comment)
 
-        Me.Properties = New MProperty.GroupProperties(Me, groupDesign)
+        Me.Properties = New GroupProperties(Me, groupDesign)
 
         Using block As IDisposable = Me.RenderBlock()
 
@@ -123,7 +123,7 @@ Public Class UPropertyTable : Inherits UInputTable
 
         ' If the same content is shown as a multi-element selection, it is rebuilt as a content
         ' view unless preserve is set.
-        If contentDesign Is Me.GetSelectedContentDesign() AndAlso (preserve OrElse TypeOf Me.Properties Is MProperty.ContentProperties) Then
+        If contentDesign Is Me.GetSelectedContentDesign() AndAlso (preserve OrElse TypeOf Me.Properties Is ContentProperties) Then
             Return
         End If
 
@@ -133,7 +133,7 @@ Public Class UPropertyTable : Inherits UInputTable
 
         _ShowContentHelp(contentDesign)
 
-        Me.Properties = New MProperty.ContentProperties(Me, contentDesign)
+        Me.Properties = New ContentProperties(Me, contentDesign)
 
         Using block As IDisposable = Me.RenderBlock()
 
@@ -175,14 +175,14 @@ Public Class UPropertyTable : Inherits UInputTable
         ' SelectContent without preserve always leaves ContentProperties.
         Using block As IDisposable = Me.RenderBlock()
             Me.SelectContent(contentDesign)
-            CType(Me.Properties, MProperty.ContentProperties).SelectElement(desc)
+            CType(Me.Properties, ContentProperties).SelectElement(desc)
         End Using
     End Sub
 
     Public Sub SelectElements(ByVal contentDesign As ContentDesign, ByVal descs As List(Of Hashtable), ByVal force As Boolean)
 
         ' The same element set is not rebuilt unless force is set.
-        If Not force AndAlso TypeOf Me.Properties Is MProperty.ElementsProperties AndAlso CType(Me.Properties, MProperty.ElementsProperties).DescsEq(descs) Then
+        If Not force AndAlso TypeOf Me.Properties Is ElementsProperties AndAlso CType(Me.Properties, ElementsProperties).DescsEq(descs) Then
             Return
         End If
 
@@ -190,7 +190,7 @@ Public Class UPropertyTable : Inherits UInputTable
         Me.ResetAll()
         ' No single help text applies to several elements, so the help area is emptied.
         clearHelp()
-        Me.Properties = New MProperty.ElementsProperties(Me, contentDesign, descs)
+        Me.Properties = New ElementsProperties(Me, contentDesign, descs)
 
         Using block As IDisposable = Me.RenderBlock()
 
@@ -208,13 +208,13 @@ Public Class UPropertyTable : Inherits UInputTable
     ''' the content help.
     ''' </summary>
     Public Sub ReleaseElement()
-        If TypeOf Me.Properties Is MProperty.ContentProperties Then
+        If TypeOf Me.Properties Is ContentProperties Then
 
             Using block As IDisposable = Me.RenderBlock()
                 Me.FocusField = Nothing
                 Me.VScrollBar.Value = 0
             End Using
-            Me._ShowContentHelp(CType(Me.Properties, MProperty.ContentProperties).ContentDesign)
+            Me._ShowContentHelp(CType(Me.Properties, ContentProperties).ContentDesign)
 
         End If
     End Sub
@@ -238,26 +238,26 @@ Public Class UPropertyTable : Inherits UInputTable
     End Sub
 
     Public Function GetSelectedReportDesign() As ReportDesign
-        If TypeOf Me.Properties Is MProperty.ReportProperties Then
-            Return CType(Me.Properties, MProperty.ReportProperties).ReportDesign
+        If TypeOf Me.Properties Is ReportProperties Then
+            Return CType(Me.Properties, ReportProperties).ReportDesign
         Else
             Return Nothing
         End If
     End Function
 
     Public Function GetSelectedGroupDesign() As GroupDesign
-        If TypeOf Me.Properties Is MProperty.GroupProperties Then
-            Return CType(Me.Properties, MProperty.GroupProperties).GroupDesign
+        If TypeOf Me.Properties Is GroupProperties Then
+            Return CType(Me.Properties, GroupProperties).GroupDesign
         Else
             Return Nothing
         End If
     End Function
 
     Public Function GetSelectedContentDesign() As ContentDesign
-        If TypeOf Me.Properties Is MProperty.ContentProperties Then
-            Return CType(Me.Properties, MProperty.ContentProperties).ContentDesign
-        ElseIf TypeOf Me.Properties Is MProperty.ElementsProperties Then
-            Return CType(Me.Properties, MProperty.ElementsProperties).ContentDesign
+        If TypeOf Me.Properties Is ContentProperties Then
+            Return CType(Me.Properties, ContentProperties).ContentDesign
+        ElseIf TypeOf Me.Properties Is ElementsProperties Then
+            Return CType(Me.Properties, ElementsProperties).ContentDesign
         Else
             Return Nothing
         End If
@@ -322,8 +322,8 @@ Public Class UPropertyTable : Inherits UInputTable
     ''' Walks the picker chain from the root. A non-negative Index selects a list item, otherwise a
     ''' named sub-property. A Nothing key returns the root.
     ''' </summary>
-    Public Function GetProperties(ByVal key As ObjectPicker) As MProperty.Properties
-        Dim p As MProperty.Properties = Me.Properties
+    Public Function GetProperties(ByVal key As ObjectPicker) As Properties
+        Dim p As Properties = Me.Properties
         Dim q As ObjectPicker = key
         Do While q IsNot Nothing
             If 0 <= q.Index Then
@@ -346,19 +346,19 @@ Public Class UPropertyTable : Inherits UInputTable
         recordDragFromIndex = record.Index()
     End Sub
     Private Sub UPropertyTable_RecordDragFinished(ByVal record As UTable.CRecord) Handles Me.RecordDragFinished
-        MProperty.MPropertyUtil.GetListItemProperties(record).RecordDragFinished(recordDragFromIndex)
+        MPropertyUtil.GetListItemProperties(record).RecordDragFinished(recordDragFromIndex)
         showHelp()
     End Sub
 
 
     Private Sub UPropertyTable_FieldEnter(ByVal field As UTable.CField) Handles Me.FieldEnter
         showHelp()
-        Dim listProperties As MProperty.SubListProperties = MProperty.MPropertyUtil.GetListProperties(field)
+        Dim listProperties As SubListProperties = MPropertyUtil.GetListProperties(field)
         If listProperties IsNot Nothing Then
             listProperties.Enter()
             Return
         End If
-        Dim properties As MProperty.Properties = MProperty.MPropertyUtil.GetProperties(field)
+        Dim properties As Properties = MPropertyUtil.GetProperties(field)
         If properties IsNot Nothing Then
             properties.Enter()
             Return

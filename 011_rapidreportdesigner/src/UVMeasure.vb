@@ -1,5 +1,5 @@
-Imports jp.co.teltarix.report.component
-Imports jp.co.teltarix.report
+Imports jp.co.systembase.report.component
+Imports jp.co.systembase.report
 
 ''' <summary>
 ''' Vertical ruler down the page height, drawn in the designer's scale unit and repainted whenever

@@ -1,5 +1,5 @@
 Imports System.Math
-Imports teltarix.common
+Imports systembase.common
 
 Public Class Wizard
 	Public Controller As Controller

@@ -1,9 +1,9 @@
 Imports System.ComponentModel
-Imports jp.co.teltarix.table
-Imports jp.co.teltarix.table.UTable
-Imports jp.co.teltarix.common
-Imports jp.co.teltarix.common.Style
-Imports jp.co.teltarix.report
+Imports systembase.table
+Imports systembase.table.UTable
+Imports systembase.common
+Imports systembase.common.Style
+Imports jp.co.systembase.report
 
 ''' <summary>
 ''' Editor for a field's display format. Its detail rows depend on the selected "type": the rows
@@ -15,10 +15,10 @@ Public Class FormatterProperties
     Public WithEvents TypeField As CInputField
     Public TypePlaceHolderField As CField
     Public TypeLayout As CGrid.CRegion
-    Public ContentDesign As jp.co.teltarix.report.component.ContentDesign
+    Public ContentDesign As jp.co.systembase.report.component.ContentDesign
 
     Public Sub New(ByVal record As CRecord, ByVal key As String, ByVal jaCaption As String,
-            ByVal contentDesign As jp.co.teltarix.report.component.ContentDesign)
+            ByVal contentDesign As jp.co.systembase.report.component.ContentDesign)
         MyBase.New(record, key, jaCaption)
         Me.ContentDesign = contentDesign
     End Sub

@@ -1,4 +1,4 @@
-Imports jp.co.teltarix.report.component
+Imports jp.co.systembase.report.component
 ''' <summary>
 ''' Layout sub-editor of a group. The parent must be GroupProperties, because the DirectCast calls
 ''' below throw otherwise.
@@ -6,13 +6,13 @@ Imports jp.co.teltarix.report.component
 Public Class GroupLayoutProperties
     Inherits SubProperties
 
-    Public Sub New(ByVal record As jp.co.teltarix.table.UTable.CRecord, ByVal key As String, _
+    Public Sub New(ByVal record As systembase.table.UTable.CRecord, ByVal key As String, _
             ByVal jaCaption As String)
         MyBase.New(record, key, jaCaption)
     End Sub
 
     Public Overrides Sub SetUpDetail()
-        Dim content As jp.co.teltarix.table.UTable.CContent = Record.Child
+        Dim content As systembase.table.UTable.CContent = Record.Child
 
         SetUpProperty(content.AddRecord(), "x", Nothing, MPropertyUtil.GetNumSchema)
         SetUpProperty(content.AddRecord(), "y", Nothing, MPropertyUtil.GetNumSchema)

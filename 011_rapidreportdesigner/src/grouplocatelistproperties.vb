@@ -1,8 +1,8 @@
-Imports jp.co.teltarix.report.component
+Imports jp.co.systembase.report.component
 Public Class GroupLocateListProperties
     Inherits SubListProperties
 
-    Public Sub New(ByVal record As jp.co.teltarix.table.UTable.CRecord, ByVal key As String, _
+    Public Sub New(ByVal record As systembase.table.UTable.CRecord, ByVal key As String, _
             ByVal jaCaption As String)
         MyBase.New(record, key, jaCaption)
     End Sub
@@ -10,7 +10,7 @@ Public Class GroupLocateListProperties
     ''' <summary>
     ''' Each row of the "locates" list is edited by a GroupLocateProperties.
     ''' </summary>
-    Public Overrides Function GetItemProperties(ByVal record As jp.co.teltarix.table.UTable.CRecord) As SubListItemProperties
+    Public Overrides Function GetItemProperties(ByVal record As systembase.table.UTable.CRecord) As SubListItemProperties
         Return New GroupLocateProperties(record)
     End Function
 

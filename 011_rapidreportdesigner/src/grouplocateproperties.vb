@@ -1,16 +1,16 @@
-Imports jp.co.teltarix.report.component
+Imports jp.co.systembase.report.component
 ''' <summary>
 ''' One fixed position in a group layout's "locates" list.
 ''' </summary>
 Public Class GroupLocateProperties
     Inherits SubListItemProperties
 
-    Public Sub New(ByVal record As jp.co.teltarix.table.UTable.CRecord)
+    Public Sub New(ByVal record As systembase.table.UTable.CRecord)
         MyBase.New(record, "locate", "位置")
     End Sub
 
     Public Overrides Sub SetUpDetail()
-        Dim content As jp.co.teltarix.table.UTable.CContent = Record.Child
+        Dim content As systembase.table.UTable.CContent = Record.Child
 
         SetUpProperty(content.AddRecord(), "x", Nothing, MPropertyUtil.GetNumSchema)
         SetUpProperty(content.AddRecord(), "y", Nothing, MPropertyUtil.GetNumSchema)

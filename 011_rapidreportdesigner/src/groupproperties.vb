@@ -1,12 +1,12 @@
 Imports System.Math
 Imports System.ComponentModel
 Imports System.Windows.Forms.Design
-Imports jp.co.teltarix.table
-Imports jp.co.teltarix.table.UTable
-Imports jp.co.teltarix.common
-Imports jp.co.teltarix.common.Style
-Imports jp.co.teltarix.report
-Imports jp.co.teltarix.report.component
+Imports systembase.table
+Imports systembase.table.UTable
+Imports systembase.common
+Imports systembase.common.Style
+Imports jp.co.systembase.report
+Imports jp.co.systembase.report.component
 ''' <summary>
 ''' Root editor for a GroupDesign. It reads and writes groupDesign.Desc.
 ''' </summary>
@@ -171,12 +171,12 @@ Public Class GroupProperties
     ''' <summary>
     ''' The report's own id is checked first, then the search descends from its root group.
     ''' </summary>
-    Private Function groupIdDuplicated(ByVal id As String, ByVal reportDesign As jp.co.teltarix.report.ReportDesign) As Boolean
+    Private Function groupIdDuplicated(ByVal id As String, ByVal reportDesign As jp.co.systembase.report.ReportDesign) As Boolean
         If id.Equals(reportDesign.Id) Then Return True
         Return groupIdDuplicated(id, reportDesign.GroupDesign)
     End Function
 
-    Private Function groupIdDuplicated(ByVal id As String, ByVal groupDesign As jp.co.teltarix.report.component.GroupDesign) As Boolean
+    Private Function groupIdDuplicated(ByVal id As String, ByVal groupDesign As jp.co.systembase.report.component.GroupDesign) As Boolean
         If id.Equals(groupDesign.Id) Then
             Return True
         End If

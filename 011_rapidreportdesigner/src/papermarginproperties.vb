@@ -4,13 +4,13 @@
 Public Class PaperMarginProperties
     Inherits SubProperties
 
-    Public Sub New(ByVal record As jp.co.teltarix.table.UTable.CRecord, ByVal key As String, _
+    Public Sub New(ByVal record As systembase.table.UTable.CRecord, ByVal key As String, _
             ByVal jaCaption As String)
         MyBase.New(record, key, jaCaption)
     End Sub
 
     Public Overrides Sub SetUpDetail()
-        Dim content As jp.co.teltarix.table.UTable.CContent = Record.Child
+        Dim content As systembase.table.UTable.CContent = Record.Child
 
         SetUpProperty(content.AddRecord, "left", "左端", MPropertyUtil.GetNumSchema)
         SetUpProperty(content.AddRecord, "top", "上端", MPropertyUtil.GetNumSchema)
