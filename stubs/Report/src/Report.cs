@@ -117,9 +117,16 @@ namespace jp.co.systembase.report
     public class ReportSetting
     {
         public IReportLogger Logger { get; set; }
-        public Dictionary<string, method.IMethod> MethodMap { get; set; } = new Dictionary<string, method.IMethod>();
+        public Dictionary<string, method.IMethod> MethodMap { get; set; } = new Dictionary<string, method.IMethod>
+        {
+            { "sum", new method.SumMethod() }, { "count", new method.CountMethod() },
+            { "global", new method.GlobalMethod() }, { "page", new method.PageMethod() },
+        };
         public Dictionary<string, @operator.IOperator> OperatorMap { get; set; } = new Dictionary<string, @operator.IOperator>();
-        public Dictionary<string, textformatter.ITextFormatter> TextFormatterMap { get; set; } = new Dictionary<string, textformatter.ITextFormatter>();
+        public Dictionary<string, textformatter.ITextFormatter> TextFormatterMap { get; set; } = new Dictionary<string, textformatter.ITextFormatter>
+        {
+            { "default", new textformatter.DefaultTextFormatter() },
+        };
         public Dictionary<string, elementpreprocessor.IElementPreprocessor> ElementPreprocessorMap { get; set; } = new Dictionary<string, elementpreprocessor.IElementPreprocessor>();
     }
 
