@@ -76,6 +76,7 @@ namespace FeeEldeniaToDotNetConvert
             dataGridView1.Columns["結果"].ReadOnly = true;
             dataGridView1.Columns["対象データ"].Width = 260;
             dataGridView1.Columns["CSVデータ名"].Width = 170;
+            dataGridView1.Columns["選択"].Width = 40;
         }
 
         private void chkboxSelect_CheckedChanged(object sender, EventArgs e)

@@ -91,10 +91,10 @@ namespace StudentEldeniaToDotNetConvert.Lib
             return i < 0 ? "" : GengoNames[i];
         }
 
-        //「令和5年04月02日」を西暦の日付にする
+        //「令和5年4月2日」「令和5年04月02日」を西暦の日付にする
         public static DateTime WarekiToSeireki(string wareki)
         {
-            return DateTime.ParseExact(wareki, "ggy年MM月dd日", Wareki());
+            return DateTime.ParseExact(wareki, "ggy年M月d日", Wareki());
         }
     }
 }
