@@ -1,0 +1,42 @@
+Imports System.IO
+Imports rapidreport.designer
+Imports systembase.common
+Imports systembase.common.Style
+
+''' <summary>
+''' A designer as DesignerMain builds it (framework, style, Environment, Controller, FmDesigner),
+''' shown without the start wizard and the version check, on a new report.
+''' </summary>
+Public Class DesignerFixture
+    Implements IDisposable
+
+    Public Controller As Controller
+    Public Form As FmDesigner
+    Public Dir As String = Path.Combine(Path.GetTempPath(), "rrd_" & Guid.NewGuid().ToString("N"))
+
+    Public Sub New()
+        Directory.CreateDirectory(Dir)
+        MFramework.InitializeFramework()
+        MStyle.Load(New Hashtable)
+        Dim env As New Environment(New Environment.StartupLogClass, New List(Of Reflection.Assembly), New List(Of Hashtable), Nothing, Nothing)
+        env.DesignerSetting.SkipWizard = True
+        env.DesignerSetting.SkipVersionCheck = True
+        Controller = New Controller(env)
+        Form = New FmDesigner(Controller, Nothing)
+        Form.Show()
+        Application.DoEvents()
+        Controller.NewReport()
+    End Sub
+
+    Public ReadOnly Property Design As jp.co.systembase.report.ReportDesign
+        Get
+            Return Controller.Env.ReportDesign
+        End Get
+    End Property
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Form.Dispose()
+        Directory.Delete(Dir, True)
+    End Sub
+
+End Class

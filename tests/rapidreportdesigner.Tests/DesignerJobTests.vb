@@ -1,0 +1,106 @@
+Imports System.IO
+Imports rapidreport.designer
+Imports jp.co.systembase.report.component
+Imports Xunit
+
+''' <summary>
+''' The designer's jobs through its Controller and the classes behind its menus: new, save and open,
+''' the component tree, the canvas, undo and redo, and the tour.
+''' </summary>
+Public Class DesignerJobTests
+
+    <Fact>
+    Public Sub SaveAndOpenKeepTheDesignAndTheTrialMarkStaysInTheFileOnly()
+        Using f As New DesignerFixture()
+            f.Design.Desc("caption") = "名簿"
+            Dim file As String = Path.Combine(f.Dir, "a.rrpt")
+            f.Controller.SaveAs(file)
+            Assert.Equal(file, f.Controller.Env.ReportFilePath)
+            ' Trial edition: the saved file carries the watermark element, the design in memory not.
+            Assert.Contains("__trial__", IO.File.ReadAllText(file))
+            Assert.Null(f.Design.GroupDesign.ContentDesigns(0).Desc("elements"))
+
+            f.Controller.NewReport()
+            Assert.Null(f.Design.Desc("caption"))
+            f.Controller.Load(systembase.common.Json.MJson.MakeHash(file), file)
+            Assert.Equal("名簿", f.Design.Desc("caption"))
+            Assert.Null(f.Design.GroupDesign.ContentDesigns(0).Desc("elements"))
+            ' The file opens through the report library as the programs that print with it do.
+            Dim report As New jp.co.systembase.report.Report(jp.co.systembase.json.Json.Read(file))
+            report.Fill(jp.co.systembase.report.data.DummyDataSource.GetInstance())
+            Assert.Single(report.GetPages())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TreeAddsAndRemovesContentsAndGroupsWithUndoAndRedo()
+        Using f As New DesignerFixture()
+            Dim tree As UComponentTree = f.Controller.ComponentTree
+            Dim groupNode As UGroupNode = tree.GetReportNode().GetGroupNode()
+            groupNode.AddContent()
+            Assert.Equal(2, f.Design.GroupDesign.ContentDesigns.Count)
+            Assert.Equal(2, tree.GetReportNode().GetGroupNode().GetContentCount())
+
+            tree.GetReportNode().GetGroupNode().GetContentNode(1).AddGroup()
+            Dim inner As GroupDesign = f.Design.GroupDesign.ContentDesigns(1).GroupDesign
+            Assert.NotNull(inner)
+            Assert.Equal(1, tree.GetReportNode().GetGroupNode().GetContentNode(1).GetGroupNode().GetContentCount())
+
+            f.Controller.Undo()
+            Assert.Null(f.Design.GroupDesign.ContentDesigns(1).GroupDesign)
+            f.Controller.UndoAll()
+            Assert.Single(f.Design.GroupDesign.ContentDesigns)
+            Assert.Equal(1, tree.GetReportNode().GetGroupNode().GetContentCount())
+            f.Controller.RedoAll()
+            Assert.NotNull(f.Design.GroupDesign.ContentDesigns(1).GroupDesign)
+
+            tree.GetReportNode().GetGroupNode().RemoveContent(1)
+            Assert.Single(f.Design.GroupDesign.ContentDesigns)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CanvasAddsAnElementAndMovesAContentSizeGrip()
+        Using f As New DesignerFixture()
+            Dim content As ContentDesign = f.Design.GroupDesign.ContentDesigns(0)
+            f.Controller.SelectContent(content)
+            Dim cd As ContentDesigner = CType(f.Controller.Designer.ComponentDesigner, ContentDesigner)
+            Dim add As New AddElementDesigner(cd, "text")
+            add.WorkingRegion = New Region(10, 20, 30, 120)
+            add.AddElement()
+            Dim el As Hashtable = CType(f.Design.GroupDesign.ContentDesigns(0).Desc("elements"), ArrayList)(0)
+            Assert.Equal("text", el("type"))
+            Assert.Equal(20D, CDec(el("layout")("x1")))
+            Assert.Equal(30D, CDec(el("layout")("y2")))
+
+            ' A size drag of the content commits its new "initial" height, snapped to the grid.
+            f.Controller.SelectContent(f.Design.GroupDesign.ContentDesigns(0))
+            cd = CType(f.Controller.Designer.ComponentDesigner, ContentDesigner)
+            Dim cmd As New ContentSizeMoveCommand(cd, New PointF(0, 0))
+            Dim top As Decimal = cd.GetRegion().Top
+            cmd.MouseMove(New DesignerMouseEventArgs With {.Location = New PointF(0, CSng(-cd.GetRegion().GetHeight() + 101))})
+            cmd.MouseUp(New DesignerMouseEventArgs With {.MouseEventArgs = New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
+            Assert.Equal(100D, CDec(f.Design.GroupDesign.ContentDesigns(0).Desc("size")("initial")))
+            Assert.Equal(top + 100, f.Controller.Designer.GetContentRegion(f.Design.GroupDesign.ContentDesigns(0)).Bottom)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TourSavesTheUndoHistoryAndReplaysIt()
+        Using f As New DesignerFixture()
+            f.Controller.ComponentTree.GetReportNode().GetGroupNode().AddContent()
+            f.Controller.ComponentTree.GetReportNode().GetGroupNode().AddContent()
+            Dim file As String = Path.Combine(f.Dir, "t.json")
+            f.Controller.SaveTour(file)
+
+            f.Controller.NewReport()
+            Assert.Single(f.Design.GroupDesign.ContentDesigns)
+            f.Controller.LoadTour(systembase.common.Json.MJson.MakeHash(file), file)
+            f.Controller.RedoAll()
+            Assert.Equal(3, f.Design.GroupDesign.ContentDesigns.Count)
+            f.Controller.ReturnToSavePoint()
+            Assert.Single(f.Design.GroupDesign.ContentDesigns)
+        End Using
+    End Sub
+
+End Class
