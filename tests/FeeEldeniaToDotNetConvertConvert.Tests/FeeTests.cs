@@ -1,0 +1,123 @@
+using System;
+using System.Collections.Generic;
+using System.Data;
+using System.Data.SQLite;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Text;
+using System.Windows.Forms;
+using FeeEldeniaToDotNetConvert.Cls;
+using FeeEldeniaToDotNetConvert.Convert;
+using FeeEldeniaToDotNetConvert.Ini;
+using Xunit;
+
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
+namespace FeeEldeniaToDotNetConvert.Tests
+{
+    public class FeeTests
+    {
+        private readonly string folder = Path.Combine(Path.GetTempPath(), "fee-" + Guid.NewGuid().ToString("N"));
+
+        /// <summary>A fee DB from fee.sql and a kihon DB from kihon.sql.</summary>
+        public FeeTests()
+        {
+            Directory.CreateDirectory(folder);
+            ClsStaticDB.StaticKihonDB = Path.Combine(folder, "kihon.db");
+            ClsStaticDB.StaticDB = Path.Combine(folder, "DbFee.db");
+            Exec(ClsStaticDB.StaticKihonDB, "kihon.sql");
+            Exec(ClsStaticDB.StaticDB, "fee.sql");
+        }
+
+        private static object Exec(string db, string sqlFile)
+        {
+            string sql = sqlFile.EndsWith(".sql") ? File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, sqlFile)) : sqlFile;
+            using (var conn = new SQLiteConnection("Data Source=" + db))
+            {
+                conn.Open();
+                using (var cmd = new SQLiteCommand(sql, conn)) return cmd.ExecuteScalar();
+            }
+        }
+
+        /// <summary>A Shift_JIS CSV with a header and one row of 60 fields 5,6,7,8,9,1,2,…</summary>
+        private string Csv(string name)
+        {
+            string row = string.Join(",", Enumerable.Range(0, 60).Select(k => ((k + 4) % 9 + 1).ToString()));
+            string path = Path.Combine(folder, name);
+            File.WriteAllText(path, Header(row) + "\r\n" + row + "\r\n", Encoding.GetEncoding(932));
+            return path;
+        }
+
+        private static string Header(string row) => string.Join(",", row.Split(',').Select((_, i) => "h" + i));
+
+        /// <summary>The exports of FormMain's list: alias, table, CSV name.</summary>
+        public static IEnumerable<object[]> Exports()
+        {
+            var list = (string[,])typeof(FormMain).GetField("List", BindingFlags.NonPublic | BindingFlags.Static).GetValue(null);
+            return Enumerable.Range(0, list.GetLength(0)).Select(i => new object[] { list[i, 0], list[i, 1], list[i, 2] });
+        }
+
+        /// <summary>Each export through the factory, the alias choosing the current-year or past-year converter.</summary>
+        [Theory]
+        [MemberData(nameof(Exports))]
+        public void ConvertsAnExport(string alias, string table, string csv)
+        {
+            var param = new ClsParameter { CsvPathAndFileName = Csv(csv), TableName = table, TableNameAlias = alias };
+            ClsKekka kekka = new ConvertFactory().CreateInstance(param).EldeniaToDotNetConvert();
+            Assert.Equal("成功", kekka.StrKekka);
+            Assert.Equal("1/1", kekka.Total);
+            Assert.Equal(1L, Exec(table == "kihon" ? ClsStaticDB.StaticKihonDB : ClsStaticDB.StaticDB, "select count(*) from " + table));
+        }
+
+        [Fact]
+        public void CurrentAndPastYearRowsStandSideBySide()
+        {
+            foreach (string alias in new[] { "調定人数1年", "調定人数1年過年度", "調定人数1年" })
+            {
+                var param = new ClsParameter { CsvPathAndFileName = Csv("c.csv"), TableName = "CyoteiHyo01", TableNameAlias = alias };
+                new ConvertFactory().CreateInstance(param).EldeniaToDotNetConvert();
+            }
+            int year = StudentEldeniaToDotNetConvert.Lib.ClsCommon.GetTodaySeirekiNendo(true);
+            Assert.Equal((year - 1) + "," + year, Exec(ClsStaticDB.StaticDB, "select group_concat(Seireki) from (select Seireki from CyoteiHyo01 order by Seireki)"));
+        }
+
+        /// <summary>実行 with two exports ticked: both converted, the DB backed up, the grid filled.</summary>
+        [Fact]
+        public void RunConvertsTheTickedExports()
+        {
+            File.WriteAllText(Path.Combine(folder, "Sp.config"), "<ClsIniSettings><xmlDBName>DbFee.db</xmlDBName><xmlDBPath>" + folder
+                + "</xmlDBPath><xmlKihonDBName>kihon.db</xmlKihonDBName><xmlKihonDBPath>" + folder + "</xmlKihonDBPath></ClsIniSettings>");
+            Csv("Fee.csv");
+            Csv("kihon.csv");
+            var captions = new List<string>();
+            BindingFlags flags = BindingFlags.NonPublic | BindingFlags.Instance;
+            using (var form = new FormMain())
+            {
+                typeof(FormMain).GetField("_AppPath", flags).SetValue(form, folder);
+                form.Show();
+                typeof(FormMain).GetField("_pathFolder", flags).SetValue(form, folder);
+                var dt = (DataTable)typeof(FormMain).GetField("dt", flags).GetValue(form);
+                ((CheckBox)typeof(FormMain).GetField("chkboxSelect", flags).GetValue(form)).Checked = false;
+                DataRow fee = dt.Select("テーブル名 = 'Fee'")[0], kihon = dt.Select("テーブル名 = 'kihon'")[0];
+                fee["選択"] = kihon["選択"] = true;
+                var timer = new Timer { Interval = 100 };
+                timer.Tick += (s, e) =>
+                {
+                    foreach (Form f in Application.OpenForms.Cast<Form>().Where(f => f != form && f.Visible && f.Modal).ToList())
+                    {
+                        captions.Add(f.Text);
+                        f.DialogResult = DialogResult.OK;
+                    }
+                };
+                timer.Start();
+                ((Button)typeof(FormMain).GetField("CmdExe", flags).GetValue(form)).PerformClick();
+                timer.Dispose();
+                Assert.Equal("1/1 成功 1/1 成功", fee["処理件数/全体件数"] + " " + fee["結果"] + " " + kihon["処理件数/全体件数"] + " " + kihon["結果"]);
+            }
+            Assert.Equal(new[] { "コンバート処理" }, captions);
+            Assert.Single(Directory.GetFiles(Path.Combine(folder, "Backup")));
+            Assert.Equal("5", Exec(ClsStaticDB.StaticKihonDB, "select schoolname from kihon"));
+        }
+    }
+}
