@@ -119,8 +119,6 @@ namespace FeeEldeniaToDotNetConvert.Convert
                     Int32 rows = 0;
                     string sql = "";
                     foreach (string[] line in _dataList) {
-                        // On cancel the result is set, but the loop then falls through to "成功",
-                        // which overwrites it.
                         if (_prg.Canceled) {
                             _objKekka.StrKekka = "キャンセル";
                             break;
@@ -148,7 +146,7 @@ namespace FeeEldeniaToDotNetConvert.Convert
                             _prg.Value = _insertCnt;
                         }
                     }
-                    _objKekka.StrKekka = "成功";
+                    if (_objKekka.StrKekka != "キャンセル") _objKekka.StrKekka = "成功";
                 }
                 catch (Exception ex) {
                     // _prg is set to null so the finally block does not close it a second time.

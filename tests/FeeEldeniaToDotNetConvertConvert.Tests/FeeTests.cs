@@ -82,6 +82,27 @@ namespace FeeEldeniaToDotNetConvert.Tests
             Assert.Equal((year - 1) + "," + year, Exec(ClsStaticDB.StaticDB, "select group_concat(Seireki) from (select Seireki from CyoteiHyo01 order by Seireki)"));
         }
 
+        /// <summary>ConvKihon, cancelled at its first row, keeps that row and reports the cancel.</summary>
+        private class CancelledKihon : ConvKihon
+        {
+            public CancelledKihon(ClsParameter param) : base(param) { }
+            protected override string CreateSQL(string[] line, int index = 0)
+            {
+                _prg.CmdCancel.PerformClick();
+                return base.CreateSQL(line, index);
+            }
+        }
+
+        [Fact]
+        public void CancelledKihonReportsTheCancel()
+        {
+            string csv = Csv("kihon.csv");
+            File.AppendAllText(csv, File.ReadAllLines(csv)[1] + "\r\n");
+            var param = new ClsParameter { CsvPathAndFileName = csv, TableName = "kihon", TableNameAlias = "基本設定" };
+            Assert.Equal("キャンセル", new CancelledKihon(param).EldeniaToDotNetConvert().StrKekka);
+            Assert.Equal(1L, Exec(ClsStaticDB.StaticKihonDB, "select count(*) from kihon"));
+        }
+
         /// <summary>実行 with two exports ticked: both converted, the DB backed up, the grid filled.</summary>
         [Fact]
         public void RunConvertsTheTickedExports()
