@@ -61,7 +61,7 @@ namespace jp.co.systembase.report.component
                     w = D("width", ReportUtil.PointTo(ScaleUnit, 595m));
                     h = D("height", ReportUtil.PointTo(ScaleUnit, 842m));
                 }
-                return new PaperSizeDesign(w, h);
+                return new PaperSizeDesign(ReportUtil.Round5(w, -2), ReportUtil.Round5(h, -2));
             }
         }
 
