@@ -24,7 +24,8 @@ Public MustInherit Class EditContext
     Public GroupLayout As Boolean = False
     ''' <summary>Leaves out the field that the group's split string makes (while editing that split string).</summary>
     Public SkipSplitString As Boolean = False
-    ''' <summary>The methods allowed in this context; ANY methods are allowed everywhere.</summary>
+    ''' <summary>The methods allowed in this context: ANY methods everywhere, CONTENT methods in a
+    ''' content and in its elements (PAGE), PAGE methods in elements only.</summary>
     Protected EvalContext As Report.EEvalContext
 
     Protected Sub New(ByVal controller As Controller, ByVal evalContext As Report.EEvalContext)
@@ -106,7 +107,8 @@ Public MustInherit Class EditContext
     Public Function CollectMethods() As List(Of MethodHelp)
         Dim ret As New List(Of MethodHelp)
         For Each m As MethodHelp In Controller.Env.MethodHelpSet.List
-            If m.Context = Report.EEvalContext.ANY OrElse m.Context = EvalContext Then
+            If m.Context = Report.EEvalContext.ANY OrElse m.Context = EvalContext OrElse
+                (EvalContext = Report.EEvalContext.PAGE AndAlso m.Context = Report.EEvalContext.CONTENT) Then
                 ret.Add(m)
             End If
         Next

@@ -2,6 +2,10 @@ Imports System.IO
 Imports rapidreport.designer
 Imports systembase.common
 Imports systembase.common.Style
+Imports Xunit
+
+' Windows Forms runs on one thread: the tests run one after another.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
 ''' A designer as DesignerMain builds it (framework, style, Environment, Controller, FmDesigner),

@@ -1,0 +1,141 @@
+Imports System.IO
+Imports rapidreport.designer
+Imports jp.co.systembase.report.component
+Imports jp.co.systembase.report.renderer.pdf
+Imports jp.co.systembase.report.renderer.xls
+Imports Xunit
+
+''' <summary>
+''' The designer's other jobs: the property table, the expression help, the preview with its
+''' exports, preview data import, the wizard and the crosstab.
+''' </summary>
+Public Class DesignerToolTests
+
+    ''' <summary>Preview data for the report's group: cols 名前 and 点, two records.</summary>
+    Private Shared Function SampleData() As Hashtable
+        Dim data As Hashtable = PreviewDataUtil.DataRefact(Nothing, Nothing)
+        data("data")("[root]") = New Hashtable From {
+            {"cols", New ArrayList From {"名前", "点"}},
+            {"data", New ArrayList From {New ArrayList From {"山田", "80"}, New ArrayList From {"佐藤", "95"}}}}
+        Return data
+    End Function
+
+    <Fact>
+    Public Sub PropertyTableChangesTheDesignAndUndoTakesItBack()
+        Using f As New DesignerFixture()
+            f.Controller.SelectReport()
+            Dim props As Properties = f.Controller.PropertyTable.Properties
+            props("caption") = "成績表"
+            f.Controller.PropertyTable.Commit(props.GetModifyTransaction("caption"))
+            Assert.Equal("成績表", f.Design.Desc("caption"))
+            f.Controller.Undo()
+            Assert.Null(f.Design.Desc("caption"))
+            Assert.Null(f.Controller.PropertyTable.Properties("caption"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ExpressionHelpListsTheDataFieldsAndTheMethods()
+        Using f As New DesignerFixture()
+            f.Controller.LoadPreviewData(SampleData(), Nothing)
+            Dim content As ContentDesign = f.Design.GroupDesign.ContentDesigns(0)
+            content.Desc("elements") = New ArrayList From {New Hashtable From {{"type", "field"}, {"exp", "sum.点"}}}
+            Dim context As New EditPageContext(f.Controller, content)
+            Dim fields As List(Of String) = context.CollectFieds().List.Select(Function(h) h.Key).ToList()
+            Assert.Equal(New List(Of String) From {"点", "名前"}, fields)
+            Assert.Contains(context.CollectMethods(), Function(m) m.Key = "sum")
+            Dim frm As New FrmEditExp(".名前", context)
+            frm.Show()
+            frm.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PreviewShowsThePreviewDataAndExportsPdfAndXls()
+        Using f As New DesignerFixture()
+            f.Design.GroupDesign.ContentDesigns(0).Desc("elements") = New ArrayList From {
+                New Hashtable From {{"type", "field"}, {"exp", ".名前"}, {"layout", New Hashtable From {{"x2", 100}, {"y2", 20}}}}}
+            f.Controller.LoadPreviewData(SampleData(), Nothing)
+            f.Controller.OpenFmPreview()
+            Dim pages As jp.co.systembase.report.ReportPages = f.Controller.FmPreview.PrintPreview.Printer.Pages
+            Assert.Equal(New List(Of String) From {"名前"}, pages.FieldNames)
+            Assert.Equal("佐藤", pages.GetValue(pages(0).Rows(1), "名前"))
+
+            Using ms As New MemoryStream()
+                pages.Render(New PdfRenderer(ms))
+                Assert.Equal("%PDF", Text.Encoding.ASCII.GetString(ms.ToArray(), 0, 4))
+            End Using
+            Dim wb As New NPOI.HSSF.UserModel.HSSFWorkbook()
+            Dim xls As New XlsRenderer(wb)
+            xls.NewSheet("report")
+            pages.Render(xls)
+            Assert.Equal("山田", wb.GetSheet("report").GetRow(1).GetCell(0).StringCellValue)
+            f.Controller.FmPreview.Close()
+        End Using
+    End Sub
+
+    ''' <summary>The import that the preview's data button runs, storing what it reads.</summary>
+    Private Class CapturingImport : Inherits DataImportBase
+        Public Stored As Hashtable
+        Public Sub New(ByVal controller As Controller)
+            MyBase.New(controller)
+        End Sub
+        Public Overrides Function GetTitle() As String
+            Return "test"
+        End Function
+        Public Overrides Sub Store(ByVal data As Hashtable)
+            Stored = data
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub ClipboardImportReadsTabSeparatedRows()
+        Using f As New DesignerFixture()
+            Clipboard.SetText("名前" & vbTab & "点" & vbCrLf & "山田" & vbTab & "80" & vbCrLf)
+            Dim import As New CapturingImport(f.Controller)
+            Assert.True(import.ImportFromClipboard())
+            Assert.Equal(New ArrayList From {"名前", "点"}, import.Stored("cols"))
+            Assert.Equal("80", CType(import.Stored("data"), ArrayList)(0)(1))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WizardMultiTemplateMakesAListDesignOfTheChosenColumns()
+        Using f As New DesignerFixture()
+            Dim w As New Wizard(f.Controller)
+            w.Data = SampleData()
+            w.TemplateType = Wizard.ETemplateType.MULTI
+            w.UpdateLayout()
+            w.SelectSetting = New Hashtable From {
+                {"名前", New Hashtable From {{"show", True}, {"caption", "氏名"}, {"align", "left"}, {"sum", False}}},
+                {"点", New Hashtable From {{"show", True}, {"caption", "点数"}, {"align", "right"}, {"sum", True}}}}
+            w.CreateColsSetting()
+            w.CreateColsType()
+            w.ExecMulti()
+            Dim exps As New List(Of String)
+            For Each e As Hashtable In f.Design.AllElementDescs()
+                If e("exp") IsNot Nothing Then exps.Add(CStr(e("exp")))
+            Next
+            Assert.Contains(".名前", exps)
+            Assert.Contains("sum.点", exps)
+            Assert.Equal("タイトル", f.Design.Caption)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CrosstabIsAddedAsTheContentsGroupAndLaidOut()
+        Using f As New DesignerFixture()
+            Dim param As New CrosstabUtil.Param With {
+                .VKey = New ArrayList From {"名前"}, .VCaption = "名前", .VCount = 5, .VSummary = True,
+                .HKey = New ArrayList From {"科目"}, .HCaption = "科目", .HCount = 4, .HSummary = True, .Field = "点"}
+            Dim content As ContentDesign = f.Design.GroupDesign.ContentDesigns(0)
+            f.Controller.Commit(New ModifyContentAddGroup(content, CrosstabUtil.CreateDesc(param)))
+            Dim root As GroupDesign = f.Design.GroupDesign.ContentDesigns(0).GroupDesign
+            Assert.Equal(jp.co.systembase.report.Report.ECrosstabPartType.DETAIL, root.CrosstabPartType)
+            Assert.Equal(3, root.ContentDesigns.Count)
+            Assert.NotEmpty(GroupDesigner.GetCrosstabHDetailContents(root))
+            Assert.NotNull(f.Controller.Designer.GetContentRegion(GroupDesigner.GetCrosstabVDetailContent(root)))
+        End Using
+    End Sub
+
+End Class
