@@ -123,6 +123,26 @@ Public Class DesignerToolTests
     End Sub
 
     <Fact>
+    Public Sub ScaleUnitConversionAndPropertyExportAndAMadeUpKeyIsRefused()
+        Using f As New DesignerFixture()
+            f.Design.GroupDesign.ContentDesigns(0).Desc("elements") = New ArrayList From {
+                New Hashtable From {{"type", "rect"}, {"layout", New Hashtable From {{"x1", 72}, {"y1", 0}, {"x2", 144}, {"y2", 36}}}}}
+            f.Controller.Commit(New ModifyEntire(DesignerUtil.TranslateScaleUnit(f.Design, jp.co.systembase.report.Report.EScaleUnit.INCH)))
+            Assert.Equal(jp.co.systembase.report.Report.EScaleUnit.INCH, f.Design.PaperDesign.ScaleUnit)
+            Dim layout As Hashtable = f.Design.GroupDesign.ContentDesigns(0).Desc("elements")(0)("layout")
+            Assert.Equal(1D, CDec(layout("x1")))
+            Assert.Equal(2D, CDec(layout("x2")))
+
+            Dim ms As New MemoryStream()
+            ExportPropsUtil.Save(ms, f.Design)
+            Assert.Contains("rect", Text.Encoding.GetEncoding("shift_jis").GetString(ms.ToArray()))
+
+            Assert.Equal(Environment.ERegistResult.INVALID, f.Controller.Env.Regist("RR-0000-0000", "made-up-key"))
+            Assert.True(f.Controller.Env.Trial)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CrosstabIsAddedAsTheContentsGroupAndLaidOut()
         Using f As New DesignerFixture()
             Dim param As New CrosstabUtil.Param With {
