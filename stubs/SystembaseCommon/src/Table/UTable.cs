@@ -380,6 +380,12 @@ namespace systembase.table
             Render();
         }
 
+        /// <summary>The room below the records is drawn in the workspace colour; BackColor is not used for it.</summary>
+        protected override void OnPaintBackground(PaintEventArgs e)
+        {
+            e.Graphics.Clear(SystemColors.AppWorkspace);
+        }
+
         protected override void OnPaint(PaintEventArgs e)
         {
             base.OnPaint(e);
@@ -485,6 +491,12 @@ namespace systembase.table
         protected override bool IsInputKey(Keys keyData)
         {
             return KeyboardOperation.IsInputKey(keyData, this, base.IsInputKey(keyData));
+        }
+
+        /// <summary>Typed characters start an edit instead of being taken as menu mnemonics.</summary>
+        protected override bool IsInputChar(char charCode)
+        {
+            return !char.IsControl(charCode) || base.IsInputChar(charCode);
         }
 
         protected override bool ProcessDialogKey(Keys keyData)
