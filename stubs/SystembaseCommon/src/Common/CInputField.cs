@@ -204,7 +204,7 @@ namespace systembase.common
             foreach (Item i in Items)
                 if (Equals(i.Value?.ToString(), value?.ToString())) { SelectedItem = i; break; }
             if (SelectedItem == null && DropDownStyle == ComboBoxStyle.DropDown) Text = value?.ToString() ?? "";
-            BeginInvoke(new Action(() => { if (!IsDisposed) DroppedDown = true; }));
+            if (IsHandleCreated) BeginInvoke(new Action(() => { if (!IsDisposed) DroppedDown = true; }));
         }
 
         public void InputChar(char c)

@@ -129,11 +129,11 @@ namespace systembase.table
             if (fc == null) { Editor = null; return false; }
             c.Bounds = fc.Rect;
             if (c is TextBox t && t.Multiline) c.Height = Math.Max(c.Height, DefaultGridSize.Row * 4);
+            Controls.Add(c);
+            c.BringToFront();
             editor.Initialize(f, f.Value);
             if (firstChar.HasValue) editor.InputChar(firstChar.Value);
             editor.ValueChanged += (s, e) => EditorValueChanged?.Invoke(f);
-            Controls.Add(c);
-            c.BringToFront();
             c.Focus();
             EditStart?.Invoke(f, editor);
             return true;
