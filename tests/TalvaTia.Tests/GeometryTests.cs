@@ -85,10 +85,10 @@ namespace TalvaTia.Tests
             Assert.Equal(100, mm.Max.x, 6);
             Assert.Equal(75, mm.Max.y, 6);
             ClsMaxMin other = new ClsMaxMin();
-            other.ChkMaxMin(P(200, 200), P(300, 300));
-            Assert.Equal(0, mm.Chk(other));
+            other.ChkMaxMin(P(10, 10), P(90, 60));
+            Assert.Equal(0, mm.Chk(other));   // inside
             other.ChkMaxMin(P(90, 10), P(300, 300));
-            Assert.Equal(1, mm.Chk(other));
+            Assert.Equal(1, mm.Chk(other));   // sticks out
         }
 
         [Fact]

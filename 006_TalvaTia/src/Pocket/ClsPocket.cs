@@ -287,6 +287,8 @@ namespace TalvaTia.Pocket {
                         // pair meet, tFig is edited twice. When they do not meet, nCenter is still
                         // the last centre.
                         tFig = ClsFigA.EditEdgePoint2(tFig, cCenter, nCenter);
+                        // Closing the loop: the first figure also ends at its crossing with the last.
+                        if (inext == 0) nFig = ClsFigA.EditEdgePoint(nFig, cCenter, StPoint);
                     }
                 } else {
                     ClsXYZ nCenter = new ClsXYZ();

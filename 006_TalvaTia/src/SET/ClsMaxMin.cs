@@ -58,12 +58,12 @@ namespace TalvaTia.SET
             return this;
         }
 
-        /// <summary>範囲が重なれば 1、離れていれば 0 (XY)</summary>
+        /// <summary>obj の範囲がこの範囲からはみ出せば 1、内に収まれば 0 (XY)</summary>
         public int Chk(ClsMaxMin obj)
         {
-            if (obj.Min.x > Max.x || obj.Max.x < Min.x) return 0;
-            if (obj.Min.y > Max.y || obj.Max.y < Min.y) return 0;
-            return 1;
+            if (obj.Min.x < Min.x || obj.Min.y < Min.y) return 1;
+            if (obj.Max.x > Max.x || obj.Max.y > Max.y) return 1;
+            return 0;
         }
     }
 }
