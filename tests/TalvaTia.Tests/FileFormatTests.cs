@@ -98,6 +98,26 @@ namespace TalvaTia.Tests
         }
 
         [Fact]
+        public void ParasolidRecordsAreSplitByTheirNodeTypes()
+        {
+            TalvaTia.Parasolid.Parasolid ps = new TalvaTia.Parasolid.Parasolid();
+            // A line (type 30) with its 14 fields, then a knot set (type 128) of 3 values.
+            ps.DivideStringBySpace("30 5 1 0 0 0 0 0 - 1 2 3 0 0 1 128 3 9 0 0.5 1");
+            ps.DataListDivideSpace();
+            ArrayList records = ps.AnalizeB();
+            Assert.Equal("30,LINE,5,1,0,0,0,0,0,-,1,2,3,0,0,1", records[0]);
+            Assert.Equal("128,KNOT_SET,3,9,0,0.5,1", records[1]);
+
+            TalvaTia.Parasolid.DataList data = new TalvaTia.Parasolid.DataList();
+            data.Load(records);
+            TalvaTia.Parasolid.Geometry.Line line = Assert.IsType<TalvaTia.Parasolid.Geometry.Line>(data[0]);
+            Assert.Equal('-', line.Sense);
+            Assert.Equal(3, line.pVec.z, 6);
+            Assert.Equal(1, line.dVec.z, 6);
+            Assert.Equal(3, ((ArrayList)data[1]).Count);
+        }
+
+        [Fact]
         public void HpglPlotsEachLineAndArcWithItsPen()
         {
             ArrayList hp = new ClsHpgl2().PlotOut(GeometryTests.Plate());
