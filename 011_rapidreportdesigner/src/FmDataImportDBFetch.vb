@@ -383,7 +383,7 @@ Public Class FmDataImportDBFetch
                 ' 取得フラグ
                 If ChkOnlySchema.Checked = False Then
                     ' コネクションプール リリース
-                    System.Data.OleDb.OleDbConnection.ReleaseObjectPool()
+                    System.Data.Odbc.OdbcConnection.ReleaseObjectPool()
 
                     ' データベース取得
                     Using con As New Data.Odbc.OdbcConnection()

@@ -38,6 +38,25 @@ Public Class DesignerFixture
         End Get
     End Property
 
+    ''' <summary>
+    ''' Closes the message boxes that a job shows when it ends (Mono draws them as forms), and keeps
+    ''' their texts.
+    ''' </summary>
+    Public Function DismissMessageBoxes() As List(Of String)
+        Dim texts As New List(Of String)
+        Dim t As New Timer() With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                   If frm.GetType().Name.Contains("MessageBox") Then
+                                       texts.Add(String.Join(" ", frm.Controls.Cast(Of Control).Select(Function(c) c.Text)))
+                                       frm.Close()
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+        Return texts
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Form.Dispose()
         Directory.Delete(Dir, True)

@@ -100,6 +100,30 @@ Public Class DesignerToolTests
     End Sub
 
     <Fact>
+    Public Sub DatabaseImportFetchesTheQueryThroughOdbc()
+        Using f As New DesignerFixture()
+            Dim conString As String = "Driver=SQLite3;Database=" & Path.Combine(f.Dir, "d.db")
+            Using con As New Data.Odbc.OdbcConnection(conString)
+                con.Open()
+                Using cmd As New Data.Odbc.OdbcCommand("create table t (name text, score integer); insert into t values ('山田', 80); insert into t values ('佐藤', 95);", con)
+                    cmd.ExecuteNonQuery()
+                End Using
+            End Using
+            Dim import As New CapturingImport(f.Controller)
+            import.DbSetting = New DataImportBase.DBSettingClass(DataImportBase.EProviderType.ODBC, conString, "select name, score from t order by score")
+            import.DbSetting.UpdateSchemaTable()
+            Dim fm As New FmDataImportDBFetch(import)
+            fm.Show()
+            Dim messages As List(Of String) = f.DismissMessageBoxes()
+            fm.BtnExecute.PerformClick()
+            Assert.True(import.Stored IsNot Nothing, String.Join(" | ", messages))
+            Assert.Equal(New ArrayList From {"name", "score"}, import.Stored("cols"))
+            Assert.Equal(2, CType(import.Stored("data"), ArrayList).Count)
+            Assert.Equal("95", CType(import.Stored("data"), ArrayList)(1)(1))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub WizardMultiTemplateMakesAListDesignOfTheChosenColumns()
         Using f As New DesignerFixture()
             Dim w As New Wizard(f.Controller)
