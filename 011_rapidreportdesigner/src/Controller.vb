@@ -3,7 +3,6 @@ Imports jp.co.systembase.report
 Imports jp.co.systembase.report.component
 Imports systembase.table
 Imports systembase.common
-Imports jp.co.systembase.report.util
 Imports System.Text.RegularExpressions
 Imports Newtonsoft.Json
 Imports rapidreport.importxlsx

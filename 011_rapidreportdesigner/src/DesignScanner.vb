@@ -2,7 +2,6 @@ Imports System.Collections.Generic
 Imports System.Drawing
 Imports jp.co.systembase.report.component
 Imports System.Drawing.Drawing2D
-Imports rapidreport.designer.Designer
 Imports jp.co.systembase.report.scanner
 
 ''' <summary>

@@ -1,5 +1,4 @@
 Imports jp.co.systembase.report.component
-Imports rapidreport.designer.Designer
 
 ''' <summary>
 ''' Moves the whole element. Holding Ctrl on release adds a copy at the new position instead.

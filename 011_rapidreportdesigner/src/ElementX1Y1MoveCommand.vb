@@ -1,4 +1,3 @@
-Imports rapidreport.designer.Designer
 Imports jp.co.systembase.report.component
 
 ''' <summary>

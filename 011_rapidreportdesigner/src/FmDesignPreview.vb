@@ -3,7 +3,6 @@ Imports jp.co.systembase.report.component
 Imports System.IO
 Imports System.Collections.Generic
 Imports System.Text
-Imports jp.co.systembase.report.parser
 Imports jp.co.systembase.report.renderer
 Imports jp.co.systembase.report.renderer.gdi
 Imports jp.co.systembase.report.data

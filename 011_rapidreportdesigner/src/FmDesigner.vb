@@ -5,8 +5,6 @@ Imports jp.co.systembase.report
 Imports jp.co.systembase.report.component
 Imports jp.co.systembase.report.Report
 Imports jp.co.systembase.report.renderer.gdi
-Imports jp.co.systembase.report.interfaces
-Imports jp.co.systembase.report.param
 Imports systembase.table
 Imports systembase.common
 Imports System.Runtime.InteropServices

@@ -1,6 +1,5 @@
 Imports jp.co.systembase.report.component
 Imports jp.co.systembase.report
-Imports jp.co.systembase.tools
 Imports systembase.common
 
 Public Class FmRegist

@@ -1,4 +1,3 @@
-Imports systembase.report
 
 ''' <summary>
 ''' Wizard step for title, paper size, orientation and, for list-style templates, sheet output.

@@ -1,9 +1,6 @@
-Imports systembase.report
-Imports systembase.base
 Imports systembase.table
 Imports systembase.common
 Imports systembase.common.Style
-Imports systembase.printing
 Imports System.Windows.Forms
 
 Public Class FrmEditCol

@@ -1,12 +1,9 @@
 Imports System.ComponentModel
 Imports jp.co.systembase.report.component
-Imports jp.co.systembase.report.dataformat
 Imports System.Drawing
 Imports systembase.table
 Imports systembase.common
 Imports systembase.common.SCM
-Imports jp.co.systembase.report.i18n
-Imports jp.co.systembase.report.interfaces
 Imports System.Windows.Forms
 
 ''' <summary>

@@ -1,10 +1,7 @@
 Imports System
 Imports System.Windows.Forms
 Imports jp.co.systembase.report
-Imports jp.co.systembase.report.dataEntities
 Imports jp.co.systembase.report.component
-Imports jp.co.systembase.report.util
-Imports jp.co.systembase.report.designer
 Imports systembase.table
 Imports systembase.common
 Imports systembase.common.SCM

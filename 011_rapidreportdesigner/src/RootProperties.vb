@@ -1,5 +1,4 @@
 Imports jp.co.systembase.report.component
-Imports jp.co.systembase.report.dataEntities
 Imports systembase.table
 Imports systembase.common
 Imports System.Collections

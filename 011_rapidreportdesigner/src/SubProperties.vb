@@ -2,11 +2,7 @@ Imports System
 Imports System.Windows.Forms
 Imports System.Collections
 Imports jp.co.systembase.report
-Imports jp.co.systembase.report.dataEntities
 Imports jp.co.systembase.report.component
-Imports jp.co.systembase.report.component.RDComponent
-Imports jp.co.systembase.report.util
-Imports jp.co.systembase.report.designer
 Imports systembase.table
 Imports systembase.common
 Imports systembase.common.SCM
