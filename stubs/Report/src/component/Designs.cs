@@ -154,22 +154,11 @@ namespace jp.co.systembase.report.component
         }
     }
 
-    /// <summary>"x1","y1","x2","y2" of an element, from the content's top left.</summary>
-    public class ElementLayoutDesign : DescWrapper
+    /// <summary>"x1","y1","x2","y2" of an element, from the content's top left, or from its right or
+    /// bottom edge where "rev_x1" ... says so; a missing x2 or y2 is the far edge.</summary>
+    public class ElementLayoutDesign : SubContentLayoutDesign
     {
         public ElementLayoutDesign(Hashtable desc) : base(desc) { }
-
-        public Region GetRegion(Region cr)
-        {
-            var r = new Region();
-            r.Left = cr.Left + D("x1");
-            r.Top = cr.Top + D("y1");
-            r.Right = Has("x2") ? cr.Left + D("x2") : cr.Right;
-            r.Bottom = Has("y2") ? cr.Top + D("y2") : cr.Bottom;
-            r.MaxBottom = r.Bottom;
-            r.MaxRight = r.Right;
-            return r;
-        }
     }
 
     /// <summary>"layout" of a sub-content: x1..y2, each optionally measured from the far edge ("rev_x1" ...).</summary>

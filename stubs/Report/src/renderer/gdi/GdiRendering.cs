@@ -96,7 +96,8 @@ namespace jp.co.systembase.report.renderer.gdi.elementrenderer
             if (font != null && font["italic"] is bool i && i) style |= FontStyle.Italic;
             using (var f = new Font(FontFamily.GenericSansSerif, Math.Max(1f, size), style, GraphicsUnit.Point))
             using (var brush = new SolidBrush(Draw.ColorOf(design.Get("color"), Color.Black)))
-            using (var sf = new StringFormat())
+            // NoClip: libgdiplus clips a layout rectangle in the wrong unit when the page unit is points.
+            using (var sf = new StringFormat(StringFormatFlags.NoClip))
             {
                 switch (design.Get("halign") as string)
                 {
