@@ -72,8 +72,9 @@ namespace Converter.Tests
             return file;
         }
 
-        /// <summary>Runs action, answering each message box with answer; returns their texts.</summary>
-        private List<string> Answer(Action action, DialogResult answer = DialogResult.OK)
+        /// <summary>Runs action, answering each message box with answer, and a file dialog with
+        /// fileName; returns their texts.</summary>
+        private List<string> Answer(Action action, DialogResult answer = DialogResult.OK, string fileName = null)
         {
             var seen = new List<string>();
             var timer = new System.Windows.Forms.Timer { Interval = 50 };
@@ -82,7 +83,16 @@ namespace Converter.Tests
                 foreach (Form f in Application.OpenForms.Cast<Form>().Where(f => f != form && f.Visible && f.Modal).ToList())
                 {
                     seen.Add(f.Text);
-                    f.DialogResult = f.Text == "質問" ? answer : DialogResult.OK;
+                    var name = All(f).OfType<ComboBox>().FirstOrDefault(c => c.Text.Contains(".") && !c.Text.Contains("("));
+                    if (name != null)
+                    {
+                        name.Text = fileName;
+                        All(f).OfType<Button>().First(b => b.Text.Contains("Open")).PerformClick();
+                    }
+                    else
+                    {
+                        f.DialogResult = f.Text == "質問" ? answer : DialogResult.OK;
+                    }
                 }
             };
             timer.Start();
@@ -97,6 +107,22 @@ namespace Converter.Tests
             for (int i = 0; i < 20; i++) { Application.DoEvents(); Thread.Sleep(10); }
             timer.Dispose();
             return seen;
+        }
+
+        private static IEnumerable<Control> All(Control c) => c.Controls.Cast<Control>().SelectMany(x => new[] { x }.Concat(All(x)));
+
+        [Fact]
+        public void PickingTheOldDatabaseRefusesANewOne()
+        {
+            string oldDB = OldDB(), newDB = NewDB();
+            form.Show();
+            StaticDB.Old_DBPathName = oldDB;
+            List<string> seen = Answer(() => Get<Button>("Cmd_Open_Old").PerformClick(), fileName: newDB);
+            Assert.Equal("情報", seen.Last());
+            Assert.Null(StaticDB.Old_DBPathName);
+            Answer(() => Get<Button>("Cmd_Open_Old").PerformClick(), fileName: oldDB);
+            Assert.Equal(oldDB, StaticDB.Old_DBPathName);
+            Assert.Equal(oldDB, Get<TextBox>("tb_Filename_Old").Text);
         }
 
         private void Pick(string oldDB, string newDB)
