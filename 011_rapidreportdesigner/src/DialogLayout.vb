@@ -8,7 +8,7 @@ Public Module DialogLayout
     Public Sub SetUp(ByVal form As Form, ByVal title As String, ByVal width As Integer, ByVal height As Integer, ByVal body As Control, ByVal ParamArray buttons() As Button)
         form.Text = title
         form.ClientSize = New Size(width, height)
-        form.StartPosition = FormStartPosition.CenterParent
+        form.StartPosition = FormStartPosition.CenterScreen
         form.MinimizeBox = False
         form.MaximizeBox = False
         form.ShowInTaskbar = False
