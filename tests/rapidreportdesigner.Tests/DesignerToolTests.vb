@@ -71,7 +71,28 @@ Public Class DesignerToolTests
             pages.Render(xls)
             Assert.Equal("山田", wb.GetSheet("report").GetRow(1).GetCell(0).StringCellValue)
             f.Controller.FmPreview.Close()
+
+            ' The preview data goes to a .rrdt file and comes back from it.
+            Dim rrdt As String = Path.Combine(f.Dir, "a.rrdt")
+            f.Controller.SavePreviewDataAs(rrdt)
+            f.Controller.ClearPreviewData()
+            f.Controller.LoadPreviewData(rrdt)
+            Assert.Equal("佐藤", f.Controller.Env.PreviewData("data")("[root]")("data")(1)(0))
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub ExtensionsAddElementTypesAndMethodsAndLogWhatFails()
+        Dim ext As New Hashtable From {
+            {"__src", "ext/a.json"},
+            {"element", New ArrayList From {New Hashtable From {{"type", "barcode"}, {"ja", "バーコード"},
+                {"properties", New ArrayList From {New Hashtable From {{"key", "code"}, {"ja", "コード"}}}}}}},
+            {"method", New ArrayList From {New Hashtable From {{"key", "today"}, {"class", "No.Such.Method"}}}}}
+        Dim env As New Environment(New Environment.StartupLogClass, New List(Of Reflection.Assembly), New List(Of Hashtable) From {ext}, Nothing, Nothing)
+        Assert.True(env.IsKnownType("barcode"))
+        Assert.Contains(DesignerUtil.GetAllProperties(env.GetElementType("barcode")).Cast(Of Hashtable), Function(p) CStr(p("key")) = "code")
+        Assert.True(env.MethodHelpSet.Map.ContainsKey("today"))
+        Assert.Contains(env.StartupLog.Errors, Function(e) e.Contains("No.Such.Method"))
     End Sub
 
     ''' <summary>The import that the preview's data button runs, storing what it reads.</summary>
