@@ -232,7 +232,7 @@ namespace systembase.common
                     case Keys.Enter:
                     case Keys.Tab:
                     case Keys.Tab | Keys.Shift:
-                        if (table.FinishEdit()) table.KeyboardOperation.ProcessDialogKey(keyData, table);
+                        table.LeaveEditTo(keyData == (Keys.Tab | Keys.Shift) ? "PREV" : "NEXT", keyData);
                         return true;
                 }
             }

@@ -70,12 +70,12 @@ namespace systembase.table
                     case Keys.Enter:
                     case Keys.Tab:
                     case Keys.Tab | Keys.Shift:
-                        if (table.FinishEdit()) table.KeyboardOperation.ProcessDialogKey(keyData, table);
+                        table.LeaveEditTo(keyData == (Keys.Tab | Keys.Shift) ? "PREV" : "NEXT", keyData);
                         return true;
                     case Keys.Up:
                     case Keys.Down:
-                        if (!table.RaiseEditLeaving(keyData == Keys.Up ? "UP" : "DOWN") && table.FinishEdit())
-                            table.KeyboardOperation.ProcessDialogKey(keyData, table);
+                        if (!table.RaiseEditLeaving(keyData == Keys.Up ? "UP" : "DOWN"))
+                            table.LeaveEditTo(keyData == Keys.Up ? "UP" : "DOWN", keyData);
                         return true;
                 }
             }
@@ -322,13 +322,6 @@ namespace systembase.table
         {
             _row = row;
             _col = col;
-        }
-
-        public CLayoutBuilder Br()
-        {
-            _row++;
-            _col = 0;
-            return this;
         }
     }
 }

@@ -102,7 +102,7 @@ namespace systembase.table
         public void MoveFocusField(CField field)
         {
             if (field == _focusField) return;
-            if (!FinishEdit()) return;
+            if (!FinishEdit() || _focusField != null && _focusField.Locked) return;
             CField old = _focusField;
             _focusField = field;
             if (old != null) FieldLeave?.Invoke(old);
@@ -164,6 +164,14 @@ namespace systembase.table
             Controls.Remove(c);
             c.Dispose();
             Focus();
+        }
+
+        /// <summary>Ends the edit and moves on by the key, unless the field's validation cleared LeavingDirection.</summary>
+        internal void LeaveEditTo(string direction, Keys key)
+        {
+            LeavingDirection = direction;
+            if (FinishEdit() && LeavingDirection != null) KeyboardOperation.ProcessDialogKey(key, this);
+            LeavingDirection = null;
         }
 
         internal bool RaiseEditLeaving(string direction)

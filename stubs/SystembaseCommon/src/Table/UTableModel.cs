@@ -103,7 +103,6 @@ namespace systembase.table
             public CSizes Rows = new CSizes();
             public CLayoutCache LayoutCache = new CLayoutCache();
             public CSetting Setting = new CSetting();
-            public object Tag;
 
             public CRecord(CContent content)
             {
@@ -199,7 +198,7 @@ namespace systembase.table
             public CRecord Record;
             public CFieldDesc Desc;
             public CDynamicSetting Setting;
-            public object Tag;
+            /// <summary>A locked field keeps the focus.</summary>
             public bool Locked;
             private object _value;
 
@@ -286,7 +285,7 @@ namespace systembase.table
             public bool Editable()
             {
                 UTable.EAllow e = DynamicSetting().Editable;
-                return e != EAllow.DISABLE && e != EAllow.READONLY && !Locked;
+                return e != EAllow.DISABLE && e != EAllow.READONLY;
             }
 
             public bool Focusable()
