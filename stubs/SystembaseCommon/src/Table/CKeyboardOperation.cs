@@ -60,6 +60,11 @@ namespace systembase.table
             {
                 case Keys.F2:
                     return table.StartEdit();
+                case Keys.Up:
+                case Keys.Down:
+                case Keys.Left:
+                case Keys.Right:
+                    return ProcessDialogKey(key, table);
                 case Keys.Space:
                     return table.FocusField.Desc.Provider.Activate(table.FocusField);
                 case Keys.Delete:
