@@ -59,6 +59,56 @@ Public Class DesignerJobTests
         End Using
     End Sub
 
+    ''' <summary>The desc as text with its keys in order, so that two descs can be compared.</summary>
+    Private Shared Function Canon(ByVal o As Object) As String
+        If TypeOf o Is Hashtable Then
+            Dim h As Hashtable = o
+            Return "{" & String.Join(",", h.Keys.Cast(Of String).OrderBy(Function(k) k, StringComparer.Ordinal).Select(Function(k) k & ":" & Canon(h(k)))) & "}"
+        ElseIf TypeOf o Is ArrayList Then
+            Return "[" & String.Join(",", CType(o, ArrayList).Cast(Of Object).Select(Function(x) Canon(x))) & "]"
+        End If
+        Return If(o Is Nothing, "null", Convert.ToString(o, Globalization.CultureInfo.InvariantCulture))
+    End Function
+
+    <Fact>
+    Public Sub EveryTreeModifyIsUndoneToTheStartAndRedoneToTheEnd()
+        Using f As New DesignerFixture()
+            Dim start As String = Canon(f.Design.Desc)
+            Dim tree As UComponentTree = f.Controller.ComponentTree
+            Dim root As Func(Of UGroupNode) = Function() tree.GetReportNode().GetGroupNode()
+            root().AddContent()
+            root().GetContentNode(1).AddGroup()
+            root().GetContentNode(1).InsertGroup()
+            root().GetContentNode(0).AddSubContent()
+            root().GetContentNode(0).AddSubContent()
+            Call New ContentNodes(root().GetContentNode(0)).SubContentNodes(1).MoveSubContent(0)
+            Call New ContentNodes(root().GetContentNode(0)).SubContentNodes(0).RemoveSubContent()
+            root().MoveContent(0, 1)
+            tree.Commit(New ModifyReportInsertGroup())
+            Dim inner As UGroupNode = root().GetContentNode(0).GetGroupNode().GetContentNode(0).GetGroupNode()
+            inner.Ascend()
+            root().GetContentNode(0).GetGroupNode().GetContentNode(0).GetGroupNode().AddContent()
+            root().RemoveContentPreserve(0)
+            Dim finish As String = Canon(f.Design.Desc)
+            Assert.NotEqual(start, finish)
+            Assert.Equal(f.Design.GroupDesign.ContentDesigns.Count, root().GetContentCount())
+
+            f.Controller.UndoAll()
+            Assert.Equal(start, Canon(f.Design.Desc))
+            Assert.Equal(1, root().GetContentCount())
+            f.Controller.RedoAll()
+            Assert.Equal(finish, Canon(f.Design.Desc))
+            ' Step by step, each undo is redone to the same design.
+            For i As Integer = 1 To 12
+                f.Controller.Undo()
+            Next
+            For i As Integer = 1 To 12
+                f.Controller.Redo()
+            Next
+            Assert.Equal(finish, Canon(f.Design.Desc))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub CanvasAddsAnElementAndMovesAContentSizeGrip()
         Using f As New DesignerFixture()
