@@ -78,5 +78,74 @@ namespace PrjDoc.Tests
                 form.Close();
             });
         }
+
+        static DataGridViewCell Cell(FormSerch form, int no, string column)
+        {
+            var grid = Ui.Get<DataGridView>(form, "dataGridView1");
+            var row = grid.Rows.Cast<DataGridViewRow>().First(r => Convert.ToInt32(((DataRowView)r.DataBoundItem)["文書番号"]) == no);
+            return row.Cells[column];
+        }
+
+        [Fact]
+        public void GridEditsDeleteAndPickedPhraseAreSavedWithF5()
+        {
+            Documents();
+            Ui.Run(() =>
+            {
+                var form = Open();
+                var grid = Ui.Get<DataGridView>(form, "dataGridView1");
+
+                grid.CurrentCell = Cell(form, 2, "題名");
+                grid.CurrentCell.Value = "職員会議 議事録";
+
+                grid.CurrentCell = Cell(form, 1, "配布先");
+                Ui.Call(form, "dataGridView1_KeyDown", grid, new KeyEventArgs(Keys.Delete));
+
+                grid.CurrentCell = Cell(form, 3, "題名");
+                Ui.Call(form, "dataGridView1_KeyDown", grid, new KeyEventArgs(Keys.F1));
+                var panel = Ui.Get<PrjDoc.Ctr.UserControl1>(form, "Panel");
+                Ui.WaitFor(() => panel.Visible);
+                Ui.Call(panel, "Pick");
+
+                var seen = Ui.Answer(() => Ui.Call(form, "FormSerch_KeyDown", form, new KeyEventArgs(Keys.F5)), "登録しました");
+                form.Close();
+            });
+            var saved = Ui.Query("SELECT 文書番号, 題名, 配布先 FROM 文書 ORDER BY 年度, 文書番号").AsEnumerable().Skip(1).ToArray();
+            Assert.Equal("教頭", saved[1]["配布先"]);
+            Assert.Equal(DBNull.Value, saved[0]["配布先"]);
+            Assert.Equal("職員会議 議事録", saved[1]["題名"]);
+            Assert.Equal("入学式について", saved[2]["題名"]);
+        }
+
+        [Fact]
+        public void CsvExportWritesTheYearInShiftJisWithNamesAndImportAddsOrUpdatesRows()
+        {
+            Documents();
+            Ui.Sql("INSERT INTO 大分類 VALUES ('1', '総務')", "INSERT INTO 保存年 VALUES (5, '5年')",
+                $"UPDATE 文書 SET 大分類 = '1', 保存期限 = '5' WHERE 文書番号 = 1");
+            string name = Guid.NewGuid().ToString("N") + ".csv";
+            Ui.Run(() =>
+            {
+                var form = Open();
+                Ui.Answer(() => Ui.Call(form, "cSVファイル作成ToolStripMenuItem_Click", form, EventArgs.Empty), "保存しました", fileName: name);
+
+                var import = Ui.Query("SELECT * FROM 文書 LIMIT 0");
+                import.Rows.Add(Nendo, null, null, null, 2, null, null, null, null, "職員会議 差替");
+                import.Rows.Add(Nendo, null, null, null, 4, null, null, null, null, "新しい文書");
+                Ui.Answer(() => Ui.Call(form, "CsvToTable", import), "追加：1 件");
+                Assert.Equal(new[] { 1, 2, 3, 4 }, Shown(form));
+                Assert.Equal("職員会議 差替", Cell(form, 2, "題名").Value);
+                Ui.Answer(() => Ui.Call(form, "FormSerch_KeyDown", form, new KeyEventArgs(Keys.F5)), "登録しました");
+                form.Close();
+            });
+            string file = System.IO.Directory.GetFiles(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), name).Single();
+            var lines = System.IO.File.ReadAllLines(file, System.Text.Encoding.GetEncoding(932));
+            System.IO.File.Delete(file);
+            Assert.StartsWith("年度,発行番号,発行日付,受付日付,文書番号", lines[0]);
+            Assert.Equal(4, lines.Length);
+            Assert.Contains("運動会の案内,1:総務,,,5年", lines[3]);
+            Assert.Equal(5, Ui.Query("SELECT * FROM 文書").Rows.Count);
+            Assert.Equal("職員会議 差替", Ui.Query("SELECT 題名 FROM 文書 WHERE 文書番号 = 2").Rows[0][0]);
+        }
     }
 }

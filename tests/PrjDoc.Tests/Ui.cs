@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Concurrent;
 using System.Collections.Generic;
 using System.Data;
 using System.IO;
@@ -33,28 +34,54 @@ namespace PrjDoc.Tests
 
         public static DataTable Query(string sql) => ClsDB.ExecuteQuery(sql);
 
-        /// <summary>Runs body on an STA thread with the Windows Forms synchronization context.</summary>
+        static readonly BlockingCollection<Action> Work = new BlockingCollection<Action>();
+
+        /// <summary>Exceptions that reached the message loop (from async void handlers).</summary>
+        public static readonly List<Exception> Errors = new List<Exception>();
+
+        /// <summary>
+        /// One UI thread serves all tests: Mono ties the Windows Forms synchronization context to
+        /// the thread that made it first.
+        /// </summary>
+        static Ui()
+        {
+            var thread = new Thread(() =>
+            {
+                Application.ThreadException += (s, e) => Errors.Add(e.Exception);
+                SynchronizationContext.SetSynchronizationContext(new WindowsFormsSynchronizationContext());
+                var timer = new System.Windows.Forms.Timer { Interval = 50 };
+                timer.Tick += (s, e) => AnswerDialogs();
+                timer.Start();
+                foreach (Action action in Work.GetConsumingEnumerable()) action();
+            }) { IsBackground = true };
+            thread.SetApartmentState(ApartmentState.STA);
+            thread.Start();
+        }
+
+        /// <summary>Runs body on the UI thread.</summary>
         public static void Run(Action body)
         {
             Exception error = null;
-            var thread = new Thread(() =>
+            using (var done = new ManualResetEventSlim())
             {
-                SynchronizationContext.SetSynchronizationContext(new WindowsFormsSynchronizationContext());
-                try { body(); } catch (Exception ex) { error = ex; }
-            });
-            thread.SetApartmentState(ApartmentState.STA);
-            thread.Start();
-            thread.Join();
+                Work.Add(() =>
+                {
+                    try { body(); } catch (Exception ex) { error = ex; } finally { done.Set(); }
+                });
+                done.Wait();
+            }
+            error = error ?? Errors.FirstOrDefault();
+            Errors.Clear();
             if (error != null) throw new Exception(error.Message, error);
         }
 
         /// <summary>Pumps messages until done() holds (fails after 20 s).</summary>
-        public static void WaitFor(Func<bool> done)
+        public static void WaitFor(Func<bool> done, Func<string> state = null)
         {
             DateTime end = DateTime.Now.AddSeconds(20);
             while (!done())
             {
-                Assert.True(DateTime.Now < end, "timed out");
+                Assert.True(DateTime.Now < end, "timed out " + state?.Invoke() + " " + Errors.FirstOrDefault());
                 Application.DoEvents();
                 Thread.Sleep(10);
             }
@@ -66,31 +93,60 @@ namespace PrjDoc.Tests
             while (DateTime.Now < end) { Application.DoEvents(); Thread.Sleep(10); }
         }
 
+        /// <summary>The dialogs answered since the last Answer began (message text | caption).</summary>
+        public static readonly List<string> Seen = new List<string>();
+        static readonly List<Form> Answered = new List<Form>();
+        static DialogResult NextAnswer = DialogResult.OK;
+        static string NextFileName;
+
         /// <summary>
-        /// Runs action, closing each message box or other dialog (beside the open forms) with answer,
-        /// until one whose text holds until has been answered; returns the texts seen.
+        /// Answers every modal dialog of the UI thread: a file dialog is given NextFileName and its
+        /// Save/Open button pressed, any other is closed with NextAnswer.
         /// </summary>
-        public static List<string> Answer(Action action, string until, DialogResult answer = DialogResult.OK)
+        static void AnswerDialogs()
         {
-            var seen = new List<string>();
-            var known = Application.OpenForms.Cast<Form>().ToList();
-            var timer = new System.Windows.Forms.Timer { Interval = 50 };
-            timer.Tick += (s, e) =>
+            foreach (Form f in Application.OpenForms.Cast<Form>().ToList())
             {
-                foreach (Form f in Application.OpenForms.Cast<Form>().ToList())
+                if (!f.Modal || !f.Visible || Answered.Contains(f)) continue;
+                Answered.Add(f);
+                Seen.Add(TextOf(f));
+                var name = All(f).OfType<ComboBox>().FirstOrDefault(c => NextFileName != null && c.DropDownStyle == ComboBoxStyle.DropDown && c.Text.Contains("."));
+                if (name != null)
                 {
-                    if (known.Contains(f) || !f.Visible) continue;
-                    seen.Add(TextOf(f));
-                    known.Add(f);
-                    f.DialogResult = answer;
+                    name.Text = NextFileName;
+                    All(f).OfType<Button>().First(b => b.Text == "Save" || b.Text == "Open").PerformClick();
                 }
-            };
-            timer.Start();
-            action();
-            WaitFor(() => seen.Any(t => t.Contains(until)));
-            timer.Dispose();
-            return seen;
+                else
+                {
+                    f.DialogResult = NextAnswer;
+                }
+            }
         }
+
+        /// <summary>
+        /// Runs action until a dialog whose text holds until has been answered (with answer, or
+        /// given fileName); returns the texts of the dialogs seen.
+        /// </summary>
+        public static List<string> Answer(Action action, string until, DialogResult answer = DialogResult.OK, string fileName = null)
+        {
+            Seen.Clear();
+            NextAnswer = answer;
+            NextFileName = fileName;
+            try
+            {
+                action();
+                WaitFor(() => Seen.Any(t => t.Contains(until)), () => string.Join(" / ", Seen));
+            }
+            finally
+            {
+                NextAnswer = DialogResult.OK;
+                NextFileName = null;
+            }
+            return Seen.ToList();
+        }
+
+        static IEnumerable<Control> All(Control control) =>
+            control.Controls.Cast<Control>().SelectMany(c => new[] { c }.Concat(All(c)));
 
         /// <summary>The message of a message box, else the caption of a form.</summary>
         static string TextOf(Form f)

@@ -158,7 +158,11 @@ namespace PrjDoc.DataMaster
             if (e.ListChangedType == ListChangedType.ItemChanged ||
                 e.ListChangedType == ListChangedType.ItemDeleted)
             {
+                // Mono's BindingSource passes on the changes that Error_Chk itself makes (.NET holds
+                // them back while it raises ListChanged), so the handler is off meanwhile.
+                bindingSource.ListChanged -= BindingSource_ListChanged;
                 Error_Chk();
+                bindingSource.ListChanged += BindingSource_ListChanged;
             }
         }
 
@@ -342,7 +346,7 @@ namespace PrjDoc.DataMaster
 
             TextRenderer.DrawText(e.Graphics,
                 (e.RowIndex + 1).ToString(),
-                e.InheritedRowStyle.Font,
+                e.InheritedRowStyle.Font ?? ((DataGridView)sender).Font,   // Mono leaves the inherited font unset
                 rect,
                 e.InheritedRowStyle.ForeColor,
                 TextFormatFlags.Right | TextFormatFlags.VerticalCenter);
@@ -614,7 +618,7 @@ namespace PrjDoc.DataMaster
                 if (!string.IsNullOrWhiteSpace(dataGridViewRow.ErrorText))
                 {
                     //CurrentCell設定
-                    dataGridViewEx1.CurrentCell = dataGridViewRow.Cells[0];
+                    dataGridViewEx1.CurrentCell = dataGridViewRow.Cells[1];   // cell 0 is the hidden rowid
 
                     //●表示位置を、CurrentCellの位置に合わせている
                     dataGridViewEx1.FirstDisplayedScrollingRowIndex = dataGridViewEx1.CurrentCell.RowIndex;

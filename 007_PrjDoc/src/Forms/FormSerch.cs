@@ -799,7 +799,7 @@ namespace PrjDoc.Forms
                     item.ReadOnly = columns[item.HeaderText].Item4;
                     item.HeaderCell.Style.Alignment = DataGridViewContentAlignment.BottomCenter;
                     item.Visible = columns[item.HeaderText].Item2;
-                    item.Width = columns[item.HeaderText].Item3;
+                    item.Width = Math.Max(columns[item.HeaderText].Item3, item.MinimumWidth);   // Mono refuses a width under MinimumWidth
                 }
 
                 switch (item.ValueType?.Name)
@@ -939,15 +939,18 @@ namespace PrjDoc.Forms
         private void dataGridView1_CellFormatting(object? sender, DataGridViewCellFormattingEventArgs e)
         {
             var gridView = (DataGridView)sender;
+            // Mono leaves the font of a column's inherited style unset, where .NET takes the grid's.
+            var columnStyle = new DataGridViewCellStyle(gridView.Columns[e.ColumnIndex].InheritedStyle);
+            columnStyle.Font ??= gridView.Font;
             if (!ハイライト表示を行うToolStripMenuItem.Checked)
             {
-                e.CellStyle = gridView.Columns[e.ColumnIndex].InheritedStyle;
+                e.CellStyle = columnStyle;
                 return;
             }
 
             if (JyoukenList.Count == 0)
             {
-                e.CellStyle = gridView.Columns[e.ColumnIndex].InheritedStyle;
+                e.CellStyle = columnStyle;
                 return;
             }
 
@@ -966,7 +969,7 @@ namespace PrjDoc.Forms
 
             if (!f)
             {
-                e.CellStyle = gridView.Columns[e.ColumnIndex].InheritedStyle;
+                e.CellStyle = columnStyle;
             }
         }
 

@@ -331,7 +331,7 @@ namespace PrjDoc.Forms
                     }
                     else
                     {
-                        col.Width = colC[col.HeaderText].width;
+                        col.Width = Math.Max(colC[col.HeaderText].width, col.MinimumWidth);   // Mono refuses a width under MinimumWidth
                     }
                     col.HeaderText = colC[col.HeaderText].title;
 

@@ -267,7 +267,7 @@ namespace PrjDoc.Forms.Print
                     }
                     else
                     {
-                        column.Width = dicName[column.HeaderText].サイズ;
+                        column.Width = Math.Max(dicName[column.HeaderText].サイズ, column.MinimumWidth);   // Mono refuses a width under MinimumWidth
                     }
                     column.HeaderText = dicName[column.HeaderText].名称;
                 }

@@ -1,0 +1,100 @@
+using System;
+using System.Data;
+using System.Linq;
+using System.Windows.Forms;
+using PrjDoc.DataMaster;
+using PrjDoc.Forms;
+using Xunit;
+
+namespace PrjDoc.Tests
+{
+    public class MasterTests
+    {
+        static string[] Rows(string sql) =>
+            Ui.Query(sql).AsEnumerable().Select(r => string.Join("|", r.ItemArray)).ToArray();
+
+        [Fact]
+        public void ClassificationSaveRebuilds大分類And中分類From小分類AndRefusesAMissingName()
+        {
+            Ui.NewDB();
+            Ui.Sql("INSERT INTO 小分類 VALUES ('1', '1', '1', '総務', '庶務', 1, '文書', '文書綴', '5', '10', NULL, '総務係')",
+                   "INSERT INTO 小分類 VALUES ('1', '2', '1', '総務', '人事', 2, '任用', '任用綴', '5', '11', NULL, '総務係')",
+                   "INSERT INTO 大分類 VALUES ('9', '古い分類')");
+            Ui.Run(() =>
+            {
+                var form = new Form分類();
+                form.Show();
+                Ui.WaitFor(() => Ui.Get<BindingSource>(form, "BindingSource").DataSource != null);
+                var table = Ui.Get<DataTable>(form, "DataTable");
+
+                table.Rows[0]["大分類"] = " 総務部 ";   // stored trimmed
+                table.Rows.Add(null, "2", "1", "1", "教務", "教育課程", 3, "時間割", "時間割綴", "3", "12", null, "教務係");
+                var bad = table.Rows.Add(null, "2", "1", "2", "教務", "教育課程", 4, " ", "行事綴", "3", "12", null, "教務係");
+                Ui.Answer(() => Ui.Call(form, "Form分類_KeyDown", form, new KeyEventArgs(Keys.F5)), "エラーデータを修正してください");
+
+                bad["Name"] = "行事";
+                Ui.Answer(() => Ui.Call(form, "Form分類_KeyDown", form, new KeyEventArgs(Keys.F5)), "登録しました");
+                form.Close();
+            });
+            Assert.Equal(new[] { "1|総務部", "2|教務" }, Rows("SELECT * FROM 大分類 ORDER BY ID"));
+            Assert.Equal(new[] { "1|1|庶務", "1|2|人事", "2|1|教育課程" }, Rows("SELECT * FROM 中分類 ORDER BY ID, ID2"));
+            Assert.Equal(new[] { "文書", "任用", "時間割", "行事" }, Rows("SELECT Name FROM 小分類 ORDER BY ID, ID2, ID3"));
+        }
+
+        [Fact]
+        public void FixedPhrasesAreSavedUnderTheChosenCategoryAndAPhraseIsRequired()
+        {
+            Ui.NewDB();
+            Ui.Run(() =>
+            {
+                var form = new Form定型文();
+                form.Show();
+                Ui.WaitFor(() => Ui.Get<DataGridView>(form, "dataGridView2").Visible);
+                var parent = Ui.Get<BindingSource>(form, "bindingSource");
+                var child = Ui.Get<BindingSource>(form, "Child_bindingSource");
+                parent.Position = 2;    // 3 出会者
+
+                var table = Ui.Get<DataTable>(form, "dataTable_定型文");
+                var row = table.NewRow();
+                row["ID2"] = 1;
+                row["定型文"] = "校長";
+                table.Rows.Add(row);
+                row = table.NewRow();
+                row["ID2"] = 2;
+                row["定型文"] = "";
+                table.Rows.Add(row);
+                Ui.Answer(() => Ui.Call(form, "Form定型文_KeyDown", form, new KeyEventArgs(Keys.F5)), "エラーデータを修正してください");
+
+                row["定型文"] = "教頭";
+                Ui.Answer(() => Ui.Call(form, "Form定型文_KeyDown", form, new KeyEventArgs(Keys.F5)), "登録しました");
+                form.Close();
+            });
+            Assert.Equal(new[] { "3|1|校長", "3|2|教頭" }, Rows("SELECT * FROM 定型文 ORDER BY ID2"));
+        }
+
+        [Fact]
+        public void SimpleMasterSavesItsRowsAndRefusesADuplicateNumber()
+        {
+            Ui.NewDB();
+            Ui.Sql("INSERT INTO 発信人 VALUES (1, '教育委員会')");
+            Ui.Run(() =>
+            {
+                var form = new FormMaster(DBName.発信人);
+                form.Show();
+                Ui.WaitFor(() => Ui.Get<DataGridView>(form, "dataGridViewEx1").Visible);
+                Assert.Equal("発信人登録編集", form.Text);
+                var table = Ui.Get<DataTable>(form, "dataTable");
+                var row = table.NewRow();
+                row["ID"] = 1;
+                row["Name"] = "校長会";
+                table.Rows.Add(row);
+                Ui.Answer(() => Ui.Call(form, "FormSyokuinDaityou_KeyDown", form, new KeyEventArgs(Keys.F5)), "エラーデータを修正してください");
+
+                row["ID"] = 2;
+                Ui.Answer(() => Ui.Call(form, "FormSyokuinDaityou_KeyDown", form, new KeyEventArgs(Keys.F5)), "登録しました");
+                form.Close();
+            });
+            Assert.Equal(new[] { "1|教育委員会", "2|校長会" }, Rows("SELECT * FROM 発信人 ORDER BY ID"));
+        }
+    }
+}
