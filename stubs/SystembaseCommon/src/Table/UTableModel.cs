@@ -290,7 +290,7 @@ namespace systembase.table
 
             public bool Focusable()
             {
-                if (Desc.Layout == null) return false;
+                if (Desc.Layout == null || Desc.Layout.Col < Table().NotSelectableCols) return false;
                 ETabStop t = DynamicSetting().TabStop;
                 return t != ETabStop.UnFocusable && Desc.Provider.Focusable();
             }
@@ -474,9 +474,10 @@ namespace systembase.table
                 return null;
             }
 
+            /// <summary>The field drawn last at the point: header, footer and fixed columns cover the scrolled ones.</summary>
             public CFieldCache FindAt(Point p)
             {
-                foreach (CFieldCache fc in Fields) if (fc.Rect.Contains(p)) return fc;
+                for (int i = Fields.Count - 1; i >= 0; i--) if (Fields[i].Rect.Contains(p)) return Fields[i];
                 return null;
             }
 
@@ -497,8 +498,9 @@ namespace systembase.table
                 Place(_table.FooterContent, x0, Math.Max(_table.ClientSize.Height - (_table.HScrollBar.Visible ? _table.HScrollBar.Height : 0) - FooterHeight(), top), null);
                 List<CFieldCache> header = Fields;
                 Fields = new List<CFieldCache>();
-                // the header and footer are drawn last so that they cover scrolled records
-                Fields.AddRange(ContentFields);
+                // fixed columns, then the header and footer, are drawn last so that they cover scrolled records
+                Fields.AddRange(ContentFields.FindAll(fc => fc.Field.Desc.Layout.Col >= _table.FixedCols));
+                Fields.AddRange(ContentFields.FindAll(fc => fc.Field.Desc.Layout.Col < _table.FixedCols));
                 foreach (CFieldCache fc in header) if (!ContentFields.Contains(fc)) Fields.Add(fc);
             }
 
@@ -531,7 +533,7 @@ namespace systembase.table
                     {
                         CGrid.CRegion l = f.Desc.Layout;
                         if (l == null) continue;
-                        int left = x0;
+                        int left = l.Col < _table.FixedCols ? 0 : x0;
                         for (int c = 0; c < l.Col; c++) left += _table.Cols.SizeOf(c);
                         int width = 0;
                         for (int c = l.Col; c <= l.RightCol; c++) width += _table.Cols.SizeOf(c);
