@@ -1,6 +1,8 @@
 using System;
 using System.Data.SQLite;
+using System.Globalization;
 using System.IO;
+using System.Threading;
 using System.Windows.Forms;
 using System.Xml.Serialization;
 using PrjStudent.Ini;
@@ -16,6 +18,8 @@ namespace PrjStudent
         [STAThread]
         private static void Main()
         {
+            // The screens read and write dates in the Japanese short form (yyyy/MM/dd), as on a Japanese Windows.
+            CultureInfo.DefaultThreadCurrentCulture = Thread.CurrentThread.CurrentCulture = new CultureInfo("ja-JP");
             Application.EnableVisualStyles();
             Application.SetCompatibleTextRenderingDefault(false);
 

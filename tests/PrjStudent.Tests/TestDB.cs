@@ -3,7 +3,10 @@ using System.Data;
 using System.Data.SQLite;
 using System.IO;
 using System.Linq;
+using System.Collections.Generic;
 using System.Windows.Forms;
+using jp.co.systembase.report;
+using jp.co.systembase.report.renderer.gdi;
 using PrjStudent;
 using PrjStudent.Ini;
 using Xunit;
@@ -19,6 +22,7 @@ namespace PrjStudent.Tests
     {
         public static string Create()
         {
+            System.Globalization.CultureInfo.DefaultThreadCurrentCulture = System.Threading.Thread.CurrentThread.CurrentCulture = new System.Globalization.CultureInfo("ja-JP");
             string dir = Path.Combine(Path.GetTempPath(), "PrjStudentTests", Guid.NewGuid().ToString("N"));
             Directory.CreateDirectory(dir);
             StaticDB.DBPathName = Path.Combine(dir, "DbStudent.db");
@@ -53,6 +57,72 @@ namespace PrjStudent.Tests
                 da.Fill(table);
             }
             return table;
+        }
+
+        /// <summary>
+        /// Runs the action as a user would answer the screens it opens: each new modal form is
+        /// handed once to <paramref name="onForm"/> (which may click through it), and closed
+        /// afterwards if it is still open. Returns the titles of the message boxes shown and the
+        /// pages of every print preview.
+        /// </summary>
+        public static (List<string> messages, List<ReportPages> previews) Drive(Action action, Action<Form> onForm = null)
+        {
+            var messages = new List<string>();
+            var previews = new List<ReportPages>();
+            var handled = new HashSet<Form>();
+            using (var timer = new Timer { Interval = 200 })
+            {
+                timer.Tick += (s, e) =>
+                {
+                    foreach (Form form in Application.OpenForms.Cast<Form>().Where(f => f.Modal && f.Visible && !handled.Contains(f)).ToList())
+                    {
+                        handled.Add(form);
+                        // Handled after the tick returns, so that a dialog it opens gets ticks too.
+                        form.BeginInvoke(new Action(() =>
+                        {
+                            if (form is FmPrintPreview preview)
+                                previews.Add(preview.Printer.Pages);
+                            else if (form.GetType().Name.Contains("MessageBox"))
+                                messages.Add(form.Text);
+                            else
+                                onForm?.Invoke(form);
+                            if (!form.IsDisposed && form.Visible)
+                                form.Close();
+                        }));
+                    }
+                };
+                timer.Start();
+                action();
+                timer.Stop();
+            }
+            return (messages, previews);
+        }
+
+        public static void Click(Form form, string buttonName)
+        {
+            ((Button)form.Controls.Find(buttonName, true)[0]).PerformClick();
+        }
+
+        /// <summary>
+        /// The values of one field on every page of a preview.
+        /// </summary>
+        public static List<string> Values(ReportPages pages, string field)
+        {
+            return pages.SelectMany(p => p.Rows).Select(r => Printer.Format(pages.GetValue(r, field))).ToList();
+        }
+
+        /// <summary>
+        /// The print classes read report\*.rrpt beside the running program; under the test host
+        /// that is the host's folder, which gets a copy of the shipped layouts (as 008's tests do).
+        /// </summary>
+        public static void Reports()
+        {
+            string folder = Path.Combine(Application.StartupPath, "report");
+            Directory.CreateDirectory(folder);
+            foreach (string file in Directory.GetFiles(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "report"), "*.rrpt"))
+            {
+                File.Copy(file, Path.Combine(folder, Path.GetFileName(file)), true);
+            }
         }
 
         /// <summary>
