@@ -47,10 +47,11 @@ namespace PrjDoc
                 ClsXmlReadWrite.WriteToXml(settings);
             }
 
-            StaticDB.DBFolderPath = settings.GetDBFolderName();
-            StaticDB.DBPathName = settings.GetDBFileName();
-            StaticDB.KihonDBFolderPath = settings.GetKihonDBFolderName();
-            StaticDB.KihonDBPathName = settings.GetKihonDBFileName();
+            // The settings join folder and file with '\'; they are turned into this system's separator.
+            StaticDB.DBFolderPath = settings.GetDBFolderName()?.Replace('\\', Path.DirectorySeparatorChar);
+            StaticDB.DBPathName = settings.GetDBFileName()?.Replace('\\', Path.DirectorySeparatorChar);
+            StaticDB.KihonDBFolderPath = settings.GetKihonDBFolderName()?.Replace('\\', Path.DirectorySeparatorChar);
+            StaticDB.KihonDBPathName = settings.GetKihonDBFileName()?.Replace('\\', Path.DirectorySeparatorChar);
 
             if (!File.Exists(StaticDB.DBPathName))
             {

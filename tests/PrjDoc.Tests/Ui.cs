@@ -95,7 +95,7 @@ namespace PrjDoc.Tests
 
         /// <summary>The dialogs answered since the last Answer began (message text | caption).</summary>
         public static readonly List<string> Seen = new List<string>();
-        static readonly List<Form> Answered = new List<Form>();
+        public static readonly List<Form> Answered = new List<Form>();
         static DialogResult NextAnswer = DialogResult.OK;
         static string NextFileName;
 

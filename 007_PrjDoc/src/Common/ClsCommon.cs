@@ -18,16 +18,10 @@ namespace PrjDoc.Common
     {
         /// <summary>
         /// Replaces any run of leading backslashes with exactly four, so a UNC path keeps its two
-        /// leading backslashes in a connection string. Other Windows paths come back unchanged.
+        /// leading backslashes in a connection string. Other paths come back unchanged.
         /// </summary>
         public static string NetworkPathCovert(string strVal)
         {
-            // Where '/' separates folders (Mono on Linux), the native SQLite library opens the path
-            // itself, without Mono's mapping of '\', so the separators are turned here.
-            if (Path.DirectorySeparatorChar == '/')
-            {
-                strVal = strVal.Replace('\\', '/');
-            }
             if (Regex.IsMatch(strVal, @"^\\+"))//先頭にバックスラッシュがあるかどうかを調べる
             {
                 string str = Regex.Replace(strVal, @"^\\+", "");//先頭のバックスラッシュをすべて削除する

@@ -1,7 +1,6 @@
 using System;
 using System.Data;
 using System.IO;
-using System.Windows.Forms;
 
 namespace PrjDoc.Common
 {
@@ -36,7 +35,7 @@ namespace PrjDoc.Common
         /// </summary>
         public static string GetReportFilePath(ReportName reportName)
         {
-            return Path.Combine(Application.StartupPath, "report", reportName + ".rrpt");
+            return Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "report", reportName + ".rrpt");
         }
     }
 }

@@ -939,9 +939,11 @@ namespace PrjDoc.Forms
         private void dataGridView1_CellFormatting(object? sender, DataGridViewCellFormattingEventArgs e)
         {
             var gridView = (DataGridView)sender;
-            // Mono leaves the font of a column's inherited style unset, where .NET takes the grid's.
-            var columnStyle = new DataGridViewCellStyle(gridView.Columns[e.ColumnIndex].InheritedStyle);
-            columnStyle.Font ??= gridView.Font;
+            // Mono's column InheritedStyle holds only the column's own settings (no font or colours);
+            // it is built here from the grid's defaults, as .NET does.
+            var columnStyle = new DataGridViewCellStyle(gridView.DefaultCellStyle);
+            columnStyle.ApplyStyle(gridView.Columns[e.ColumnIndex].DefaultCellStyle);
+            columnStyle.Font = gridView.Font;
             if (!ハイライト表示を行うToolStripMenuItem.Checked)
             {
                 e.CellStyle = columnStyle;
