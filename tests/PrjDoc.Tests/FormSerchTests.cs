@@ -147,5 +147,34 @@ namespace PrjDoc.Tests
             Assert.Equal(5, Ui.Query("SELECT * FROM 文書").Rows.Count);
             Assert.Equal("職員会議 差替", Ui.Query("SELECT 題名 FROM 文書 WHERE 文書番号 = 2").Rows[0][0]);
         }
+
+        [Fact]
+        public void ViewMenuShowsAllColumnsFreezesAtTitleAndUndoesEdits()
+        {
+            Documents();
+            Ui.Run(() =>
+            {
+                var form = Open();
+                var grid = Ui.Get<DataGridView>(form, "dataGridView1");
+                Assert.False(grid.Columns["発行番号"].Visible);
+                Ui.Get<ToolStripMenuItem>(form, "すべての項目を表示するToolStripMenuItem").Checked = true;
+                Assert.True(grid.Columns["発行番号"].Visible);
+
+                Ui.Get<ToolStripMenuItem>(form, "題名で固定するToolStripMenuItem").Checked = true;
+                Assert.True(grid.Columns["題名"].Frozen);
+
+                grid.CurrentCell = Cell(form, 1, "題名");
+                grid.CurrentCell.Value = "書き換え";
+                Ui.Call(form, "元に戻すUToolStripMenuItem_Click", form, EventArgs.Empty);
+                Assert.Equal("運動会の案内", Cell(form, 1, "題名").Value);
+
+                Cell(form, 1, "題名").Value = "書き換え";
+                Cell(form, 2, "題名").Value = "書き換え";
+                Ui.Answer(() => Ui.Call(form, "すべての編集を元に戻すToolStripMenuItem_Click", form, EventArgs.Empty), "すべての変更を元に戻します", DialogResult.Yes);
+                Assert.Null(Ui.Get<DataTable>(form, "_DataTable").GetChanges());
+                Assert.Equal("職員会議 資料", Cell(form, 2, "題名").Value);
+                form.Close();
+            });
+        }
     }
 }
