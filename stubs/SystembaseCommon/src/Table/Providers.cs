@@ -29,7 +29,7 @@ namespace systembase.table
             TextChanged += (s, e) => ValueChanged?.Invoke(this, e);
         }
 
-        public new event EventHandler ValueChanged;
+        public event EventHandler ValueChanged;
         public Control Control => this;
 
         public virtual void Initialize(UTable.CField field, object value)
