@@ -258,9 +258,9 @@ namespace TalvaTia.ClsFile
         public static string ChkPath(string strPath)
         {
             strPath = DelQuotation(strPath);
-            if (strPath.EndsWith("\\") == false)
+            if (strPath.EndsWith("\\") == false && strPath.EndsWith(Path.DirectorySeparatorChar.ToString()) == false)
             {
-                strPath += "\\";
+                strPath += Path.DirectorySeparatorChar;
             }
             return strPath;
         }

@@ -9,7 +9,8 @@ namespace TalvaTia.Print
     /// </summary>
     public class ClsPrintWHF
     {
-        public PageSettings storedPageSettings = new PageSettings();
+        /// <summary>Lists print in landscape unless the page setup says otherwise.</summary>
+        public PageSettings storedPageSettings = new PageSettings { Landscape = true };
 
         const int TopY = 80;             // 見出し行の上端
         const int HeightA = 20;          // 見出し行高

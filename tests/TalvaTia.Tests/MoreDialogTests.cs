@@ -1,0 +1,162 @@
+using System;
+using System.Collections;
+using System.IO;
+using System.Windows.Forms;
+using TalvaTia.CSV;
+using TalvaTia.DB;
+using TalvaTia.Dim;
+using TalvaTia.Fig;
+using TalvaTia.FigList;
+using TalvaTia.Print;
+using TalvaTia.SolidWorks;
+using TalvaTia.SolidWorks.Tanzo;
+using TalvaTia.SYS;
+using Xunit;
+
+namespace TalvaTia.Tests
+{
+    /// <summary>List printing, the two-level list, dimension, steel-section and print-layout dialogs.</summary>
+    public class MoreDialogTests : IDisposable
+    {
+        readonly string dir = Path.Combine(Path.GetTempPath(), "talvatia-ui2-" + Guid.NewGuid().ToString("N"));
+        readonly string oldDir = Environment.CurrentDirectory;
+
+        public MoreDialogTests()
+        {
+            Directory.CreateDirectory(dir);
+            Environment.CurrentDirectory = dir;
+        }
+
+        public void Dispose()
+        {
+            Environment.CurrentDirectory = oldDir;
+            Directory.Delete(dir, true);
+        }
+
+        [Fact]
+        public void CsvListShowsItsRowsUnderTheFileHeadings()
+        {
+            string file = Path.Combine(dir, "list.csv");
+            ArrayList lines = new ArrayList { "code,name,qty" };
+            for (int i = 1; i <= 45; i++) lines.Add(i + ",item" + i + "," + i);
+            ClsSystem.PutStringData(file, lines);
+            FormDisplayA f = new FormDisplayA { strFlnm = file, LinesPerPage = 40 };
+            using (Ui.Shown(f))
+            {
+                ListView lv = Ui.Get<ListView>(f, "listView1");
+                Assert.Equal(new[] { "No", "code", "name", "qty" }, new[] { lv.Columns[0].Text, lv.Columns[1].Text, lv.Columns[2].Text, lv.Columns[3].Text });
+                Assert.Equal(45, lv.Items.Count);
+                Assert.Equal("item45", lv.Items[44].SubItems[2].Text);
+            }
+        }
+
+        [Fact]
+        public void TwoLevelListKeepsItsEntriesAndSubEntries()
+        {
+            FormDataBase02 f = new FormDataBase02 { strFlnm = "db02.txt", strPath = dir };
+            File.WriteAllText(Path.Combine(dir, "db02.txt"), "");
+            using (Ui.Shown(f))
+            {
+                Ui.Get<TextBox>(f, "tb02").Text = "A01";
+                Ui.Get<TextBox>(f, "tb03").Text = "Maker";
+                Ui.Click(f, "CmdADD_Click");
+                Ui.Get<ListView>(f, "listView1").Items[0].Selected = true;
+                Application.DoEvents();
+                Ui.Get<TextBox>(f, "tb05").Text = "P01";
+                Ui.Get<TextBox>(f, "tb06").Text = "Part";
+                Ui.Click(f, "CmdAdd02_Click");
+                Ui.Click(f, "CmdOK_Click");
+            }
+            ClsDataBase02List back = new ClsDataBase02List { strFlnm = "db02.txt" };
+            back.Load(dir);
+            ClsDataBase02 entry = Assert.Single(back.Cast());
+            Assert.Equal("A01", entry.Code);
+            Assert.Single(entry.dList);
+        }
+
+        [Fact]
+        public void DimensionValueMovesTheFiguresAtItsEnd()
+        {
+            ClsDimension dim = new ClsDimension();
+            dim.Set(new ClsXYZ(0, 0, 0), new ClsXYZ(50, 0, 0), new ClsXYZ(25, 10, 0), 0);
+            ClsFigList figs = new ClsFigList();
+            figs.Add(new ClsLine(new ClsXYZ(50, 0, 0), new ClsXYZ(50, 20, 0)));
+            FormDimensionEdit f = new FormDimensionEdit { Dat = dim, vecFig = figs };
+            using (Ui.Shown(f))
+            {
+                Ui.Get<TextBox>(f, "textBoxVal").Text = "60";
+                Ui.Click(f, "CmdOK_Click");
+            }
+            Assert.Equal(60, dim.LineM.Length(), 6);
+            Assert.Equal(60, dim.Ep.x, 6);
+        }
+
+        [Fact]
+        public void SteelSectionPickedInTheDialogGivesItsOutline()
+        {
+            FormSwData f = new FormSwData();
+            using (Ui.Shown(f))
+            {
+                ComboBox type = Ui.Get<ComboBox>(f, "cmbType");
+                type.SelectedIndex = type.FindString("H");
+                Application.DoEvents();
+                Ui.Get<TextBox>(f, "tbLength").Text = "1500";
+                Ui.Click(f, "CmdOK_Click");
+            }
+            Assert.EndsWith(",1500", f.strRet);
+            ClsSteelH h = new ClsSteelH();
+            h.Set(f.strRet);
+            ClsTalvaBounds(h.GetFigList(), h.Vb, h.Va);
+        }
+
+        static void ClsTalvaBounds(ClsFigList figs, double w, double hgt)
+        {
+            TalvaTia.SET.ClsMaxMin mm = figs.GetMaxMin();
+            Assert.Equal(w, mm.Max.x - mm.Min.x, 6);
+            Assert.Equal(hgt, mm.Max.y - mm.Min.y, 6);
+        }
+
+        [Fact]
+        public void BalconyFrameSizesAreReadFromTheBoxes()
+        {
+            FormTanzo02_04 f = new FormTanzo02_04();
+            using (Ui.Shown(f))
+            {
+                Ui.Get<TextBox>(f, "tb01").Text = "1200";
+                Ui.Get<TextBox>(f, "tb05").Text = "850.5";
+                Ui.Click(f, "CmdOK_Click");
+            }
+            Assert.Equal(1200, f.Tanzo.d1, 6);
+            Assert.Equal(850.5, f.Tanzo.h1, 6);
+        }
+
+        [Fact]
+        public void PrintLayoutIsSavedAndLoadedAgain()
+        {
+            string file = Path.Combine(dir, "a.PrnINI3");
+            ClsSetPrint3Array set = new ClsSetPrint3Array();
+            set.Set(1, 5, false, "25");
+            set.SwYear = 1;
+            set.Save(file);
+            FormPrintSet2 f = new FormPrintSet2();
+            f.PSetArray.Load(file);
+            using (Ui.Shown(f))
+            {
+                Assert.False(Ui.Get<CheckBox>(f, "Chk15").Checked);
+                Assert.Equal("25", Ui.Get<TextBox>(f, "tb15").Text);
+                Assert.True(Ui.Get<RadioButton>(f, "rbWago").Checked);
+                Ui.Get<CheckBox>(f, "Chk15").Checked = true;
+                Ui.Click(f, "CmdOK_Click");
+            }
+            Assert.Equal(1, f.PSetArray.PSetArray[1, 5].Sw);
+        }
+    }
+
+    static class ListCast
+    {
+        public static System.Collections.Generic.IEnumerable<ClsDataBase02> Cast(this ClsDataBase02List list)
+        {
+            foreach (ClsDataBase02 d in list) yield return d;
+        }
+    }
+}
