@@ -131,6 +131,29 @@ namespace TalvaTia.Tests
         }
 
         [Fact]
+        public void PointControlsTakeTypedPointsAndPositions()
+        {
+            using (Form host = new Form())
+            {
+                TalvaTia.CSV.UCtrl.UcXYZ points = new TalvaTia.CSV.UCtrl.UcXYZ();
+                TalvaTia.CSV.UCtrl.UcInput pos = new TalvaTia.CSV.UCtrl.UcInput();
+                host.Controls.Add(points);
+                host.Controls.Add(pos);
+                Ui.Shown(host);
+                Ui.Get<TextBox>(points, "tb02").Text = "1.5";
+                Ui.Get<TextBox>(points, "tb03").Text = "2";
+                Ui.Get<TextBox>(points, "tb04").Text = "-3";
+                Ui.Click(points, "CmdADD_Click");
+                ClsXYZ p = (ClsXYZ)points.GetPtList()[0];
+                Assert.Equal(new[] { 1.5, 2, -3 }, new[] { p.x, p.y, p.z });
+
+                pos.Set("1,2,3,0,0,90");
+                Ui.Get<TextBox>(pos, "tb06").Text = "45";
+                Assert.Equal("1.000,2.000,3.000,0.000,0.000,45,", pos.GetData());
+            }
+        }
+
+        [Fact]
         public void PrintLayoutIsSavedAndLoadedAgain()
         {
             string file = Path.Combine(dir, "a.PrnINI3");
