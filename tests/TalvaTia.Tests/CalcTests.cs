@@ -75,6 +75,35 @@ namespace TalvaTia.Tests
         }
 
         [Fact]
+        public void WiringNodesGiveTheExtentOfTheirCircles()
+        {
+            TalvaTia.Electric.ClsNode a = new TalvaTia.Electric.ClsNode();
+            a.Set(new ClsXYZ(0, 0, 0), 5, "SW1", "AC");
+            TalvaTia.Electric.ClsNode b = new TalvaTia.Electric.ClsNode();
+            b.Set(new ClsXYZ(100, 0, 0), 5, "L1", "");
+            TalvaTia.Electric.ClsBranch w = new TalvaTia.Electric.ClsBranch();
+            w.Set(new ClsXYZ(5, 0, 0), new ClsXYZ(95, 0, 0));
+            ClsFigList figs = new ClsFigList { a, w, b };
+            ClsMaxMin mm = figs.GetMaxMin();
+            Assert.Equal(-5, mm.Min.x, 6);
+            Assert.Equal(105, mm.Max.x, 6);
+        }
+
+        [Fact]
+        public void ToolRowsAndLeadChecks()
+        {
+            TalvaTia.JALMEVEL.ClsSetToolList tools = new TalvaTia.JALMEVEL.ClsSetToolList();
+            tools.Set(new ArrayList { "加工工具設定", "01,20,8,6,1200,300,2" });
+            Assert.Equal(20, tools.GetPn(0));
+            Assert.Equal(1200, tools.GetSn(0));
+            TalvaTia.JALMEVEL.ClsLeadType lead = new TalvaTia.JALMEVEL.ClsLeadType();
+            Assert.Equal(0, lead.ChkError(10, 0, 5, 0, 3));
+            Assert.Equal(1, lead.ChkError(0, 5, 5, 0, 0));
+            Assert.Equal(2, lead.ChkError(10, 8, 0, 0, 0));
+            Assert.Equal(3, lead.ChkError(10, 8, 5, 0, 3));
+        }
+
+        [Fact]
         public void OvertimeIsPaidPerSlot()
         {
             ClsTimes table = new ClsTimes();
