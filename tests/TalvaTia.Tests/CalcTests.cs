@@ -43,6 +43,28 @@ namespace TalvaTia.Tests
         }
 
         [Fact]
+        public void CamRiseIsDividedAlongItsCurve()
+        {
+            TalvaTia.CAM.ClsCAM cam = new TalvaTia.CAM.ClsCAM();
+            TalvaTia.CAM.ClsCamData a = new TalvaTia.CAM.ClsCamData();
+            a.Set(0, 50);
+            TalvaTia.CAM.ClsCamData b = new TalvaTia.CAM.ClsCamData();
+            b.Set(90, 60);
+            cam.Add(a);
+            cam.Add(b);
+            TalvaTia.CAM.ClsCAM steps = cam.GetDivideData(new ClsXYZ(), 10, TalvaTia.CAM.ClsCamCurve.CAM_CURVE_SIN);
+            Assert.Equal(11, steps.Count);
+            double last = 0;
+            foreach (TalvaTia.CAM.ClsCamData d in steps)
+            {
+                Assert.True(d.Rad >= last);   // the radius only rises
+                last = d.Rad;
+            }
+            Assert.Equal(60, last, 6);
+            Assert.Equal(60, ((TalvaTia.CAM.ClsCamData)steps[10]).pp.y, 6);
+        }
+
+        [Fact]
         public void SprocketPitchDiameterFollowsTheTeeth()
         {
             ClsSprocket s = new ClsSprocket { Dr = 7.95, Pp = 12.7, Nn = 20 };
