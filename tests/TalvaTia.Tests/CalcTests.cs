@@ -97,6 +97,24 @@ namespace TalvaTia.Tests
         }
 
         [Fact]
+        public void TransitionPieceUnfoldsWithTrueEdgeLengths()
+        {
+            // A square hopper: 50 x 50 at the top (z 100) down to 100 x 100 at the bottom.
+            ClsXYZList top = new ClsXYZList { new ClsXYZ(-25, -25, 100), new ClsXYZ(25, -25, 100), new ClsXYZ(25, 25, 100), new ClsXYZ(-25, 25, 100) };
+            ClsXYZList bottom = new ClsXYZList { new ClsXYZ(-50, -50, 0), new ClsXYZ(50, -50, 0), new ClsXYZ(50, 50, 0), new ClsXYZ(-50, 50, 0) };
+            TalvaTia.DpDevelop.ClsDevelop dev = new TalvaTia.DpDevelop.ClsDevelop();
+            dev.SetUpper(top);
+            dev.SetLower(bottom);
+            dev.GetWeightCenter();
+            dev.Move();
+            dev.SetMinimumPoint();
+            dev.MakeMatrix();
+            Assert.Equal("10101010", dev.Search());   // one step on each outline in turn
+            ClsMaxMin mm = dev.MakeDevelop(0).GetMaxMin();
+            Assert.Equal(-Math.Sqrt(25 * 25 * 2 + 100 * 100), mm.Min.y, 6);   // a corner edge at its true length
+        }
+
+        [Fact]
         public void WiringNodesGiveTheExtentOfTheirCircles()
         {
             TalvaTia.Electric.ClsNode a = new TalvaTia.Electric.ClsNode();
