@@ -95,6 +95,16 @@ namespace TalvaTia.Tests
             }
             Assert.Equal(-1, reg.MagicToDay("", reg.m_InstID));
             Assert.Equal(new ClsRegistry().LimitDay, reg.LimitDay);
+
+            // The product dialogs refuse in the same way.
+            TalvaTia.Licence.Keyence.KikiKanri.ClsKeyenceKikikanri kreg = new TalvaTia.Licence.Keyence.KikiKanri.ClsKeyenceKikikanri();
+            TalvaTia.Licence.Keyence.KikiKanri.FormKeyenceKikiKanriUs k = new TalvaTia.Licence.Keyence.KikiKanri.FormKeyenceKikiKanriUs(kreg);
+            using (Ui.Shown(k))
+            {
+                Ui.Get<TextBox>(k, "tbCode1").Text = "9999";
+                Ui.Click(k, "CmdSET_Click");
+            }
+            Assert.Equal(new TalvaTia.Licence.Keyence.KikiKanri.ClsKeyenceKikikanri().LimitDay, kreg.LimitDay);
         }
 
         [Fact]

@@ -128,6 +128,40 @@ namespace TalvaTia.Tests
             }
             Assert.Equal(1200, f.Tanzo.d1, 6);
             Assert.Equal(850.5, f.Tanzo.h1, 6);
+
+            FormTanzo03_05 g = new FormTanzo03_05();
+            using (Ui.Shown(g))
+            {
+                Ui.Get<TextBox>(g, "tb05").Text = "300";
+                Ui.Get<TextBox>(g, "tb10").Text = "90";
+                Ui.Click(g, "CmdOK_Click");
+            }
+            Assert.Equal(300, g.Tanzo.d5, 6);
+            Assert.Equal(90, g.Tanzo.h5, 6);
+        }
+
+        [Fact]
+        public void PlainCsvViewerAndSecondEditorWork()
+        {
+            string file = Path.Combine(dir, "plain.csv");
+            ClsSystem.PutStringData(file, new ArrayList { "code,name", "1,Sato", "2,Ito" });
+            FormDisplay view = new FormDisplay { strFlnm = file };
+            using (Ui.Shown(view))
+            {
+                Assert.Equal(2, Ui.Get<ListView>(view, "listView1").Items.Count);
+            }
+
+            FormDisplayInputA edit = new FormDisplayInputA();
+            edit.dList = new ArrayList { "code,name,", "1,Sato," };   // this editor keeps the trailing commas
+            using (Ui.Shown(edit))
+            {
+                Ui.Get<TextBox>(edit, "tb02").Text = "2";
+                Ui.Get<TextBox>(edit, "tb03").Text = "Ito";
+                Ui.Click(edit, "CmdADD_Click");
+                Ui.Click(edit, "CmdOK_Click");
+            }
+            Assert.Equal(3, edit.dList.Count);
+            Assert.Equal("2,Ito,", edit.dList[2]);
         }
 
         [Fact]
