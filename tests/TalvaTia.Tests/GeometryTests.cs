@@ -101,6 +101,27 @@ namespace TalvaTia.Tests
         }
 
         [Fact]
+        public void TrimCutsALineBetweenItsCrossings()
+        {
+            ClsVecFigElm edit = new ClsVecFigElm();
+            edit.vecFigElm.Add(new ClsLine(P(0, 0), P(100, 0)));
+            edit.vecFigElm.Add(new ClsLine(P(30, -10), P(30, 10)));
+            edit.vecFigElm.Add(new ClsLine(P(70, -10), P(70, 10)));
+            using (Bitmap bmp = new Bitmap(200, 200))
+            using (Graphics g = Graphics.FromImage(bmp))
+            {
+                edit.figTrim(g, new ClsSetData(), new ClsLayer(), P(50, 0), 1);
+            }
+            ArrayList kept = new ArrayList();
+            foreach (object o in edit.vecFigElm.GetFigDataList())
+            {
+                if (o is ClsLine l && !l.Em.ChkDel() && Math.Abs(l.Sp.y - l.Ep.y) < 1e-9) kept.Add(Math.Min(l.Sp.x, l.Ep.x) + "-" + Math.Max(l.Sp.x, l.Ep.x));
+            }
+            kept.Sort();
+            Assert.Equal(new object[] { "0-30", "70-100" }, kept.ToArray());
+        }
+
+        [Fact]
         public void TextSaveAndLoadKeepTheFigures()
         {
             // Load skips the item line and the line after it.
