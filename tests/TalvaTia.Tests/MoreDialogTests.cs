@@ -51,6 +51,25 @@ namespace TalvaTia.Tests
         }
 
         [Fact]
+        public void XyDataSetsAreListedWithTheFirstSetsPoints()
+        {
+            string file = Path.Combine(dir, "xy.txt");
+            File.WriteAllLines(file, new[] { "temp,0,20.5,1,21", "load,0,5" });
+            TalvaTia.Data.FormDisplayB f = new TalvaTia.Data.FormDisplayB { strFlnm = file };
+            using (Ui.Shown(f))
+            {
+                ListView sets = Ui.Get<ListView>(f, "listView2");
+                Assert.Equal(new[] { "temp", "load" }, new[] { sets.Items[0].SubItems[1].Text, sets.Items[1].SubItems[1].Text });
+                ListView points = Ui.Get<ListView>(f, "listView1");
+                Assert.Equal(2, points.Items.Count);
+                Assert.Equal("21", points.Items[1].SubItems[2].Text);
+                sets.Items[1].Selected = true;
+                Application.DoEvents();
+                Assert.Equal("load", Ui.Get<TextBox>(f, "tbAName").Text);
+            }
+        }
+
+        [Fact]
         public void TwoLevelListKeepsItsEntriesAndSubEntries()
         {
             FormDataBase02 f = new FormDataBase02 { strFlnm = "db02.txt", strPath = dir };

@@ -110,9 +110,11 @@ namespace TalvaTia.Data
         }
         private void SetListView()
         {
-            // Loads the data sets only. The lists are filled by other methods.
+            // The data sets fill the upper list, and the first set's points the lower one.
             XyDatas.Load(strFlnm);
             int cnt2 = XyDatas.Count;
+            SetListView2();
+            if (cnt2 > 0) SetListView1((ClsXYList)XyDatas[0]);
         }
 
         /// <summary>
