@@ -207,6 +207,22 @@ namespace TalvaTia.Tests
         }
 
         [Fact]
+        public void RowListControlKeepsTextAndChoiceColumns()
+        {
+            using (Form host = new Form())
+            {
+                TalvaTia.CSV.UCtrl.LTbCb.UcTextListBC rows = new TalvaTia.CSV.UCtrl.LTbCb.UcTextListBC();
+                rows.TbCbList.Set(new ArrayList { "0,100", "1,60" });
+                rows.CombList.Set(new ArrayList { "1,,Kg,Ton" });
+                rows.Init();
+                host.Controls.Add(rows);
+                Ui.Shown(host);
+                rows.SetData(new ArrayList { "steel,Kg", "", "wood,Ton" });
+                Assert.Equal(new object[] { "steel,Kg,", "wood,Ton," }, rows.GetData().ToArray());
+            }
+        }
+
+        [Fact]
         public void PrintLayoutIsSavedAndLoadedAgain()
         {
             string file = Path.Combine(dir, "a.PrnINI3");
