@@ -30,7 +30,6 @@ namespace systembase.table
         public enum ETabStop { DEFAULT = 0, ENABLED = 1, TabSkip = 2, UnFocusable = 3 }
 
         public event FieldEventHandler FieldEnter;
-        public event FieldEventHandler FieldLeave;
         public event FieldEditStartEventHandler EditStart;
         public event FieldEventHandler EditFinished;
         public event FieldEditLeavingEventHandler EditLeaving;
@@ -103,9 +102,7 @@ namespace systembase.table
         {
             if (field == _focusField) return;
             if (!FinishEdit() || _focusField != null && _focusField.Locked) return;
-            CField old = _focusField;
             _focusField = field;
-            if (old != null) FieldLeave?.Invoke(old);
             if (field != null)
             {
                 FocusGrid.Row = field.Desc.Layout != null ? field.Desc.Layout.Row : 0;
@@ -117,7 +114,7 @@ namespace systembase.table
         }
 
         // ---- editing ----
-        public bool StartEdit(char? firstChar = null)
+        internal bool StartEdit(char? firstChar = null)
         {
             CField f = _focusField;
             if (f == null || Editor != null || !f.Editable()) return false;
@@ -139,7 +136,7 @@ namespace systembase.table
             return true;
         }
 
-        public bool FinishEdit()
+        internal bool FinishEdit()
         {
             if (Editor == null) return true;
             IEditor editor = Editor;
@@ -156,7 +153,7 @@ namespace systembase.table
             return true;
         }
 
-        public void CancelEdit()
+        internal void CancelEdit()
         {
             if (Editor == null) return;
             Control c = Editor.Control;
@@ -361,7 +358,7 @@ namespace systembase.table
             Invalidate();
         }
 
-        public void ScrollToField(CField field)
+        internal void ScrollToField(CField field)
         {
             CRenderCache.CFieldCache fc = RenderCache.FindField(field);
             if (fc == null) return;
@@ -533,7 +530,7 @@ namespace systembase.table
         }
 
         /// <summary>Fields in display order that take the focus.</summary>
-        public List<CField> FocusableFields()
+        internal List<CField> FocusableFields()
         {
             RenderCache.Build();
             List<CField> ret = new List<CField>();
