@@ -26,6 +26,7 @@ namespace PrjStaff2
             this.Cmd_Kinmu = new System.Windows.Forms.Button();
             this.Cmd_Kurikoshi = new System.Windows.Forms.Button();
             this.Cmd_TenkinTaisyoku = new System.Windows.Forms.Button();
+            this.Cmd_PrintMenu = new System.Windows.Forms.Button();
             this.Cmd_Master = new System.Windows.Forms.Button();
             this.Cmd_Backup = new System.Windows.Forms.Button();
             this.Cmd_Restore = new System.Windows.Forms.Button();
@@ -141,13 +142,24 @@ namespace PrjStaff2
             this.Cmd_TenkinTaisyoku.UseVisualStyleBackColor = true;
             this.Cmd_TenkinTaisyoku.Click += new System.EventHandler(this.Cmd_TenkinTaisyoku_Click);
             // 
+            // Cmd_PrintMenu
+            // 
+            this.Cmd_PrintMenu.Font = new System.Drawing.Font("游ゴシック", 15.75F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(128)));
+            this.Cmd_PrintMenu.Location = new System.Drawing.Point(93, 283);
+            this.Cmd_PrintMenu.Name = "Cmd_PrintMenu";
+            this.Cmd_PrintMenu.Size = new System.Drawing.Size(223, 36);
+            this.Cmd_PrintMenu.TabIndex = 10;
+            this.Cmd_PrintMenu.Text = "職員 印刷";
+            this.Cmd_PrintMenu.UseVisualStyleBackColor = true;
+            this.Cmd_PrintMenu.Click += new System.EventHandler(this.Cmd_PrintMenu_Click);
+            // 
             // Cmd_Master
             // 
             this.Cmd_Master.Font = new System.Drawing.Font("游ゴシック", 15.75F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(128)));
-            this.Cmd_Master.Location = new System.Drawing.Point(93, 283);
+            this.Cmd_Master.Location = new System.Drawing.Point(344, 283);
             this.Cmd_Master.Name = "Cmd_Master";
             this.Cmd_Master.Size = new System.Drawing.Size(223, 36);
-            this.Cmd_Master.TabIndex = 10;
+            this.Cmd_Master.TabIndex = 11;
             this.Cmd_Master.Text = "初期設定";
             this.Cmd_Master.UseVisualStyleBackColor = true;
             this.Cmd_Master.Click += new System.EventHandler(this.Cmd_Master_Click);
@@ -155,10 +167,10 @@ namespace PrjStaff2
             // Cmd_Backup
             // 
             this.Cmd_Backup.Font = new System.Drawing.Font("游ゴシック", 15.75F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(128)));
-            this.Cmd_Backup.Location = new System.Drawing.Point(344, 283);
+            this.Cmd_Backup.Location = new System.Drawing.Point(93, 333);
             this.Cmd_Backup.Name = "Cmd_Backup";
             this.Cmd_Backup.Size = new System.Drawing.Size(223, 36);
-            this.Cmd_Backup.TabIndex = 11;
+            this.Cmd_Backup.TabIndex = 12;
             this.Cmd_Backup.Text = "バックアップ";
             this.Cmd_Backup.UseVisualStyleBackColor = true;
             this.Cmd_Backup.Click += new System.EventHandler(this.Cmd_Backup_Click);
@@ -166,10 +178,10 @@ namespace PrjStaff2
             // Cmd_Restore
             // 
             this.Cmd_Restore.Font = new System.Drawing.Font("游ゴシック", 15.75F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(128)));
-            this.Cmd_Restore.Location = new System.Drawing.Point(93, 333);
+            this.Cmd_Restore.Location = new System.Drawing.Point(344, 333);
             this.Cmd_Restore.Name = "Cmd_Restore";
             this.Cmd_Restore.Size = new System.Drawing.Size(223, 36);
-            this.Cmd_Restore.TabIndex = 12;
+            this.Cmd_Restore.TabIndex = 13;
             this.Cmd_Restore.Text = "復　元";
             this.Cmd_Restore.UseVisualStyleBackColor = true;
             this.Cmd_Restore.Click += new System.EventHandler(this.Cmd_Restore_Click);
@@ -177,10 +189,10 @@ namespace PrjStaff2
             // Cmd_Close
             // 
             this.Cmd_Close.Font = new System.Drawing.Font("游ゴシック", 15.75F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(128)));
-            this.Cmd_Close.Location = new System.Drawing.Point(344, 333);
+            this.Cmd_Close.Location = new System.Drawing.Point(93, 383);
             this.Cmd_Close.Name = "Cmd_Close";
             this.Cmd_Close.Size = new System.Drawing.Size(223, 36);
-            this.Cmd_Close.TabIndex = 13;
+            this.Cmd_Close.TabIndex = 14;
             this.Cmd_Close.Text = "閉じる (F10)";
             this.Cmd_Close.UseVisualStyleBackColor = true;
             this.Cmd_Close.Click += new System.EventHandler(this.Cmd_Close_Click);
@@ -189,11 +201,12 @@ namespace PrjStaff2
             // 
             this.AutoScaleDimensions = new System.Drawing.SizeF(96F, 96F);
             this.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi;
-            this.ClientSize = new System.Drawing.Size(652, 403);
+            this.ClientSize = new System.Drawing.Size(652, 453);
             this.Controls.Add(this.Cmd_Close);
             this.Controls.Add(this.Cmd_Restore);
             this.Controls.Add(this.Cmd_Backup);
             this.Controls.Add(this.Cmd_Master);
+            this.Controls.Add(this.Cmd_PrintMenu);
             this.Controls.Add(this.Cmd_TenkinTaisyoku);
             this.Controls.Add(this.Cmd_Kurikoshi);
             this.Controls.Add(this.Cmd_Kinmu);
@@ -226,6 +239,7 @@ namespace PrjStaff2
         private System.Windows.Forms.Button Cmd_Kinmu;
         private System.Windows.Forms.Button Cmd_Kurikoshi;
         private System.Windows.Forms.Button Cmd_TenkinTaisyoku;
+        private System.Windows.Forms.Button Cmd_PrintMenu;
         private System.Windows.Forms.Button Cmd_Master;
         private System.Windows.Forms.Button Cmd_Backup;
         private System.Windows.Forms.Button Cmd_Restore;

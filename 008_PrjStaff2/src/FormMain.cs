@@ -44,12 +44,21 @@ namespace PrjStaff2
         /// </summary>
         public static bool DB_Ini()
         {
-            Converter.Ini.ClsIniSettings settings = new ClsIni(ClsIni.ConfigPath).IniLoad();
+            return DB_Ini(ClsIni.ConfigPath);
+        }
+
+        /// <summary>
+        /// 設定ファイルのフォルダを基準にDBのパスを決める（kihon.sqlとXMLの設定もそのフォルダ）
+        /// </summary>
+        public static bool DB_Ini(string configPath)
+        {
+            Converter.Ini.ClsIniSettings settings = new ClsIni(configPath).IniLoad();
             if (settings == null || !settings.flg)
             {
-                MessageBox.Show("設定ファイルが読み込めません。\n" + ClsIni.ConfigPath, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error);
+                MessageBox.Show("設定ファイルが読み込めません。\n" + configPath, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error);
                 return false;
             }
+            ClsIni.AppDataPath = Path.GetDirectoryName(Path.GetFullPath(configPath));
             StaticDB.DBPathName = Path.Combine(ClsIni.AppDataPath, settings.xmlDBPath ?? "", settings.xmlDBName);
             StaticDB.KihonDBPathName = Path.Combine(ClsIni.AppDataPath, settings.xmlKihonDBPath ?? "", settings.xmlKihonDBName);
 
@@ -167,6 +176,8 @@ namespace PrjStaff2
         private void Cmd_Kurikoshi_Click(object sender, EventArgs e) => Form_Show(new NenjiKurikoshi.FormKurikoshi());
 
         private void Cmd_TenkinTaisyoku_Click(object sender, EventArgs e) => Form_Show(new TenkinTaisyoku.FormTenkinTaisyoku());
+
+        private void Cmd_PrintMenu_Click(object sender, EventArgs e) => Form_Show(new Print.FormPrintMenu());
 
         private void Cmd_Master_Click(object sender, EventArgs e) => Form_Show(new DataMaster.FormMasterMenu());
 

@@ -108,6 +108,18 @@ namespace PrjStaff2.Ctl
             }
         }
 
+        /// <summary>
+        /// Monoは行の継承スタイルにフォントを入れないので、行番号を描くハンドラーのためにグリッドのフォントを入れる
+        /// </summary>
+        protected override void OnRowPostPaint(DataGridViewRowPostPaintEventArgs e)
+        {
+            if (e.InheritedRowStyle.Font == null)
+            {
+                e.InheritedRowStyle.Font = DefaultCellStyle.Font ?? Font;
+            }
+            base.OnRowPostPaint(e);
+        }
+
         protected override void OnColumnWidthChanged(DataGridViewColumnEventArgs e)
         {
             base.OnColumnWidthChanged(e);

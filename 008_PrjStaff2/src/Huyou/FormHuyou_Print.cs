@@ -71,16 +71,25 @@ namespace PrjStaff2.Huyou
             return dt;
         }
 
+        /// <summary>
+        /// 基準日（本日・年度末（3月31日）・指定日付）
+        /// </summary>
+        internal static DateTime Get_Kijyunbi(BasicDay basicDay, DateTime today, DateTime shitei)
+        {
+            return FormPrintMenu.Get_Kijyunbi((Print.BasicDay)basicDay, today, shitei);
+        }
+
         private void Cmd_Print_Click(object sender, EventArgs e)
         {
             int reportNumber = Cmb_Report.SelectedIndex + 1;
-            DataTable dt = Make_Table(dataSet, dtp_Kijyunbi.Value.Date, reportNumber);
+            DateTime kijyunbi = Get_Kijyunbi(rb_Nendomatu.Checked ? BasicDay.年度末 : rb_Shitei.Checked ? BasicDay.指定日付 : BasicDay.本日, DateTime.Today, dtp_Kijyunbi.Value);
+            DataTable dt = Make_Table(dataSet, kijyunbi, reportNumber);
             if (dt.Rows.Count == 0)
             {
                 MessageBox.Show("印刷データがありません。", "確認", MessageBoxButtons.OK, MessageBoxIcon.Information);
                 return;
             }
-            new ClsPrintHuyou().PrintPreview(dt, new ClsHuyouGlobalData() { Kijyunbi = dtp_Kijyunbi.Value.Date }, reportNumber);
+            new ClsPrintHuyou().PrintPreview(dt, new ClsHuyouGlobalData() { Kijyunbi = kijyunbi }, reportNumber);
         }
 
         private void Cmd_Close_Click(object sender, EventArgs e)
@@ -93,6 +102,9 @@ namespace PrjStaff2.Huyou
         private Label lbl_Title;
         private ComboBox Cmb_Report;
         private Label lbl_Kijyunbi;
+        private RadioButton rb_Honjitu;
+        private RadioButton rb_Nendomatu;
+        private RadioButton rb_Shitei;
         private DateTimePicker dtp_Kijyunbi;
         private Button Cmd_Print;
         private Button Cmd_Close;
@@ -112,15 +124,18 @@ namespace PrjStaff2.Huyou
             lbl_Title = new Label() { Name = "lbl_Title", Text = "扶養台帳 印刷", BackColor = Color.MidnightBlue, ForeColor = SystemColors.Window, Font = new Font("MS UI Gothic", 15.75F), Location = new Point(12, 9), Size = new Size(420, 36), TextAlign = ContentAlignment.MiddleCenter };
             Cmb_Report = new ComboBox() { Name = "Cmb_Report", DropDownStyle = ComboBoxStyle.DropDownList, Location = new Point(12, 60), Size = new Size(420, 24), TabIndex = 1 };
             lbl_Kijyunbi = new Label() { Name = "lbl_Kijyunbi", Text = "基準日", Location = new Point(12, 100), Size = new Size(100, 24), TextAlign = ContentAlignment.MiddleLeft };
-            dtp_Kijyunbi = new DateTimePicker() { Name = "dtp_Kijyunbi", Location = new Point(120, 100), Size = new Size(180, 24), TabIndex = 2 };
-            Cmd_Print = new Button() { Name = "Cmd_Print", Text = "印刷", Location = new Point(122, 144), Size = new Size(150, 36), TabIndex = 3, UseVisualStyleBackColor = true };
-            Cmd_Close = new Button() { Name = "Cmd_Close", Text = "閉じる", Location = new Point(282, 144), Size = new Size(150, 36), TabIndex = 4, UseVisualStyleBackColor = true };
+            rb_Honjitu = new RadioButton() { Name = "rb_Honjitu", Text = "本日", Checked = true, Location = new Point(120, 100), Size = new Size(80, 24), TabIndex = 2 };
+            rb_Nendomatu = new RadioButton() { Name = "rb_Nendomatu", Text = "年度末", Location = new Point(204, 100), Size = new Size(90, 24), TabIndex = 3 };
+            rb_Shitei = new RadioButton() { Name = "rb_Shitei", Text = "指定日付", Location = new Point(298, 100), Size = new Size(100, 24), TabIndex = 4 };
+            dtp_Kijyunbi = new DateTimePicker() { Name = "dtp_Kijyunbi", Location = new Point(120, 132), Size = new Size(180, 24), TabIndex = 5 };
+            Cmd_Print = new Button() { Name = "Cmd_Print", Text = "印刷", Location = new Point(122, 176), Size = new Size(150, 36), TabIndex = 6, UseVisualStyleBackColor = true };
+            Cmd_Close = new Button() { Name = "Cmd_Close", Text = "閉じる", Location = new Point(282, 176), Size = new Size(150, 36), TabIndex = 7, UseVisualStyleBackColor = true };
             Cmd_Print.Click += new EventHandler(Cmd_Print_Click);
             Cmd_Close.Click += new EventHandler(Cmd_Close_Click);
-            Controls.AddRange(new Control[] { Cmd_Close, Cmd_Print, dtp_Kijyunbi, lbl_Kijyunbi, Cmb_Report, lbl_Title });
+            Controls.AddRange(new Control[] { Cmd_Close, Cmd_Print, dtp_Kijyunbi, rb_Shitei, rb_Nendomatu, rb_Honjitu, lbl_Kijyunbi, Cmb_Report, lbl_Title });
             AutoScaleDimensions = new SizeF(96F, 96F);
             AutoScaleMode = AutoScaleMode.Dpi;
-            ClientSize = new Size(444, 194);
+            ClientSize = new Size(444, 226);
             Font = new Font("MS UI Gothic", 11.25F);
             FormBorderStyle = FormBorderStyle.FixedSingle;
             MaximizeBox = false;

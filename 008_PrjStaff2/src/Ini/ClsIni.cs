@@ -13,33 +13,24 @@ namespace PrjStaff2.Ini
         }
 
         /// <summary>
-        /// 設定ファイルの置き場所（実行ファイルのフォルダ）
+        /// 設定ファイルの置き場所（実行ファイルのフォルダ。読んだ設定ファイルのフォルダになる）
         /// </summary>
-        public static string AppDataPath
-        {
-            get { return Application.StartupPath; }
-        }
+        public static string AppDataPath { get; set; } = Application.StartupPath;
 
         /// <summary>
-        /// 設定ファイル名。起動引数があれば Sp[引数].config
+        /// 設定ファイル名
         /// </summary>
         public static string ConfigPath
         {
-            get { return Path.Combine(AppDataPath, "Sp" + Suffix() + ".config"); }
+            get { return Path.Combine(AppDataPath, "Sp.config"); }
         }
 
         /// <summary>
-        /// XMLファイル名。起動引数があれば FileName[引数].xml
+        /// XMLファイル名
         /// </summary>
         public static string GetXmlPath(string FileName)
         {
-            return Path.Combine(AppDataPath, FileName + Suffix() + ".xml");
-        }
-
-        private static string Suffix()
-        {
-            string[] aryPa = System.Environment.GetCommandLineArgs();
-            return aryPa.Length == 1 ? "" : aryPa[1];
+            return Path.Combine(AppDataPath, FileName + ".xml");
         }
     }
 

@@ -74,11 +74,11 @@ namespace PrjStaff2.SyokuinDaityou
         {
             foreach (TextBox tb in new[] { tb_SyokuinID, tb_SyokuinName, tb_SyokuinKana, tb_Gakunen, tb_Class, tb_Menkyo, tb_MenkyoYear, tb_PostNo, tb_Address, tb_Tel, tb_Bikou })
             {
-                tb.DataBindings.Add(new Binding("Text", bindingSource, tb.Name.Substring(3), true, DataSourceUpdateMode.OnValidation, DBNull.Value, "") { NullValue = "" });
+                tb.DataBindings.Add(new Binding("Text", bindingSource, tb.Name.Substring(3), true, DataSourceUpdateMode.OnPropertyChanged, DBNull.Value, "") { NullValue = "" });
             }
             foreach (TextBox tb in new[] { tb_Birthday, tb_Saiyouday, tb_Genkouday })
             {
-                tb.DataBindings.Add(new Binding("Text", bindingSource, tb.Name.Substring(3), true, DataSourceUpdateMode.OnValidation, DBNull.Value, "yyyy/MM/dd") { NullValue = "" });
+                tb.DataBindings.Add(new Binding("Text", bindingSource, tb.Name.Substring(3), true, DataSourceUpdateMode.OnPropertyChanged, DBNull.Value, "yyyy/MM/dd") { NullValue = "" });
             }
             foreach (var m in masters)
             {
@@ -130,6 +130,20 @@ namespace PrjStaff2.SyokuinDaityou
             return true;
         }
 
+        /// <summary>
+        /// 画面の表示で書き戻されただけの行（値が元のまま）は変更にしない
+        /// </summary>
+        public static void Accept_Unchanged(DataTable dataTable)
+        {
+            foreach (DataRow row in dataTable.Select("", "", DataViewRowState.ModifiedCurrent))
+            {
+                if (dataTable.Columns.Cast<DataColumn>().All(c => Equals(row[c, DataRowVersion.Original], row[c, DataRowVersion.Current])))
+                {
+                    row.AcceptChanges();
+                }
+            }
+        }
+
         private void Cmd_New_Click(object sender, EventArgs e)
         {
             bindingSource.AddNew();
@@ -138,8 +152,8 @@ namespace PrjStaff2.SyokuinDaityou
 
         private void Cmd_Enter_Click(object sender, EventArgs e)
         {
-            Validate();
             bindingSource.EndEdit();
+            Accept_Unchanged(dataTable);
             if (dataTable.GetChanges() == null)
             {
                 MessageBox.Show("更新されたデータがありません。", "情報", MessageBoxButtons.OK, MessageBoxIcon.Information);
@@ -187,8 +201,8 @@ namespace PrjStaff2.SyokuinDaityou
 
         private void FormSyokuinDaityou_FormClosing(object sender, FormClosingEventArgs e)
         {
-            Validate();
             bindingSource.EndEdit();
+            Accept_Unchanged(dataTable);
             if (dataTable != null && dataTable.GetChanges() != null &&
                 MessageBox.Show("登録されていないデータがあります。閉じますか。", "確認", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) == DialogResult.No)
             {

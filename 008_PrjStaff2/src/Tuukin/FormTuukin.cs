@@ -62,7 +62,7 @@ namespace PrjStaff2.Tuukin
 
         private void Bind(Control control, string column)
         {
-            control.DataBindings.Add(new Binding("Text", bindingSource, column, true, DataSourceUpdateMode.OnValidation, DBNull.Value) { NullValue = "" });
+            control.DataBindings.Add(new Binding("Text", bindingSource, column, true, DataSourceUpdateMode.OnPropertyChanged, DBNull.Value) { NullValue = "" });
         }
 
         /// <summary>
@@ -70,7 +70,6 @@ namespace PrjStaff2.Tuukin
         /// </summary>
         private void Syokuin_Changed()
         {
-            Validate();
             bindingSource.EndEdit();
             if (bindingSource_Syokuin.Current == null)
             {
@@ -88,30 +87,33 @@ namespace PrjStaff2.Tuukin
         }
 
         /// <summary>
-        /// 値の無い新しい行は登録しない
+        /// 値の無い新しい行（登録しない行）
         /// </summary>
-        public static void Remove_EmptyRows(DataTable dataTable)
+        public static DataRow[] Get_EmptyRows(DataTable dataTable)
         {
-            foreach (DataRow row in dataTable.Select("", "", DataViewRowState.Added))
-            {
-                if (dataTable.Columns.Cast<DataColumn>().All(c => c.ColumnName == "SyokuinID" || row[c] == DBNull.Value))
-                {
-                    dataTable.Rows.Remove(row);
-                }
-            }
+            return dataTable.Select("", "", DataViewRowState.Added)
+                .Where(row => dataTable.Columns.Cast<DataColumn>().All(c => c.ColumnName == "SyokuinID" || row[c] == DBNull.Value)).ToArray();
+        }
+
+        /// <summary>
+        /// 登録する変更があるか
+        /// </summary>
+        private bool Has_Changes()
+        {
+            DataTable changes = dataTable.GetChanges();
+            return changes != null && changes.Rows.Count > Get_EmptyRows(dataTable).Length;
         }
 
         private void Cmd_Enter_Click(object sender, EventArgs e)
         {
-            Validate();
             bindingSource.EndEdit();
-            Remove_EmptyRows(dataTable);
-            if (dataTable.GetChanges() == null)
+            if (!Has_Changes())
             {
                 MessageBox.Show("更新されたデータがありません。", "情報", MessageBoxButtons.OK, MessageBoxIcon.Information);
             }
-            else if (ClsTuukinDB.DB_Proc(dataTable))
+            else if (ClsTuukinDB.DB_Proc(Without_EmptyRows()))
             {
+                foreach (DataRow row in Get_EmptyRows(dataTable)) dataTable.Rows.Remove(row);
                 dataTable.AcceptChanges();
                 MessageBox.Show("登録しました。", "情報", MessageBoxButtons.OK, MessageBoxIcon.Information);
             }
@@ -120,6 +122,16 @@ namespace PrjStaff2.Tuukin
                 MessageBox.Show("登録に失敗しました。", "情報", MessageBoxButtons.OK, MessageBoxIcon.Information);
             }
             Syokuin_Changed();
+        }
+
+        /// <summary>
+        /// 登録する行（値の無い新しい行を除いた写し）
+        /// </summary>
+        private DataTable Without_EmptyRows()
+        {
+            DataTable copy = dataTable.Copy();
+            foreach (DataRow row in Get_EmptyRows(copy)) copy.Rows.Remove(row);
+            return copy;
         }
 
         private void Cmd_Delete_Click(object sender, EventArgs e)
@@ -148,10 +160,8 @@ namespace PrjStaff2.Tuukin
 
         private void FormTuukin_FormClosing(object sender, FormClosingEventArgs e)
         {
-            Validate();
             bindingSource.EndEdit();
-            Remove_EmptyRows(dataTable);
-            if (dataTable.GetChanges() != null &&
+            if (Has_Changes() &&
                 MessageBox.Show("登録されていないデータがあります。閉じますか。", "確認", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) == DialogResult.No)
             {
                 e.Cancel = true;

@@ -1,0 +1,73 @@
+using System.IO;
+using System.Linq;
+using System.Windows.Forms;
+using PrjStaff2.DB;
+using PrjStaff2.Ini;
+using Xunit;
+
+namespace PrjStaff2.Tests
+{
+    public class StartTests
+    {
+        [Fact]
+        public void Start_MakesTheDBsFromTheSettings_UpgradesThem_AndShowsTheSchool()
+        {
+            string dir = TestDB.Create();
+            Assert.Equal(Path.Combine(dir, "data", "staff.db"), StaticDB.DBPathName);
+            Assert.True(ClsDB.DB_Check());
+            Assert.Contains("SchoolTypeID", ClsDB.Get_DB_Fields(DBName.職員台帳));
+            Assert.Contains("KateiAllFlag", ClsDB.Get_DB_Fields(DBName.職));
+            Assert.Contains("HuyouteateGaku", ClsDB.Get_DB_Fields(DBName.扶養台帳));
+
+            TestDB.Execute("INSERT INTO kihon (schoolname, headmastername) VALUES ('県立高校', '校長 太郎')", StaticDB.KihonDBPathName);
+            string shown = null;
+            var (messages, _) = TestDB.OnForm(new FormMain(), f => shown = TestDB.Control<Label>(f, "lbl_SchoolName").Text);
+
+            Assert.Empty(messages);
+            Assert.Equal("県立高校", shown);
+            Assert.Equal("校長 太郎", PrjStudent.ClsGlobalVar._headmasterName);
+        }
+
+        [Fact]
+        public void Start_WithoutSettings_SaysSo_AndStops()
+        {
+            bool ok = true;
+            var (messages, _) = TestDB.Drive(() => ok = FormMain.DB_Ini(Path.Combine(Path.GetTempPath(), "none", "Sp.config")));
+
+            Assert.False(ok);
+            Assert.Contains(messages, m => m.Contains("設定ファイルが読み込めません"));
+        }
+
+        [Fact]
+        public void DBCheck_RefusesADBWithoutTheSchoolTypeTable_UntilTheUpgradeAddsIt()
+        {
+            TestDB.Create();
+            TestDB.Execute("DROP TABLE SchoolType");
+            Assert.False(ClsDB.DB_Check());
+
+            ClsDB.DBTablesCheck(StaticDB.DBPathName);
+            ClsDB.DBFieldsCheck();
+
+            Assert.True(ClsDB.DB_Check());
+            Assert.Single(ClsDB.Get_DB_Fields(DBName.職員台帳), f => f == "SchoolType");
+        }
+
+        [Fact]
+        public void Menu_OpensEachScreen()
+        {
+            TestDB.Seed();
+            var opened = new System.Collections.Generic.List<string>();
+            var (messages, _) = TestDB.OnForm(new FormMain(), f =>
+            {
+                foreach (Button b in f.Controls.OfType<Button>().Where(b => b.Name != "Cmd_Close"))
+                {
+                    b.PerformClick();
+                }
+            }, f => opened.Add(f.Name));
+
+            Assert.Equal(new[] { "FormSyokuinDaityou", "FormHuyou", "FormJidouteate", "FormTuukin", "FormKinmuInput", "frmKinmuJyouKyouSeikyuu",
+                "FormKurikoshi", "FormTenkinTaisyoku", "FormPrintMenu", "FormMasterMenu", "FormBackupRestore", "FormRestore" }.OrderBy(n => n), opened.OrderBy(n => n));
+            Assert.Empty(messages);
+        }
+    }
+}
