@@ -83,6 +83,10 @@ namespace PrjDoc.Tests
                 Ui.Pump();
                 Assert.Equal(1, Ui.Get<DataGridView>(form, "dataGridView1").Rows.Count);
 
+                Ui.Get<DataGridView>(form, "dataGridView1").ClearSelection();   // 選択 with no row
+                Ui.Answer(() => Ui.Call(form, "FormHaihusaki_KeyDown", form, new KeyEventArgs(Keys.F4)), "印刷データがありません");
+
+                Ui.Get<RadioButton>(form, "RbAll").Checked = true;
                 Ui.Answer(() => Ui.Call(form, "FormHaihusaki_KeyDown", form, new KeyEventArgs(Keys.F4)), "印刷プレビュー");
                 preview = Ui.Answered.OfType<FmPrintPreview>().Last();
                 form.Close();

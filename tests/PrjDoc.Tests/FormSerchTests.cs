@@ -124,15 +124,30 @@ namespace PrjDoc.Tests
             Ui.Sql("INSERT INTO 大分類 VALUES ('1', '総務')", "INSERT INTO 保存年 VALUES (5, '5年')",
                 $"UPDATE 文書 SET 大分類 = '1', 保存期限 = '5' WHERE 文書番号 = 1");
             string name = Guid.NewGuid().ToString("N") + ".csv";
+            string import = System.IO.Path.Combine(System.IO.Path.GetTempPath(), name);
             Ui.Run(() =>
             {
                 var form = Open();
                 Ui.Answer(() => Ui.Call(form, "cSVファイル作成ToolStripMenuItem_Click", form, EventArgs.Empty), "保存しました", fileName: name);
 
-                var import = Ui.Query("SELECT * FROM 文書 LIMIT 0");
-                import.Rows.Add(Nendo, null, null, null, 2, null, null, null, null, "職員会議 差替");
-                import.Rows.Add(Nendo, null, null, null, 4, null, null, null, null, "新しい文書");
-                Ui.Answer(() => Ui.Call(form, "CsvToTable", import), "追加：1 件");
+                // 取込: the CSV dialog pairs the columns by name and its preview is confirmed.
+                System.IO.File.WriteAllLines(import, new[] { "年度,文書番号,題名", $"{Nendo},2,職員会議 差替", $"{Nendo},4,新しい文書" }, System.Text.Encoding.GetEncoding(932));
+                Ui.Answer(() => Ui.Call(form, "cSVファイル取込ToolStripMenuItem_Click", form, EventArgs.Empty), "追加：1 件", fileName: import, handle: f =>
+                {
+                    if (f is PrjDoc.Csv.csv_read dialog)
+                    {
+                        dialog.BeginInvoke(new Action(() =>
+                        {
+                            Ui.Call(dialog, "button1_Click", dialog, EventArgs.Empty);
+                            Ui.Call(dialog, "btAddAll_Click", dialog, EventArgs.Empty);
+                            Ui.Call(dialog, "bt_reg_Click", dialog, EventArgs.Empty);
+                        }));
+                        return true;
+                    }
+                    var ok = Ui.All(f).OfType<Button>().FirstOrDefault(b => b.Text == "取込");   // the preview
+                    ok?.PerformClick();
+                    return ok != null;
+                });
                 Assert.Equal(new[] { 1, 2, 3, 4 }, Shown(form));
                 Assert.Equal("職員会議 差替", Cell(form, 2, "題名").Value);
                 Ui.Answer(() => Ui.Call(form, "FormSerch_KeyDown", form, new KeyEventArgs(Keys.F5)), "登録しました");
@@ -141,6 +156,7 @@ namespace PrjDoc.Tests
             string file = System.IO.Directory.GetFiles(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), name).Single();
             var lines = System.IO.File.ReadAllLines(file, System.Text.Encoding.GetEncoding(932));
             System.IO.File.Delete(file);
+            System.IO.File.Delete(import);
             Assert.StartsWith("年度,発行番号,発行日付,受付日付,文書番号", lines[0]);
             Assert.Equal(4, lines.Length);
             Assert.Contains("運動会の案内,1:総務,,,5年", lines[3]);

@@ -97,6 +97,9 @@ namespace PrjDoc.Tests
         public static readonly List<string> Seen = new List<string>();
         public static readonly List<Form> Answered = new List<Form>();
         static DialogResult NextAnswer = DialogResult.OK;
+
+        /// <summary>A dialog for which this returns true is left to it, before the default answer.</summary>
+        public static Func<Form, bool> Handle;
         static string NextFileName;
 
         /// <summary>
@@ -110,6 +113,7 @@ namespace PrjDoc.Tests
                 if (!f.Modal || !f.Visible || Answered.Contains(f)) continue;
                 Answered.Add(f);
                 Seen.Add(TextOf(f));
+                if (Handle != null && Handle(f)) continue;
                 var name = All(f).OfType<ComboBox>().FirstOrDefault(c => NextFileName != null && c.DropDownStyle == ComboBoxStyle.DropDown && c.Text.Contains("."));
                 if (name != null)
                 {
@@ -127,11 +131,12 @@ namespace PrjDoc.Tests
         /// Runs action until a dialog whose text holds until has been answered (with answer, or
         /// given fileName); returns the texts of the dialogs seen.
         /// </summary>
-        public static List<string> Answer(Action action, string until, DialogResult answer = DialogResult.OK, string fileName = null)
+        public static List<string> Answer(Action action, string until, DialogResult answer = DialogResult.OK, string fileName = null, Func<Form, bool> handle = null)
         {
             Seen.Clear();
             NextAnswer = answer;
             NextFileName = fileName;
+            Handle = handle;
             try
             {
                 action();
@@ -141,11 +146,12 @@ namespace PrjDoc.Tests
             {
                 NextAnswer = DialogResult.OK;
                 NextFileName = null;
+                Handle = null;
             }
             return Seen.ToList();
         }
 
-        static IEnumerable<Control> All(Control control) =>
+        public static IEnumerable<Control> All(Control control) =>
             control.Controls.Cast<Control>().SelectMany(c => new[] { c }.Concat(All(c)));
 
         /// <summary>The message of a message box, else the caption of a form.</summary>
@@ -155,10 +161,26 @@ namespace PrjDoc.Tests
             return (field?.GetValue(f) as string ?? "") + "|" + f.Text;
         }
 
-        public static T Get<T>(object form, string name) =>
-            (T)form.GetType().GetField(name, BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public).GetValue(form);
+        const BindingFlags Members = BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public;
 
-        public static object Call(object form, string name, params object[] args) =>
-            form.GetType().GetMethod(name, BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public).Invoke(form, args);
+        /// <summary>A field of form or of one of its base classes.</summary>
+        public static T Get<T>(object form, string name)
+        {
+            for (Type type = form.GetType(); ; type = type.BaseType)
+            {
+                FieldInfo field = type.GetField(name, Members);
+                if (field != null) return (T)field.GetValue(form);
+            }
+        }
+
+        /// <summary>Calls a method of form or of one of its base classes.</summary>
+        public static object Call(object form, string name, params object[] args)
+        {
+            for (Type type = form.GetType(); ; type = type.BaseType)
+            {
+                MethodInfo method = type.GetMethod(name, Members);
+                if (method != null) return method.Invoke(form, args);
+            }
+        }
     }
 }

@@ -165,7 +165,6 @@ namespace PrjStudent.Csv
 			this.dataGridView2.DefaultCellStyle.Font = F;
 			this.dataGridView3.DefaultCellStyle.Font = F;
 
-			F.Dispose();
 			#endregion
 			// 起動と同時にフォーカスを設定
 			if (dataGridView1.Rows.Count > 0)
