@@ -123,6 +123,17 @@ Public Class DesignerJobTests
             Assert.Equal(20D, CDec(el("layout")("x1")))
             Assert.Equal(30D, CDec(el("layout")("y2")))
 
+            ' Cut takes the element away through the clipboard, and paste puts it back where it was.
+            f.Controller.SelectElement(f.Design.GroupDesign.ContentDesigns(0), el)
+            cd = CType(f.Controller.Designer.ComponentDesigner, ContentDesigner)
+            CType(cd.ElementDesigner, ElementDesigner).Cut()
+            Assert.Null(f.Design.GroupDesign.ContentDesigns(0).Desc("elements"))
+            cd = CType(f.Controller.Designer.ComponentDesigner, ContentDesigner)
+            cd.Paste(New PointF(20, 10))
+            el = CType(f.Design.GroupDesign.ContentDesigns(0).Desc("elements"), ArrayList)(0)
+            Assert.Equal("text", el("type"))
+            Assert.Equal(20D, CDec(el("layout")("x1")))
+
             ' A size drag of the content commits its new "initial" height, snapped to the grid.
             f.Controller.SelectContent(f.Design.GroupDesign.ContentDesigns(0))
             cd = CType(f.Controller.Designer.ComponentDesigner, ContentDesigner)
