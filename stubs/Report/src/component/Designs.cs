@@ -39,8 +39,6 @@ namespace jp.co.systembase.report.component
             return l;
         }
         public bool Detail => B("detail");
-        public bool Blank => B("blank");
-        public bool PageBreak => B("page_break");
         public Report.ECrosstabPartType CrosstabPartType
         {
             get
@@ -200,7 +198,6 @@ namespace jp.co.systembase.report.component
         public bool SpecInitial => Has("initial");
         public bool SpecMax => Has("max");
         public bool RevInitial => B("rev_initial");
-        public bool RevMax => B("rev_max");
         public bool NotExtendable => B("not_extendable");
         public string InitialExp => Desc["initial_exp"] as string;
         public string MaxExp => Desc["max_exp"] as string;

@@ -25,8 +25,6 @@ namespace jp.co.systembase.report.component
 
         public decimal GetWidth() => Right - Left;
         public decimal GetHeight() => Bottom - Top;
-        public decimal GetMaxWidth() => MaxRight - Left;
-        public decimal GetMaxHeight() => MaxBottom - Top;
 
         public Region GetMergedRegion(Region r)
         {

@@ -134,11 +134,6 @@ namespace jp.co.systembase.report.component
         public ContentState ContentState { get; }
         public Evaluator(Content content, ContentState contentState) { Content = content; ContentState = contentState; }
 
-        public object EvalTry(string exp)
-        {
-            try { return Eval(exp); } catch (EvalException) { return null; }
-        }
-
         public object Eval(string exp)
         {
             exp = (exp ?? "").Trim();
