@@ -24,7 +24,8 @@ namespace PrjStaff2.Huyoudaityou
                 using (SQLiteTransaction tran = cn.BeginTransaction())
                 {
                     bool ret = true;
-                    foreach (DataRow r in dataTable.Rows)
+                    // 削除を先に（削除した扶養CDを新しい行が使うことがある）
+                    foreach (DataRow r in dataTable.Rows.Cast<DataRow>().OrderBy(r => r.RowState == DataRowState.Deleted ? 0 : 1))
                     {
                         if (!ret) break;
                         using (SQLiteCommand cmd = Make_Command(cn, dBName, r))

@@ -52,12 +52,11 @@ namespace PrjStaff2.SyokuinDaityou
         /// </summary>
         private void DataLoad()
         {
-            dataTable = ClsDB.SelectDB_RowID(DBName.職員台帳);
-            ClsDB.Set_SortID(dataTable);
+            // 並べ替えは読込み時だけ（入力中の行が動かないように）
+            dataTable = new DataView(ClsDB.SelectDB_RowID(DBName.職員台帳)) { Sort = "SyokuID ASC, SortID ASC, SyokuinID ASC" }.ToTable();
             dataTable.AcceptChanges();
             dataTable.TableNewRow += (s, e) => { e.Row["KinmuCheck"] = true; e.Row["TokureiCheck"] = false; };
             bindingSource.DataSource = dataTable;
-            bindingSource.Sort = "SyokuID ASC, SortID ASC, SyokuinID ASC";
             dataGridViewEx1.DataSource = bindingSource;
             foreach (DataGridViewColumn col in dataGridViewEx1.Columns)
             {
@@ -146,7 +145,10 @@ namespace PrjStaff2.SyokuinDaityou
 
         private void Cmd_New_Click(object sender, EventArgs e)
         {
-            bindingSource.AddNew();
+            bindingSource.EndEdit();
+            DataRow row = dataTable.NewRow();
+            dataTable.Rows.Add(row);
+            bindingSource.Position = bindingSource.Count - 1;
             tb_SyokuinID.Focus();
         }
 

@@ -1,0 +1,131 @@
+using System;
+using System.Data;
+using System.Linq;
+using System.Windows.Forms;
+using PrjStaff2.DataMaster;
+using PrjStaff2.Huyou;
+using PrjStaff2.SyokuinDaityou;
+using Xunit;
+
+namespace PrjStaff2.Tests
+{
+    /// <summary>
+    /// The code masters, the staff ledger and the dependants, through their screens.
+    /// </summary>
+    public class EntryTests
+    {
+        [Fact]
+        public void CodeMaster_FromTheMenu_SavesRows_AndRenamesThemInTheLedger()
+        {
+            TestDB.Seed();
+            var (messages, _) = TestDB.OnForm(new FormMasterMenu(), menu => TestDB.Click(menu, "Cmd_Kyouka"), f =>
+            {
+                var dt = TestDB.Field<DataTable>(f, "dataTable");
+                dt.Select("ID = 1")[0]["Kyouka"] = "現代文";
+                dt.Rows.Add(3, "英語");
+                TestDB.Click(f, "Cmd_Enter");
+            });
+
+            Assert.Equal(new[] { "情報 登録しました。" }, messages.Select(m => m.Trim()));
+            Assert.Equal(3L, TestDB.Scalar("SELECT COUNT(*) FROM Kyouka"));
+            Assert.Equal("現代文", TestDB.Scalar("SELECT Kyouka FROM SyokuinDaityou WHERE SyokuinID = '900002'"));
+        }
+
+        [Fact]
+        public void AllowanceAmounts_FromTheMenu_AreSaved_AndANonNumberIsRefused()
+        {
+            TestDB.Seed();
+            var (messages, _) = TestDB.OnForm(new FormMasterMenu(), menu => TestDB.Click(menu, "Cmd_Jioduteate"), f =>
+            {
+                string[] values = { "abc", "10000", "15000", "10000", "5000" };
+                for (int i = 1; i <= 5; i++) TestDB.Control<TextBox>(f, "tb_Gaku" + i).Text = values[i - 1];
+                TestDB.Click(f, "Cmd_Enter");
+                TestDB.Control<TextBox>(f, "tb_Gaku1").Text = "15000";
+                TestDB.Click(f, "Cmd_Enter");
+            });
+
+            Assert.Contains("数値を入力してください", messages[0]);
+            Assert.Contains("登録しました", messages[1]);
+            DataRow row = TestDB.Query("SELECT * FROM Jidouteategaku").Rows.Cast<DataRow>().Single();
+            Assert.Equal(new object[] { 15000L, 10000L, 15000L, 10000L, 5000L }, row.ItemArray);
+        }
+
+        [Fact]
+        public void StaffLedger_NewStaff_IsSavedWithTheNamesOfItsMasters_AndTheAddressFromThePostCode()
+        {
+            TestDB.Seed();
+            TestDB.Execute("INSERT INTO Post_Address (PostNo, Todouhuken, Sityouson, Tyoumei) VALUES ('1000001', '東京都', '千代田区', '千代田')");
+            var (messages, _) = TestDB.OnForm(new FormSyokuinDaityou(), f =>
+            {
+                TestDB.Click(f, "Cmd_New");
+                TestDB.Control<TextBox>(f, "tb_SyokuinID").Text = "900004";
+                TestDB.Control<TextBox>(f, "tb_SyokuinName").Text = "鈴木 三郎";
+                TestDB.Control<TextBox>(f, "tb_Birthday").Text = "1995/04/01";
+                TestDB.Control<ComboBox>(f, "cmb_SyokuID").SelectedValue = 2L;
+                TestDB.Control<ComboBox>(f, "cmb_KyoukaID").SelectedValue = 2L;
+                TestDB.Click(f, "Cmd_Post");
+                TestDB.Click(f, "Cmd_Enter");
+            }, f => f.DialogResult = DialogResult.OK);
+
+            Assert.Contains("登録しました", messages.Single());
+            DataRow row = TestDB.Query("SELECT * FROM SyokuinDaityou WHERE SyokuinID = '900004'").Rows[0];
+            Assert.Equal("鈴木 三郎", row["SyokuinName"]);
+            Assert.Equal("教諭", row["SyokuMei"]);
+            Assert.Equal("数学", row["Kyouka"]);
+            Assert.Equal(new DateTime(1995, 4, 1), row["Birthday"]);
+            Assert.Equal("1000001", row["PostNo"]);
+            Assert.Equal("東京都千代田区千代田", row["Address"]);
+            Assert.Equal(true, row["KinmuCheck"]);
+        }
+
+        [Fact]
+        public void StaffLedger_RefusesAMissingOrRepeatedStaffNumber()
+        {
+            TestDB.Seed();
+            var (messages, _) = TestDB.OnForm(new FormSyokuinDaityou(), f =>
+            {
+                TestDB.Click(f, "Cmd_New");
+                TestDB.Control<TextBox>(f, "tb_SyokuinName").Text = "鈴木 三郎";
+                TestDB.Click(f, "Cmd_Enter");
+                TestDB.Control<TextBox>(f, "tb_SyokuinID").Text = "900001";
+                TestDB.Click(f, "Cmd_Enter");
+                TestDB.Field<BindingSource>(f, "bindingSource").CancelEdit();
+                TestDB.Field<DataTable>(f, "dataTable").RejectChanges();
+            });
+
+            Assert.Contains("職員番号を入力してください", messages[0]);
+            Assert.Contains("900001 が重複しています", messages[1]);
+            Assert.Equal(3L, TestDB.Scalar("SELECT COUNT(*) FROM SyokuinDaityou"));
+        }
+
+        [Fact]
+        public void Dependants_AddedEditedAndDeleted_AreSavedByTheirRowState()
+        {
+            TestDB.Seed();
+            TestDB.Execute("INSERT INTO HuyouDaityou (SyokuinID, HuyouID, Name, Birthday, ZokugaraID, Huyouteate) VALUES ('900002', 1, '田中 一郎', '2015-06-01', 1, 1), ('900002', 2, '田中 花', '2017-02-01', 2, 1)");
+            var (messages, _) = TestDB.OnForm(new FormHuyou(), f =>
+            {
+                var bindingSource = TestDB.Field<BindingSource>(f, "bindingSource");
+                bindingSource.Position = bindingSource.Find("SyokuinID", "900002");
+                DataTable huyou = TestDB.Field<DataSet>(f, "dataSet").Tables["Huyou"];
+                var grid = TestDB.Control<DataGridView>(f, "customHeaderDataGridView1");
+                grid.Rows[0].Cells["Name"].Value = "田中 太郎";
+                TestDB.Field<BindingSource>(f, "Child_bindingSource").EndEdit();
+                huyou.Select("HuyouID = 2")[0].Delete();
+                DataRow row = huyou.NewRow();
+                row["Name"] = "田中 二郎";
+                row["BirthdayGengou"] = "令和";
+                row["BirthdayYear"] = "2";
+                row["BirthdayMonth"] = "5";
+                row["BirthdayDay"] = "3";
+                row["ZokugaraID"] = 1;
+                huyou.Rows.Add(row);
+                TestDB.Click(f, "Cmd_Enter");
+            });
+
+            Assert.Contains("登録しました", messages[0]);
+            var rows = TestDB.Query("SELECT HuyouID, Name, Birthday FROM HuyouDaityou ORDER BY HuyouID").Rows.Cast<DataRow>().Select(r => $"{r[0]} {r[1]} {r[2]:yyyy-MM-dd}");
+            Assert.Equal(new[] { "1 田中 太郎 2015-06-01", "2 田中 二郎 2020-05-03" }, rows);
+        }
+    }
+}
