@@ -32,33 +32,6 @@ Public Class DesignerJobTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub TreeAddsAndRemovesContentsAndGroupsWithUndoAndRedo()
-        Using f As New DesignerFixture()
-            Dim tree As UComponentTree = f.Controller.ComponentTree
-            Dim groupNode As UGroupNode = tree.GetReportNode().GetGroupNode()
-            groupNode.AddContent()
-            Assert.Equal(2, f.Design.GroupDesign.ContentDesigns.Count)
-            Assert.Equal(2, tree.GetReportNode().GetGroupNode().GetContentCount())
-
-            tree.GetReportNode().GetGroupNode().GetContentNode(1).AddGroup()
-            Dim inner As GroupDesign = f.Design.GroupDesign.ContentDesigns(1).GroupDesign
-            Assert.NotNull(inner)
-            Assert.Equal(1, tree.GetReportNode().GetGroupNode().GetContentNode(1).GetGroupNode().GetContentCount())
-
-            f.Controller.Undo()
-            Assert.Null(f.Design.GroupDesign.ContentDesigns(1).GroupDesign)
-            f.Controller.UndoAll()
-            Assert.Single(f.Design.GroupDesign.ContentDesigns)
-            Assert.Equal(1, tree.GetReportNode().GetGroupNode().GetContentCount())
-            f.Controller.RedoAll()
-            Assert.NotNull(f.Design.GroupDesign.ContentDesigns(1).GroupDesign)
-
-            tree.GetReportNode().GetGroupNode().RemoveContent(1)
-            Assert.Single(f.Design.GroupDesign.ContentDesigns)
-        End Using
-    End Sub
-
     ''' <summary>The desc as text with its keys in order, so that two descs can be compared.</summary>
     Private Shared Function Canon(ByVal o As Object) As String
         If TypeOf o Is Hashtable Then
@@ -89,6 +62,8 @@ Public Class DesignerJobTests
             inner.Ascend()
             root().GetContentNode(0).GetGroupNode().GetContentNode(0).GetGroupNode().AddContent()
             root().RemoveContentPreserve(0)
+            root().AddContent()
+            root().RemoveContent(1)
             Dim finish As String = Canon(f.Design.Desc)
             Assert.NotEqual(start, finish)
             Assert.Equal(f.Design.GroupDesign.ContentDesigns.Count, root().GetContentCount())
@@ -99,10 +74,10 @@ Public Class DesignerJobTests
             f.Controller.RedoAll()
             Assert.Equal(finish, Canon(f.Design.Desc))
             ' Step by step, each undo is redone to the same design.
-            For i As Integer = 1 To 12
+            For i As Integer = 1 To 14
                 f.Controller.Undo()
             Next
-            For i As Integer = 1 To 12
+            For i As Integer = 1 To 14
                 f.Controller.Redo()
             Next
             Assert.Equal(finish, Canon(f.Design.Desc))
