@@ -50,6 +50,7 @@ namespace PrjDoc.Tests
                 var form = new Form定型文();
                 form.Show();
                 Ui.WaitFor(() => Ui.Get<DataGridView>(form, "dataGridView2").Visible);
+                Assert.Equal("表示順", Ui.Get<DataGridView>(form, "dataGridView2").Columns["ID2"].HeaderText);
                 var parent = Ui.Get<BindingSource>(form, "bindingSource");
                 var child = Ui.Get<BindingSource>(form, "Child_bindingSource");
                 parent.Position = 2;    // 3 出会者
@@ -83,6 +84,7 @@ namespace PrjDoc.Tests
                 form.Show();
                 Ui.WaitFor(() => Ui.Get<DataGridView>(form, "dataGridViewEx1").Visible);
                 Assert.Equal("発信人登録編集", form.Text);
+                Assert.Equal("コード", Ui.Get<DataGridView>(form, "dataGridViewEx1").Columns["ID"].HeaderText);
                 var table = Ui.Get<DataTable>(form, "dataTable");
                 var row = table.NewRow();
                 row["ID"] = 1;

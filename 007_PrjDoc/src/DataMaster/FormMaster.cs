@@ -99,6 +99,9 @@ namespace PrjDoc.DataMaster
             bindingSource.DataSource = dataTable;
             dataGridViewEx1.DataSource = bindingSource;
 
+            // The designer starts the grid hidden; it is shown before its columns are set up, because
+            // Mono makes the bound columns of a hidden grid only once it is shown.
+            dataGridViewEx1.Visible = true;
             Dgv_Ini();
 
             // Handlers are attached only after the rows are loaded, accepted and bound, so filling
@@ -112,9 +115,6 @@ namespace PrjDoc.DataMaster
 
             Error_Chk();
 
-            // The designer starts the grid hidden, so it appears only after the columns are set up
-            // and the first check has run.
-            dataGridViewEx1.Visible = true;
         }
 
         private void BindingSource_CurrentChanged(object sender, EventArgs e)

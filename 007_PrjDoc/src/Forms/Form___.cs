@@ -59,9 +59,10 @@ namespace PrjDoc.Forms
         {
             // Columns exist only once binding is done, so this must finish before DgvIni.
             await Relation_Ini();
-            DgvIni();
-            // The child grid stays hidden until binding and column setup are done.
+            // The child grid stays hidden until binding is done; it is shown before its columns are set
+            // up, because Mono makes the bound columns of a hidden grid only once it is shown.
             dataGridView2.Visible = true;
+            DgvIni();
         }
         /// <summary>
         /// dgv初期処理
