@@ -118,6 +118,18 @@ Public Class DesignerJobTests
             cmd.MouseUp(New DesignerMouseEventArgs With {.MouseEventArgs = New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
             Assert.Equal(100D, CDec(f.Design.GroupDesign.ContentDesigns(0).Desc("size")("initial")))
             Assert.Equal(top + 100, f.Controller.Designer.GetContentRegion(f.Design.GroupDesign.ContentDesigns(0)).Bottom)
+
+            ' A group in the content moves by its location grip; the canvas lays it out there.
+            f.Controller.ComponentTree.GetReportNode().GetGroupNode().GetContentNode(0).AddGroup()
+            f.Controller.SelectGroup(f.Design.GroupDesign.ContentDesigns(0).GroupDesign)
+            Dim gd As GroupDesigner = CType(f.Controller.Designer.ComponentDesigner, GroupDesigner)
+            Dim move As New GroupLocationMoveCommand(gd, New PointF(0, 0))
+            move.MouseMove(New DesignerMouseEventArgs With {.Location = New PointF(31, 19)})
+            move.MouseUp(New DesignerMouseEventArgs With {.Location = New PointF(31, 19)})
+            Dim inner As jp.co.systembase.report.component.GroupDesign = f.Design.GroupDesign.ContentDesigns(0).GroupDesign
+            Assert.Equal(30D, CDec(inner.Layout.Desc("x")))
+            Assert.Equal(20D, CDec(inner.Layout.Desc("y")))
+            Assert.Equal(top + 20, f.Controller.Designer.GetGroupRegion(inner).Top)
         End Using
     End Sub
 
