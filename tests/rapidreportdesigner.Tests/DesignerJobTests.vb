@@ -130,6 +130,18 @@ Public Class DesignerJobTests
             Assert.Equal(30D, CDec(inner.Layout.Desc("x")))
             Assert.Equal(20D, CDec(inner.Layout.Desc("y")))
             Assert.Equal(top + 20, f.Controller.Designer.GetGroupRegion(inner).Top)
+
+            ' A sub content's right edge is dragged, snapped to the grid, and kept from the base's left.
+            f.Controller.ComponentTree.GetReportNode().GetGroupNode().GetContentNode(0).AddSubContent()
+            Dim subContent As ContentDesign = f.Design.GroupDesign.ContentDesigns(0).SubContentDesigns(0)
+            f.Controller.SelectContent(subContent)
+            cd = CType(f.Controller.Designer.ComponentDesigner, ContentDesigner)
+            Dim width As Decimal = cd.GetRegion().GetWidth()
+            Dim edge As New SubContentX2MoveCommand(cd, New PointF(0, 0))
+            edge.MouseMove(New DesignerMouseEventArgs With {.Location = New PointF(-41, 0)})
+            edge.MouseUp(New DesignerMouseEventArgs With {.Location = New PointF(-41, 0)})
+            subContent = f.Design.GroupDesign.ContentDesigns(0).SubContentDesigns(0)
+            Assert.Equal(Math.Round((width - 41) / 5) * 5, CDec(subContent.Desc("layout")("x2")))
         End Using
     End Sub
 
