@@ -20,12 +20,22 @@ namespace PrjDoc.Ctr
             Controls.Add(List);
             Controls.Add(LblTitle);
             List.DoubleClick += (s, e) => Pick();
-            List.KeyDown += (s, e) =>
+            VisibleChanged += (s, e) => { if (Visible) { BeginInvoke(new System.Action(() => List.Focus())); } };
+        }
+
+        /// <summary>Enter and Escape are taken here, before the form turns Enter into Tab.</summary>
+        protected override bool ProcessDialogKey(Keys keyData)
+        {
+            switch (keyData)
             {
-                if (e.KeyCode == Keys.Enter) { Pick(); e.Handled = true; }
-                else if (e.KeyCode == Keys.Escape) { Close(); e.Handled = true; }
-            };
-            VisibleChanged += (s, e) => { if (Visible) { List.Focus(); } };
+                case Keys.Enter:
+                    Pick();
+                    return true;
+                case Keys.Escape:
+                    Close();
+                    return true;
+            }
+            return base.ProcessDialogKey(keyData);
         }
 
         public string Title { get => LblTitle.Text; set => LblTitle.Text = value; }
