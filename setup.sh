@@ -3,7 +3,7 @@
 set -euo pipefail
 SUDO=""
 [ "$(id -u)" = 0 ] || SUDO=sudo
-PKGS="mono-complete xvfb xauth libgdiplus libsqlite3-0 sqlite3 fonts-ipafont-gothic fonts-ipafont-mincho fontconfig"
+PKGS="mono-complete xvfb xauth libgdiplus libsqlite3-0 sqlite3 fonts-ipafont-gothic fonts-ipafont-mincho fontconfig unixodbc odbcinst libsqliteodbc"
 missing=""
 for p in $PKGS; do
   dpkg -s "$p" >/dev/null 2>&1 || missing="$missing $p"
