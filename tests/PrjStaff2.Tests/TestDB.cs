@@ -81,6 +81,11 @@ namespace PrjStaff2.Tests
         /// </summary>
         public static (List<string> messages, List<ReportPages> previews) Drive(Action action, Action<Form> onForm = null, params DialogResult[] answers)
         {
+            // As in the program: awaits and FormMain.context post back to the screens' thread.
+            if (!(SynchronizationContext.Current is WindowsFormsSynchronizationContext))
+            {
+                SynchronizationContext.SetSynchronizationContext(new WindowsFormsSynchronizationContext());
+            }
             var messages = new List<string>();
             var previews = new List<ReportPages>();
             var queue = new Queue<DialogResult>(answers);

@@ -46,11 +46,14 @@ namespace PrjStaff2.Jidouteate
                 }
             }
 
-            // Because the joined subquery is aliased, the adapter returns its key columns with the
-            // alias prefix; they are renamed so later lookups and inserts can use the plain names.
-            dataTable.Columns["HuyouDaityou2.SyokuinID"].ColumnName = "SyokuinID";
+            // Older SQLite versions return the key columns of the aliased subquery with the alias
+            // prefix; they are renamed so later lookups and inserts can use the plain names.
+            // Newer versions already return the plain names.
+            if (dataTable.Columns.Contains("HuyouDaityou2.SyokuinID"))
+                dataTable.Columns["HuyouDaityou2.SyokuinID"].ColumnName = "SyokuinID";
 
-            dataTable.Columns["HuyouDaityou2.HuyouID"].ColumnName = "HuyouID";
+            if (dataTable.Columns.Contains("HuyouDaityou2.HuyouID"))
+                dataTable.Columns["HuyouDaityou2.HuyouID"].ColumnName = "HuyouID";
 
             foreach (DataRow r in dataTable.Rows)
             {
