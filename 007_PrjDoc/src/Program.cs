@@ -3,6 +3,7 @@ global using Converter; // ClsFormCommon and the date extensions are 001_Convert
 using System;
 using System.Data;
 using System.IO;
+using System.Threading.Tasks;
 using System.Windows.Forms;
 using PrjDoc.DB;
 using PrjDoc.DBIni;
@@ -56,7 +57,9 @@ namespace PrjDoc
             if (!File.Exists(StaticDB.DBPathName))
             {
                 Directory.CreateDirectory(StaticDB.DBFolderPath);
-                ClsDB.CreateNewDBAsync(StaticDB.DBPathName).Wait();
+                // Run on the thread pool: waiting here on a task that returns to this thread's forms
+                // context (there is one once a dialog has been shown) would never end.
+                Task.Run(() => ClsDB.CreateNewDBAsync(StaticDB.DBPathName)).GetAwaiter().GetResult();
             }
             if (!ClsDB.DB_Check())
             {
