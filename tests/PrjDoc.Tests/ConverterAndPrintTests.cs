@@ -48,9 +48,9 @@ namespace PrjDoc.Tests
                 Ui.Answer(() => Ui.Call(form, "FormConverter_KeyDown", form, new KeyEventArgs(Keys.F5)), "完了しました");
                 form.Close();
             });
-            Assert.Equal(new[] { "2020|3||||2020-04-02|年間計画|1|1|1|", "2020|5|1|R2-5|2020-05-01||研修の案内|1|2|1|会議室|県教委|職員|出席" },
-                Rows("SELECT 年度, 文書番号, 枝番, 発行番号, 発行日付, 受付日付, 題名, 大分類, 中分類, 小分類, 場所, 発信人, 配布先, 伺い内容 FROM 文書 ORDER BY 文書番号")
-                    .Select(r => r.TrimEnd('|')).ToArray().Select((r, i) => i == 0 ? r + "|" : r).ToArray());
+            // An impossible date (0000/00/00) is left empty.
+            Assert.Equal(new[] { "2020|3||||2020-04-02|年間計画|1|1|1||||", "2020|5|1|R2-5|2020-05-01||研修の案内|1|2|1|会議室|県教委|職員|出席" },
+                Rows("SELECT 年度, 文書番号, 枝番, 発行番号, 発行日付, 受付日付, 題名, 大分類, 中分類, 小分類, 場所, 発信人, 配布先, 伺い内容 FROM 文書 ORDER BY 文書番号"));
             Assert.Equal(new[] { "1|総務" }, Rows("SELECT * FROM 大分類"));
             Assert.Equal(new[] { "1|1|庶務", "1|2|人事" }, Rows("SELECT * FROM 中分類 ORDER BY ID2"));
             Assert.Equal(new[] { "1|1|1|総務|庶務|1|文書|文書綴|5|10||総務係", "1|2|1|総務|人事|2|任用|任用綴|30|11||総務係" }, Rows("SELECT * FROM 小分類 ORDER BY ID2"));
