@@ -64,6 +64,13 @@ namespace PrjDoc.Tests
                 Search(form, "該当なし");
                 Assert.Empty(Shown(form));
 
+                // 検索項目 【配布先】: 職員 in a title no longer counts.
+                var assist = Ui.Get<PrjDoc.Ctr.SerchAssist>(form, "PanelAssist");
+                Ui.Call(Ui.All(assist).OfType<Label>().First(l => l.Text == "配布先"), "OnClick", EventArgs.Empty);
+                Search(form, "職員");
+                Assert.Equal(new[] { 1 }, Shown(form));
+                Ui.Call(Ui.All(assist).OfType<Label>().First(l => l.Text == "すべて"), "OnClick", EventArgs.Empty);
+
                 Search(form, "");
                 Ui.Get<TextBox>(form, "TxtMin").Text = "2";
                 Ui.Get<TextBox>(form, "TxtMax").Text = "2";
