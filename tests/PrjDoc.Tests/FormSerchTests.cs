@@ -186,6 +186,9 @@ namespace PrjDoc.Tests
                 Ui.Get<ToolStripMenuItem>(form, "題名で固定するToolStripMenuItem").Checked = true;
                 Assert.True(grid.Columns["題名"].Frozen);
 
+                var fontItem = Ui.Get<ToolStripMenuItem>(form, "表示VToolStripMenuItem").DropDownItems.Cast<ToolStripItem>().Single(i => i.Text == "フォント...");
+                Ui.Answer(() => fontItem.PerformClick(), "Font");
+
                 grid.CurrentCell = Cell(form, 1, "題名");
                 grid.CurrentCell.Value = "書き換え";
                 Ui.Call(form, "元に戻すUToolStripMenuItem_Click", form, EventArgs.Empty);

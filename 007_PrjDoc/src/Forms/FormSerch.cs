@@ -153,6 +153,8 @@ namespace PrjDoc.Forms
         public FormSerch()
         {
             InitializeComponent();
+            // BtnFont_Click had no menu item to start it.
+            表示VToolStripMenuItem.DropDownItems.Add("フォント...", null, BtnFont_Click);
             /// <summary>和暦用カルチャ</summary>
             ci = new CultureInfo("ja-JP");
             ci.DateTimeFormat.Calendar = new JapaneseCalendar();
