@@ -79,6 +79,7 @@ namespace PrjDoc.Tests
                 var recipients = Ui.Get<ComboBox>(form, "Cmb配布先");
                 Ui.WaitFor(() => recipients.Enabled);
                 Assert.Equal(2, Ui.Get<DataGridView>(form, "dataGridView1").Rows.Count);
+                Assert.True(Ui.Get<DataGridView>(form, "dataGridView1").Columns["題名"].Width > 100);
                 recipients.SelectedIndex = 1;   // 職員
                 Ui.Pump();
                 Assert.Equal(1, Ui.Get<DataGridView>(form, "dataGridView1").Rows.Count);

@@ -291,6 +291,9 @@ namespace PrjDoc.Forms.Print
                 }
             }
 
+            // Mono gives a Fill column its width only in a layout pass.
+            dgv.PerformLayout();
+
             // DataGridViewGridの数値位置
             // values ( columns 配置順 ) : ( name 名称, num 配置順 )
             foreach (var item in dicIndex)
