@@ -94,7 +94,7 @@ namespace PrjDoc.Tests
         }
 
         [Fact]
-        public void GridEditsDeleteAndPickedPhraseAreSavedWithF5()
+        public void GridEditPasteDeleteAndPickedPhraseAreSavedWithF5()
         {
             Documents();
             Ui.Run(() =>
@@ -108,16 +108,21 @@ namespace PrjDoc.Tests
                 grid.CurrentCell = Cell(form, 1, "配布先");
                 Ui.Call(form, "dataGridView1_KeyDown", grid, new KeyEventArgs(Keys.Delete));
 
+                Clipboard.SetText("校長\t無視される列");
+                grid.CurrentCell = Cell(form, 2, "出会者1");
+                Ui.Call(form, "dataGridView1_KeyDown", grid, new KeyEventArgs(Keys.Control | Keys.V));
+
                 grid.CurrentCell = Cell(form, 3, "題名");
                 Ui.Call(form, "dataGridView1_KeyDown", grid, new KeyEventArgs(Keys.F1));
                 var panel = Ui.Get<PrjDoc.Ctr.UserControl1>(form, "Panel");
                 Ui.WaitFor(() => panel.Visible);
-                Ui.Call(panel, "Pick");
+                Ui.Call(panel, "ProcessDialogKey", Keys.Enter);
 
-                var seen = Ui.Answer(() => Ui.Call(form, "FormSerch_KeyDown", form, new KeyEventArgs(Keys.F5)), "登録しました");
+                Ui.Answer(() => Ui.Call(form, "FormSerch_KeyDown", form, new KeyEventArgs(Keys.F5)), "登録しました");
                 form.Close();
             });
-            var saved = Ui.Query("SELECT 文書番号, 題名, 配布先 FROM 文書 ORDER BY 年度, 文書番号").AsEnumerable().Skip(1).ToArray();
+            var saved = Ui.Query("SELECT 文書番号, 題名, 配布先, 出会者1 FROM 文書 ORDER BY 年度, 文書番号").AsEnumerable().Skip(1).ToArray();
+            Assert.Equal("校長", saved[1]["出会者1"]);
             Assert.Equal("教頭", saved[1]["配布先"]);
             Assert.Equal(DBNull.Value, saved[0]["配布先"]);
             Assert.Equal("職員会議 議事録", saved[1]["題名"]);
