@@ -5,6 +5,7 @@ using System.Data;
 using System.IO;
 using System.Threading.Tasks;
 using System.Windows.Forms;
+using PrjDoc.Common;
 using PrjDoc.DB;
 using PrjDoc.DBIni;
 
@@ -25,7 +26,11 @@ namespace PrjDoc
             string shipped = Path.Combine(Application.StartupPath, Path.GetFileName(AppConfig.ConfigPath));
             if (!File.Exists(AppConfig.ConfigPath) && File.Exists(shipped))
             {
-                Directory.CreateDirectory(AppConfig.AppDataPath);
+                if (!Directory.Exists(AppConfig.AppDataPath))
+                {
+                    Directory.CreateDirectory(AppConfig.AppDataPath);
+                    ClsCommon.SetAccessControl(AppConfig.AppDataPath);
+                }
                 File.Copy(shipped, AppConfig.ConfigPath);
             }
 
