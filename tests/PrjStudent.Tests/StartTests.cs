@@ -1,5 +1,6 @@
 using System;
 using System.IO;
+using System.Linq;
 using PrjStudent.Ini;
 using Xunit;
 
@@ -25,6 +26,35 @@ namespace PrjStudent.Tests
             Assert.Equal("定時制", ClsGlobalVar._course);
             Assert.Equal(3, ClsGlobalVar._maxGakunen);
             Assert.Equal(" order by Gakunen asc,Length(Class) asc,Class asc,SyssekiNo asc, SeitoCode ASC", ClsGlobalVar._sortSqlKey);
+        }
+    
+        [Fact]
+        public void MainMenu_OpensEveryScreen()
+        {
+            TestDB.Create();
+            TestDB.Reports();
+            TestDB.Execute("INSERT INTO kihon (schoolname, course) VALUES ('県立高校', '全日制')", StaticDB.KihonDBPathName);
+            new ClsKihonDB().GetDBKihonData();
+            new ClsKihonDB().GetDBSeitKihonData();
+            var errors = new System.Collections.Generic.List<string>();
+            var opened = new System.Collections.Generic.List<string>();
+            string current = null;
+            System.Threading.ThreadExceptionEventHandler onError = (s, e) => errors.Add(current + ": " + e.Exception);
+            System.Windows.Forms.Application.ThreadException += onError;
+            using (var menu = new Main.FormMain(new ClsIniSettings()))
+            {
+                menu.Show();
+                foreach (var button in menu.Controls[0].Controls.OfType<System.Windows.Forms.Button>().Where(b => b.Text != "終了").ToList())
+                {
+                    current = button.Text;
+                    TestDB.Drive(() => button.PerformClick(), f => opened.Add(button.Text + ":" + f.GetType().Name + ":" + f.Controls.Count));
+                }
+            }
+            System.Windows.Forms.Application.ThreadException -= onError;
+
+            Assert.Empty(errors);
+            Assert.DoesNotContain(opened, o => o.EndsWith(":0"));
+            Assert.Equal(27, opened.Count);
         }
     }
 }

@@ -74,7 +74,15 @@ namespace PrjStudent.Tests
             {
                 timer.Tick += (s, e) =>
                 {
-                    foreach (Form form in Application.OpenForms.Cast<Form>().Where(f => f.Modal && f.Visible && !handled.Contains(f)).ToList())
+                    List<Form> open = Application.OpenForms.Cast<Form>().Where(f => f.Modal && f.Visible).ToList();
+                    // A handled dialog still open on top (its close came while it was loading,
+                    // or a check on leaving a field held it) is left again.
+                    if (open.Count > 0 && handled.Contains(open[open.Count - 1]))
+                    {
+                        Form top = open[open.Count - 1];
+                        top.BeginInvoke(new Action(() => Leave(top)));
+                    }
+                    foreach (Form form in open.Where(f => !handled.Contains(f)))
                     {
                         handled.Add(form);
                         // Handled after the tick returns, so that a dialog it opens gets ticks too.
@@ -87,7 +95,7 @@ namespace PrjStudent.Tests
                             else
                                 onForm?.Invoke(form);
                             if (!form.IsDisposed && form.Visible)
-                                form.Close();
+                                Leave(form);
                         }));
                     }
                 };
@@ -96,6 +104,18 @@ namespace PrjStudent.Tests
                 timer.Stop();
             }
             return (messages, previews);
+        }
+
+        /// <summary>
+        /// Leaves a screen as a user does: its 戻る button where it has one, else closing it.
+        /// </summary>
+        static void Leave(Form form)
+        {
+            Button back = form.Controls.Find("btnEnd", true).OfType<Button>().FirstOrDefault();
+            if (back != null && back.Enabled)
+                back.PerformClick();
+            else
+                form.Close();
         }
 
         public static void Click(Form form, string buttonName)

@@ -68,7 +68,14 @@ namespace PrjStudent.Main
         private void AddButton(string text, Action action)
         {
             Button button = new Button { Text = text, Size = new Size(290, 32), Font = new Font("MS UI Gothic", 11F) };
-            button.Click += (s, e) => action();
+            button.Click += (s, e) =>
+            {
+                action();
+                // Mono leaves the menu disabled when a screen closes itself with Dispose (its 戻る
+                // button) instead of Close; this enables it again.
+                Enabled = false;
+                Enabled = true;
+            };
             panel.Controls.Add(button);
         }
 

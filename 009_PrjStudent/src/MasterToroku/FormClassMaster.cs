@@ -242,7 +242,7 @@ namespace PrjStudent.MasterToroku
             bounds.Width = ((DataGridView)sender).RowHeadersWidth - 4;
             // Row numbers start at 1, so row index 0 shows "1". The width is reduced by 4 to keep
             // the text off the header's right edge.
-            TextRenderer.DrawText(e.Graphics, (e.RowIndex + 1).ToString(), e.InheritedRowStyle.Font, bounds, e.InheritedRowStyle.ForeColor, TextFormatFlags.Right | TextFormatFlags.VerticalCenter);
+            TextRenderer.DrawText(e.Graphics, (e.RowIndex + 1).ToString(), e.InheritedRowStyle.Font ?? ((DataGridView)sender).Font, bounds, e.InheritedRowStyle.ForeColor, TextFormatFlags.Right | TextFormatFlags.VerticalCenter);
         }
     }
 }

@@ -36,7 +36,7 @@ namespace PrjStudent.Print.Sotugyo
         public static void Class_Update(DataTable dataTable)
         {
             // If the alias table has no rows, the input table is left unchanged.
-            DataTable Class別名 = ClsDB.SelectDB(DBName.Class別名, "Not Class Is Null");
+            DataTable Class別名 = ClsDB.SelectDB(DBName.Class別名, "Not Class Is Null", "");
 
             if (Class別名.Rows.Count == 0)
             {
