@@ -18,6 +18,8 @@ namespace PrjStudent.Tests
                 + " ('0001', '普通科', '3', '1', 1, '山田', 'やまだ', '在学', '2008/04/02', 101),"
                 + " ('0002', '普通科', '3', '1', 2, '田中', 'たなか', '在学', '2008/05/03', 102),"
                 + " ('0003', '商業科', '2', '2', 1, '佐藤', 'さとう', '在学', '2009/06/04', 0)");
+            TestDB.Execute("INSERT INTO kihon (schoolname, course) VALUES ('県立高校', '全日制')", Ini.StaticDB.KihonDBPathName);
+            new ClsKihonDB().GetDBKihonData();
             new ClsKihonDB().GetDBSeitKihonData();
             TestDB.Reports();
         }
@@ -61,6 +63,61 @@ namespace PrjStudent.Tests
 
                 Assert.Single(messages);
                 Assert.Equal(new[] { "田中" }, TestDB.Values(previews.Single(), "Name"));
+            }
+        }
+    
+        [Fact]
+        public void ClassList_PrintsTheChosenClass()
+        {
+            Seed();
+            using (var form = new FormM010ClassPrint())
+            {
+                form.Show();
+                var classes = (ComboBox)form.Controls.Find("Cmb_Class", true)[0];
+                classes.SelectedValue = "3,1";
+                var (messages, previews) = TestDB.Drive(() => TestDB.Click(form, "btnKensaku"));
+
+                Assert.Equal(new[] { "山田", "田中" }, TestDB.Values(previews.Single(), "Name"));
+            }
+        }
+
+        [Fact]
+        public void GraduateList_PrintsTheGraduatesLeftChecked_AndRefusesNone()
+        {
+            Seed();
+            TestDB.Execute("INSERT INTO Sotugyo (Seq, SeitoCode, Name, SyosyoNo, SotugyoNendo, SotugyoYMDSeireki) VALUES"
+                + " (1, '0101', '鈴木', 1, '6', '2025/03/01'), (2, '0102', '高橋', 2, '6', '2025/03/01')");
+            using (var form = new Print.Sotugyosei.FormSg021MeiboPrint())
+            {
+                form.Show();
+                var (messages, previews) = TestDB.Drive(() => TestDB.Click(form, "btnKensaku"), f =>
+                {
+                    var check = (FormCheckList)f;
+                    foreach (DataRow row in check.pTable.Rows)
+                        row[FormCheckList.CheckColumn] = false;
+                    check.PrintChecked();
+                    check.pTable.Rows[1][FormCheckList.CheckColumn] = true;
+                    check.PrintChecked();
+                });
+
+                Assert.Single(messages);
+                Assert.Equal(new[] { "高橋" }, TestDB.Values(previews.Single(), "Name"));
+            }
+        }
+
+        [Fact]
+        public void CertificateNumbers_GoInPrintOrder_AndTheAwardRegisterListsThemByNumber()
+        {
+            Seed();
+            TestDB.Execute("UPDATE SeitoDaicyo SET SyosyoNo = NULL");
+            Assert.Equal(2, Print.Sotugyo.FormS01SyosyoSetAuto.SetSyosyoNo(50));
+            using (var form = new Print.Sotugyo.FormS040JyuyoDaicyoPrint())
+            {
+                form.Show();
+                var (messages, previews) = TestDB.Drive(form.PrintStart);
+
+                Assert.Equal(new[] { "50", "51" }, TestDB.Values(previews.Single(), "SyosyoNo"));
+                Assert.Equal(new[] { "山田", "田中" }, TestDB.Values(previews.Single(), "Name"));
             }
         }
     }
