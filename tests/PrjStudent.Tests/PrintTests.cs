@@ -82,6 +82,19 @@ namespace PrjStudent.Tests
         }
 
         [Fact]
+        public void ClassList_LeftAsItIs_PrintsEveryClass()
+        {
+            Seed();
+            using (var form = new FormM010ClassPrint())
+            {
+                form.Show();
+                var (messages, previews) = TestDB.Drive(() => TestDB.Click(form, "btnKensaku"));
+
+                Assert.Equal(new[] { "佐藤", "山田", "田中" }, TestDB.Values(previews.Single(), "Name"));
+            }
+        }
+
+        [Fact]
         public void GraduateList_PrintsTheGraduatesLeftChecked_AndRefusesNone()
         {
             Seed();

@@ -417,7 +417,6 @@ namespace PrjStudent.Print
                 // from the start.
                 Cmb_Class.ValueMember = "Value";
                 Cmb_Class.DisplayMember = "Display";
-                Cmb_Class.DataSource = dv;
 
                 switch (ClsGlobalVar._course)
                 {
@@ -431,6 +430,9 @@ namespace PrjStudent.Print
                         dv.Sort = "Sort ASC, Gakunen ASC, Class ASC";
                         break;
                 }
+                // Bound after the sort: Mono leaves no row selected when a bound view is re-sorted,
+                // where Windows keeps the first (指定なし) row.
+                Cmb_Class.DataSource = dv;
             }
         }
     }
