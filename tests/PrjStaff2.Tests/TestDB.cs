@@ -75,7 +75,7 @@ namespace PrjStaff2.Tests
 
         /// <summary>
         /// Runs the action and answers every modal form that it opens: a message box is answered
-        /// with the next of <paramref name="answers"/> (Yes, then OK/No/Cancel, when none is left),
+        /// with the next of <paramref name="answers"/> (OK, or else Yes, when none is left),
         /// a print preview is recorded, and any other form is handed to <paramref name="onForm"/>
         /// and closed afterwards. An exception that a screen throws is recorded as a message too.
         /// </summary>
@@ -110,7 +110,8 @@ namespace PrjStaff2.Tests
                                     .Where(fi => fi.FieldType == typeof(string)).Select(fi => fi.GetValue(form))));
                                 var buttons = form.Controls.OfType<Button>().ToList();
                                 DialogResult want = queue.Count > 0 ? queue.Dequeue() : DialogResult.OK;
-                                Button button = buttons.FirstOrDefault(b => b.DialogResult == want) ?? buttons.FirstOrDefault(b => b.DialogResult == DialogResult.OK || b.DialogResult == DialogResult.No);
+                                // Mono's message box buttons are told apart by their text.
+                                Button button = buttons.FirstOrDefault(b => b.Text.Replace("&", "") == want.ToString()) ?? buttons.FirstOrDefault(b => b.Text == "OK") ?? buttons.FirstOrDefault(b => b.Text.Replace("&", "") == "Yes");
                                 if (button != null) { button.PerformClick(); return; }
                             }
                             else

@@ -92,7 +92,7 @@ namespace PrjStaff2.Tuukin
         public static DataRow[] Get_EmptyRows(DataTable dataTable)
         {
             return dataTable.Select("", "", DataViewRowState.Added)
-                .Where(row => dataTable.Columns.Cast<DataColumn>().All(c => c.ColumnName == "SyokuinID" || row[c] == DBNull.Value)).ToArray();
+                .Where(row => dataTable.Columns.Cast<DataColumn>().All(c => c.ColumnName == "SyokuinID" || row[c].ToString() == "")).ToArray();
         }
 
         /// <summary>
