@@ -95,6 +95,32 @@ namespace PrjStudent.Tests
         }
 
         [Fact]
+        public void ClassNameSlips_FromTheMenu_PrintTheChosenClass()
+        {
+            Seed();
+            using (var menu = new Main.FormMain(new Ini.ClsIniSettings()))
+            {
+                menu.Show();
+                var button = menu.Controls[0].Controls.OfType<Button>().Single(b => b.Text == "クラス名票");
+                var (messages, previews) = TestDB.Drive(button.PerformClick, f =>
+                {
+                    if (f is FormSelectMH select)
+                    {
+                        ((ComboBox)select.Controls.Find("Cmb_Gakunen", true)[0]).SelectedValue = "3";
+                        ((ComboBox)select.Controls.Find("Cmb_Class", true)[0]).SelectedValue = "1";
+                        TestDB.Click(select, "btnKensaku");
+                    }
+                    else
+                    {
+                        ((FormCheckList)f).PrintChecked();
+                    }
+                });
+
+                Assert.Equal(new[] { "山田", "田中" }, TestDB.Values(previews.Single(), "Name"));
+            }
+        }
+
+        [Fact]
         public void GraduateList_PrintsTheGraduatesLeftChecked_AndRefusesNone()
         {
             Seed();

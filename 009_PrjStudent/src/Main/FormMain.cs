@@ -55,7 +55,7 @@ namespace PrjStudent.Main
             AddButton("卒業証明書（英文）", () => new Print.FormZ071EnglishPrint().ShowDialog());
             AddButton("学級編成表", () => new Print.FormM010ClassPrint().ShowDialog());
             AddButton("身分証明書発行台帳", () => new Print.FormM030MiDaicyoPrint().ShowDialog());
-            AddButton("クラス名票", () => new Print.FormSelectMH().ShowDialog());
+            AddButton("クラス名票", () => new Print.FormSelectMH { _data = new Print.ClsPrintData() }.ShowDialog());
             AddButton("異動者一覧（転入・転出）", () => new Print.FormM061IdoPrint().ShowDialog());
             AddButton("異動者一覧（退学・休学）", () => new Print.FormM062IdoPrint().ShowDialog());
             AddButton("卒業生 卒業証明書", () => new Print.Sotugyosei.FormSg010SyoumeiPrint().ShowDialog());
