@@ -24,14 +24,16 @@ CREATE TABLE IF NOT EXISTS TaigakuKyugaku (
     GakusekiNO TEXT, Name TEXT, Katei TEXT, Gakka TEXT, Gakunen TEXT, Class TEXT, Riyu TEXT, Kahi TEXT,
     KyugakuStWareki TEXT, KyugakuStYMD TEXT, KyugakuEdWareki TEXT, KyugakuEdYMD TEXT, KyokaWareki TEXT,
     KyokaYMD TEXT, IdoWareki TEXT, IdoYMD TEXT, Bikou TEXT, UketukeSeireki TEXT, KyugakuStSeireki TEXT,
-    KyugakuEdSeireki TEXT, KyokaSeireki TEXT, IdoSeireki TEXT, NendoWareki TEXT, NendoSeireki TEXT
+    KyugakuEdSeireki TEXT, KyokaSeireki TEXT, IdoSeireki TEXT, NendoWareki TEXT, NendoSeireki TEXT,
+    PRIMARY KEY (NendoWareki, NendoKubun, SeiriNo, SeitoCode)
 );
 CREATE TABLE IF NOT EXISTS TennyuTensyutu (
     NendoKubun INTEGER, SeiriNo INTEGER, Kubun TEXT, UketukeWareki TEXT, UketukeYMD TEXT, SeitoCode TEXT,
     GakusekiNO TEXT, Name TEXT, Katei TEXT, Gakka TEXT, Gakunen TEXT, Class TEXT, TengakuSyokaiko TEXT,
     SyokaiNo TEXT, Kahi TEXT, KyokaWareki TEXT, KyokaYMD TEXT, IdoWareki TEXT, IdoYMD TEXT,
     TengakuSyokaikoKatei TEXT, TengakuSyokaikoGakka TEXT, TengakuSyokaikoGakunen TEXT, SeirekiUketuke TEXT,
-    SeirekiKyoka TEXT, SeirekiIdo TEXT, NendoWareki TEXT, NendoSeireki TEXT
+    SeirekiKyoka TEXT, SeirekiIdo TEXT, NendoWareki TEXT, NendoSeireki TEXT,
+    PRIMARY KEY (NendoWareki, NendoKubun, SeiriNo, SeitoCode)
 );
 CREATE TABLE IF NOT EXISTS TentaiDaicyo (
     SeitoCode TEXT, GasekiNo TEXT, Gakka TEXT, Gakunen TEXT, Class TEXT, Name TEXT, NameKana TEXT,

@@ -34,6 +34,31 @@ namespace PrjStudent.Tests
         }
 
         [Fact]
+        public void WithdrawalTable_SavesAnEditedCell_AndLeavesTheInputScreenUsable()
+        {
+            TestDB.Create();
+            new ClsTblTaiKyuGaku { PpConStr = TestDB.ConnectionString(), Pp01Nendo = "8", Pp24NendoWareki = "令和", Pp02SeiriNo = "", Pp03Kubun = "休学", Pp05SeitoCode = "0003", Pp06GakusekiNo = "1003",
+                Pp04UketukeWar = "", Pp14KyuugakuFrWar = "", Pp15KyuugakuToWa = "", Pp16KyokaWar = "", Pp17IdoWar = "" }.DataUpdate();
+            using (var form = new InputSeitoIdo.FormSeitoIdo1 { PpGengo = "令和", PpNendo = "8" })
+            using (var answerYes = new System.Windows.Forms.Timer { Interval = 50 })
+            {
+                // The table screen asks "データを更新しますか？" on leaving: answered Yes.
+                answerYes.Tick += (s, e) => System.Windows.Forms.Application.OpenForms.Cast<System.Windows.Forms.Form>()
+                    .SelectMany(f => f.Controls.OfType<System.Windows.Forms.Button>()).FirstOrDefault(b => b.Text == "Yes")?.PerformClick();
+                answerYes.Start();
+                form.Show();
+                TestDB.Drive(() => TestDB.Click(form, "BtnPf04"), f =>
+                {
+                    ((DataRowView)((System.Windows.Forms.DataGridView)f.Controls.Find("Dgv1", true)[0]).Rows[0].DataBoundItem).Row["学籍番号"] = "1099";
+                    TestDB.Click(f, "CmdEXE");
+                });
+
+                Assert.Equal("1099", TestDB.Query("SELECT GakusekiNO FROM TaigakuKyugaku").Rows[0][0]);
+                Assert.True(form.Enabled);
+            }
+        }
+
+        [Fact]
         public void Transfer_IsNumberedWithinItsYear()
         {
             TestDB.Create();

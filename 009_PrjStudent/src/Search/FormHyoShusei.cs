@@ -1327,9 +1327,10 @@ namespace PrjStudent.Search
                     //<-- 2007/10/10
                 } // End Using
             }
-            // The form is disposed whether or not the user confirmed, so answering No closes it
-            // without saving. PpGyoPos changes only on Yes.
-            Dispose();
+            // The form is closed whether or not the user confirmed, so answering No closes it
+            // without saving. PpGyoPos changes only on Yes. Close, not Dispose: Mono leaves the
+            // screen that opened this one disabled after a Dispose.
+            Close();
         }
 
         private void Dgv1_CellValidated(object sender, DataGridViewCellEventArgs e)

@@ -152,7 +152,8 @@ namespace PrjStudent.Search
             }
 
             //'FormSearchSeito閉じる
-            Dispose();
+            // Close, not Dispose: Mono leaves the screen that opened this one disabled after a Dispose.
+            Close();
         }
         //*************************
         // 戻る
@@ -160,7 +161,7 @@ namespace PrjStudent.Search
         private void button2_Click(object sender, EventArgs e)
         {
             PpSelSeitoCD = "";
-            Dispose();
+            Close();
         }
         private void txtKana_TextChanged(object sender, EventArgs e)
         {

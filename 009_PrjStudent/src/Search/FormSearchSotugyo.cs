@@ -114,7 +114,8 @@ namespace PrjStudent.Search
             }
 
             //'FormSearchSotugyo閉じる
-            Dispose();
+            // Close, not Dispose: Mono leaves the screen that opened this one disabled after a Dispose.
+            Close();
         }
         //*************************
         // 戻る
@@ -122,7 +123,7 @@ namespace PrjStudent.Search
         private void button2_Click(object sender, EventArgs e)
         {
             PpSelSeiriNo = -1;
-            Dispose();
+            Close();
         }
         private void txtKana_TextChanged(object sender, EventArgs e)
         {

@@ -134,7 +134,8 @@ namespace PrjStudent.SinnendoSeito {
                 _StrKeyCode = "";
             }
 
-            this.Dispose();
+            // Close, not Dispose: Mono leaves the screen that opened this one disabled after a Dispose.
+            this.Close();
         }
 
         /// <summary>
@@ -144,7 +145,7 @@ namespace PrjStudent.SinnendoSeito {
         /// <param name="e"></param>
         private void btnEnd_Click(object sender, EventArgs e) {
             // Returning leaves every result property unchanged.
-            this.Dispose();
+            this.Close();
         }
     }
 }

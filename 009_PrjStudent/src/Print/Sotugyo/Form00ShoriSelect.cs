@@ -45,7 +45,8 @@ namespace PrjStudent.Print.Sotugyo
         /// <param name="e"></param>
         private void BtnEnd_Click(object sender, EventArgs e)
         {
-            this.Dispose();
+            // Close, not Dispose: Mono leaves the screen that opened this one disabled after a Dispose.
+            this.Close();
         }
 
         /// <summary>
@@ -125,7 +126,7 @@ namespace PrjStudent.Print.Sotugyo
                         break;
                     // Typing 9 closes the menu the same way as the back button.
                     case "9":
-                        this.Dispose();
+                        this.Close();
                         break;
                     default:
                         // Unrecognised input clears the box and keeps focus there.

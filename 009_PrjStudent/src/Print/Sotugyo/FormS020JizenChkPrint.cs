@@ -108,7 +108,8 @@ namespace PrjStudent.Print.Sotugyo {
         //閉じるボタンをクリック
         private void btnEnd_Click(object sender, System.EventArgs e) {
             //画面終了
-            this.Dispose();
+            // Close, not Dispose: Mono leaves the screen that opened this one disabled after a Dispose.
+            this.Close();
         }
 
         //検索ボタンをクリック

@@ -162,7 +162,8 @@ namespace PrjStudent.Print.Sotugyo
             SubTouroku();
 
             // Saving happens first, because disposing the form ends access to its data.
-            Dispose();
+            // Close, not Dispose: Mono leaves the screen that opened this one disabled after a Dispose.
+            Close();
         }
 
         private void BtnClassSelect_Click(object sender, EventArgs e)

@@ -88,7 +88,8 @@ namespace PrjStudent.Print.Sotugyo
 
         private void btnEnd_Click(object sender, EventArgs e)
         {
-            Dispose();
+            // Close, not Dispose: Mono leaves the screen that opened this one disabled after a Dispose.
+            Close();
         }
 
         private void btnKensaku_Click(object sender, EventArgs e)
