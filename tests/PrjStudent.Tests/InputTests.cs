@@ -129,5 +129,21 @@ namespace PrjStudent.Tests
             Assert.Single(rows.Rows);
             Assert.Equal("いち組", rows.Rows[0]["Class"]);
         }
+
+        [Fact]
+        public void ClassMasterScreen_StoresTheNameOfAClassTakenFromTheRegister()
+        {
+            TestDB.Create();
+            TestDB.Execute("INSERT INTO SeitoDaicyo (SeitoCode, Class) VALUES ('0001', '3')");
+            using (var form = new FormClassMaster())
+            {
+                form.Show();
+                var grid = (System.Windows.Forms.DataGridView)form.Controls.Find("dataGridViewEx1", true)[0];
+                ((DataRowView)grid.Rows[0].DataBoundItem).Row["Class"] = "三組";
+                TestDB.CloseDialogs(() => TestDB.Click(form, "Cmd_Enter"));
+            }
+
+            Assert.Equal("三組", TestDB.Query("SELECT Class FROM ClassMaster WHERE ID = '3'").Rows[0][0]);
+        }
     }
 }

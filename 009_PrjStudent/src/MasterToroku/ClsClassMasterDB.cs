@@ -62,9 +62,10 @@ namespace PrjStudent.MasterToroku
                                 }
                                 else
                                 {
+                                    // A changed row may be a class the screen took from the register, not yet stored.
                                     cmd.CommandText = row.RowState == DataRowState.Added
                                         ? "INSERT INTO ClassMaster (ID, Class) VALUES (@ID, @Class)"
-                                        : "UPDATE ClassMaster SET ID = @ID, Class = @Class WHERE ID = @OldID";
+                                        : "DELETE FROM ClassMaster WHERE ID = @OldID; INSERT INTO ClassMaster (ID, Class) VALUES (@ID, @Class)";
                                     cmd.Parameters.AddWithValue("@ID", row["ID"]);
                                     cmd.Parameters.AddWithValue("@Class", row["Class"]);
                                 }
