@@ -16,7 +16,7 @@ CREATE TABLE IF NOT EXISTS Sotugyo (
     SeitoCode TEXT, GakusekiNo TEXT, SotugyoWareki TEXT, SotugyoYMD TEXT, SotugyoNendoWa TEXT, SotugyoNendo TEXT,
     SyosyoNo INTEGER, Gakka TEXT, Gakunen TEXT, Class TEXT, SyussekiNo INTEGER, Name TEXT, Namekana TEXT, Sex TEXT,
     BirthdayWareki TEXT, Birthday TEXT, PostNo TEXT, RenrakuSaki TEXT, Tel TEXT, SyusyokuSingakuSaki TEXT,
-    OldName TEXT, Flag TEXT, Sotugyoko TEXT, Seq INTEGER, SotugyoYMDSeireki TEXT, BirthdaySeireki TEXT,
+    OldName TEXT, Flag TEXT, Sotugyoko TEXT, Seq INTEGER PRIMARY KEY, SotugyoYMDSeireki TEXT, BirthdaySeireki TEXT,
     SotugyoNendoSeireki TEXT, Katei TEXT, e_Gakka TEXT
 );
 CREATE TABLE IF NOT EXISTS TaigakuKyugaku (
