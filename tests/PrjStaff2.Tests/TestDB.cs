@@ -86,6 +86,7 @@ namespace PrjStaff2.Tests
             {
                 SynchronizationContext.SetSynchronizationContext(new WindowsFormsSynchronizationContext());
             }
+            FormMain.context = SynchronizationContext.Current;
             var messages = new List<string>();
             var previews = new List<ReportPages>();
             var queue = new Queue<DialogResult>(answers);

@@ -1214,6 +1214,8 @@ namespace PrjStaff2.DB
                 string filter = "name IN (" + string.Join(",", Tables_Name) + ")";
 
                 DataTable dataTable = GetDBTables(File_Name);
+                // GetDBTables gives null for a file that is not a database
+                if (dataTable == null) return false;
                 int i = dataTable.Select(filter).Count();
                 if (i != Tables_Name.Count) return false;
             }

@@ -640,8 +640,9 @@ namespace PrjStaff2.Jidouteate
 
 		private async void Cmd_Print_Click(object sender, EventArgs e)
 		{
+			// The print screen is made on the screen's own thread: under Mono a form made on a
+			// worker thread cannot be shown.
 			FormJidouteatePrint frm = null;
-			await Task.Run(() => 
 			{
 				frm = new FormJidouteatePrint()
 				{
@@ -650,8 +651,7 @@ namespace PrjStaff2.Jidouteate
 					dataTable = this.dataTable,
 					Year = this.Year
 				};
-				return;
-			});
+			}
 			frm.ShowDialog();
 			frm.Dispose();
 

@@ -100,6 +100,7 @@ namespace PrjStaff2.Tuukin
         /// </summary>
         private bool Has_Changes()
         {
+            SyokuinDaityou.FormSyokuinDaityou.Accept_Unchanged(dataTable);
             DataTable changes = dataTable.GetChanges();
             return changes != null && changes.Rows.Count > Get_EmptyRows(dataTable).Length;
         }
