@@ -1278,9 +1278,6 @@ namespace PrjStudent.Search
                 // Validate commits a value that is still being typed into a cell, so it is
                 // included when mUpdate runs.
                 Validate();
-                // Mono's Validate does nothing: the cell and the row being edited are committed here.
-                Dgv1.EndEdit();
-                _bindingSource.EndEdit();
 
                 // SQLite
 
