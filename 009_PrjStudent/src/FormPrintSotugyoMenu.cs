@@ -185,6 +185,10 @@ namespace PrjStudent
         /// </summary>
         private void SetFocus()
         {
+            // Mono leaves this menu disabled after a screen that hid itself for its preview.
+            Enabled = false;
+            Enabled = true;
+
             //データを入れるテキストボックスに合わせる
             TbFunc.Focus();
 
