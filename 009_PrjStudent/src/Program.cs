@@ -29,9 +29,11 @@ namespace PrjStudent
                 MessageBox.Show("Sp.config が読めません。", "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error);
                 return;
             }
-            StaticDB.DBPathName = appSettings.GetDataSource();
-            StaticDB.KihonDBPathName = appSettings.GetKihonDataSource();
-            StaticDB.DBSotugyouPathName = appSettings.GetSotugyouDataSource();
+            // The settings join folder and file with '\', which native SQLite on Linux takes as part of the
+            // file name (and the file copies of the backups then miss it); this system's separator is put in.
+            StaticDB.DBPathName = appSettings.GetDataSource()?.Replace('\\', Path.DirectorySeparatorChar);
+            StaticDB.KihonDBPathName = appSettings.GetKihonDataSource()?.Replace('\\', Path.DirectorySeparatorChar);
+            StaticDB.DBSotugyouPathName = appSettings.GetSotugyouDataSource()?.Replace('\\', Path.DirectorySeparatorChar);
 
             CreateDB(StaticDB.DBPathName, "student.sql");
             CreateDB(StaticDB.KihonDBPathName, "kihon.sql");
