@@ -279,7 +279,8 @@ namespace PrjStaff2.Jidouteate
         {
             // コンボボックス作成
             DataTable dt = new DataTable();
-            dt.Columns.Add("Year", typeof(Int64));
+            // int, as Year is: Mono's SelectedValue finds the item only where Equals holds, which an Int64 never does with an int.
+            dt.Columns.Add("Year", typeof(int));
             dt.Columns.Add("Display", typeof(string));
 
             // The fiscal year starts in April, so dates from January to March belong to the
