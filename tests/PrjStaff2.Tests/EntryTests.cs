@@ -32,6 +32,31 @@ namespace PrjStaff2.Tests
         }
 
         [Fact]
+        public void CodeMaster_Empty_TakesItsFirstRowTypedIn_AndKeepsNoUntouchedRow()
+        {
+            TestDB.Create();
+            var (messages, _) = TestDB.OnForm(new FormMaster(DB.DBName.教科), f =>
+            {
+                var grid = TestDB.Control<DataGridView>(f, "dataGridViewEx1");
+                Application.DoEvents();
+                foreach (var (column, text) in new[] { (0, "1"), (1, "英語") })
+                {
+                    grid.CurrentCell = grid[column, 0];
+                    grid.BeginEdit(false);
+                    grid.EditingControl.Text = text;
+                    grid.EndEdit();
+                }
+                grid.CurrentCell = grid[0, 1];
+                grid.CurrentCell = grid[1, 0];
+                TestDB.Click(f, "Cmd_Enter");
+            });
+
+            Assert.Equal(new[] { "情報 登録しました。" }, messages.Select(m => m.Trim()));
+            Assert.Equal("英語", TestDB.Scalar("SELECT Kyouka FROM Kyouka WHERE ID = 1"));
+            Assert.Equal(1L, TestDB.Scalar("SELECT COUNT(*) FROM Kyouka"));
+        }
+
+        [Fact]
         public void AllowanceAmounts_FromTheMenu_AreSaved_AndANonNumberIsRefused()
         {
             TestDB.Seed();

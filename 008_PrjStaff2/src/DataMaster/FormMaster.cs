@@ -137,7 +137,10 @@ namespace PrjStaff2.DataMaster
             // Added rows are checked once a value is entered, which raises ItemChanged.
             if (e.ListChangedType == ListChangedType.ItemChanged || e.ListChangedType == ListChangedType.ItemDeleted)
             {
+                // Mono's BindingSource re-raises the ItemChanged that each RowError change gives, which Windows' does not; detached so Error_Chk doesn't recurse.
+                bindingSource.ListChanged -= BindingSource_ListChanged;
                 Error_Chk();
+                bindingSource.ListChanged += BindingSource_ListChanged;
             }
         }
 
