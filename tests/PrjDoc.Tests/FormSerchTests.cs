@@ -137,10 +137,11 @@ namespace PrjDoc.Tests
                 $"UPDATE 文書 SET 大分類 = '1', 保存期限 = '5' WHERE 文書番号 = 1");
             string name = Guid.NewGuid().ToString("N") + ".csv";
             string import = System.IO.Path.Combine(System.IO.Path.GetTempPath(), name);
+            string file = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "export-" + name);
             Ui.Run(() =>
             {
                 var form = Open();
-                Ui.Answer(() => Ui.Call(form, "cSVファイル作成ToolStripMenuItem_Click", form, EventArgs.Empty), "保存しました", fileName: name);
+                Ui.Answer(() => Ui.Call(form, "cSVファイル作成ToolStripMenuItem_Click", form, EventArgs.Empty), "保存しました", fileName: file);
 
                 // 取込: the CSV dialog pairs the columns by name and its preview is confirmed.
                 System.IO.File.WriteAllLines(import, new[] { "年度,文書番号,題名", $"{Nendo},2,職員会議 差替", $"{Nendo},4,新しい文書" }, System.Text.Encoding.GetEncoding(932));
@@ -165,7 +166,6 @@ namespace PrjDoc.Tests
                 Ui.Answer(() => Ui.Call(form, "FormSerch_KeyDown", form, new KeyEventArgs(Keys.F5)), "登録しました");
                 form.Close();
             });
-            string file = System.IO.Directory.GetFiles(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), name).Single();
             var lines = System.IO.File.ReadAllLines(file, System.Text.Encoding.GetEncoding(932));
             System.IO.File.Delete(file);
             System.IO.File.Delete(import);
