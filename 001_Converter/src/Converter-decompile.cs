@@ -153,7 +153,7 @@ namespace Converter.Ini
 }
 namespace Converter.Ctl
 {
-	internal class DataGridViewEx : DataGridView
+	internal partial class DataGridViewEx : DataGridView
 	{
 		public bool blnEnterRightMove;
 

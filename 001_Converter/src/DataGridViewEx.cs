@@ -1,0 +1,94 @@
+using System;
+using System.ComponentModel;
+using System.Windows.Forms;
+
+namespace Converter.Ctl
+{
+    internal partial class DataGridViewEx
+    {
+        private static readonly bool blnMono = Type.GetType("Mono.Runtime") != null;
+        private bool blnUserAddingRow, blnNewRowEdited;
+
+        /// <summary>
+        /// Monoは変えていないセルの編集も書き戻し、空の文字を数値に直せないので、変えていない編集は取り消し、空にした数値はDBNullにし、手を付けていない新しい行は取り消す
+        /// </summary>
+        private bool Mono_LeaveCell(bool blnLeaveRow)
+        {
+            if (!blnMono || blnUserAddingRow || DataSource == null)
+            {
+                return false;
+            }
+            if (IsCurrentCellInEditMode && EditingControl != null && EditingControl.Text == Convert.ToString(CurrentCell.FormattedValue))
+            {
+                CancelEdit();
+            }
+            else if (IsCurrentCellInEditMode && EditingControl != null && EditingControl.Text.Length == 0 && CurrentCell.ValueType != typeof(string))
+            {
+                CancelEdit();
+                CurrentCell.Value = DBNull.Value;
+            }
+            BindingManagerBase manager = BindingContext[DataSource, DataMember];
+            if (!blnLeaveRow || blnNewRowEdited || manager.Position < 0 || !(manager.Current is System.Data.DataRowView view) || !view.IsNew)
+            {
+                return false;
+            }
+            blnUserAddingRow = true;
+            try
+            {
+                CancelEdit();
+                manager.CancelCurrentEdit();
+            }
+            finally { blnUserAddingRow = false; }
+            return true;
+        }
+
+        protected override bool SetCurrentCellAddressCore(int columnIndex, int rowIndex, bool setAnchorCellAddress, bool validateCurrentCell, bool throughMouseClick)
+        {
+            int intRow = CurrentCellAddress.Y;
+            if ((rowIndex != intRow || columnIndex != CurrentCellAddress.X) && Mono_LeaveCell(rowIndex != intRow) && rowIndex > intRow)
+            {
+                rowIndex--;
+            }
+            return base.SetCurrentCellAddressCore(columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick);
+        }
+
+        protected override void OnValidating(CancelEventArgs e)
+        {
+            Mono_LeaveCell(true);
+            base.OnValidating(e);
+        }
+
+        protected override void OnCellValueChanged(DataGridViewCellEventArgs e)
+        {
+            blnNewRowEdited = true;
+            base.OnCellValueChanged(e);
+        }
+
+        // Mono: the new row is kept as an uncommitted AddNew row above the grid's blank row, as Windows does, since Mono's own handling commits and adds rows each time the cursor lands on it.
+        protected override void OnUserAddedRow(DataGridViewRowEventArgs e)
+        {
+            if (!blnMono || DataSource == null)
+            {
+                base.OnUserAddedRow(e);
+                return;
+            }
+            if (blnUserAddingRow)
+            {
+                return;
+            }
+            blnUserAddingRow = true;
+            try
+            {
+                BindingManagerBase manager = BindingContext[DataSource, DataMember];
+                manager.EndCurrentEdit();
+                if (Rows.Count > manager.Count + 1)
+                {
+                    ((CurrencyManager)manager).Refresh();
+                }
+                manager.AddNew();
+                blnNewRowEdited = false;
+            }
+            finally { blnUserAddingRow = false; }
+        }
+    }
+}
