@@ -58,6 +58,17 @@ namespace NorriTra.Tests
         }
 
         [Fact]
+        public void AppendAndPutDataListWriteShiftJisAsTheReadersRead()
+        {
+            string path = Sjis("j.csv", "コード,氏名\r\n");
+            ClsCsv.AppendDataList(path, new ArrayList { new[] { "1", "加藤, 五郎" } });
+            Assert.Equal(new[] { "1", "加藤, 五郎" }, (string[])ClsCsv.FileReadEx(path)[1]);
+
+            ClsCsv.PutDataList(path, new ArrayList { new[] { "2", "山田" } });
+            Assert.Equal("2,山田\n", Encoding.GetEncoding(932).GetString(System.IO.File.ReadAllBytes(path)).Replace("\r", ""));
+        }
+
+        [Fact]
         public void FileWriteAppendsAndOverwritesText()
         {
             string path = Path.Combine(dir, "log.txt");

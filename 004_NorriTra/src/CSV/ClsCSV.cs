@@ -30,8 +30,6 @@ namespace NorriTra.CSV
                         MessageBoxButtons.OK, MessageBoxIcon.Error);
                     return retList;
                 }
-                // Reads as Shift_JIS, while the writers below use Encoding.Default; the two agree
-                // only on a Japanese-locale system.
                 using (StreamReader sr = new StreamReader(
                     path, Encoding.GetEncoding("Shift_JIS")))
                 {
@@ -139,7 +137,7 @@ namespace NorriTra.CSV
                 NorriTra.File.ClsFileWrite.CreateFile(csvPath);
             }
 
-            StreamWriter sw1 = new StreamWriter(csvPath, true, Encoding.Default);
+            StreamWriter sw1 = new StreamWriter(csvPath, true, Encoding.GetEncoding(932));
 
             // lstCnt is the index of the last record: 3 records give 2, and an empty list gives
             // -1, which never matches.
@@ -251,7 +249,7 @@ namespace NorriTra.CSV
 
             // Overwrites the whole file; the CreateFile call above only creates it when it is
             // missing.
-            StreamWriter sw1 = new StreamWriter(csvPath, false, Encoding.Default);
+            StreamWriter sw1 = new StreamWriter(csvPath, false, Encoding.GetEncoding(932));
 
             int lstCnt = dataList.Count - 1;
             int rCnt = 0;
