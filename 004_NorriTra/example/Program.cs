@@ -18,6 +18,10 @@ namespace NorriTraExample
                 return 2;
             }
             ArrayList rows = ClsCsv.FileReadEx(args[0]);
+            if (!System.IO.File.Exists(args[0]))
+            {
+                return 1;
+            }
             foreach (string[] row in rows)
             {
                 Console.WriteLine(string.Join(" | ", row));

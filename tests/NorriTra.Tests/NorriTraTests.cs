@@ -69,6 +69,29 @@ namespace NorriTra.Tests
         }
 
         [Fact]
+        public void ExampleEndsAfterTheFileNotFoundMessage()
+        {
+            string path = Path.Combine(dir, "typo.csv");
+            string shown = null;
+            using (var timer = new System.Windows.Forms.Timer { Interval = 200 })
+            {
+                timer.Tick += (s, e) =>
+                {
+                    foreach (System.Windows.Forms.Form form in System.Windows.Forms.Application.OpenForms)
+                    {
+                        shown = form.Text;
+                        form.Close();
+                        return;
+                    }
+                };
+                timer.Start();
+                System.Reflection.Assembly.Load("NorriTraExample").EntryPoint.Invoke(null, new object[] { new[] { path, "2", "x" } });
+            }
+            Assert.Equal("エラー", shown);
+            Assert.False(System.IO.File.Exists(path));
+        }
+
+        [Fact]
         public void FileWriteAppendsAndOverwritesText()
         {
             string path = Path.Combine(dir, "log.txt");
