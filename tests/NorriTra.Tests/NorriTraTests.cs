@@ -58,6 +58,40 @@ namespace NorriTra.Tests
         }
 
         [Fact]
+        public void AppendAndPutDataListWriteShiftJisAsTheReadersRead()
+        {
+            string path = Sjis("j.csv", "コード,氏名\r\n");
+            ClsCsv.AppendDataList(path, new ArrayList { new[] { "1", "加藤, 五郎" } });
+            Assert.Equal(new[] { "1", "加藤, 五郎" }, (string[])ClsCsv.FileReadEx(path)[1]);
+
+            ClsCsv.PutDataList(path, new ArrayList { new[] { "2", "山田" } });
+            Assert.Equal("2,山田\n", Encoding.GetEncoding(932).GetString(System.IO.File.ReadAllBytes(path)).Replace("\r", ""));
+        }
+
+        [Fact]
+        public void ExampleEndsAfterTheFileNotFoundMessage()
+        {
+            string path = Path.Combine(dir, "typo.csv");
+            string shown = null;
+            using (var timer = new System.Windows.Forms.Timer { Interval = 200 })
+            {
+                timer.Tick += (s, e) =>
+                {
+                    foreach (System.Windows.Forms.Form form in System.Windows.Forms.Application.OpenForms)
+                    {
+                        shown = form.Text;
+                        form.Close();
+                        return;
+                    }
+                };
+                timer.Start();
+                System.Reflection.Assembly.Load("NorriTraExample").EntryPoint.Invoke(null, new object[] { new[] { path, "2", "x" } });
+            }
+            Assert.Equal("エラー", shown);
+            Assert.False(System.IO.File.Exists(path));
+        }
+
+        [Fact]
         public void FileWriteAppendsAndOverwritesText()
         {
             string path = Path.Combine(dir, "log.txt");
