@@ -94,6 +94,8 @@ namespace TalvaTia.BackUp
         void DataLoad()
         {
             ArrayList fData = ClsSystem.GetStringData(strDataFlnm);
+            // No settings file yet (first use): the form opens empty.
+            if (fData == null) return;
             // Index order must match DataSave; the file needs at least two entries or this throws.
             strDataPath = (string)fData[0];
             strBkupPath = (string)fData[1];

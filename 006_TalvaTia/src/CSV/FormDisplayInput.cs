@@ -715,6 +715,8 @@ namespace TalvaTia.CSV
             Lvd.Columns.Clear();
             LvcdList.Init();
             int iCol = dt.Length;
+            // A header written by GetTitle ends with a comma: its empty last field is no column.
+            if (dt[iCol - 1] == "") iCol--;
             for (int i = 0; i < iCol; i++)
             {
                 Lvd.Columns.Add(dt[i]);

@@ -22,6 +22,10 @@ namespace TalvaTia.IGES
         /// </summary>
         ClsIgesDataLists DataList = new ClsIgesDataLists();
         /// <summary>
+        /// The figures of the last Load
+        /// </summary>
+        public ClsFigList Figlist = new ClsFigList();
+        /// <summary>
         /// クラスコンストラクタ
         /// </summary>
         public ClsIGES()
@@ -42,9 +46,8 @@ namespace TalvaTia.IGES
             datalist.Set(strList);
             ClsIgesDataLists dataDatas = new ClsIgesDataLists();
             dataDatas.Divide(datalist);
-            // The analyzed figure list stays local and the DataList field is left untouched, so
-            // nothing loaded here reaches the caller.
-            ClsFigList Figlist = dataDatas.ppList.Analyze();
+            DataList = dataDatas;
+            Figlist = dataDatas.ppList.Analyze();
         }
 
         /// <summary>

@@ -212,17 +212,15 @@ namespace TalvaTia.NC
             }
             WTaper.Load(wkList); }
 
-            // Worked out for 1.3: StopCount2 is 28, so NcTaperCode is at line 28 but is read only
-            // when the count is above 29. The last line present is therefore never read.
-            if (strList.Count > StopCount2 + 1)
+            if (strList.Count > StopCount2)
             { string tmp1 = (string)strList[StopCount2];  NcTaperCode = ClsValue.StrToInt(tmp1); }
-            if (strList.Count > StopCount2 + 2)
+            if (strList.Count > StopCount2 + 1)
             { string tmp1 = (string)strList[StopCount2 + 1]; SwNcKeta = ClsValue.StrToInt(tmp1); }
 
-            if (strList.Count > StopCount2 + 3)
+            if (strList.Count > StopCount2 + 2)
             { string tmp1 = (string)strList[StopCount2 + 2]; NcDef.OvCut = ClsValue.StrToDouble(tmp1); }
 
-            if (strList.Count > StopCount2 + 4)
+            if (strList.Count > StopCount2 + 3)
             {
                 string tmp1 = (string)strList[StopCount2 + 3]; SwGcodeModal = ClsValue.StrToInt(tmp1);
             }

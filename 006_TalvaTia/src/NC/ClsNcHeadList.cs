@@ -10,8 +10,7 @@ namespace TalvaTia.NC
     public class ClsNcHeadList
     {
         /// <summary>
-        /// A lookup table of header codes and their names. The constructor does not call Init, so
-        /// the list stays empty and GetNcHfpHead then always returns a blank header.
+        /// A lookup table of header codes and their names, filled by Init from the constructor.
         /// </summary>
         public ArrayList alHfp = new ArrayList();
 
@@ -108,6 +107,7 @@ namespace TalvaTia.NC
 
         public ClsNcHeadList()
         {
+            Init();
         }
 
     }

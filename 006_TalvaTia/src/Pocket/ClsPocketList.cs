@@ -62,9 +62,9 @@ namespace TalvaTia.Pocket
         public ArrayList GetNcList()
         {
             ArrayList ncList = new ArrayList();
-            // The loop body is empty, so the returned list is always empty.
             foreach (ClsPocket pocket in this)
             {
+                ncList.AddRange(pocket.GetNcList());
             }
             return ncList;
         }

@@ -152,16 +152,16 @@ namespace TalvaTia.SYS
             Spmv.Set(Dat.Sp);
             ClsFigList MvList = vecFig.getSrchFigLC();
             ClsFigList FEpvecFig = MvList.GetLinkFigList(Spmv, Ep);
-            // Linked figures are removed through UndoDelCmd, and their moved copies are added
-            // back.
-            vecFig.UndoDelCmd(FEpvecFig);
+            // Linked figures are copied and moved first, then removed through UndoDelCmd, and
+            // their moved copies are added back.
             ClsFigList FigWork = FEpvecFig.Move2(Spmv, Ep, mv);
+            vecFig.UndoDelCmd(FEpvecFig);
             if (FigWork.Count > 0) vecFig.Add(FigWork);
 
             Ep.Set(Dat.Ep);
             ClsFigList FMvvecFig = MvList.GetLinkFigList(Spmv, Ep);
-            vecFig.UndoDelCmd(FMvvecFig);
             ClsFigList FigWork2 = FMvvecFig.Move2(Spmv, Ep, mv);
+            vecFig.UndoDelCmd(FMvvecFig);
             if (FigWork2.Count > 0) vecFig.Add(FigWork2);
 
             // Dat.Ep moves last because both searches above must use its old position to find

@@ -98,14 +98,15 @@ namespace TalvaTia.SolidWorks {
             do {
                 int c = pList.Count;
                 if (c > 0) {
-                    // xyz is never reassigned, so each match is made against the first segment's
-                    // end. If no remaining segment touches it, the loop never ends.
+                    // If no remaining segment touches the search point, the loop never ends.
                     ClsXYZ pp = xyz.GetEndP();
                     int no = pList.GetNoNextList(pp);
                     if (no != -1) {
                         ClsXYZList xyz5 = (ClsXYZList)pList[no];
                         addList.Add(xyz5);
                         pList.RemoveAt(no);
+                        // the next search starts at the far end of the segment just added
+                        xyz = xyz5.GetSartP().IsSame(pp) ? xyz5 : xyz5.ExchangeSE();
                     }
                 }
             } while (pList.Count > 0);

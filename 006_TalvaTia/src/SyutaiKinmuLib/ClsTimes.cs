@@ -98,9 +98,8 @@ namespace TalvaTia.SyutaiKinmuLib
         {
             ClsTimes ret = new ClsTimes();
             int iNo = 0;
-            // Money is reset for each call but OtMin is not, so calling this again on the same
-            // table adds to the earlier total.
             Money = 0;
+            OtMin = 0;
             foreach (ClsTime obj in this)
             {
                 ClsTime w = obj.Chk(StTime, EdTime);
