@@ -23,8 +23,10 @@ namespace TalvaTiaExample
             {
                 Application.EnableVisualStyles();
                 // The form edits the lines it is given (header first); OK hands them back to be saved.
+                ArrayList csv = ClsSystem.GetStringData(0, args[1]);
+                if (csv.Count == 0) return 1;   // the library has said "File Not Exists"
                 FormDisplayInput form = new FormDisplayInput();
-                form.dList = ClsSystem.GetStringData(0, args[1]);
+                form.dList = csv;
                 form.strFrmSizeColumnWidth = Path.ChangeExtension(args[1], null);
                 ArrayList before = form.dList;
                 form.ShowDialog();
@@ -42,6 +44,7 @@ namespace TalvaTiaExample
             string name = Path.GetFileNameWithoutExtension(dxfFile);
 
             ArrayList lines = ClsSystem.GetStringData(0, dxfFile);
+            if (lines.Count == 0) return 1;   // the library has said "File Not Exists"
             ClsFigList figs = new TalvaTia.DXF.ClsDXF().GetDxfData(1, 0, lines);
             foreach (object fig in figs)
             {
@@ -54,20 +57,31 @@ namespace TalvaTiaExample
             figs.DxfSave(outDxf);
             Console.WriteLine("DXF " + outDxf);
 
-            // NC: the settings file gives the folders; the contour starts at its lowest-left corner.
+            // NC: the settings file gives the folders; the contour starts at the figure end nearest
+            // its lowest-left corner (a rounded corner is not on the outline).
+            ClsXYZ start = mm.Min;
+            double nearest = double.MaxValue;
+            foreach (object fig in figs)
+            {
+                ClsXYZ[] ends = fig is ClsLine l ? new[] { l.Sp, l.Ep } : fig is ClsArc a ? new[] { a.Sp, a.Ep } : new ClsXYZ[0];
+                foreach (ClsXYZ p in ends)
+                {
+                    if (p.Distance3D(mm.Min) < nearest) { nearest = p.Distance3D(mm.Min); start = p; }
+                }
+            }
             ClsNcEnv env = new ClsNcEnv();
             env.Load("");
             ClsNcMake make = new ClsNcMake();
             make.NcData.NcDef.Set(env.NcDef);
             make.NcData.NcDef.strNcFlnm = name;
-            make.NcData.Org.Set(mm.Min);
-            make.NcData.Sp.Set(mm.Min);
-            make.NcData.Op.Set(mm.Min);
-            make.NcData.Dp.Set(mm.Min);
+            make.NcData.Org.Set(start);
+            make.NcData.Sp.Set(start);
+            make.NcData.Op.Set(start);
+            make.NcData.Dp.Set(start);
             ClsFigList work = new ClsFigList();
             work.AddList(figs);
             ArrayList tmps = make.NcData.NcOut2DF(1, env.strTmpDir, work, new ClsFigList());
-            make.NcMake(0, 0, ClsNcMake.DmgOff, tmps, env, 11, mm.Min);
+            make.NcMake(0, 0, ClsNcMake.DmgOff, tmps, env, 11, start);
             Console.WriteLine("NC " + ClsSystem.GetNcFlnm(make.NcData.NcDef.strNcFlnm, env));
             return 0;
         }
