@@ -151,6 +151,8 @@ namespace TalvaTia.Tests
             ClsTimes paid = table.GetTimes(new ClsHhMm("08:00"), new ClsHhMm("18:00"));
             Assert.Equal(200, paid.Money);
             Assert.Equal(58, paid.OtMin);
+            // The next shift on the same table counts its own overtime only.
+            Assert.Equal(0, table.GetTimes(new ClsHhMm("08:30"), new ClsHhMm("17:30")).OtMin);
         }
 
         [Fact]

@@ -1,6 +1,7 @@
 using System;
 using System.Collections;
 using System.IO;
+using System.Linq;
 using System.Windows.Forms;
 using TalvaTia.BackUp;
 using TalvaTia.CSV;
@@ -53,6 +54,24 @@ namespace TalvaTia.Tests
                 Assert.Equal(new object[] { "code,name,", "1,Sano,", "3,Kato," }, f.dList.ToArray());
                 Assert.Equal("2", lv.Items[1].SubItems[0].Text);   // rows are numbered again
             }
+        }
+
+        [Fact]
+        public void CsvEditorSavedListOpensWithTheSameColumns()
+        {
+            ArrayList saved = new ArrayList { "code,name", "1,Sato" };
+            for (int open = 0; open < 2; open++)
+            {
+                FormDisplayInput f = new FormDisplayInput();
+                f.dList = saved;
+                using (Ui.Shown(f))
+                {
+                    Assert.Equal(3, Ui.Get<ListView>(f, "Lvd").Columns.Count);   // No, code, name
+                    Ui.Click(f, "CmdOK_Click");
+                }
+                saved = f.dList;
+            }
+            Assert.Equal(new object[] { "code,name,", "1,Sato," }, saved.ToArray());
         }
 
         [Fact]
@@ -161,6 +180,25 @@ namespace TalvaTia.Tests
                 Assert.True(Ui.Get<CheckBox>(g, "Chk35").Checked);
                 Assert.False(Ui.Get<CheckBox>(g, "Chk02").Checked);
             }
+        }
+
+        [Fact]
+        public void BackupIsSetUpOnFirstUse()
+        {
+            Exception failed = null;
+            System.Threading.ThreadExceptionEventHandler onError = (s, e) => failed = e.Exception;
+            Application.ThreadException += onError;
+            FormBackUp f = new FormBackUp();
+            Ui.Answer(DialogResult.OK);   // "File Not Found" for the missing BackUp.SET
+            using (Ui.Shown(f))
+            {
+                Application.ThreadException -= onError;
+                Assert.Null(failed);
+                Ui.Get<TextBox>(f, "tbDataFolder").Text = Path.Combine(dir, "data");
+                Ui.Get<TextBox>(f, "tbBkUpFolder").Text = Path.Combine(dir, "bk");
+                Ui.Click(f, "CmdOK_Click");
+            }
+            Assert.Equal(new[] { Path.Combine(dir, "data"), Path.Combine(dir, "bk") }, File.ReadAllLines(Path.Combine(dir, "BackUp.SET")).Select(l => l.Trim('\uFEFF')));
         }
 
         [Fact]

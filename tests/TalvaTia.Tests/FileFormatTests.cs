@@ -1,12 +1,15 @@
 using System;
 using System.Collections;
 using System.IO;
+using System.Linq;
 using TalvaTia.DXF;
 using TalvaTia.Fig;
 using TalvaTia.FigList;
 using TalvaTia.IGES;
 using TalvaTia.NC;
 using TalvaTia.Plotter;
+using TalvaTia.Pocket;
+using TalvaTia.SolidWorks;
 using TalvaTia.SYS;
 using Xunit;
 
@@ -81,6 +84,42 @@ namespace TalvaTia.Tests
             Assert.Equal(100, line.Ep.x, 6);
             ClsArc arc = Assert.IsType<ClsArc>(figs[1]);
             Assert.Equal(25, arc.rr, 6);
+        }
+
+        [Fact]
+        public void PocketListIgesFileAndSegmentSortHandOnTheirResults()
+        {
+            ClsPocket outline = new ClsPocket();
+            outline.SetData(new ArrayList { "ST,(0,0,0)", "G01,(100,0,0)", "G01,(100,100,0)", "G01,(0,100,0)", "G01,(0,0,0)" });
+            Assert.Equal(12, new ClsPocketList().MakePocList(outline, 10, 3, 1).GetNcList().Count);
+
+            string igs = Path.Combine(dir, "line.igs");
+            File.WriteAllLines(igs, new[] { Iges("line", 'S', 1, 0), Iges("110,0.,0.,0.,100.,0.,0.;", 'P', 1, 1) });
+            ClsIGES iges = new ClsIGES();
+            iges.Load(igs);
+            Assert.IsType<ClsLine>(Assert.Single(iges.Figlist));
+
+            ClsObjectList segments = new ClsObjectList();
+            segments.Set(new double[] { 0, 0, 0, 10, 0, 0 });
+            segments.Set(new double[] { 20, 0, 0, 30, 0, 0 });
+            segments.Set(new double[] { 10, 0, 0, 20, 0, 0 });
+            ClsObjectList sorted = null;
+            System.Threading.Thread sort = new System.Threading.Thread(() => sorted = segments.GetSort()) { IsBackground = true };
+            sort.Start();
+            Assert.True(sort.Join(5000), "sorting never ends");
+            Assert.Equal(new[] { 0.0, 10, 20, 30 }, sorted.GetXyzList().ToArray().Select(p => ((ClsXYZ)p).x));
+        }
+
+        [Fact]
+        public void NcSettingsComeBackAsSavedAndHeadersAreNamed()
+        {
+            ClsNcEnv env = new ClsNcEnv();
+            env.SwGcodeModal = 1;
+            env.Save(dir + Path.DirectorySeparatorChar);
+            ClsNcEnv back = new ClsNcEnv();
+            back.Load(dir + Path.DirectorySeparatorChar);
+            Assert.Equal(1, back.SwGcodeModal);
+            Assert.Equal("ST10", new ClsNcHeadList().GetNcHfpHead(ClsNcHeadList.HFP_ST10).NcHead);
         }
 
         [Fact]

@@ -108,6 +108,17 @@ namespace TalvaTia.Tests
             }
             Assert.Equal(60, dim.LineM.Length(), 6);
             Assert.Equal(60, dim.Ep.x, 6);
+            // The line at the dimension's end is there at its new place, not deleted with the old one.
+            Assert.Contains(Lines(figs), l => Math.Abs(l.Sp.x - 60) < 1e-6 && !TalvaTia.SET.ClsFigA.ChkDel(l));
+        }
+
+        static System.Collections.Generic.IEnumerable<ClsLine> Lines(ArrayList figs)
+        {
+            foreach (object o in figs)
+            {
+                if (o is ClsLine l) yield return l;
+                if (o is ClsFigList inner) foreach (ClsLine m in Lines(inner)) yield return m;
+            }
         }
 
         [Fact]
