@@ -1,5 +1,6 @@
 using System.Collections.Generic;
 using System.Data;
+using System.IO;
 using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
@@ -51,11 +52,22 @@ namespace StudentEldeniaToDotNetConvert.Tests
             Assert.Equal(2L, Db.Scalar("select count(*) from Syussinko"));
         }
 
+        /// <summary>A CSV that is not there (a moved folder) fails and leaves the table; a CSV that is there replaces it.</summary>
         [Fact]
-        public void ConversionReplacesTheTable()
+        public void ConversionReplacesTheTableUnlessItsCsvIsMissing()
         {
             Db.New();
             Db.Exec("insert into PTA values('9', '旧', '0')");
+            ClsKekka kekka;
+            using (var timer = new Timer { Interval = 100, Enabled = true })
+            {
+                // The library's "not found" box is answered OK.
+                timer.Tick += (s, e) => Application.OpenForms.Cast<Form>().Where(f => f.Modal).ToList().ForEach(f => f.DialogResult = DialogResult.OK);
+                kekka = Convert("PTA", Path.Combine(Db.Folder, "moved", "SE002.csv"));
+            }
+            Assert.Equal("失敗", kekka.StrKekka);
+            Assert.Contains("SE002.csv", kekka.LogMsg);
+            Assert.Equal("旧", Db.Scalar("select group_concat(Place) from PTA"));
             Convert("PTA", Db.Csv("SE002.csv", "1,本町,0"));
             Assert.Equal("本町", Db.Scalar("select group_concat(Place) from PTA"));
         }

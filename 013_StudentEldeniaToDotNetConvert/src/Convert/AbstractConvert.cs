@@ -156,6 +156,8 @@ namespace StudentEldeniaToDotNetConvert.Convert
             try
             {
                 CsvReader();
+                // 読めなかった（ファイルが無い等）CSVでは既存の行を消さない
+                if (_dataList.Count == 0) throw new Exception("CSVファイルを読み込めませんでした。" + _param.CsvPathAndFileName);
             }
             catch (Exception ex)
             {
