@@ -132,11 +132,10 @@ namespace FeeEldeniaToDotNetConvert.Convert
             sql.Append(ClsDbSql.SqlEescape(gengo));
             sql.Append("," + year);
             sql.Append("," + taisyoNen);
-            // line[1] goes into Seireki, so the value written here is taken from the file itself,
-            // while DBDelete matches Seireki against the year chosen with the false argument.
-            sql.Append("," + ClsCommon.StrToInt(line[1]));
             // Gakunen is always 9 for this table, and this is the value that DBDelete filters on.
             sql.Append(",9");
+            // line[1] (the fee) goes into Fee.
+            sql.Append("," + ClsCommon.StrToInt(line[1]));
             sql.Append("," + ClsCommon.StrToInt(line[2]));
             sql.Append("," + ClsCommon.StrToInt(line[3]));
             sql.Append("," + ClsCommon.StrToInt(line[4]));

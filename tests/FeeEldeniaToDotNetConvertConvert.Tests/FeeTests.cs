@@ -82,6 +82,23 @@ namespace FeeEldeniaToDotNetConvert.Tests
             Assert.Equal((year - 1) + "," + year, Exec(ClsStaticDB.StaticDB, "select group_concat(Seireki) from (select Seireki from CyoteiHyo01 order by Seireki)"));
         }
 
+        /// <summary>The sports-insurance counts, current and past year, run twice: Gakunen 9, the fee in Fee, each row replaced.</summary>
+        [Fact]
+        public void SportsInsuranceRowsAreReplacedOnARerun()
+        {
+            int year = StudentEldeniaToDotNetConvert.Lib.ClsCommon.GetTodaySeirekiNendo(true);
+            int reiwa = new System.Globalization.JapaneseCalendar().GetYear(new DateTime(year, 4, 2));
+            string csv = Path.Combine(folder, "s.csv");
+            foreach (string alias in new[] { "スポーツ共済掛金納入生徒数", "スポーツ共済掛金納入生徒数過年度", "スポーツ共済掛金納入生徒数", "スポーツ共済掛金納入生徒数過年度" })
+            {
+                bool past = alias.EndsWith("過年度");
+                File.WriteAllText(csv, "h\r\n" + (past ? reiwa - 1 : reiwa) + "," + (past ? 201 : 101) + string.Concat(Enumerable.Repeat(",1", 15)) + "\r\n", Encoding.GetEncoding(932));
+                var param = new ClsParameter { CsvPathAndFileName = csv, TableName = "NonyuSeito", TableNameAlias = alias };
+                new ConvertFactory().CreateInstance(param).EldeniaToDotNetConvert();
+            }
+            Assert.Equal((year - 1) + ":9:201," + year + ":9:101", Exec(ClsStaticDB.StaticDB, "select group_concat(Seireki || ':' || Gakunen || ':' || Fee) from (select * from NonyuSeito order by Seireki)"));
+        }
+
         /// <summary>ConvKihon, cancelled at its first row, keeps that row and reports the cancel.</summary>
         private class CancelledKihon : ConvKihon
         {
