@@ -13,6 +13,7 @@ namespace FeeEldeniaToDotNetConvert.Convert
     {
         public ConvChoutei(ClsParameter param) : base(param)
         {
+            _parameters = new[] { new SQLiteParameter("@Seireki", ClsCommon.GetTodaySeirekiNendo(true)) };
         }
 
         protected override void CsvReader()
@@ -22,13 +23,13 @@ namespace FeeEldeniaToDotNetConvert.Convert
 
         protected override string CreateSQL(string[] line, int index = 0)
         {
-            // 西暦年を前年度から今年度にする
-            return base.CreateSQL(line, index).Replace("Values( " + ClsCommon.GetTodaySeirekiNendo(false), "Values( " + ClsCommon.GetTodaySeirekiNendo(true));
+            // 西暦年を前年度から今年度（@Seireki）にする
+            return base.CreateSQL(line, index).Replace("Values( " + ClsCommon.GetTodaySeirekiNendo(false), "Values( @Seireki");
         }
 
         protected override bool DBDelete()
         {
-            string sql = "Delete from " + _param.TableName + " where Seireki = " + ClsCommon.GetTodaySeirekiNendo(true);
+            string sql = "Delete from " + _param.TableName + " where Seireki = @Seireki";
             ClsDbSql cDbSql = new ClsDbSql(sql);
             using (SQLiteConnection conn = new SQLiteConnection("Data Source=" + Ini.ClsStaticDB.StaticDB))
             {
@@ -38,7 +39,7 @@ namespace FeeEldeniaToDotNetConvert.Convert
                     cDbSql.Open();
                     cDbSql.CreateCommand();
                     cDbSql.Begin();
-                    cDbSql.UPDATE_Tran(sql);
+                    cDbSql.UPDATE_Tran(sql, _parameters);
                     cDbSql.Commit();
                     return true;
                 }

@@ -25,6 +25,10 @@ namespace StudentEldeniaToDotNetConvert.Convert
         protected int _insertCnt;
         protected StringBuilder _sb = new StringBuilder();
         protected long _maxId;
+        /// <summary>
+        /// CreateSQL の文が名前で示すパラメータ（全行で同じ値）
+        /// </summary>
+        protected SQLiteParameter[] _parameters = new SQLiteParameter[0];
 
         protected AbstractConvert(ClsParameter param)
         {
@@ -108,7 +112,7 @@ namespace StudentEldeniaToDotNetConvert.Convert
                         }
                         try
                         {
-                            _insertCnt = db.UPDATE_Tran(CreateSQL(line, rows));
+                            _insertCnt = db.UPDATE_Tran(CreateSQL(line, rows), _parameters);
                             _objKekka.KekkaCnt += _insertCnt;
                             _maxId++;
                         }

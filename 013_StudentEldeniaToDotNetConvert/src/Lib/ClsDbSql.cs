@@ -30,9 +30,11 @@ namespace StudentEldeniaToDotNetConvert.Lib
             _command.Transaction = _transaction;
         }
 
-        public int UPDATE_Tran(string sql)
+        public int UPDATE_Tran(string sql, params SQLiteParameter[] parameters)
         {
             _command.CommandText = sql;
+            _command.Parameters.Clear();
+            _command.Parameters.AddRange(parameters);
             return _command.ExecuteNonQuery();
         }
 
