@@ -160,8 +160,8 @@ namespace StudentEldeniaToDotNetConvert.Convert
             try
             {
                 CsvReader();
-                // 読めなかった（ファイルが無い等）CSVでは既存の行を消さない
-                if (_dataList.Count == 0) throw new Exception("CSVファイルを読み込めませんでした。" + _param.CsvPathAndFileName);
+                // CSVが無い（フォルダ・ファイル名の誤り）ときは既存の行を消さない
+                if (!System.IO.File.Exists(_param.CsvPathAndFileName)) throw new Exception("CSVファイルが見つかりません。" + _param.CsvPathAndFileName);
             }
             catch (Exception ex)
             {
