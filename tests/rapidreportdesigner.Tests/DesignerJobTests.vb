@@ -146,6 +146,34 @@ Public Class DesignerJobTests
     End Sub
 
     <Fact>
+    Public Sub CanvasDrawsATextInsideItsBoxAtTheMarginAndZoom()
+        Using f As New DesignerFixture()
+            f.Controller.Load(New Hashtable From {
+                {"paper", New Hashtable From {{"margin", New Hashtable From {{"top", 60}, {"left", 60}}}}},
+                {"group", New Hashtable From {{"contents", New ArrayList From {New Hashtable From {{"elements", New ArrayList From {
+                    New Hashtable From {{"type", "text"}, {"text", "HH"}, {"font", New Hashtable From {{"size", 20}}},
+                        {"layout", New Hashtable From {{"x1", 10}, {"y1", 10}, {"x2", 110}, {"y2", 40}}}}}}}}}}}}, Nothing)
+            f.Controller.Designer.Zoom = 1.5D
+            f.Controller.Designer.UpdateBuffer()
+            Dim page As Bitmap = f.Controller.Designer.PageBuffer
+            ' The box in the buffer's pixels: points from the paper's corner, in pixels at the zoom.
+            Dim k As Double = f.Controller.Designer.ToPixelX(72) / 72 * 1.5
+            Dim top As Double = f.Controller.Designer.GetContentRegion(f.Design.GroupDesign.ContentDesigns(0)).Top
+            Dim box As New RectangleF(CSng((60 + 10) * k), CSng((60 + top + 10) * k), CSng(100 * k), CSng(30 * k))
+            Dim ink As New List(Of Point)
+            For y As Integer = 0 To page.Height - 1
+                For x As Integer = 0 To page.Width - 1
+                    Dim c As Color = page.GetPixel(x, y)
+                    If c.R < 100 AndAlso c.G < 100 AndAlso c.B < 100 Then ink.Add(New Point(x, y))
+                Next
+            Next
+            Assert.NotEmpty(ink)
+            box.Inflate(1, 1)
+            Assert.All(ink, Sub(p) Assert.True(box.Contains(p), p.ToString() & " outside " & box.ToString()))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TourSavesTheUndoHistoryAndReplaysIt()
         Using f As New DesignerFixture()
             f.Controller.ComponentTree.GetReportNode().GetGroupNode().AddContent()

@@ -110,13 +110,13 @@ namespace jp.co.systembase.report.renderer.gdi.elementrenderer
                     case "bottom": sf.LineAlignment = StringAlignment.Far; break;
                 }
                 // libgdiplus places text drawn in point page units at 72/96 of its place: draw it in
-                // pixels, scaled to points.
+                // pixels, scaled to points after the caller's transform (its margin translation is in points).
                 var state = env.Graphics.Save();
                 if (env.Graphics.PageUnit == GraphicsUnit.Point)
                 {
                     float k = env.Graphics.DpiX / 72f;
                     env.Graphics.PageUnit = GraphicsUnit.Pixel;
-                    env.Graphics.ScaleTransform(k, k);
+                    env.Graphics.ScaleTransform(k, k, System.Drawing.Drawing2D.MatrixOrder.Append);
                 }
                 env.Graphics.DrawString(text, f, brush, r, sf);
                 env.Graphics.Restore(state);
