@@ -178,7 +178,7 @@ Public Class EditExp
         Dim help As EditContext.FieldHelp = field.Record.Fields("help").Value
         Dim xc As String = ""
         Select Case help.Type
-            Case EditContext.EFieldType.sys, EditContext.EFieldType.list
+            Case EditContext.EFieldType.sys, EditContext.EFieldType.list, EditContext.EFieldType.FIELD, EditContext.EFieldType.DB_FIELD
                 ' No space is added after a field accessor, so the field attaches directly to it.
                 If before.Length > 0 And Not before.EndsWith(" ") And Not before.EndsWith(vbCrLf) And _
                     Not Context.Controller.Env.FieldAccessors.Contains(getLastMethod(before)) Then

@@ -44,8 +44,18 @@ Public Class DesignerToolTests
             Dim fields As List(Of String) = context.CollectFieds().List.Select(Function(h) h.Key).ToList()
             Assert.Equal(New List(Of String) From {"点", "名前"}, fields)
             Assert.Contains(context.CollectMethods(), Function(m) m.Key = "sum")
-            Dim frm As New FrmEditExp(".名前", context)
+            Dim frm As New FrmEditExp("sum.点", context)
             frm.Show()
+            Application.DoEvents()
+            ' A double click on the preview data's column puts it at the caret.
+            Dim editor As EditExp = frm.Controls.Find("EditExp", True).Single()
+            Dim table As systembase.table.UTable = editor.Controls.Find("TblField", True).Single()
+            editor.TxtExp.SelectionStart = 0
+            table.UpdateLayout()
+            Dim cell As Rectangle = table.RenderCache.Fields.Single(Function(c) Equals(c.Field.Value, ".名前")).Rect
+            GetType(Control).GetMethod("OnMouseDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(table,
+                {New MouseEventArgs(MouseButtons.Left, 2, cell.X + 2, cell.Y + 2, 0)})
+            Assert.Equal(".名前 sum.点", editor.TxtExp.Text)
             frm.Close()
         End Using
     End Sub
