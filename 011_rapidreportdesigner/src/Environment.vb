@@ -733,28 +733,28 @@ Public Class Environment
     For Each desc As Hashtable In descs
       If desc.ContainsKey("method") Then
         If Not TypeOf desc("method") Is ArrayList Then
-          StartupLog.Errors.Add(desc("_src") & ": methodにはリストを指定してください")
+          StartupLog.Errors.Add(desc("__src") & ": methodにはリストを指定してください")
         Else
           Dim methods As ArrayList = desc("method")
           For i As Integer = 0 To methods.Count - 1
             If Not TypeOf methods(i) Is Hashtable Then
-              StartupLog.Errors.Add(desc("_src") & ": method[" & i & "]にはハッシュを指定してください")
+              StartupLog.Errors.Add(desc("__src") & ": method[" & i & "]にはハッシュを指定してください")
               Continue For
             End If
             Dim methodDesc As Hashtable = methods(i)
             If Not methodDesc.ContainsKey("key") Then
-              StartupLog.Errors.Add(desc("_src") & ": method[" & i & "]にはkey要素が必要です")
+              StartupLog.Errors.Add(desc("__src") & ": method[" & i & "]にはkey要素が必要です")
               Continue For
             End If
             If Not TypeOf methodDesc("key") Is String Then
-              StartupLog.Errors.Add(desc("_src") & ": method[" & i & "].keyには文字列を指定してください")
+              StartupLog.Errors.Add(desc("__src") & ": method[" & i & "].keyには文字列を指定してください")
               Continue For
             End If
             If loadedTypes.ContainsKey(methodDesc("key")) Then
-              StartupLog.Errors.Add(desc("_src") & ": method[" & i & "] (key=" & methodDesc("key") & ") は重複しているため、反映されませんでした")
+              StartupLog.Errors.Add(desc("__src") & ": method[" & i & "] (key=" & methodDesc("key") & ") は重複しているため、反映されませんでした")
               Continue For
             End If
-            _LoadMethodKeys_Aux(methodDesc, desc("_src"), i)
+            _LoadMethodKeys_Aux(methodDesc, desc("__src"), i)
             StartupLog.Messages.Add("カスタムメソッド: " & methodDesc("key") & "を追加しました")
             loadedTypes.Add(methodDesc("key"), True)
           Next
@@ -895,25 +895,25 @@ Public Class Environment
     For Each desc As Hashtable In descs
       If desc.ContainsKey("operator") Then
         If Not TypeOf desc("operator") Is ArrayList Then
-          StartupLog.Errors.Add(desc("_src") & ": operatorにはリストを指定してください")
+          StartupLog.Errors.Add(desc("__src") & ": operatorにはリストを指定してください")
         Else
           Dim operators As ArrayList = desc("operator")
           For i As Integer = 0 To operators.Count - 1
             If Not TypeOf operators(i) Is Hashtable Then
-              StartupLog.Errors.Add(desc("_src") & ": operator[" & i & "]にはハッシュを指定してください")
+              StartupLog.Errors.Add(desc("__src") & ": operator[" & i & "]にはハッシュを指定してください")
               Continue For
             End If
             Dim operatorDesc As Hashtable = operators(i)
             If Not operatorDesc.ContainsKey("key") Then
-              StartupLog.Errors.Add(desc("_src") & ": operator[" & i & "]にはkey要素が必要です")
+              StartupLog.Errors.Add(desc("__src") & ": operator[" & i & "]にはkey要素が必要です")
               Continue For
             End If
             If Not TypeOf operatorDesc("key") Is String Then
-              StartupLog.Errors.Add(desc("_src") & ": operator[" & i & "].keyには文字列を指定してください")
+              StartupLog.Errors.Add(desc("__src") & ": operator[" & i & "].keyには文字列を指定してください")
               Continue For
             End If
             If loadedTypes.ContainsKey(operatorDesc("key")) Then
-              StartupLog.Errors.Add(desc("_src") & ": Operator[" & i & "] (key=" & operatorDesc("key") & ") は重複しているため、反映されませんでした")
+              StartupLog.Errors.Add(desc("__src") & ": Operator[" & i & "] (key=" & operatorDesc("key") & ") は重複しているため、反映されませんでした")
               Continue For
             End If
             _LoadOperatorKeys_Aux(operatorDesc, desc("__src"), i)

@@ -98,11 +98,15 @@ Public Class DesignerToolTests
             {"element", New ArrayList From {New Hashtable From {{"type", "barcode"}, {"ja", "バーコード"},
                 {"properties", New ArrayList From {New Hashtable From {{"key", "code"}, {"ja", "コード"}}}}}}},
             {"method", New ArrayList From {New Hashtable From {{"key", "today"}, {"class", "No.Such.Method"}}}}}
-        Dim env As New Environment(New Environment.StartupLogClass, New List(Of Reflection.Assembly), New List(Of Hashtable) From {ext}, Nothing, Nothing)
+        Dim broken As New Hashtable From {{"__src", "ext/b.json"}, {"method", New ArrayList From {"x"}}, {"operator", "x"}}
+        Dim env As New Environment(New Environment.StartupLogClass, New List(Of Reflection.Assembly), New List(Of Hashtable) From {ext, broken}, Nothing, Nothing)
         Assert.True(env.IsKnownType("barcode"))
         Assert.Contains(DesignerUtil.GetAllProperties(env.GetElementType("barcode")).Cast(Of Hashtable), Function(p) CStr(p("key")) = "code")
         Assert.True(env.MethodHelpSet.Map.ContainsKey("today"))
         Assert.Contains(env.StartupLog.Errors, Function(e) e.Contains("No.Such.Method"))
+        ' A broken method or operator list is logged under its file's name.
+        Assert.Contains("ext/b.json: method[0]にはハッシュを指定してください", env.StartupLog.Errors)
+        Assert.Contains("ext/b.json: operatorにはリストを指定してください", env.StartupLog.Errors)
     End Sub
 
     ''' <summary>The import that the preview's data button runs, storing what it reads.</summary>
