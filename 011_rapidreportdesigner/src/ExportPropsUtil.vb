@@ -95,7 +95,7 @@ Module ExportPropsUtil
 
         If Not cd.Size.NotExtendable Then
             If cd.Size.SpecMax Then
-                s &= cd.Size.Max
+                s &= "-" & cd.Size.Max
             Else
                 s += "-max"
             End If

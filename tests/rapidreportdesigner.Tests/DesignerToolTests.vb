@@ -186,6 +186,7 @@ Public Class DesignerToolTests
         Using f As New DesignerFixture()
             f.Design.GroupDesign.ContentDesigns(0).Desc("elements") = New ArrayList From {
                 New Hashtable From {{"type", "rect"}, {"layout", New Hashtable From {{"x1", 72}, {"y1", 0}, {"x2", 144}, {"y2", 36}}}}}
+            f.Design.GroupDesign.ContentDesigns(0).Desc("size") = New Hashtable From {{"initial", 72}, {"max", 108}}
             f.Controller.Commit(New ModifyEntire(DesignerUtil.TranslateScaleUnit(f.Design, jp.co.systembase.report.Report.EScaleUnit.INCH)))
             Assert.Equal(jp.co.systembase.report.Report.EScaleUnit.INCH, f.Design.PaperDesign.ScaleUnit)
             Dim layout As Hashtable = f.Design.GroupDesign.ContentDesigns(0).Desc("elements")(0)("layout")
@@ -194,7 +195,9 @@ Public Class DesignerToolTests
 
             Dim ms As New MemoryStream()
             ExportPropsUtil.Save(ms, f.Design)
-            Assert.Contains("rect", Text.Encoding.GetEncoding("shift_jis").GetString(ms.ToArray()))
+            Dim csv As String = Text.Encoding.GetEncoding("shift_jis").GetString(ms.ToArray())
+            Assert.Contains("rect", csv)
+            Assert.Contains(",1-1.5,", csv)
 
             Assert.Equal(Environment.ERegistResult.INVALID, f.Controller.Env.Regist("RR-0000-0000", "made-up-key"))
             Assert.True(f.Controller.Env.Trial)
