@@ -44,8 +44,18 @@ Public Class DesignerToolTests
             Dim fields As List(Of String) = context.CollectFieds().List.Select(Function(h) h.Key).ToList()
             Assert.Equal(New List(Of String) From {"点", "名前"}, fields)
             Assert.Contains(context.CollectMethods(), Function(m) m.Key = "sum")
-            Dim frm As New FrmEditExp(".名前", context)
+            Dim frm As New FrmEditExp("sum.点", context)
             frm.Show()
+            Application.DoEvents()
+            ' A double click on the preview data's column puts it at the caret.
+            Dim editor As EditExp = frm.Controls.Find("EditExp", True).Single()
+            Dim table As systembase.table.UTable = editor.Controls.Find("TblField", True).Single()
+            editor.TxtExp.SelectionStart = 0
+            table.UpdateLayout()
+            Dim cell As Rectangle = table.RenderCache.Fields.Single(Function(c) Equals(c.Field.Value, ".名前")).Rect
+            GetType(Control).GetMethod("OnMouseDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(table,
+                {New MouseEventArgs(MouseButtons.Left, 2, cell.X + 2, cell.Y + 2, 0)})
+            Assert.Equal(".名前 sum.点", editor.TxtExp.Text)
             frm.Close()
         End Using
     End Sub
@@ -88,11 +98,15 @@ Public Class DesignerToolTests
             {"element", New ArrayList From {New Hashtable From {{"type", "barcode"}, {"ja", "バーコード"},
                 {"properties", New ArrayList From {New Hashtable From {{"key", "code"}, {"ja", "コード"}}}}}}},
             {"method", New ArrayList From {New Hashtable From {{"key", "today"}, {"class", "No.Such.Method"}}}}}
-        Dim env As New Environment(New Environment.StartupLogClass, New List(Of Reflection.Assembly), New List(Of Hashtable) From {ext}, Nothing, Nothing)
+        Dim broken As New Hashtable From {{"__src", "ext/b.json"}, {"method", New ArrayList From {"x"}}, {"operator", "x"}}
+        Dim env As New Environment(New Environment.StartupLogClass, New List(Of Reflection.Assembly), New List(Of Hashtable) From {ext, broken}, Nothing, Nothing)
         Assert.True(env.IsKnownType("barcode"))
         Assert.Contains(DesignerUtil.GetAllProperties(env.GetElementType("barcode")).Cast(Of Hashtable), Function(p) CStr(p("key")) = "code")
         Assert.True(env.MethodHelpSet.Map.ContainsKey("today"))
         Assert.Contains(env.StartupLog.Errors, Function(e) e.Contains("No.Such.Method"))
+        ' A broken method or operator list is logged under its file's name.
+        Assert.Contains("ext/b.json: method[0]にはハッシュを指定してください", env.StartupLog.Errors)
+        Assert.Contains("ext/b.json: operatorにはリストを指定してください", env.StartupLog.Errors)
     End Sub
 
     ''' <summary>The import that the preview's data button runs, storing what it reads.</summary>
@@ -172,6 +186,7 @@ Public Class DesignerToolTests
         Using f As New DesignerFixture()
             f.Design.GroupDesign.ContentDesigns(0).Desc("elements") = New ArrayList From {
                 New Hashtable From {{"type", "rect"}, {"layout", New Hashtable From {{"x1", 72}, {"y1", 0}, {"x2", 144}, {"y2", 36}}}}}
+            f.Design.GroupDesign.ContentDesigns(0).Desc("size") = New Hashtable From {{"initial", 72}, {"max", 108}}
             f.Controller.Commit(New ModifyEntire(DesignerUtil.TranslateScaleUnit(f.Design, jp.co.systembase.report.Report.EScaleUnit.INCH)))
             Assert.Equal(jp.co.systembase.report.Report.EScaleUnit.INCH, f.Design.PaperDesign.ScaleUnit)
             Dim layout As Hashtable = f.Design.GroupDesign.ContentDesigns(0).Desc("elements")(0)("layout")
@@ -180,7 +195,9 @@ Public Class DesignerToolTests
 
             Dim ms As New MemoryStream()
             ExportPropsUtil.Save(ms, f.Design)
-            Assert.Contains("rect", Text.Encoding.GetEncoding("shift_jis").GetString(ms.ToArray()))
+            Dim csv As String = Text.Encoding.GetEncoding("shift_jis").GetString(ms.ToArray())
+            Assert.Contains("rect", csv)
+            Assert.Contains(",1-1.5,", csv)
 
             Assert.Equal(Environment.ERegistResult.INVALID, f.Controller.Env.Regist("RR-0000-0000", "made-up-key"))
             Assert.True(f.Controller.Env.Trial)
