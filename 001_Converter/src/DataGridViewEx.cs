@@ -58,6 +58,39 @@ namespace Converter.Ctl
             base.OnValidating(e);
         }
 
+        // Mono's own OnLeave commits the cell being edited, also the empty cell of an untouched new row (a number cell
+        // then fails to parse): that row is dropped first, as on leaving it within the grid.
+        protected override void OnLeave(EventArgs e)
+        {
+            Mono_LeaveCell(true);
+            base.OnLeave(e);
+        }
+
+        // Mono's editing control claims every key but the arrows, and its grid then hands the key to no form's
+        // KeyPreview: F5 (登録) typed into a cell did nothing. The key goes on to the form as on Windows.
+        protected override bool ProcessKeyPreview(ref Message m)
+        {
+            if (blnMono && m.Msg == 0x100 && Parent != null && EditingControl is IDataGridViewEditingControl control && control.EditingControlWantsInputKey((Keys)m.WParam.ToInt32() | ModifierKeys, false))
+            {
+                object[] args = { m };
+                return (bool)typeof(Control).GetMethod("ProcessKeyPreview", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(Parent, args);
+            }
+            return base.ProcessKeyPreview(ref m);
+        }
+
+        /// <summary>
+        /// 登録の前に編集中のセルと行を確定する（MonoのValidate()は何もしない）。手を付けていない新しい行は取り消す
+        /// </summary>
+        internal void EndEditRow()
+        {
+            Mono_LeaveCell(true);
+            EndEdit();
+            if (DataSource != null)
+            {
+                BindingContext[DataSource, DataMember].EndCurrentEdit();
+            }
+        }
+
         protected override void OnCellValueChanged(DataGridViewCellEventArgs e)
         {
             blnNewRowEdited = true;

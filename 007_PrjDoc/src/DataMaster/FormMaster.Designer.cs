@@ -35,7 +35,7 @@ namespace PrjDoc.DataMaster
             this.Cmd_Cancel = new System.Windows.Forms.Button();
             this.lbl_Title = new System.Windows.Forms.Label();
             this.Cmd_Delete = new System.Windows.Forms.Button();
-            this.dataGridViewEx1 = new System.Windows.Forms.DataGridView();
+            this.dataGridViewEx1 = new Converter.Ctl.DataGridViewEx();
             ((System.ComponentModel.ISupportInitialize)(this.dataGridViewEx1)).BeginInit();
             this.SuspendLayout();
             // 
@@ -157,7 +157,7 @@ namespace PrjDoc.DataMaster
 
         #endregion
 
-        private System.Windows.Forms.DataGridView dataGridViewEx1;
+        private Converter.Ctl.DataGridViewEx dataGridViewEx1;
         private System.Windows.Forms.Button Cmd_Enter;
         private System.Windows.Forms.Button Cmd_Close;
         private System.Windows.Forms.Button Cmd_Cancel;

@@ -443,6 +443,7 @@ namespace PrjDoc.DataMaster
         {
             // dataGridViewにフォーカスを戻す
             Validate();
+            dataGridViewEx1.EndEditRow();
 
             Error_Chk();
 

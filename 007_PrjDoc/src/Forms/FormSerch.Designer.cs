@@ -20,7 +20,7 @@ namespace PrjDoc.Forms
             System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(FormSerch));
             this.LblNendo = new System.Windows.Forms.Label();
             this.CmbNendo = new System.Windows.Forms.ComboBox();
-            this.dataGridView1 = new System.Windows.Forms.DataGridView();
+            this.dataGridView1 = new Converter.Ctl.DataGridViewEx();
             this.LblCount = new System.Windows.Forms.Label();
             this.Cmd_Delete = new System.Windows.Forms.Button();
             this.Cmd_Enter = new System.Windows.Forms.Button();
@@ -516,7 +516,7 @@ namespace PrjDoc.Forms
 
         private System.Windows.Forms.Label LblNendo;
         private System.Windows.Forms.ComboBox CmbNendo;
-        private System.Windows.Forms.DataGridView dataGridView1;
+        private Converter.Ctl.DataGridViewEx dataGridView1;
         private PrjDoc.Ctr.TextBoxEx TxtSerch;
         private System.Windows.Forms.Label LblCount;
         private System.Windows.Forms.Button Cmd_Delete;

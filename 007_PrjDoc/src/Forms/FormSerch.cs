@@ -1110,6 +1110,7 @@ namespace PrjDoc.Forms
         private async void Cmd_Enter_Click(object? sender, EventArgs e)
         {
             this.Validate();
+            dataGridView1.EndEditRow();
             if (DataTable.GetChanges() == null)
             {
                 System.Windows.Forms.MessageBox.Show("更新されたデータがありません。", "情報", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Asterisk);

@@ -22,7 +22,7 @@ namespace PrjDoc.Forms
             this.Cmd_Cancel = new System.Windows.Forms.Button();
             this.Cmd_Enter = new System.Windows.Forms.Button();
             this.Cmd_Close = new System.Windows.Forms.Button();
-            this.dataGridView1 = new System.Windows.Forms.DataGridView();
+            this.dataGridView1 = new Converter.Ctl.DataGridViewEx();
             ((System.ComponentModel.ISupportInitialize)(this.dataGridView1)).BeginInit();
             this.SuspendLayout();
             // 
@@ -140,6 +140,6 @@ namespace PrjDoc.Forms
         private System.Windows.Forms.Button Cmd_Cancel;
         private System.Windows.Forms.Button Cmd_Enter;
         private System.Windows.Forms.Button Cmd_Close;
-        private System.Windows.Forms.DataGridView dataGridView1;
+        private Converter.Ctl.DataGridViewEx dataGridView1;
     }
 }

@@ -374,9 +374,10 @@ namespace PrjDoc.Forms
         private async void Cmd_Enter_Click(object sender, EventArgs e)
         {
 
-            // Validate commits the cell being edited, so its value is counted in HasErrors and
-            // GetChanges.
+            // The cell and row being edited are committed, so their values are counted in HasErrors
+            // and GetChanges.
             Validate();
+            dataGridView1.EndEditRow();
 
             if (DataTable.HasErrors)
             {

@@ -30,7 +30,7 @@ namespace PrjDoc.Forms
             this.Cmd_Cancel = new System.Windows.Forms.Button();
             this.Cmd_Enter = new System.Windows.Forms.Button();
             this.Cmd_Close = new System.Windows.Forms.Button();
-            this.dataGridView2 = new System.Windows.Forms.DataGridView();
+            this.dataGridView2 = new Converter.Ctl.DataGridViewEx();
             this.splitContainer1 = new System.Windows.Forms.SplitContainer();
             ((System.ComponentModel.ISupportInitialize)(this.dataGridView1)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.dataGridView2)).BeginInit();
@@ -201,7 +201,7 @@ namespace PrjDoc.Forms
         private System.Windows.Forms.Button Cmd_Cancel;
         private System.Windows.Forms.Button Cmd_Enter;
         private System.Windows.Forms.Button Cmd_Close;
-        private System.Windows.Forms.DataGridView dataGridView2;
+        private Converter.Ctl.DataGridViewEx dataGridView2;
         private System.Windows.Forms.SplitContainer splitContainer1;
     }
 }

@@ -275,8 +275,9 @@ namespace PrjDoc.Forms
         /// </summary>
         private async void Cmd_Enter_Click(object sender, EventArgs e)
         {
-            // Commits the cell still being edited, so HasErrors sees its value.
+            // Commits the cell and row still being edited, so HasErrors sees its value.
             Validate();
+            dataGridView2.EndEditRow();
             if (dataTable_定型文.HasErrors)
             {
                 _ = MessageBox.Show("エラーデータを修正してください。", "情報", MessageBoxButtons.OK, MessageBoxIcon.Information);
