@@ -35,7 +35,8 @@ namespace PrjDoc
             }
 
             ClsXmlSettings settings = ClsXmlReadWrite.ReadFromXml();
-            if (settings.GetDBFileName() == null)
+            bool blnPicked = settings.GetDBFileName() == null;
+            if (blnPicked)
             {
                 // No database yet: the user picks one, or names a new one.
                 var ofd = new OpenFileDialog
@@ -50,7 +51,6 @@ namespace PrjDoc
                 }
                 settings.xmlDBPath = Path.GetDirectoryName(ofd.FileName);
                 settings.xmlDBName = Path.GetFileName(ofd.FileName);
-                ClsXmlReadWrite.WriteToXml(settings);
             }
 
             // The settings join folder and file with '\'; they are turned into this system's separator.
@@ -70,6 +70,11 @@ namespace PrjDoc
             {
                 MessageBox.Show(StaticDB.DBPathName + "\n\nは文書管理のデータベースではありません。", "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error);
                 return;
+            }
+            // The choice is saved only once it passes the check, so that the next start asks again.
+            if (blnPicked)
+            {
+                ClsXmlReadWrite.WriteToXml(settings);
             }
 
             // 学校名と登録代号 come from the school's basic settings (table kihon), where there are any.

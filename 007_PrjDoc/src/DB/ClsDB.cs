@@ -1040,7 +1040,8 @@ namespace PrjDoc.DB
 			try
 			{
 				string DBTableName = "name IN (" + string.Join(",", Tables) + ")";
-				if (GetDBTables(File_Name)!.Select(DBTableName).Count() != Tables.Count)
+				// GetDBTables gives null for a file that is not a database
+				if (GetDBTables(File_Name)?.Select(DBTableName).Count() != Tables.Count)
 				{
 					return false;
 				}
