@@ -130,6 +130,21 @@ namespace PrjDoc.Tests
         }
 
         [Fact]
+        public void ATitleTypedIntoTheGridIsSavedByF5WithoutLeavingTheCell()
+        {
+            Documents();
+            Ui.Run(() =>
+            {
+                var form = Open();
+                var grid = Ui.Get<DataGridView>(form, "dataGridView1");
+                grid.CurrentCell = grid.Rows[0].Cells["題名"];    // 3 ＰＴＡ総会
+                Ui.Answer(() => Ui.Type(grid, "ＰＴＡ総会の案内", Keys.F5), "登録しました");
+                form.Close();
+            });
+            Assert.Equal("ＰＴＡ総会の案内", Ui.Query($"SELECT 題名 FROM 文書 WHERE 年度 = {Nendo} AND 文書番号 = 3").Rows[0][0]);
+        }
+
+        [Fact]
         public void CsvExportWritesTheYearInShiftJisWithNamesAndImportAddsOrUpdatesRows()
         {
             Documents();

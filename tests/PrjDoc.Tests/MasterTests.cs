@@ -74,6 +74,50 @@ namespace PrjDoc.Tests
         }
 
         [Fact]
+        public void SimpleMasterTakesRowsTypedIntoItsGridEmptyOrNotAndStillRefusesADuplicateCode()
+        {
+            Ui.NewDB();
+            Ui.Run(() =>
+            {
+                var form = new FormMaster(DBName.受信人);
+                form.Show();
+                var grid = Ui.Get<DataGridView>(form, "dataGridViewEx1");
+                Ui.WaitFor(() => grid.Visible);
+                grid.CurrentCell = grid[1, 0];   // column 0 is the hidden rowid
+                foreach (string text in new[] { "1", "Alpha", "2", "Beta" }) Ui.Type(grid, text);
+                Ui.Answer(() => Ui.Get<Button>(form, "Cmd_Enter").PerformClick(), "登録しました");
+                grid.CurrentCell = grid[1, grid.NewRowIndex];
+                foreach (string text in new[] { "3", "Kyoto" }) Ui.Type(grid, text);
+                Ui.Answer(() => Ui.Get<Button>(form, "Cmd_Enter").PerformClick(), "登録しました");
+                grid.CurrentCell = grid[1, grid.NewRowIndex];
+                foreach (string text in new[] { "1", "Dup" }) Ui.Type(grid, text);
+                Ui.Answer(() => Ui.Get<Button>(form, "Cmd_Enter").PerformClick(), "エラーデータを修正してください");
+                Ui.Get<DataTable>(form, "dataTable").RejectChanges();
+                form.Close();
+            });
+            Assert.Equal(new[] { "1|Alpha", "2|Beta", "3|Kyoto" }, Rows("SELECT * FROM 受信人 ORDER BY ID"));
+        }
+
+        [Fact]
+        public void APhraseTypedIntoANewRowIsSavedByF5WithoutLeavingTheCell()
+        {
+            Ui.NewDB();
+            Ui.Run(() =>
+            {
+                var form = new Form定型文();
+                form.Show();
+                var grid = Ui.Get<DataGridView>(form, "dataGridView2");
+                Ui.WaitFor(() => grid.Visible);
+                Ui.Get<BindingSource>(form, "bindingSource").Position = 2;    // 3 出会者
+                grid.CurrentCell = grid["ID2", 0];
+                Ui.Type(grid, "1");
+                Ui.Answer(() => Ui.Type(grid, "校長", Keys.F5), "登録しました");
+                form.Close();
+            });
+            Assert.Equal(new[] { "3|1|校長" }, Rows("SELECT * FROM 定型文"));
+        }
+
+        [Fact]
         public void SimpleMasterSavesItsRowsAndRefusesADuplicateNumber()
         {
             Ui.NewDB();

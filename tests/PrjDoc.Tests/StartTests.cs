@@ -55,6 +55,32 @@ namespace PrjDoc.Tests
         }
 
         [Fact]
+        public void AFileThatIsNotADatabaseIsRefusedAtTheStartAndTheNextStartAsksAgain()
+        {
+            string text = Path.GetTempFileName();
+            File.WriteAllText(text, "not a database");
+            File.Delete(AppConfig.ConfigPath);
+            try
+            {
+                Ui.Run(() => Ui.Answer(() => typeof(FormMenu).Assembly.GetType("PrjDoc.Program").GetMethod("Main", BindingFlags.NonPublic | BindingFlags.Static).Invoke(null, null),
+                    "文書管理のデータベースではありません", handle: f =>
+                    {
+                        var name = Ui.All(f).OfType<ComboBox>().FirstOrDefault(c => c.DropDownStyle == ComboBoxStyle.DropDown);
+                        if (name == null) return false;
+                        name.Text = text;
+                        Ui.All(f).OfType<Button>().First(b => b.Text == "Open").PerformClick();
+                        return true;
+                    }));
+                Assert.Null(ClsXmlReadWrite.ReadFromXml().GetDBFileName());
+            }
+            finally
+            {
+                File.Delete(AppConfig.ConfigPath);
+                File.Delete(text);
+            }
+        }
+
+        [Fact]
         public void ANewDatabasePassesTheCheckAndAnotherDatabaseDoesNot()
         {
             string file = Ui.NewDB();

@@ -151,6 +151,22 @@ namespace PrjDoc.Tests
             return Seen.ToList();
         }
 
+        /// <summary>A key pressed in control, handed on as the message loop does: PreProcessMessage, then the window procedure.</summary>
+        public static void Key(Control control, Keys key)
+        {
+            Message m = Message.Create(control.Handle, 0x100, (IntPtr)key, IntPtr.Zero);
+            if (!control.PreProcessMessage(ref m)) Call(control, "WndProc", m);
+        }
+
+        /// <summary>Types text into the current cell of grid through its editing control, then presses key.</summary>
+        public static void Type(DataGridView grid, string text, Keys key = Keys.Tab)
+        {
+            grid.BeginEdit(true);
+            grid.EditingControl.Text = text;
+            Key(grid.EditingControl, key);
+            Pump(100);
+        }
+
         public static IEnumerable<Control> All(Control control) =>
             control.Controls.Cast<Control>().SelectMany(c => new[] { c }.Concat(All(c)));
 
