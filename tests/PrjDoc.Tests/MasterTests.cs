@@ -84,14 +84,18 @@ namespace PrjDoc.Tests
                 var grid = Ui.Get<DataGridView>(form, "dataGridViewEx1");
                 Ui.WaitFor(() => grid.Visible);
                 grid.CurrentCell = grid[1, 0];   // column 0 is the hidden rowid
+                var enter = Ui.Get<Button>(form, "Cmd_Enter");
+                Action click = () => { enter.Select(); enter.PerformClick(); };   // the focus leaves the grid first
                 foreach (string text in new[] { "1", "Alpha", "2", "Beta" }) Ui.Type(grid, text);
-                Ui.Answer(() => Ui.Get<Button>(form, "Cmd_Enter").PerformClick(), "登録しました");
+                Ui.Answer(click, "登録しました");
+                grid.Select();
                 grid.CurrentCell = grid[1, grid.NewRowIndex];
                 foreach (string text in new[] { "3", "Kyoto" }) Ui.Type(grid, text);
-                Ui.Answer(() => Ui.Get<Button>(form, "Cmd_Enter").PerformClick(), "登録しました");
+                Ui.Answer(click, "登録しました");
+                grid.Select();
                 grid.CurrentCell = grid[1, grid.NewRowIndex];
                 foreach (string text in new[] { "1", "Dup" }) Ui.Type(grid, text);
-                Ui.Answer(() => Ui.Get<Button>(form, "Cmd_Enter").PerformClick(), "エラーデータを修正してください");
+                Ui.Answer(click, "エラーデータを修正してください");
                 Ui.Get<DataTable>(form, "dataTable").RejectChanges();
                 form.Close();
             });
