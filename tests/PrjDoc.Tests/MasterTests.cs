@@ -42,38 +42,6 @@ namespace PrjDoc.Tests
         }
 
         [Fact]
-        public void FixedPhrasesAreSavedUnderTheChosenCategoryAndAPhraseIsRequired()
-        {
-            Ui.NewDB();
-            Ui.Run(() =>
-            {
-                var form = new Form定型文();
-                form.Show();
-                Ui.WaitFor(() => Ui.Get<DataGridView>(form, "dataGridView2").Visible);
-                Assert.Equal("表示順", Ui.Get<DataGridView>(form, "dataGridView2").Columns["ID2"].HeaderText);
-                var parent = Ui.Get<BindingSource>(form, "bindingSource");
-                var child = Ui.Get<BindingSource>(form, "Child_bindingSource");
-                parent.Position = 2;    // 3 出会者
-
-                var table = Ui.Get<DataTable>(form, "dataTable_定型文");
-                var row = table.NewRow();
-                row["ID2"] = 1;
-                row["定型文"] = "校長";
-                table.Rows.Add(row);
-                row = table.NewRow();
-                row["ID2"] = 2;
-                row["定型文"] = "";
-                table.Rows.Add(row);
-                Ui.Answer(() => Ui.Call(form, "Form定型文_KeyDown", form, new KeyEventArgs(Keys.F5)), "エラーデータを修正してください");
-
-                row["定型文"] = "教頭";
-                Ui.Answer(() => Ui.Call(form, "Form定型文_KeyDown", form, new KeyEventArgs(Keys.F5)), "登録しました");
-                form.Close();
-            });
-            Assert.Equal(new[] { "3|1|校長", "3|2|教頭" }, Rows("SELECT * FROM 定型文 ORDER BY ID2"));
-        }
-
-        [Fact]
         public void SimpleMasterTakesRowsTypedIntoItsGridEmptyOrNotAndStillRefusesADuplicateCode()
         {
             Ui.NewDB();
@@ -103,7 +71,7 @@ namespace PrjDoc.Tests
         }
 
         [Fact]
-        public void APhraseTypedIntoANewRowIsSavedByF5WithoutLeavingTheCell()
+        public void FixedPhrasesTypedIntoNewRowsAreSavedByF5UnderTheChosenCategoryAndAPhraseIsRequired()
         {
             Ui.NewDB();
             Ui.Run(() =>
@@ -112,13 +80,16 @@ namespace PrjDoc.Tests
                 form.Show();
                 var grid = Ui.Get<DataGridView>(form, "dataGridView2");
                 Ui.WaitFor(() => grid.Visible);
+                Assert.Equal("表示順", grid.Columns["ID2"].HeaderText);
                 Ui.Get<BindingSource>(form, "bindingSource").Position = 2;    // 3 出会者
                 grid.CurrentCell = grid["ID2", 0];
-                Ui.Type(grid, "1");
-                Ui.Answer(() => Ui.Type(grid, "校長", Keys.F5), "登録しました");
+                foreach (string text in new[] { "1", "校長", "2" }) Ui.Type(grid, text);
+                Ui.Answer(() => Ui.Type(grid, "", Keys.F5), "エラーデータを修正してください");
+
+                Ui.Answer(() => Ui.Type(grid, "教頭", Keys.F5), "登録しました");   // without leaving the cell
                 form.Close();
             });
-            Assert.Equal(new[] { "3|1|校長" }, Rows("SELECT * FROM 定型文"));
+            Assert.Equal(new[] { "3|1|校長", "3|2|教頭" }, Rows("SELECT * FROM 定型文 ORDER BY ID2"));
         }
 
         [Fact]
