@@ -42,32 +42,51 @@ namespace PrjDoc.Tests
         }
 
         [Fact]
-        public void FixedPhrasesAreSavedUnderTheChosenCategoryAndAPhraseIsRequired()
+        public void SimpleMasterTakesRowsTypedIntoItsGridEmptyOrNotAndStillRefusesADuplicateCode()
+        {
+            Ui.NewDB();
+            Ui.Run(() =>
+            {
+                var form = new FormMaster(DBName.受信人);
+                form.Show();
+                var grid = Ui.Get<DataGridView>(form, "dataGridViewEx1");
+                Ui.WaitFor(() => grid.Visible);
+                grid.CurrentCell = grid[1, 0];   // column 0 is the hidden rowid
+                var enter = Ui.Get<Button>(form, "Cmd_Enter");
+                Action click = () => { enter.Select(); enter.PerformClick(); };   // the focus leaves the grid first
+                foreach (string text in new[] { "1", "Alpha", "2", "Beta" }) Ui.Type(grid, text);
+                Ui.Answer(click, "登録しました");
+                grid.Select();
+                grid.CurrentCell = grid[1, grid.NewRowIndex];
+                foreach (string text in new[] { "3", "Kyoto" }) Ui.Type(grid, text);
+                Ui.Answer(click, "登録しました");
+                grid.Select();
+                grid.CurrentCell = grid[1, grid.NewRowIndex];
+                foreach (string text in new[] { "1", "Dup" }) Ui.Type(grid, text);
+                Ui.Answer(click, "エラーデータを修正してください");
+                Ui.Get<DataTable>(form, "dataTable").RejectChanges();
+                form.Close();
+            });
+            Assert.Equal(new[] { "1|Alpha", "2|Beta", "3|Kyoto" }, Rows("SELECT * FROM 受信人 ORDER BY ID"));
+        }
+
+        [Fact]
+        public void FixedPhrasesTypedIntoNewRowsAreSavedByF5UnderTheChosenCategoryAndAPhraseIsRequired()
         {
             Ui.NewDB();
             Ui.Run(() =>
             {
                 var form = new Form定型文();
                 form.Show();
-                Ui.WaitFor(() => Ui.Get<DataGridView>(form, "dataGridView2").Visible);
-                Assert.Equal("表示順", Ui.Get<DataGridView>(form, "dataGridView2").Columns["ID2"].HeaderText);
-                var parent = Ui.Get<BindingSource>(form, "bindingSource");
-                var child = Ui.Get<BindingSource>(form, "Child_bindingSource");
-                parent.Position = 2;    // 3 出会者
+                var grid = Ui.Get<DataGridView>(form, "dataGridView2");
+                Ui.WaitFor(() => grid.Visible);
+                Assert.Equal("表示順", grid.Columns["ID2"].HeaderText);
+                Ui.Get<BindingSource>(form, "bindingSource").Position = 2;    // 3 出会者
+                grid.CurrentCell = grid["ID2", 0];
+                foreach (string text in new[] { "1", "校長", "2" }) Ui.Type(grid, text);
+                Ui.Answer(() => Ui.Type(grid, "", Keys.F5), "エラーデータを修正してください");
 
-                var table = Ui.Get<DataTable>(form, "dataTable_定型文");
-                var row = table.NewRow();
-                row["ID2"] = 1;
-                row["定型文"] = "校長";
-                table.Rows.Add(row);
-                row = table.NewRow();
-                row["ID2"] = 2;
-                row["定型文"] = "";
-                table.Rows.Add(row);
-                Ui.Answer(() => Ui.Call(form, "Form定型文_KeyDown", form, new KeyEventArgs(Keys.F5)), "エラーデータを修正してください");
-
-                row["定型文"] = "教頭";
-                Ui.Answer(() => Ui.Call(form, "Form定型文_KeyDown", form, new KeyEventArgs(Keys.F5)), "登録しました");
+                Ui.Answer(() => Ui.Type(grid, "教頭", Keys.F5), "登録しました");   // without leaving the cell
                 form.Close();
             });
             Assert.Equal(new[] { "3|1|校長", "3|2|教頭" }, Rows("SELECT * FROM 定型文 ORDER BY ID2"));
