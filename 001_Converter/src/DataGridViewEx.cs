@@ -83,8 +83,9 @@ namespace Converter.Ctl
         /// </summary>
         internal void EndEditRow()
         {
-            Mono_LeaveCell(true);
+            Mono_LeaveCell(false);
             EndEdit();
+            Mono_LeaveCell(true);
             if (DataSource != null)
             {
                 BindingContext[DataSource, DataMember].EndCurrentEdit();
