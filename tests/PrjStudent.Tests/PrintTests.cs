@@ -67,17 +67,20 @@ namespace PrjStudent.Tests
         }
     
         [Fact]
-        public void ClassList_PrintsTheChosenClass()
+        public void ClassList_PrintsTheChosenClass_WithItsGradeClassTeacherAndCount()
         {
             Seed();
+            TestDB.Execute("INSERT INTO Class (Gakunen, Class, Tannin) VALUES ('3', '1', '鈴木')");
             using (var form = new FormM010ClassPrint())
             {
                 form.Show();
                 var classes = (ComboBox)form.Controls.Find("Cmb_Class", true)[0];
                 classes.SelectedValue = "3,1";
-                var (messages, previews) = TestDB.Drive(() => TestDB.Click(form, "btnKensaku"));
+                var (messages, previews) = TestDB.Drive(() => TestDB.Click(form, "btnKensaku"), f => ((FormCheckList)f).PrintChecked());
 
                 Assert.Equal(new[] { "山田", "田中" }, TestDB.Values(previews.Single(), "Name"));
+                var scope = previews.Single().Report.GlobalScope;
+                Assert.Equal(new[] { "3", "1", "鈴木", "2" }, new[] { "Gakunen", "Kumi", "Tannin", "Ninzu" }.Select(key => scope[key]?.ToString()));
             }
         }
 

@@ -228,9 +228,9 @@ namespace PrjStudent.Print
                     printData.G_Kubun = 2;
                 }
 
-                // Both text boxes must be non-empty to open FormM011ClCheck. Otherwise the roster
-                // preview is built directly here.
-                if (txt01Gakunen.Text != "" && txt02Class.Text != "")
+                // A chosen class opens FormM011ClCheck. Otherwise (指定なし) the roster preview is
+                // built directly here.
+                if (Cmb_Class.SelectedValue != DBNull.Value)
                 {
                     this.Hide();
                     FormM011ClCheck tmpFormM011ClCheck = new FormM011ClCheck("Class");
