@@ -145,5 +145,33 @@ namespace PrjStudent.Tests
 
             Assert.Equal("三組", TestDB.Query("SELECT Class FROM ClassMaster WHERE ID = '3'").Rows[0][0]);
         }
+
+        [Fact]
+        public void ClassMasterScreen_StoresRowsTypedWithEnterAndTab_AndAnEditedName()
+        {
+            TestDB.Create();
+            TestDB.Execute("INSERT INTO ClassMaster VALUES ('1', 'A'), ('2', 'B')");
+            using (var form = new FormClassMaster())
+            {
+                form.Show();
+                var grid = (System.Windows.Forms.DataGridView)form.Controls.Find("dataGridViewEx1", true)[0];
+                void Type(int column, int row, string text, System.Windows.Forms.Keys key)
+                {
+                    grid.CurrentCell = grid[column, row];
+                    grid.BeginEdit(true);
+                    grid.EditingControl.Text = text;
+                    typeof(System.Windows.Forms.DataGridView).GetMethod("ProcessDialogKey", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(grid, new object[] { key });
+                }
+                Type(0, 2, "3", System.Windows.Forms.Keys.Enter);
+                Type(1, 2, "C", System.Windows.Forms.Keys.Enter);
+                Type(0, 3, "4", System.Windows.Forms.Keys.Tab);
+                Type(1, 3, "D", System.Windows.Forms.Keys.Tab);
+                Type(1, 1, "Bx", System.Windows.Forms.Keys.Enter);
+                TestDB.CloseDialogs(() => TestDB.Click(form, "Cmd_Enter"));
+            }
+
+            DataTable rows = TestDB.Query("SELECT quote(ID) || '=' || quote(Class) FROM ClassMaster ORDER BY ID");
+            Assert.Equal(new[] { "'1'='A'", "'2'='Bx'", "'3'='C'", "'4'='D'" }, rows.Rows.Cast<DataRow>().Select(r => r[0]));
+        }
     }
 }
