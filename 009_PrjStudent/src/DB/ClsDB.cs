@@ -52,12 +52,13 @@ namespace PrjStudent.DB
             return SelectDB_SQL(dBName, sql);
         }
 
-        public static DataTable SelectDB_SQL(DBName dBName, string sql)
+        public static DataTable SelectDB_SQL(DBName dBName, string sql, params SQLiteParameter[] parameters)
         {
             var dataTable = new DataTable(Get_DBName(dBName));
             using (var cn = new SQLiteConnection(sb_Ini(dBName)))
             using (var da = new SQLiteDataAdapter(sql, cn))
             {
+                da.SelectCommand.Parameters.AddRange(parameters);
                 da.Fill(dataTable);
             }
             return dataTable;

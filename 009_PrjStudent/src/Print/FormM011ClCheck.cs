@@ -19,13 +19,13 @@ namespace PrjStudent.Print
                 + ",SeirekiBirthDay,ZaigakuCD,Syussinkou,ParentName,ParentNamekana,PostNo,ParentAddress,Tel,KumiNo"
                 + ",Class.Tannin,Class.FukuTannin from SeitoDaicyo as seito"
                 + " Left join Class on seito.Gakunen = Class.Gakunen and seito.Class = Class.Class"
-                + " Where seito.Class = '" + _printData.Kumi.Replace("'", "''") + "'";
+                + " Where seito.Class = @Class";
             if (_printData.Gakunen != null)
             {
-                strSql += " And seito.Gakunen = '" + _printData.Gakunen.Replace("'", "''") + "'";
+                strSql += " And seito.Gakunen = @Gakunen";
             }
             strSql += (ClsGlobalVar._sortSqlKey ?? "").Replace("Length(Class)", "Length(seito.Class)");
-            DataTable table = Read(strSql);
+            DataTable table = DB.ClsDB.SelectDB_SQL(DB.DBName.生徒台帳, strSql, new System.Data.SQLite.SQLiteParameter("@Class", _printData.Kumi), new System.Data.SQLite.SQLiteParameter("@Gakunen", _printData.Gakunen));
             table.Columns.Add("SeirekiBirthDayCast", typeof(DateTime));
             foreach (DataRow row in table.Rows)
             {

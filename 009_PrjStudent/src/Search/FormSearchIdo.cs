@@ -2,8 +2,6 @@ using System;
 using System.Data;
 using System.Data.SQLite;
 using System.Windows.Forms;
-using PrjStudent.Ini;
-using PrjStudent.Lib;
 
 namespace PrjStudent.Search
 {
@@ -22,7 +20,6 @@ namespace PrjStudent.Search
 
         private readonly DataGridView dataGridView1 = new DataGridView { Dock = DockStyle.Fill, ReadOnly = true, AllowUserToAddRows = false, SelectionMode = DataGridViewSelectionMode.FullRowSelect };
         private readonly Button btnSelect = new Button { Text = "選択", Dock = DockStyle.Bottom };
-        private readonly ClsUtility cUtil = new ClsUtility();
 
         public FormSearchIdo()
         {
@@ -39,18 +36,11 @@ namespace PrjStudent.Search
         public DataTable SearchTable()
         {
             string strSql = "select SeiriNo,Kubun,Name from " + (PpKbn == 1 ? "TaigakuKyugaku" : "TennyuTensyutu")
-                + " where NendoKubun = " + PpNendo + " and NendoWareki = " + cUtil.FncAddCortStr(PpGengo);
+                + " where NendoKubun = @NendoKubun and NendoWareki = @NendoWareki";
             if (!string.IsNullOrEmpty(PpStrCond))
                 strSql += " and " + PpStrCond;
             strSql += " order by SeiriNo";
-            using (SQLiteConnection conn = new SQLiteConnection("Data Source = " + StaticDB.DBPathName))
-            {
-                conn.Open();
-                var cDbW = new ClsDbSql2(strSql);
-                cDbW.pConn = conn;
-                cDbW.read();
-                return cDbW.pTable;
-            }
+            return DB.ClsDB.SelectDB_SQL(DB.DBName.生徒台帳, strSql, new SQLiteParameter("@NendoKubun", PpNendo), new SQLiteParameter("@NendoWareki", PpGengo));
         }
 
         private void SelectRow()

@@ -41,7 +41,8 @@ namespace PrjStudent.Print.Sotugyo
         public static int SetSyosyoNo(int startNo)
         {
             DataTable table = DB.ClsDB.SelectDB_SQL(DB.DBName.生徒台帳,
-                "select SeitoCode, SyosyoNo from SeitoDaicyo where ZaigakuCD = '在学' and Gakunen = '" + ClsGlobalVar._maxGakunen + "'" + ClsGlobalVar._sortSqlKey);
+                "select SeitoCode, SyosyoNo from SeitoDaicyo where ZaigakuCD = '在学' and Gakunen = @Gakunen" + ClsGlobalVar._sortSqlKey,
+                new System.Data.SQLite.SQLiteParameter("@Gakunen", ClsGlobalVar._maxGakunen.ToString()));
             table.Columns.Add("SelectChk", typeof(bool));
             for (int i = 0; i < table.Rows.Count; i++)
             {

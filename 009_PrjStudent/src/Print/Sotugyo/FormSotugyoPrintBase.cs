@@ -69,10 +69,10 @@ namespace PrjStudent.Print.Sotugyo
         /// </summary>
         public DataTable SelectStudents()
         {
-            string sql = "select * from SeitoDaicyo where ZaigakuCD = '在学' and Gakunen = '" + ClsGlobalVar._maxGakunen + "'";
+            string sql = "select * from SeitoDaicyo where ZaigakuCD = '在学' and Gakunen = @Gakunen";
             if (IsZenkiKouki)
             {
-                sql += " and SotugyouKubunCD = " + (rbKouki.Checked ? "2" : "1");
+                sql += " and SotugyouKubunCD = @SotugyouKubunCD";
             }
             if (UsesSyosyoNo)
             {
@@ -82,7 +82,8 @@ namespace PrjStudent.Print.Sotugyo
             {
                 sql += ClsGlobalVar._sortSqlKey;
             }
-            DataTable table = DB.ClsDB.SelectDB_SQL(DB.DBName.生徒台帳, sql);
+            DataTable table = DB.ClsDB.SelectDB_SQL(DB.DBName.生徒台帳, sql, new System.Data.SQLite.SQLiteParameter("@Gakunen", ClsGlobalVar._maxGakunen.ToString()),
+                new System.Data.SQLite.SQLiteParameter("@SotugyouKubunCD", rbKouki.Checked ? "2" : "1"));
             table.Columns.Add("SeirekiBirthDayCast", typeof(DateTime));
             foreach (DataRow row in table.Rows)
             {

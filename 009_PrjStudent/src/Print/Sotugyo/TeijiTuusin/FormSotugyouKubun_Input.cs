@@ -33,7 +33,8 @@ namespace PrjStudent.Print.Sotugyo.TeijiTuusin
             {
                 dataTable = DB.ClsDB.SelectDB_SQL(DB.DBName.生徒台帳,
                     "select SeitoCode, Gakka, Gakunen, Class, SyssekiNo, Name, SotugyouKubun, SotugyouKubunCD from SeitoDaicyo"
-                    + " where ZaigakuCD = '在学' and Gakunen = '" + ClsGlobalVar._maxGakunen + "'" + ClsGlobalVar._sortSqlKey);
+                    + " where ZaigakuCD = '在学' and Gakunen = @Gakunen" + ClsGlobalVar._sortSqlKey,
+                    new System.Data.SQLite.SQLiteParameter("@Gakunen", ClsGlobalVar._maxGakunen.ToString()));
                 Dgv1.AutoGenerateColumns = false;
                 foreach (DataColumn column in dataTable.Columns)
                 {

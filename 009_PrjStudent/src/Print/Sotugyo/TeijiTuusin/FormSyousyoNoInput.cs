@@ -48,7 +48,8 @@ namespace PrjStudent.Print.Sotugyo.TeijiTuusin
         {
             dataTable = DB.ClsDB.SelectDB_SQL(DB.DBName.生徒台帳,
                 "select SeitoCode, Gakka, Gakunen, Class, SyssekiNo, Name, SyosyoNo from SeitoDaicyo where ZaigakuCD = '在学'"
-                + " and SotugyouKubunCD = " + (rbKouki.Checked ? "2" : "1") + ClsGlobalVar._sortSqlKey);
+                + " and SotugyouKubunCD = @SotugyouKubunCD" + ClsGlobalVar._sortSqlKey,
+                new System.Data.SQLite.SQLiteParameter("@SotugyouKubunCD", rbKouki.Checked ? "2" : "1"));
             dataTable.Columns.Add("SelectChk", typeof(bool)).SetOrdinal(0);
             foreach (DataRow row in dataTable.Rows)
             {
