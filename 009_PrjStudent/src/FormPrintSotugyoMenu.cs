@@ -212,6 +212,10 @@ namespace PrjStudent
             frm.ShowDialog(this);
             this.Show();
             Lbl00Kakushi.Dock = DockStyle.None;
+            // Mono's Dock setter puts the strip's bounds back without resizing its window, which
+            // would go on covering the menu: a changed height makes the window follow.
+            Lbl00Kakushi.Height = 0;
+            Lbl00Kakushi.Height = 5;
 
             //フォーカスを移動する
             SetFocus();
