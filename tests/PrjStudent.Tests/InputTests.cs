@@ -1,3 +1,5 @@
+using System;
+using System.Collections.Generic;
 using System.Data;
 using System.Linq;
 using PrjStudent.DB;
@@ -55,6 +57,52 @@ namespace PrjStudent.Tests
 
                 Assert.Equal("1099", TestDB.Query("SELECT GakusekiNO FROM TaigakuKyugaku").Rows[0][0]);
                 Assert.True(form.Enabled);
+            }
+        }
+
+        [Fact]
+        public void WithdrawalTable_ClosesOnYesAndOnNo_WhileTheWindowManagerKeepsTheInputScreenActive()
+        {
+            TestDB.Create();
+            IntPtr display = TestDB.XOpenDisplay(null), root = TestDB.XDefaultRootWindow(display), active = TestDB.XInternAtom(display, "_NET_ACTIVE_WINDOW", false);
+            using (var form = new InputSeitoIdo.FormSeitoIdo1 { PpGengo = "令和", PpNendo = "8" })
+            using (var answer = new System.Windows.Forms.Timer { Interval = 50 })
+            using (var giveUp = new System.Windows.Forms.Timer { Interval = 3000 })
+            {
+                string reply = null;
+                var stuck = new List<string>();
+                answer.Tick += (s, e) => System.Windows.Forms.Application.OpenForms.Cast<System.Windows.Forms.Form>()
+                    .SelectMany(f => f.Controls.OfType<System.Windows.Forms.Button>()).FirstOrDefault(b => b.Text == reply)?.PerformClick();
+                // A screen that does not close is given up on: the active window goes back to none.
+                giveUp.Tick += (s, e) => { stuck.Add(reply); TestDB.XDeleteProperty(display, root, active); TestDB.XFlush(display); };
+                answer.Start();
+                try
+                {
+                    // The input screen is opened from the menu as a dialog, and opens the table screen.
+                    TestDB.Drive(() => form.ShowDialog(), f =>
+                    {
+                        if (f != form)
+                            TestDB.Click(f, "CmdEXE");
+                        else
+                            foreach (string r in new[] { "Yes", "No" })
+                            {
+                                // A window manager that gives no focus to a newly opened screen leaves the input screen active.
+                                TestDB.XChangeProperty(display, root, active, (IntPtr)33, 32, 0, new[] { form.Handle }, 1);
+                                TestDB.XFlush(display);
+                                reply = r;
+                                giveUp.Start();
+                                TestDB.Click(form, "BtnPf04");
+                                giveUp.Stop();
+                            }
+                    });
+                }
+                finally
+                {
+                    TestDB.XDeleteProperty(display, root, active);
+                    TestDB.XFlush(display);
+                }
+
+                Assert.Empty(stuck);
             }
         }
 

@@ -57,13 +57,6 @@ namespace PrjStudent.Tests
             Assert.Equal(27, opened.Count);
         }
 
-        [System.Runtime.InteropServices.DllImport("libX11")]
-        static extern IntPtr XOpenDisplay(string name);
-        [System.Runtime.InteropServices.DllImport("libX11")]
-        static extern IntPtr XDefaultRootWindow(IntPtr display);
-        [System.Runtime.InteropServices.DllImport("libX11")]
-        static extern bool XTranslateCoordinates(IntPtr display, IntPtr from, IntPtr to, int x, int y, out int toX, out int toY, out IntPtr child);
-
         [Fact]
         public void GraduationMenu_AfterCertificateNumbers_AClickOnEachButtonReachesIt()
         {
@@ -75,14 +68,14 @@ namespace PrjStudent.Tests
                 System.Windows.Forms.Application.DoEvents();
 
                 // The X server's deepest window at each button's centre, where a click lands.
-                IntPtr display = XOpenDisplay(null), root = XDefaultRootWindow(display);
+                IntPtr display = TestDB.XOpenDisplay(null), root = TestDB.XDefaultRootWindow(display);
                 foreach (string name in new[] { "btnC01_Syousyo", "btnC03_Jyousyo", "btnC04_Daicyo", "btnC05_Yomiage", "btnC06_Meibo", "btnEnd" })
                 {
                     var button = menu.Controls.Find(name, true)[0];
                     var centre = button.PointToScreen(new System.Drawing.Point(button.Width / 2, button.Height / 2));
                     IntPtr window = IntPtr.Zero, child = root;
                     while (child != IntPtr.Zero)
-                        XTranslateCoordinates(display, root, window = child, centre.X, centre.Y, out _, out _, out child);
+                        TestDB.XTranslateCoordinates(display, root, window = child, centre.X, centre.Y, out _, out _, out child);
                     Assert.Same(button, System.Windows.Forms.Control.FromChildHandle(window));
                 }
             }

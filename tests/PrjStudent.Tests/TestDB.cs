@@ -20,6 +20,22 @@ namespace PrjStudent.Tests
     /// </summary>
     internal static class TestDB
     {
+        // The X server, as a window manager or a mouse click sees the program's windows.
+        [System.Runtime.InteropServices.DllImport("libX11")]
+        public static extern IntPtr XOpenDisplay(string name);
+        [System.Runtime.InteropServices.DllImport("libX11")]
+        public static extern IntPtr XDefaultRootWindow(IntPtr display);
+        [System.Runtime.InteropServices.DllImport("libX11")]
+        public static extern bool XTranslateCoordinates(IntPtr display, IntPtr from, IntPtr to, int x, int y, out int toX, out int toY, out IntPtr child);
+        [System.Runtime.InteropServices.DllImport("libX11")]
+        public static extern IntPtr XInternAtom(IntPtr display, string name, bool onlyIfExists);
+        [System.Runtime.InteropServices.DllImport("libX11")]
+        public static extern int XChangeProperty(IntPtr display, IntPtr window, IntPtr property, IntPtr type, int format, int mode, IntPtr[] data, int count);
+        [System.Runtime.InteropServices.DllImport("libX11")]
+        public static extern int XDeleteProperty(IntPtr display, IntPtr window, IntPtr property);
+        [System.Runtime.InteropServices.DllImport("libX11")]
+        public static extern int XFlush(IntPtr display);
+
         public static string Create()
         {
             System.Globalization.CultureInfo.DefaultThreadCurrentCulture = System.Threading.Thread.CurrentThread.CurrentCulture = new System.Globalization.CultureInfo("ja-JP");

@@ -1328,9 +1328,10 @@ namespace PrjStudent.Search
                 } // End Using
             }
             // The form is closed whether or not the user confirmed, so answering No closes it
-            // without saving. PpGyoPos changes only on Yes. Close, not Dispose: Mono leaves the
-            // screen that opened this one disabled after a Dispose.
-            Close();
+            // without saving. PpGyoPos changes only on Yes. Not Dispose: Mono leaves the screen
+            // that opened this one disabled after a Dispose. Not Close: Mono ignores it while the
+            // window manager still has the opening screen active.
+            DialogResult = DialogResult.Cancel;
         }
 
         private void Dgv1_CellValidated(object sender, DataGridViewCellEventArgs e)
