@@ -702,6 +702,10 @@ namespace PrjStaff2.Huyou
 
         private void Cmd_Delete_Click(object sender, EventArgs e)
         {
+            // Monoでは行ヘッダーのクリックで現在の行が動かないので、編集を終えて選ばれた行を現在の行にする
+            customHeaderDataGridView1.EndEdit();
+            DataGridViewRow selected = customHeaderDataGridView1.SelectedRows.Cast<DataGridViewRow>().FirstOrDefault(r => !r.IsNewRow);
+            if (selected != null) Child_bindingSource.Position = selected.Index;
             if (Child_bindingSource.Current == null)
             {
                 return;

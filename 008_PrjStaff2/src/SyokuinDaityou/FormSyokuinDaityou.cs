@@ -77,7 +77,10 @@ namespace PrjStaff2.SyokuinDaityou
             }
             foreach (TextBox tb in new[] { tb_Birthday, tb_Saiyouday, tb_Genkouday })
             {
-                tb.DataBindings.Add(new Binding("Text", bindingSource, tb.Name.Substring(3), true, DataSourceUpdateMode.OnPropertyChanged, DBNull.Value, "yyyy/MM/dd") { NullValue = "" });
+                // Monoはコンストラクターの書式設定の指定を捨て（書きかけの日付で例外）、空の文字をDateTime.MinValueにする
+                Binding binding = new Binding("Text", bindingSource, tb.Name.Substring(3), true, DataSourceUpdateMode.OnPropertyChanged, DBNull.Value, "yyyy/MM/dd") { NullValue = "", FormattingEnabled = true };
+                binding.Parse += (s, e) => { if (e.Value as string == "") e.Value = DBNull.Value; };
+                tb.DataBindings.Add(binding);
             }
             foreach (var m in masters)
             {

@@ -62,7 +62,8 @@ namespace PrjStaff2.Tuukin
 
         private void Bind(Control control, string column)
         {
-            control.DataBindings.Add(new Binding("Text", bindingSource, column, true, DataSourceUpdateMode.OnPropertyChanged, DBNull.Value) { NullValue = "" });
+            // Monoはコンストラクターの書式設定の指定を捨てる（数値でない文字で例外）
+            control.DataBindings.Add(new Binding("Text", bindingSource, column, true, DataSourceUpdateMode.OnPropertyChanged, DBNull.Value) { NullValue = "", FormattingEnabled = true });
         }
 
         /// <summary>
