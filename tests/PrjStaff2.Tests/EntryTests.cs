@@ -152,5 +152,67 @@ namespace PrjStaff2.Tests
             var rows = TestDB.Query("SELECT HuyouID, Name, Birthday FROM HuyouDaityou ORDER BY HuyouID").Rows.Cast<DataRow>().Select(r => $"{r[0]} {r[1]} {r[2]:yyyy-MM-dd}");
             Assert.Equal(new[] { "1 田中 太郎 2015-06-01", "2 田中 二郎 2020-05-03" }, rows);
         }
+
+        [Fact]
+        public void StaffLedger_DatesTypedKeyByKey_AreSaved_AndAnEmptyDateStaysEmpty()
+        {
+            TestDB.Seed();
+            var (messages, _) = TestDB.OnForm(new FormSyokuinDaityou(), f =>
+            {
+                TestDB.Click(f, "Cmd_New");
+                TestDB.Type(TestDB.Control<TextBox>(f, "tb_SyokuinID"), "900004");
+                TestDB.Type(TestDB.Control<TextBox>(f, "tb_Birthday"), "1995/04/15");
+                TestDB.Click(f, "Cmd_Enter");
+            }, null, DialogResult.Yes);
+
+            Assert.Contains("登録しました", messages[0]);
+            DataRow row = TestDB.Query("SELECT * FROM SyokuinDaityou WHERE SyokuinID = '900004'").Rows[0];
+            Assert.Equal(new DateTime(1995, 4, 15), row["Birthday"]);
+            Assert.Equal(DBNull.Value, row["Saiyouday"]);
+        }
+
+        [Fact]
+        public void Dependants_DeleteTakesTheRowChosenByItsHeader_AndKeepsTheEditOnItsRow()
+        {
+            TestDB.Seed();
+            TestDB.Execute("INSERT INTO HuyouDaityou (SyokuinID, HuyouID, Name, Birthday, ZokugaraID, Huyouteate) VALUES ('900002', 1, '田中 一郎', '2015-06-01', 1, 1), ('900002', 2, '田中 花', '2017-02-01', 2, 1)");
+            TestDB.OnForm(new FormHuyou(), f =>
+            {
+                var staff = TestDB.Control<DataGridView>(f, "dataGridViewEx1");
+                TestDB.MouseClick(staff, staff.GetCellDisplayRectangle(1, 1, false).Location + new System.Drawing.Size(5, 5));
+                var grid = TestDB.Control<DataGridView>(f, "customHeaderDataGridView1");
+                grid.CurrentCell = grid["Name", 0];
+                TestDB.Type(grid.EditingControl, "田中 太郎");
+                TestDB.MouseClick(grid, grid.GetCellDisplayRectangle(-1, 1, false).Location + new System.Drawing.Size(5, 5));
+                TestDB.Click(f, "Cmd_Delete");
+                TestDB.Click(f, "Cmd_Enter");
+            }, null, DialogResult.Yes);
+
+            var rows = TestDB.Query("SELECT HuyouID, Name FROM HuyouDaityou").Rows.Cast<DataRow>().Select(r => $"{r[0]} {r[1]}");
+            Assert.Equal(new[] { "1 田中 太郎" }, rows);
+        }
+
+        [Fact]
+        public void CodeMaster_TwoRowsTypedAndSavedAtOnce_AreStored_UnderJapaneseHeaders()
+        {
+            TestDB.Seed();
+            string[] headers = null;
+            var (messages, _) = TestDB.OnForm(new FormMasterMenu(), menu => TestDB.Click(menu, "Cmd_Kyouka"), f =>
+            {
+                var grid = TestDB.Control<DataGridView>(f, "dataGridViewEx1");
+                headers = grid.Columns.Cast<DataGridViewColumn>().Select(c => c.HeaderText).ToArray();
+                grid.CurrentCell = grid[0, 2];
+                foreach (string text in new[] { "3", "英語", "4", "理科" })
+                {
+                    TestDB.Type(grid.EditingControl, text);
+                    if (text != "理科") TestDB.Press(grid.EditingControl, Keys.Tab);
+                }
+                TestDB.Click(f, "Cmd_Enter");
+            });
+
+            Assert.Equal(new[] { "No", "教　科" }, headers);
+            Assert.Equal(new[] { "情報 登録しました。" }, messages.Select(m => m.Trim()));
+            Assert.Equal(new[] { "1 国語", "2 数学", "3 英語", "4 理科" }, TestDB.Query("SELECT * FROM Kyouka ORDER BY ID").Rows.Cast<DataRow>().Select(r => $"{r[0]} {r[1]}"));
+        }
     }
 }

@@ -158,6 +158,28 @@ namespace PrjStaff2.Tests
             ((Button)form.Controls.Find(buttonName, true)[0]).PerformClick();
         }
 
+        private static readonly MethodInfo wndProc = typeof(Control).GetMethod("WndProc", BindingFlags.Instance | BindingFlags.NonPublic);
+
+        /// <summary>Types the text key by key (WM_CHAR) into the control.</summary>
+        public static void Type(Control control, string text)
+        {
+            foreach (char c in text) wndProc.Invoke(control, new object[] { Message.Create(control.Handle, 0x0102, (IntPtr)c, IntPtr.Zero) });
+        }
+
+        /// <summary>Presses a key (WM_KEYDOWN) on the control, as the message loop hands it on.</summary>
+        public static void Press(Control control, Keys key)
+        {
+            Message m = Message.Create(control.Handle, 0x0100, (IntPtr)key, IntPtr.Zero);
+            if (!control.PreProcessMessage(ref m)) wndProc.Invoke(control, new object[] { m });
+        }
+
+        /// <summary>Clicks the left button at a point of the control.</summary>
+        public static void MouseClick(Control control, System.Drawing.Point p)
+        {
+            foreach (int msg in new[] { 0x0201, 0x0202 })
+                wndProc.Invoke(control, new object[] { Message.Create(control.Handle, msg, (IntPtr)(msg == 0x0201 ? 1 : 0), (IntPtr)((p.Y << 16) | p.X)) });
+        }
+
         public static T Control<T>(Form form, string name) where T : Control => (T)form.Controls.Find(name, true)[0];
 
         public static T Field<T>(object obj, string name)

@@ -40,6 +40,23 @@ namespace PrjStaff2.Tests
         }
 
         [Fact]
+        public void Commuting_ALetterTypedIntoDistanceOrAmount_IsIgnored_WithoutClosingTheScreen()
+        {
+            TestDB.Seed();
+            var (messages, _) = TestDB.OnForm(new FormTuukin(), f =>
+            {
+                var staff = TestDB.Field<BindingSource>(f, "bindingSource_Syokuin");
+                staff.Position = staff.Find("SyokuinID", "900002");
+                TestDB.Type(TestDB.Control<TextBox>(f, "tb_Kyori1"), "2a");
+                TestDB.Type(TestDB.Control<TextBox>(f, "tb_Kingaku1"), "4200x");
+                TestDB.Click(f, "Cmd_Enter");
+            });
+
+            Assert.Contains("登録しました", messages.Single());
+            Assert.Equal("900002 2 4200", string.Join(" ", TestDB.Query("SELECT SyokuinID, Kyori1, Kingaku1 FROM TuukinDaityou").Rows[0].ItemArray));
+        }
+
+        [Fact]
         public void Attendance_WhoIsCounted_AndTheMonthsFigures_AreSaved()
         {
             TestDB.Seed();

@@ -90,6 +90,8 @@ namespace PrjStaff2.DataMaster
 
             bindingSource.DataSource = dataTable;
             dataGridViewEx1.DataSource = bindingSource;
+            // Monoは隠した表を表示するときに列を作り直すので、列の設定の前に表示する
+            dataGridViewEx1.Visible = true;
             Dgv_Ini();
 
             // These handlers are attached only after loading and column setup. The loaded values
@@ -103,9 +105,6 @@ namespace PrjStaff2.DataMaster
             // Runs once on load so that duplicates already in the table are flagged before any
             // edit.
             Error_Chk();
-            // The grid stays hidden from the designer until headers, widths and row errors are in
-            // place.
-            dataGridViewEx1.Visible = true;
             PrjStaff2.Debug.Form_Status.Row_Status_Update(this, new BindingSource[] { bindingSource });
         }
 
@@ -409,6 +408,12 @@ namespace PrjStaff2.DataMaster
         {
             // Commits any cell still being edited so the check below sees its value.
             Validate();
+            // MonoのValidateは何もしないので、編集中のセルと行をここで確定する（何も入れていない新しい行は確定しない）
+            if (!(bindingSource.Current is DataRowView view && view.IsNew && Array.TrueForAll(view.Row.ItemArray, v => v == DBNull.Value) && (dataGridViewEx1.EditingControl?.Text ?? "") == ""))
+            {
+                dataGridViewEx1.EndEdit();
+                bindingSource.EndEdit();
+            }
 
             // エラーチェック
             Error_Chk();
