@@ -546,7 +546,7 @@ namespace PrjStaff2.DB
         /// <param name="WHERE"></param>
         /// <param name="ORDERBY"></param>
         /// <returns></returns>
-        public static DataTable SelectDB_Where(DBName dBName, string WHERE, string ORDERBY = null)
+        public static DataTable SelectDB_Where(DBName dBName, string WHERE, string ORDERBY = null, params SQLiteParameter[] parameters)
         {
             String SQL_str = null;
 
@@ -558,7 +558,7 @@ namespace PrjStaff2.DB
             {
                 SQL_str = @"SELECT * FROM " + DBName_Str[(int)dBName] + (string.IsNullOrWhiteSpace(WHERE) ? "" : $" WHERE {WHERE}") + (string.IsNullOrWhiteSpace(ORDERBY) ? "" : $" ORDER BY {ORDERBY}");
             }
-            return Get_Table(dBName, SQL_str);
+            return Get_Table(dBName, SQL_str, parameters);
         }
 
         /// <summary>
@@ -577,7 +577,7 @@ namespace PrjStaff2.DB
         /// <summary>
         /// 指定データを取得
         /// </summary>
-        private static DataTable Get_Table(DBName dBName, String SQL)
+        private static DataTable Get_Table(DBName dBName, String SQL, params SQLiteParameter[] parameters)
         {
             DataTable dataTable = new DataTable();
 
@@ -590,6 +590,7 @@ namespace PrjStaff2.DB
                     {
                         using (SQLiteDataAdapter sda = new SQLiteDataAdapter(sqlitecommand.CommandText, sqliteconnection))
                         {
+                            sda.SelectCommand.Parameters.AddRange(parameters);
                             sda.Fill(dataTable);
                         }
                     }

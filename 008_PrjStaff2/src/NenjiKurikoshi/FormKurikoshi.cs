@@ -53,7 +53,7 @@ namespace PrjStaff2.NenjiKurikoshi
             {
                 dataTable.Columns.Add(c.ColumnName, c.DataType);
             }
-            DataTable kurikoshi = ClsDB.SelectDB_Where(DBName.繰越台帳, "Year = " + year);
+            DataTable kurikoshi = ClsDB.SelectDB_Where(DBName.繰越台帳, "Year = @Year", null, new System.Data.SQLite.SQLiteParameter("@Year", year));
             DataTable syokuin = ClsDB.SelectDB(DBName.職員台帳);
             foreach (DataRow s in new DataView(syokuin) { Sort = "SyokuID ASC, SortID ASC, SyokuinID ASC" }.ToTable().Rows)
             {
