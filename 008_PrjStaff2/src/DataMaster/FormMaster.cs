@@ -409,11 +409,7 @@ namespace PrjStaff2.DataMaster
             // Commits any cell still being edited so the check below sees its value.
             Validate();
             // MonoのValidateは何もしないので、編集中のセルと行をここで確定する（何も入れていない新しい行は確定しない）
-            if (!(bindingSource.Current is DataRowView view && view.IsNew && Array.TrueForAll(view.Row.ItemArray, v => v == DBNull.Value) && (dataGridViewEx1.EditingControl?.Text ?? "") == ""))
-            {
-                dataGridViewEx1.EndEdit();
-                bindingSource.EndEdit();
-            }
+            dataGridViewEx1.EndEditRow();
 
             // エラーチェック
             Error_Chk();
