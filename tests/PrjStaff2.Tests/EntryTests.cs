@@ -162,12 +162,14 @@ namespace PrjStaff2.Tests
                 TestDB.Click(f, "Cmd_New");
                 TestDB.Type(TestDB.Control<TextBox>(f, "tb_SyokuinID"), "900004");
                 TestDB.Type(TestDB.Control<TextBox>(f, "tb_Birthday"), "1995/04/15");
+                TestDB.Type(TestDB.Control<TextBox>(f, "tb_Genkouday"), "2020/04/01");
                 TestDB.Click(f, "Cmd_Enter");
-            }, null, DialogResult.Yes);
+            });
 
-            Assert.Contains("登録しました", messages[0]);
+            Assert.Contains("登録しました", messages.Single()); // and closing right after asks nothing
             DataRow row = TestDB.Query("SELECT * FROM SyokuinDaityou WHERE SyokuinID = '900004'").Rows[0];
             Assert.Equal(new DateTime(1995, 4, 15), row["Birthday"]);
+            Assert.Equal(new DateTime(2020, 4, 1), row["Genkouday"]);
             Assert.Equal(DBNull.Value, row["Saiyouday"]);
         }
 

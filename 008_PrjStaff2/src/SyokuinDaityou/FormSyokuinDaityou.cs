@@ -74,6 +74,8 @@ namespace PrjStaff2.SyokuinDaityou
             foreach (TextBox tb in new[] { tb_SyokuinID, tb_SyokuinName, tb_SyokuinKana, tb_Gakunen, tb_Class, tb_Menkyo, tb_MenkyoYear, tb_PostNo, tb_Address, tb_Tel, tb_Bikou })
             {
                 tb.DataBindings.Add(new Binding("Text", bindingSource, tb.Name.Substring(3), true, DataSourceUpdateMode.OnPropertyChanged, DBNull.Value, "") { NullValue = "" });
+                // Monoは表示した空の文字をそのまま書き戻す（DBNullが""になり、登録の後に閉じると未登録と問う）
+                tb.DataBindings[0].Parse += (s, e) => { if (e.Value as string == "") e.Value = DBNull.Value; };
             }
             foreach (TextBox tb in new[] { tb_Birthday, tb_Saiyouday, tb_Genkouday })
             {
