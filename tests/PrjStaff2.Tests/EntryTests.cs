@@ -195,6 +195,37 @@ namespace PrjStaff2.Tests
         }
 
         [Fact]
+        public void DependantsAndAllowance_ClosedRightAfterASave_AskNothing()
+        {
+            TestDB.Seed();
+            TestDB.Execute("INSERT INTO Jidouteategaku VALUES (15000, 10000, 15500, 10500, 5000)");
+            TestDB.Execute($"INSERT INTO HuyouDaityou (SyokuinID, HuyouID, Name, Birthday, ZokugaraID, Huyouteate) VALUES ('900002', 1, '田中 一郎', '{DateTime.Today.Year - 10}-06-01', 1, 1), ('900002', 2, '田中 花', '{DateTime.Today.Year - 8}-02-01', 2, 1)");
+            var (messages, _) = TestDB.OnForm(new FormHuyou(), f =>
+            {
+                var staff = TestDB.Control<DataGridView>(f, "dataGridViewEx1");
+                TestDB.MouseClick(staff, staff.GetCellDisplayRectangle(1, 1, false).Location + new System.Drawing.Size(5, 5));
+                var grid = TestDB.Control<DataGridView>(f, "customHeaderDataGridView1");
+                TestDB.MouseClick(grid, grid.GetCellDisplayRectangle(-1, 1, false).Location + new System.Drawing.Size(5, 5));
+                TestDB.Click(f, "Cmd_Delete");
+                TestDB.Click(f, "Cmd_Enter");
+                TestDB.Click(f, "Cmd_Close");
+            });
+            var (allowance, _) = TestDB.OnForm(new Jidouteate.FormJidouteate(), f =>
+            {
+                for (int i = 0; i < 200 && TestDB.Field<bool>(f, "Booting_Flag"); i++)
+                {
+                    Application.DoEvents();
+                    System.Threading.Thread.Sleep(50);
+                }
+                TestDB.Click(f, "Cmd_Close");
+            });
+
+            Assert.Equal(new[] { "質問 扶養家族を削除しますか。", "情報 扶養家族を削除しました。", "情報 登録しました。" }, messages.Select(m => m.Trim()));
+            Assert.Equal("田中 一郎", TestDB.Scalar("SELECT group_concat(Name) FROM HuyouDaityou"));
+            Assert.Empty(allowance); // the year's amounts are saved on opening
+        }
+
+        [Fact]
         public void CodeMaster_TwoRowsTypedAndSavedAtOnce_AreStored_UnderJapaneseHeaders()
         {
             TestDB.Seed();

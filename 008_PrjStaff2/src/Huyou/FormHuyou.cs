@@ -934,6 +934,8 @@ namespace PrjStaff2.Huyou
         private void FormHuyou_FormClosing(object sender, FormClosingEventArgs e)
         {
             this.Validate();
+            // Monoは閉じるときに特例給付のチェックの値を職員の行へ書き戻す（値は元のまま）
+            SyokuinDaityou.FormSyokuinDaityou.Accept_Unchanged(dataTable);
             if (dataSet.GetChanges() != null)
             {
                 // Choosing OK closes the form and discards unsaved edits.

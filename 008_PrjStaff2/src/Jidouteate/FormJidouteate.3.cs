@@ -710,6 +710,8 @@ namespace PrjStaff2.Jidouteate
 				return;
 			}
 			this.Validate();
+			// Monoは閉じるときに特例給付のチェックの値を職員の行へ書き戻し、手当を計算し直す（値は元のまま）
+			foreach (System.Data.DataTable table in dataSet.Tables) SyokuinDaityou.FormSyokuinDaityou.Accept_Unchanged(table);
 			if (dataSet.HasChanges())
 			{
 				//変更がある場合は確認メッセージを表示する。
