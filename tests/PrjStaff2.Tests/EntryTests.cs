@@ -134,8 +134,8 @@ namespace PrjStaff2.Tests
                 bindingSource.Position = bindingSource.Find("SyokuinID", "900002");
                 DataTable huyou = TestDB.Field<DataSet>(f, "dataSet").Tables["Huyou"];
                 var grid = TestDB.Control<DataGridView>(f, "customHeaderDataGridView1");
-                grid.Rows[0].Cells["Name"].Value = "田中 太郎";
-                TestDB.Field<BindingSource>(f, "Child_bindingSource").EndEdit();
+                grid.CurrentCell = grid["Name", 0];
+                TestDB.Type(grid.EditingControl, "田中 太郎");   // saved below without leaving the cell
                 huyou.Select("HuyouID = 2")[0].Delete();
                 DataRow row = huyou.NewRow();
                 row["Name"] = "田中 二郎";

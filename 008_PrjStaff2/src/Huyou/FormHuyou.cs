@@ -632,6 +632,9 @@ namespace PrjStaff2.Huyou
         private void Cmd_Enter_Click(object sender, EventArgs e)
         {
             this.Validate();
+            // MonoのValidateは何もしないので、編集中のセルと行をここで確定する
+            customHeaderDataGridView1.EndEdit();
+            Child_bindingSource.EndEdit();
 
             if (dataSet.HasErrors)
             {
