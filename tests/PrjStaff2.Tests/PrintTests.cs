@@ -127,6 +127,27 @@ namespace PrjStaff2.Tests
         }
 
         [Fact]
+        public void StaffList_TwoStaffChosenWithCtrlClick_BothPrint()
+        {
+            Seed();
+            // Mono's grid reads Ctrl from the keyboard state that its X11 driver keeps, not from the click message.
+            object keyboard = Type.GetType("System.Windows.Forms.XplatUIX11, System.Windows.Forms").GetField("Keyboard", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Static).GetValue(null);
+            byte[] keys = TestDB.Field<byte[]>(keyboard, "key_state_table");
+            var (messages, previews) = TestDB.OnForm(new FormPrintMenu(), f =>
+            {
+                var grid = TestDB.Control<DataGridView>(f, "dataGridViewEx1");
+                TestDB.MouseClick(grid, grid.GetCellDisplayRectangle(grid.Columns["SyokuinName"].Index, 0, false).Location + new System.Drawing.Size(5, 5));
+                keys[(int)Keys.ControlKey] = 0x80;
+                try { TestDB.MouseClick(grid, grid.GetCellDisplayRectangle(grid.Columns["SyokuMei"].Index, 2, false).Location + new System.Drawing.Size(5, 5)); }
+                finally { keys[(int)Keys.ControlKey] = 0; }
+                TestDB.Click(f, "Cmd_PrintList");
+            });
+
+            Assert.Empty(messages);
+            Assert.Equal(new[] { "山田 一郎", "佐藤 次郎" }, TestDB.Values(previews.Single(), "SyokuinName"));
+        }
+
+        [Fact]
         public void AttendanceReport_AndLeaveCarryOver_PrintTheMonthAndTheYear()
         {
             Seed();

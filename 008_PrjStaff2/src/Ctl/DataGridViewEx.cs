@@ -1,5 +1,6 @@
 using System;
 using System.ComponentModel;
+using System.Linq;
 using System.Windows.Forms;
 using System.Security.Permissions;
 
@@ -109,6 +110,21 @@ namespace PrjStaff2.Ctl
                 // As above, a failure reports the key as not processed.
                 return false;
             }
+        }
+
+        /// <summary>
+        /// Monoはクリックで現在の行が動くと選択を消してその行を選び、Ctrl+クリックではそれを反転する（何も選ばれない）ので、Ctrl+クリックの前の選択を戻す
+        /// </summary>
+        protected override bool SetCurrentCellAddressCore(int columnIndex, int rowIndex, bool setAnchorCellAddress, bool validateCurrentCell, bool throughMouseClick)
+        {
+            DataGridViewRow[] selected = throughMouseClick && (ModifierKeys & Keys.Control) == Keys.Control && Type.GetType("Mono.Runtime") != null ? SelectedRows.Cast<DataGridViewRow>().ToArray() : null;
+            bool result = base.SetCurrentCellAddressCore(columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick);
+            if (selected != null)
+            {
+                ClearSelection();
+                Array.ForEach(selected, r => r.Selected = true);
+            }
+            return result;
         }
 
         /// <summary>
