@@ -78,5 +78,42 @@ namespace PrjStaff2.Tests
                 "FormKurikoshi", "FormTenkinTaisyoku", "FormPrintMenu", "FormMasterMenu", "FormBackupRestore", "FormRestore" }.OrderBy(n => n), opened.OrderBy(n => n));
             Assert.DoesNotContain(messages, m => m.StartsWith("EXCEPTION"));
         }
+
+        [Fact]
+        public void StaffLists_ShowTheJapaneseHeaders_WithTheFilledColumnReadable()
+        {
+            TestDB.Seed();
+            TestDB.Execute("INSERT INTO HuyouDaityou (SyokuinID, HuyouID, Name, Birthday, ZokugaraID) VALUES ('900002', 1, '田中 一郎', '2020-06-01', 1)");
+            var shown = new System.Collections.Generic.List<string>();
+            TestDB.OnForm(new FormMain(), f =>
+            {
+                foreach (string button in new[] { "Cmd_Huyou", "Cmd_Jidouteate", "Cmd_KinmuInput", "Cmd_Tuukin" }) TestDB.Click(f, button);
+            }, f =>
+            {
+                // The commuting print menu opens from the commuting ledger.
+                if (f.Name == "FormTuukin")
+                {
+                    TestDB.Click(f, "Cmd_Print");
+                    return;
+                }
+                for (int i = 0; i < 100 && f is Jidouteate.FormJidouteate && TestDB.Field<bool>(f, "Booting_Flag"); i++)
+                {
+                    Application.DoEvents();
+                    System.Threading.Thread.Sleep(50);
+                }
+                foreach (string name in f.Name == "FormKinmuInput" ? new[] { "dataGridViewEx1", "dataGridViewEx2" } : new[] { "dataGridViewEx1" })
+                {
+                    shown.Add(f.Name + ": " + string.Join(" ", TestDB.Control<DataGridView>(f, name).Columns.Cast<DataGridViewColumn>().Where(c => c.Visible)
+                        .Select(c => c.HeaderText + (c.Width < 60 ? "(narrow)" : ""))));
+                }
+            });
+
+            Assert.Equal(new[] {
+                "FormHuyou: 職員番号 職名 職員名",
+                "FormJidouteate: 職員番号 職名 職員名",
+                "FormKinmuInput: 職員番号 職 職員名 現校年月日 選択",
+                "FormKinmuInput: 職",
+                "FormTuukinPrint: 職員番号 職名 職員名" }, shown);
+        }
     }
 }

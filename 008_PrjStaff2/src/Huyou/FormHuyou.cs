@@ -331,13 +331,15 @@ namespace PrjStaff2.Huyou
             Relation_Ini();
 
             data_Binding();
+            // Monoは隠した表を表示するときに列を作り直すので、列の設定の前に表示する
+            dataGridViewEx1.Visible = true;
             dgv_Ini();
             dgv_Column_Edit();
+            // Monoは列を隠しても伸縮する列の幅を計り直さないので、列の設定の後に計り直す
+            dataGridViewEx1.PerformLayout();
             dgv_Column_Edit(customHeaderDataGridView1);
 
             ClsFormCommon.Make_Shadows(this);
-            // The employee grid stays hidden until its columns have been configured.
-            dataGridViewEx1.Visible = true;
 
             Form_Status.Row_Status_Update(this, new BindingSource[] { bindingSource, Child_bindingSource });
         }

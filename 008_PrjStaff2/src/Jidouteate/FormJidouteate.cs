@@ -171,6 +171,8 @@ namespace PrjStaff2.Jidouteate
             dataTable_Syokuin.AcceptChanges();
             dataTable.AcceptChanges();
             this.dataGridViewEx1.DataSource = this.bindingSource_Syokuin;
+            // Monoは隠した表を表示するときに列を作り直すので、列の設定の前に表示する
+            dataGridViewEx1.Visible = true;
             // Change handlers are attached after loading, so building the tables does not disable
             // the year combo or recalculate.
             dataTable.ColumnChanging += new DataColumnChangeEventHandler(DataTable_ColumnChanging);
@@ -181,6 +183,8 @@ namespace PrjStaff2.Jidouteate
             bindingSource_Syokuin.PositionChanged += bindingSource_Syokuin_PositionChanged;
             // DGV初期化、カレントの再修正
             Dgv_Ini();
+            // Monoは列を隠しても伸縮する列の幅を計り直さないので、列の設定の後に計り直す
+            dataGridViewEx1.PerformLayout();
             // Called once by hand so the first employee's children are shown without waiting for a
             // position change.
             bindingSource_Syokuin_PositionChanged(this.bindingSource_Syokuin, null);
@@ -197,7 +201,6 @@ namespace PrjStaff2.Jidouteate
 
             // Clearing the flag last keeps keys inactive until every control is enabled and bound.
             Booting_Flag = false;
-            dataGridViewEx1.Visible = true;
         }
 
 

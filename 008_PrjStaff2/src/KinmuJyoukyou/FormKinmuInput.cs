@@ -60,11 +60,13 @@ namespace PrjStaff2.KinmuJyoukyou
 			DataLoad();
 
 			Binding_Ini();          //データソースの作成
-			Dgv_Ini();              //テーブル様式
-
-			// Both grids stay hidden in the designer until their columns are styled.
+			// Monoは隠した表を表示するときに列を作り直すので、列の設定の前に表示する
 			dataGridViewEx1.Visible = true;
 			dataGridViewEx2.Visible = true;
+			Dgv_Ini();              //テーブル様式
+			// Monoは列を隠しても伸縮する列の幅を計り直さないので、列の設定の後に計り直す
+			dataGridViewEx1.PerformLayout();
+
 			PrjStaff2.Debug.Form_Status.Row_Status_Update(this, bindingSource);
 			return;
 		}

@@ -30,12 +30,12 @@ namespace PrjStaff2.Tuukin
 
             this.BindingSource.DataSource = DataSet.Tables[0];
             this.dataGridViewEx1.DataSource = BindingSource;
-            Dgv_Ini();
-            Combobox_Ini_SchoolType();
-
-            // The grid starts hidden in the designer and is shown only after its columns are set
-            // up.
+            // Monoは隠した表を表示するときに列を作り直すので、列の設定の前に表示する
             this.dataGridViewEx1.Visible = true;
+            Dgv_Ini();
+            // Monoは列を隠しても伸縮する列の幅を計り直さないので、列の設定の後に計り直す
+            this.dataGridViewEx1.PerformLayout();
+            Combobox_Ini_SchoolType();
         }
 
         private void FormTuukinPrint_KeyDown(object sender, KeyEventArgs e)
