@@ -179,7 +179,7 @@ namespace PrjStaff2.Tests
             TestDB.OnForm(new FormHuyou(), f =>
             {
                 var staff = TestDB.Control<DataGridView>(f, "dataGridViewEx1");
-                TestDB.MouseClick(staff, staff.GetCellDisplayRectangle(1, 1, false).Location + new System.Drawing.Size(5, 5));
+                TestDB.MouseClick(staff, staff.GetCellDisplayRectangle(0, 1, false).Location + new System.Drawing.Size(5, 5));
                 var grid = TestDB.Control<DataGridView>(f, "customHeaderDataGridView1");
                 grid.CurrentCell = grid["Name", 0];
                 TestDB.Type(grid.EditingControl, "田中 太郎");
