@@ -203,7 +203,7 @@ namespace PrjStaff2.Tests
             var (messages, _) = TestDB.OnForm(new FormHuyou(), f =>
             {
                 var staff = TestDB.Control<DataGridView>(f, "dataGridViewEx1");
-                TestDB.MouseClick(staff, staff.GetCellDisplayRectangle(1, 1, false).Location + new System.Drawing.Size(5, 5));
+                TestDB.MouseClick(staff, staff.GetCellDisplayRectangle(0, 1, false).Location + new System.Drawing.Size(5, 5));
                 var grid = TestDB.Control<DataGridView>(f, "customHeaderDataGridView1");
                 TestDB.MouseClick(grid, grid.GetCellDisplayRectangle(-1, 1, false).Location + new System.Drawing.Size(5, 5));
                 TestDB.Click(f, "Cmd_Delete");
