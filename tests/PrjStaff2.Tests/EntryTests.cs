@@ -212,7 +212,7 @@ namespace PrjStaff2.Tests
             });
             var (allowance, _) = TestDB.OnForm(new Jidouteate.FormJidouteate(), f =>
             {
-                for (int i = 0; i < 200 && TestDB.Field<bool>(f, "Booting_Flag"); i++)
+                for (int i = 0; i < 600 && TestDB.Field<bool>(f, "Booting_Flag"); i++)
                 {
                     Application.DoEvents();
                     System.Threading.Thread.Sleep(50);

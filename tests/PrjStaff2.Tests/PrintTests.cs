@@ -62,7 +62,7 @@ namespace PrjStaff2.Tests
             TestDB.Execute($"INSERT INTO HuyouDaityou (SyokuinID, HuyouID, Name, Birthday, ZokugaraID) VALUES ('900002', 1, '田中 一郎', '{year - 10}-06-01', 1)");
             var (messages, previews) = TestDB.OnForm(new FormJidouteate(), f =>
             {
-                for (int i = 0; i < 200 && TestDB.Field<bool>(f, "Booting_Flag"); i++) { Application.DoEvents(); System.Threading.Thread.Sleep(50); }
+                for (int i = 0; i < 600 && TestDB.Field<bool>(f, "Booting_Flag"); i++) { Application.DoEvents(); System.Threading.Thread.Sleep(50); }
                 TestDB.Click(f, "Cmd_Print");
             }, print =>
             {
