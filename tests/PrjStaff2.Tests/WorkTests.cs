@@ -31,6 +31,7 @@ namespace PrjStaff2.Tests
                 TestDB.Control<ComboBox>(f, "cmb_Tuukin1").Text = "バス";
                 TestDB.Control<TextBox>(f, "tb_Kingaku1").Text = "4200";
                 staff.Position = staff.Find("SyokuinID", "900003");
+                Assert.Equal("", TestDB.Control<TextBox>(f, "tb_Kingaku1").Text);
                 TestDB.Click(f, "Cmd_Enter");
             });
 
