@@ -62,7 +62,7 @@ namespace PrjStaff2.Tuukin
 
         private void Bind(Control control, string column)
         {
-            // Monoはコンストラクターの書式設定の指定を捨てる（数値でない文字で例外）
+            // Monoはコンストラクターの書式設定の指定を捨てる（数値でない文字や空欄で例外、空欄なら後の欄に前の職員の値が残る）
             control.DataBindings.Add(new Binding("Text", bindingSource, column, true, DataSourceUpdateMode.OnPropertyChanged, DBNull.Value) { NullValue = "", FormattingEnabled = true });
         }
 
