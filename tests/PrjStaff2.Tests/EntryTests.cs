@@ -195,6 +195,35 @@ namespace PrjStaff2.Tests
         }
 
         [Fact]
+        public void Dependants_NameBeingTyped_StaysOnItsStaff_WhenAnotherStaffIsClicked()
+        {
+            TestDB.Seed();
+            TestDB.Execute("INSERT INTO HuyouDaityou (SyokuinID, HuyouID, Name, Birthday, ZokugaraID, Huyouteate) VALUES ('900002', 1, '田中 一郎', '2015-06-01', 1, 1), ('900002', 2, '田中 花', '2017-02-01', 2, 1), ('900003', 3, '佐藤 三郎', '2016-03-03', 1, 1)");
+            var shown = new System.Collections.Generic.List<string>();
+            var (messages, _) = TestDB.OnForm(new FormHuyou(), f =>
+            {
+                var staff = TestDB.Control<DataGridView>(f, "dataGridViewEx1");
+                var grid = TestDB.Control<DataGridView>(f, "customHeaderDataGridView1");
+                void ClickStaff(int row)
+                {
+                    TestDB.MouseClick(staff, staff.GetCellDisplayRectangle(0, row, false).Location + new System.Drawing.Size(5, 5));
+                    shown.Add(string.Join(",", grid.Rows.Cast<DataGridViewRow>().Where(r => !r.IsNewRow).Select(r => r.Cells["Name"].Value)));
+                }
+                ClickStaff(1);
+                grid.CurrentCell = grid["Name", 0];
+                TestDB.Type(grid.EditingControl, "田中 太郎");   // no Tab: the next staff is clicked while it is typed
+                ClickStaff(0);   // none
+                ClickStaff(2);
+                TestDB.Click(f, "Cmd_Enter");
+            });
+
+            Assert.Contains("登録しました", messages[0]);
+            Assert.Equal(new[] { "田中 一郎,田中 花", "", "佐藤 三郎" }, shown);
+            var rows = TestDB.Query("SELECT HuyouID, Name, SyokuinID FROM HuyouDaityou ORDER BY HuyouID").Rows.Cast<DataRow>().Select(r => $"{r[0]} {r[1]} {r[2]}");
+            Assert.Equal(new[] { "1 田中 太郎 900002", "2 田中 花 900002", "3 佐藤 三郎 900003" }, rows);
+        }
+
+        [Fact]
         public void DependantsAndAllowance_ClosedRightAfterASave_AskNothing()
         {
             TestDB.Seed();

@@ -98,6 +98,10 @@ namespace PrjStaff2.Huyou
             Child_bindingSource.DataMember = "SyokuinANDHuyou";
 
             dataGridViewEx1.DataSource = bindingSource;
+            // Monoは職員を替えるとき、扶養者の入力中の行を確定せず、扶養者の位置を前の職員のまま表に渡す（IndexOutOfRangeException）ので、
+            // 替わる前に行を確定し、表より先に位置を新しい一覧の中へ戻す
+            bindingSource.CurrentChanged += (s, e) => Child_bindingSource.EndEdit();
+            Child_bindingSource.CurrencyManager.ListChanged += (s, e) => { if (Child_bindingSource.Position >= Child_bindingSource.Count) Child_bindingSource.CurrencyManager.Refresh(); };
             customHeaderDataGridView1.DataSource = Child_bindingSource;
 
             bindingSource.Sort = "SyokuID ASC, SortID ASC, SyokuinID ASC";
