@@ -919,6 +919,8 @@ namespace PrjStaff2.Huyou
         {
             // Committing immediately puts the checkbox value into the employee row, so GetChanges
             // sees it before any other action.
+            // MonoのEndEditはチェックの値を行へ書かないので、先に書く
+            chk_Tokurei.DataBindings["Checked"].WriteValue();
             bindingSource.EndEdit();
         }
 

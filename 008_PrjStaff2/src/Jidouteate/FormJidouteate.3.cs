@@ -699,6 +699,8 @@ namespace PrjStaff2.Jidouteate
 
 		private void chk_Tokurei_CheckStateChanged(object sender, EventArgs e)
 		{
+			// MonoのEndEditはチェックの値を行へ書かないので、先に書く
+			chk_Tokurei.DataBindings["Checked"].WriteValue();
 			bindingSource_Syokuin.EndEdit();
 		}
 
