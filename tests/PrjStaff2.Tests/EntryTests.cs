@@ -224,6 +224,23 @@ namespace PrjStaff2.Tests
         }
 
         [Fact]
+        public void Dependants_RelationshipColumn_ShowsTheNames()
+        {
+            TestDB.Seed();
+            TestDB.Execute("INSERT INTO HuyouDaityou (SyokuinID, HuyouID, Name, Birthday, ZokugaraID, Huyouteate) VALUES ('900002', 1, '田中 一郎', '2015-06-01', 1, 1), ('900002', 2, '田中 花', '2017-02-01', 2, 1)");
+            var shown = new System.Collections.Generic.List<object>();
+            TestDB.OnForm(new FormHuyou(), f =>
+            {
+                var staff = TestDB.Control<DataGridView>(f, "dataGridViewEx1");
+                TestDB.MouseClick(staff, staff.GetCellDisplayRectangle(0, 1, false).Location + new System.Drawing.Size(5, 5));
+                var grid = TestDB.Control<DataGridView>(f, "customHeaderDataGridView1");
+                shown.AddRange(grid.Rows.Cast<DataGridViewRow>().Where(r => !r.IsNewRow).Select(r => r.Cells["ZokugaraID"].FormattedValue));
+            });
+
+            Assert.Equal(new object[] { "長男", "長女" }, shown);
+        }
+
+        [Fact]
         public void DependantsAndAllowance_ClosedRightAfterASave_AskNothing()
         {
             TestDB.Seed();

@@ -579,6 +579,8 @@ namespace PrjStaff2.Huyou
             cbc1.DisplayStyleForCurrentCellOnly = false;//コンボボックスの表示されているセルのみ表示する。初期値ならコンボボックスのスタイルやセルに影響を与える。
             cbc1.DisplayStyle = DataGridViewComboBoxDisplayStyle.Nothing;//ボタンの表示有無
             cbc1.DropDownWidth = 240;
+            // Monoのコンボボックスのセルは値を表示名に替えないので、一覧から表示名を引く
+            dgv.CellFormatting += (s, e) => { DataRow r = e.ColumnIndex == cbc1.Index ? dt.Rows.Cast<DataRow>().FirstOrDefault(x => Equals(x[0], e.Value)) : null; if (r != null) { e.Value = r[1]; e.FormattingApplied = true; } };
         }
 
         private void data_Binding()
