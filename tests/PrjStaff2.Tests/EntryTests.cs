@@ -241,6 +241,29 @@ namespace PrjStaff2.Tests
         }
 
         [Fact]
+        public void Dependants_CursorOnlyPlacedOnACell_SaveFindsNothing_AndClosingAsksNothing()
+        {
+            TestDB.Seed();
+            TestDB.Execute("INSERT INTO HuyouDaityou (SyokuinID, HuyouID, Name, Birthday, ZokugaraID, Huyouteate) VALUES ('900002', 1, '田中 一郎', '2015-06-01', 1, 1), ('900002', 2, '田中 花', '2017-02-01', 2, 1)");
+            System.Collections.Generic.List<string> Open(bool clicked) => TestDB.OnForm(new FormHuyou(), f =>
+            {
+                var staff = TestDB.Control<DataGridView>(f, "dataGridViewEx1");
+                TestDB.MouseClick(staff, staff.GetCellDisplayRectangle(0, 1, false).Location + new System.Drawing.Size(5, 5));
+                var grid = TestDB.Control<DataGridView>(f, "customHeaderDataGridView1");
+                foreach (string button in new[] { "Cmd_Enter", "Cmd_Close" })
+                {
+                    grid.Focus();
+                    TestDB.MouseClick(grid, grid.GetCellDisplayRectangle(grid.Columns["Name"].Index, 1, false).Location + new System.Drawing.Size(5, 5));
+                    TestDB.Control<Button>(f, button).Focus();   // as a click on it takes the focus from the grid
+                    if (clicked) TestDB.Click(f, button);
+                }
+            }).messages.Select(m => m.Trim()).ToList();
+
+            Assert.Equal(new[] { "情報 更新されたデータがありません。" }, Open(true));
+            Assert.Empty(Open(false));   // closed by the window's own close
+        }
+
+        [Fact]
         public void DependantsAndAllowance_ClosedRightAfterASave_AskNothing()
         {
             TestDB.Seed();

@@ -594,6 +594,8 @@ namespace PrjStaff2.Huyou
         {
             // Validate commits the cell being edited, so its value is counted by GetChanges.
             this.Validate();
+            // Monoは編集を終えるとき、元のままの値も行へ書き戻す
+            SyokuinDaityou.FormSyokuinDaityou.Accept_Unchanged(dataTable_Huyou);
             if (dataSet.GetChanges() != null)
             {
                 if (dataSet.HasErrors)
@@ -643,6 +645,8 @@ namespace PrjStaff2.Huyou
             // MonoのValidateは何もしないので、編集中のセルと行をここで確定する
             customHeaderDataGridView1.EndEdit();
             Child_bindingSource.EndEdit();
+            // Monoは編集を終えるとき、元のままの値も行へ書き戻す
+            SyokuinDaityou.FormSyokuinDaityou.Accept_Unchanged(dataTable_Huyou);
 
             if (dataSet.HasErrors)
             {
@@ -947,8 +951,9 @@ namespace PrjStaff2.Huyou
         private void FormHuyou_FormClosing(object sender, FormClosingEventArgs e)
         {
             this.Validate();
-            // Monoは閉じるときに特例給付のチェックの値を職員の行へ書き戻す（値は元のまま）
+            // Monoは閉じるときに特例給付のチェックの値を職員の行へ、編集中のセルの値を扶養者の行へ書き戻す（値は元のまま）
             SyokuinDaityou.FormSyokuinDaityou.Accept_Unchanged(dataTable);
+            SyokuinDaityou.FormSyokuinDaityou.Accept_Unchanged(dataTable_Huyou);
             if (dataSet.GetChanges() != null)
             {
                 // Choosing OK closes the form and discards unsaved edits.
