@@ -241,6 +241,31 @@ namespace PrjStaff2.Tests
         }
 
         [Fact]
+        public void Dependants_RelationshipChosenFromTheList_IsSaved_AndShown()
+        {
+            TestDB.Seed();
+            TestDB.Execute("INSERT INTO HuyouDaityou (SyokuinID, HuyouID, Name, Birthday, ZokugaraID, Huyouteate) VALUES ('900002', 1, '田中 一郎', '2015-06-01', 1, 1)");
+            object shown = null;
+            var (messages, _) = TestDB.OnForm(new FormHuyou(), f =>
+            {
+                var staff = TestDB.Control<DataGridView>(f, "dataGridViewEx1");
+                TestDB.MouseClick(staff, staff.GetCellDisplayRectangle(0, 1, false).Location + new System.Drawing.Size(5, 5));
+                var grid = TestDB.Control<DataGridView>(f, "customHeaderDataGridView1");
+                grid.Focus();
+                TestDB.MouseClick(grid, grid.GetCellDisplayRectangle(grid.Columns["ZokugaraID"].Index, 0, false).Location + new System.Drawing.Size(5, 5));
+                grid.BeginEdit(false);
+                TestDB.Press(grid.EditingControl, Keys.Down);   // from 長男, the row's own, to the next
+                TestDB.Control<Button>(f, "Cmd_Enter").Focus();
+                TestDB.Click(f, "Cmd_Enter");
+                shown = grid.Rows[0].Cells["ZokugaraID"].FormattedValue;
+            });
+
+            Assert.Equal(new[] { "情報 登録しました。" }, messages.Select(m => m.Trim()));
+            Assert.Equal(2L, TestDB.Scalar("SELECT ZokugaraID FROM HuyouDaityou"));
+            Assert.Equal("長女", shown);
+        }
+
+        [Fact]
         public void Dependants_CursorOnlyPlacedOnACell_SaveFindsNothing_AndClosingAsksNothing()
         {
             TestDB.Seed();

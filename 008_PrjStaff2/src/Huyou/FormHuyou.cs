@@ -579,8 +579,10 @@ namespace PrjStaff2.Huyou
             cbc1.DisplayStyleForCurrentCellOnly = false;//コンボボックスの表示されているセルのみ表示する。初期値ならコンボボックスのスタイルやセルに影響を与える。
             cbc1.DisplayStyle = DataGridViewComboBoxDisplayStyle.Nothing;//ボタンの表示有無
             cbc1.DropDownWidth = 240;
-            // Monoのコンボボックスのセルは値を表示名に替えないので、一覧から表示名を引く
+            // Monoのコンボボックスのセルは値を表示名に替えず、選んだ表示名を値に戻さない(確定でDataError)ので、一覧から引き、選んだ値を書く
             dgv.CellFormatting += (s, e) => { DataRow r = e.ColumnIndex == cbc1.Index ? dt.Rows.Cast<DataRow>().FirstOrDefault(x => Equals(x[0], e.Value)) : null; if (r != null) { e.Value = r[1]; e.FormattingApplied = true; } };
+            dgv.EditingControlShowing += (s, e) => { if (dgv.CurrentCell.ColumnIndex == cbc1.Index) ((ComboBox)e.Control).SelectedValue = dgv.CurrentCell.Value; };
+            dgv.DataError += (s, e) => { if (e.ColumnIndex == cbc1.Index && dgv.EditingControl is ComboBox box) { dgv.CurrentCell.Value = box.SelectedValue; dgv.CancelEdit(); } };
         }
 
         private void data_Binding()
