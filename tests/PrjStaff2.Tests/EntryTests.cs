@@ -341,5 +341,29 @@ namespace PrjStaff2.Tests
             Assert.Equal(new[] { "情報 登録しました。" }, messages.Select(m => m.Trim()));
             Assert.Equal(new[] { "1 国語", "2 数学", "3 英語", "4 理科" }, TestDB.Query("SELECT * FROM Kyouka ORDER BY ID").Rows.Cast<DataRow>().Select(r => $"{r[0]} {r[1]}"));
         }
+
+        [Fact]
+        public void Dependants_SavedWithTheCursorInAnEmptyGradeCell_StayInTheGrid()
+        {
+            TestDB.Seed();
+            TestDB.Execute("INSERT INTO Zaigaku (ID, Zaigaku) VALUES (1, '小学校'); INSERT INTO HuyouDaityou (SyokuinID, HuyouID, Name, Birthday, ZokugaraID, SchoolID, Huyouteate) VALUES ('900002', 1, '田中 一郎', '2015-06-01', 1, 1, 1)");
+            var shown = new System.Collections.Generic.List<string>();
+            var (messages, _) = TestDB.OnForm(new FormHuyou(), f =>
+            {
+                var staff = TestDB.Control<DataGridView>(f, "dataGridViewEx1");
+                TestDB.MouseClick(staff, staff.GetCellDisplayRectangle(0, 1, false).Location + new System.Drawing.Size(5, 5));
+                var grid = TestDB.Control<DataGridView>(f, "customHeaderDataGridView1");
+                grid.Focus();
+                TestDB.MouseClick(grid, grid.GetCellDisplayRectangle(grid.Columns["Gakunen"].Index, 0, false).Location + new System.Drawing.Size(5, 5));
+                TestDB.MouseClick(TestDB.Control<CheckBox>(f, "chk_Tokurei"), new System.Drawing.Point(37, 11));
+                TestDB.Control<Button>(f, "Cmd_Enter").Focus();
+                TestDB.Click(f, "Cmd_Enter");
+                Application.DoEvents();
+                shown.AddRange(grid.Rows.Cast<DataGridViewRow>().Where(r => !r.IsNewRow).Select(r => r.Cells["Name"].Value.ToString()));
+            });
+
+            Assert.Equal(new[] { "情報 登録しました。" }, messages.Select(m => m.Trim()));
+            Assert.Equal(new[] { "田中 一郎" }, shown);
+        }
     }
 }

@@ -910,6 +910,14 @@ namespace PrjStaff2.Huyou
 
         private void dataGridViewEx2_DataError(object sender, DataGridViewDataErrorEventArgs e)
         {
+            // Monoは空の数値のセル（学年など）を確定するとき空をDBNullに替えず変換に失敗し、セルを出られない（登録で扶養者が表から消える）ので、DBNullを書いて編集を終える
+            DataGridView dgv = (DataGridView)sender;
+            if (dgv.EditingControl is DataGridViewTextBoxEditingControl box && box.Text == "")
+            {
+                dgv.CurrentCell.Value = DBNull.Value;
+                dgv.CancelEdit();
+                return;
+            }
             // The numeric-input message appears only for this exact context combination. All other
             // data errors are suppressed with no message.
             if (e.Context == (DataGridViewDataErrorContexts.Parsing | DataGridViewDataErrorContexts.Commit | DataGridViewDataErrorContexts.CurrentCellChange))
