@@ -181,11 +181,11 @@ namespace PrjStaff2.Tests
             TestDB.OnForm(new FormHuyou(), f =>
             {
                 var staff = TestDB.Control<DataGridView>(f, "dataGridViewEx1");
-                TestDB.MouseClick(staff, staff.GetCellDisplayRectangle(0, 1, false).Location + new System.Drawing.Size(5, 5));
+                TestDB.ClickCell(staff, 0, 1);
                 var grid = TestDB.Control<DataGridView>(f, "customHeaderDataGridView1");
                 grid.CurrentCell = grid["Name", 0];
                 TestDB.Type(grid.EditingControl, "田中 太郎");
-                TestDB.MouseClick(grid, grid.GetCellDisplayRectangle(-1, 1, false).Location + new System.Drawing.Size(5, 5));
+                TestDB.ClickCell(grid, -1, 1);
                 TestDB.Click(f, "Cmd_Delete");
                 TestDB.Click(f, "Cmd_Enter");
             }, null, DialogResult.Yes);
@@ -206,7 +206,7 @@ namespace PrjStaff2.Tests
                 var grid = TestDB.Control<DataGridView>(f, "customHeaderDataGridView1");
                 void ClickStaff(int row)
                 {
-                    TestDB.MouseClick(staff, staff.GetCellDisplayRectangle(0, row, false).Location + new System.Drawing.Size(5, 5));
+                    TestDB.ClickCell(staff, 0, row);
                     shown.Add(string.Join(",", grid.Rows.Cast<DataGridViewRow>().Where(r => !r.IsNewRow).Select(r => r.Cells["Name"].Value)));
                 }
                 ClickStaff(1);
@@ -232,7 +232,7 @@ namespace PrjStaff2.Tests
             TestDB.OnForm(new FormHuyou(), f =>
             {
                 var staff = TestDB.Control<DataGridView>(f, "dataGridViewEx1");
-                TestDB.MouseClick(staff, staff.GetCellDisplayRectangle(0, 1, false).Location + new System.Drawing.Size(5, 5));
+                TestDB.ClickCell(staff, 0, 1);
                 var grid = TestDB.Control<DataGridView>(f, "customHeaderDataGridView1");
                 shown.AddRange(grid.Rows.Cast<DataGridViewRow>().Where(r => !r.IsNewRow).Select(r => r.Cells["ZokugaraID"].FormattedValue));
             });
@@ -249,10 +249,10 @@ namespace PrjStaff2.Tests
             var (messages, _) = TestDB.OnForm(new FormHuyou(), f =>
             {
                 var staff = TestDB.Control<DataGridView>(f, "dataGridViewEx1");
-                TestDB.MouseClick(staff, staff.GetCellDisplayRectangle(0, 1, false).Location + new System.Drawing.Size(5, 5));
+                TestDB.ClickCell(staff, 0, 1);
                 var grid = TestDB.Control<DataGridView>(f, "customHeaderDataGridView1");
                 grid.Focus();
-                TestDB.MouseClick(grid, grid.GetCellDisplayRectangle(grid.Columns["ZokugaraID"].Index, 0, false).Location + new System.Drawing.Size(5, 5));
+                TestDB.ClickCell(grid, grid.Columns["ZokugaraID"].Index, 0);
                 grid.BeginEdit(false);
                 TestDB.Press(grid.EditingControl, Keys.Down);   // from 長男, the row's own, to the next
                 TestDB.Control<Button>(f, "Cmd_Enter").Focus();
@@ -273,12 +273,12 @@ namespace PrjStaff2.Tests
             System.Collections.Generic.List<string> Open(bool clicked) => TestDB.OnForm(new FormHuyou(), f =>
             {
                 var staff = TestDB.Control<DataGridView>(f, "dataGridViewEx1");
-                TestDB.MouseClick(staff, staff.GetCellDisplayRectangle(0, 1, false).Location + new System.Drawing.Size(5, 5));
+                TestDB.ClickCell(staff, 0, 1);
                 var grid = TestDB.Control<DataGridView>(f, "customHeaderDataGridView1");
                 foreach (string button in new[] { "Cmd_Enter", "Cmd_Close" })
                 {
                     grid.Focus();
-                    TestDB.MouseClick(grid, grid.GetCellDisplayRectangle(grid.Columns["Name"].Index, 1, false).Location + new System.Drawing.Size(5, 5));
+                    TestDB.ClickCell(grid, grid.Columns["Name"].Index, 1);
                     TestDB.Control<Button>(f, button).Focus();   // as a click on it takes the focus from the grid
                     if (clicked) TestDB.Click(f, button);
                 }
@@ -297,9 +297,9 @@ namespace PrjStaff2.Tests
             var (messages, _) = TestDB.OnForm(new FormHuyou(), f =>
             {
                 var staff = TestDB.Control<DataGridView>(f, "dataGridViewEx1");
-                TestDB.MouseClick(staff, staff.GetCellDisplayRectangle(0, 1, false).Location + new System.Drawing.Size(5, 5));
+                TestDB.ClickCell(staff, 0, 1);
                 var grid = TestDB.Control<DataGridView>(f, "customHeaderDataGridView1");
-                TestDB.MouseClick(grid, grid.GetCellDisplayRectangle(-1, 1, false).Location + new System.Drawing.Size(5, 5));
+                TestDB.ClickCell(grid, -1, 1);
                 TestDB.Click(f, "Cmd_Delete");
                 TestDB.Click(f, "Cmd_Enter");
                 TestDB.Click(f, "Cmd_Close");
@@ -351,10 +351,10 @@ namespace PrjStaff2.Tests
             var (messages, _) = TestDB.OnForm(new FormHuyou(), f =>
             {
                 var staff = TestDB.Control<DataGridView>(f, "dataGridViewEx1");
-                TestDB.MouseClick(staff, staff.GetCellDisplayRectangle(0, 1, false).Location + new System.Drawing.Size(5, 5));
+                TestDB.ClickCell(staff, 0, 1);
                 var grid = TestDB.Control<DataGridView>(f, "customHeaderDataGridView1");
                 grid.Focus();
-                TestDB.MouseClick(grid, grid.GetCellDisplayRectangle(grid.Columns["Gakunen"].Index, 0, false).Location + new System.Drawing.Size(5, 5));
+                TestDB.ClickCell(grid, grid.Columns["Gakunen"].Index, 0);
                 TestDB.MouseClick(TestDB.Control<CheckBox>(f, "chk_Tokurei"), new System.Drawing.Point(37, 11));
                 TestDB.Control<Button>(f, "Cmd_Enter").Focus();
                 TestDB.Click(f, "Cmd_Enter");

@@ -136,9 +136,9 @@ namespace PrjStaff2.Tests
             var (messages, previews) = TestDB.OnForm(new FormPrintMenu(), f =>
             {
                 var grid = TestDB.Control<DataGridView>(f, "dataGridViewEx1");
-                TestDB.MouseClick(grid, grid.GetCellDisplayRectangle(grid.Columns["SyokuinName"].Index, 0, false).Location + new System.Drawing.Size(5, 5));
+                TestDB.ClickCell(grid, grid.Columns["SyokuinName"].Index, 0);
                 keys[(int)Keys.ControlKey] = 0x80;
-                try { TestDB.MouseClick(grid, grid.GetCellDisplayRectangle(grid.Columns["SyokuMei"].Index, 2, false).Location + new System.Drawing.Size(5, 5)); }
+                try { TestDB.ClickCell(grid, grid.Columns["SyokuMei"].Index, 2); }
                 finally { keys[(int)Keys.ControlKey] = 0; }
                 TestDB.Click(f, "Cmd_PrintList");
             });

@@ -180,6 +180,12 @@ namespace PrjStaff2.Tests
                 wndProc.Invoke(control, new object[] { Message.Create(control.Handle, msg, (IntPtr)(msg == 0x0201 ? 1 : 0), (IntPtr)((p.Y << 16) | p.X)) });
         }
 
+        /// <summary>Clicks the left button inside a cell of the grid (column -1: the row header).</summary>
+        public static void ClickCell(DataGridView grid, int column, int row)
+        {
+            MouseClick(grid, grid.GetCellDisplayRectangle(column, row, false).Location + new System.Drawing.Size(5, 5));
+        }
+
         public static T Control<T>(Form form, string name) where T : Control => (T)form.Controls.Find(name, true)[0];
 
         public static T Field<T>(object obj, string name)
