@@ -170,6 +170,8 @@ Public Class DesignerJobTests
             Assert.NotEmpty(ink)
             box.Inflate(1, 1)
             Assert.All(ink, Sub(p) Assert.True(box.Contains(p), p.ToString() & " outside " & box.ToString()))
+            ' At its own size: the H of a 20 pt font is about 14-15 pt tall, not a third more.
+            Assert.InRange((ink.Max(Function(p) p.Y) - ink.Min(Function(p) p.Y) + 1) / k, 13.0, 16.5)
         End Using
     End Sub
 

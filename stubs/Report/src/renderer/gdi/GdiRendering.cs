@@ -94,7 +94,8 @@ namespace jp.co.systembase.report.renderer.gdi.elementrenderer
             var style = FontStyle.Regular;
             if (font != null && font["bold"] is bool b && b) style |= FontStyle.Bold;
             if (font != null && font["italic"] is bool i && i) style |= FontStyle.Italic;
-            using (var f = new Font(FontFamily.GenericSansSerif, Math.Max(1f, size), style, GraphicsUnit.Point))
+            using (var f = new Font(FontFamily.GenericSansSerif, Math.Max(1f, size), style,
+                env.Graphics.PageUnit == GraphicsUnit.Point ? GraphicsUnit.Pixel : GraphicsUnit.Point))
             using (var brush = new SolidBrush(Draw.ColorOf(design.Get("color"), Color.Black)))
             // NoClip: libgdiplus clips a layout rectangle in the wrong unit when the page unit is points.
             using (var sf = new StringFormat(StringFormatFlags.NoClip))
@@ -109,8 +110,8 @@ namespace jp.co.systembase.report.renderer.gdi.elementrenderer
                     case "center": sf.LineAlignment = StringAlignment.Center; break;
                     case "bottom": sf.LineAlignment = StringAlignment.Far; break;
                 }
-                // libgdiplus places text drawn in point page units at 72/96 of its place: draw it in
-                // pixels, scaled to points after the caller's transform (its margin translation is in points).
+                // libgdiplus places text drawn in point page units at 72/96 of its place: draw it, and
+                // its font, in pixels scaled to points after the caller's transform (its margin translation is in points).
                 var state = env.Graphics.Save();
                 if (env.Graphics.PageUnit == GraphicsUnit.Point)
                 {
