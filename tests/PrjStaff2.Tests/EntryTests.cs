@@ -365,5 +365,30 @@ namespace PrjStaff2.Tests
             Assert.Equal(new[] { "情報 登録しました。" }, messages.Select(m => m.Trim()));
             Assert.Equal(new[] { "田中 一郎" }, shown);
         }
+
+        [Fact]
+        public void CodeMaster_RowBeingTyped_AsksOnClosing_AndIsSavedOrDropped()
+        {
+            TestDB.Seed();
+            string Stored() => string.Join(",", TestDB.Query("SELECT * FROM Kyouka ORDER BY ID").Rows.Cast<DataRow>().Select(r => $"{r[0]} {r[1]}"));
+            // 閉じる answered いいえ, the window's close answered OK, 閉じる answered はい
+            foreach (var (button, answer, question, stored) in new[] { (true, DialogResult.No, "登録して終了しますか？", "1 国語,2 数学"), (false, DialogResult.OK, "終了しますか？", "1 国語,2 数学"), (true, DialogResult.Yes, "登録して終了しますか？", "1 国語,2 数学,3 eigo") })
+            {
+                var (messages, _) = TestDB.OnForm(new FormMasterMenu(), menu => TestDB.Click(menu, "Cmd_Kyouka"), f =>
+                {
+                    var grid = TestDB.Control<DataGridView>(f, "dataGridViewEx1");
+                    TestDB.ClickCell(grid, 0, 2);
+                    TestDB.Type(grid.EditingControl, "3");
+                    TestDB.Press(grid.EditingControl, Keys.Tab);
+                    TestDB.Type(grid.EditingControl, "eigo");
+                    TestDB.Control<Button>(f, "Cmd_Close").Focus();   // as a click on it takes the focus from the grid
+                    if (button) TestDB.Click(f, "Cmd_Close");
+                    else f.Close();
+                }, answer);
+
+                Assert.StartsWith("確認 データの変更がありますが、登録されていません。\n\n" + question, messages.FirstOrDefault()?.Trim());
+                Assert.Equal(stored, Stored());
+            }
+        }
     }
 }

@@ -454,6 +454,7 @@ namespace PrjStaff2.DataMaster
         private void Cmd_Close_Click(object sender, EventArgs e)
         {
             Validate();
+            dataGridViewEx1.EndEditRow();
             // No errors and no changes, so the form closes without asking.
             if (dataTable.HasErrors == false & dataTable.GetChanges() == null)
             {
@@ -676,9 +677,10 @@ namespace PrjStaff2.DataMaster
 
         private void FormMaster_FormClosing(object sender, FormClosingEventArgs e)
         {
-            // Also reached from the window's close box. Validate commits an edit in progress so it
-            // counts as a pending change.
+            // Also reached from the window's close box. EndEditRow commits an edit in progress so it
+            // counts as a pending change (Mono's Validate does nothing).
             Validate();
+            dataGridViewEx1.EndEditRow();
             if (dataTable.GetChanges() != null)
             {
                 DialogResult result = MessageBox.Show("データの変更がありますが、登録されていません。\n\n終了しますか？", "確認",
