@@ -221,5 +221,32 @@ namespace PrjStudent.Tests
             DataTable rows = TestDB.Query("SELECT quote(ID) || '=' || quote(Class) FROM ClassMaster ORDER BY ID");
             Assert.Equal(new[] { "'1'='A'", "'2'='Bx'", "'3'='C'", "'4'='D'" }, rows.Rows.Cast<DataRow>().Select(r => r[0]));
         }
+
+        [Fact]
+        public void ClassMasterScreen_StoresNoEmptyRow_WhenTheFocusGoesFromTheNewRowToTheButton()
+        {
+            TestDB.Create();
+            TestDB.Execute("INSERT INTO ClassMaster VALUES ('1', 'A'), ('2', 'B')");
+            using (var form = new FormClassMaster())
+            {
+                form.Show();
+                var grid = (System.Windows.Forms.DataGridView)form.Controls.Find("dataGridViewEx1", true)[0];
+                grid.Select();
+                foreach (var (column, text) in new[] { (0, "3"), (1, "C") })
+                {
+                    grid.CurrentCell = grid[column, 2];
+                    grid.BeginEdit(true);
+                    grid.EditingControl.Text = text;
+                    typeof(System.Windows.Forms.DataGridView).GetMethod("ProcessDialogKey", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(grid, new object[] { System.Windows.Forms.Keys.Enter });
+                }
+                // The cursor is on the untouched new row; a mouse click on 登録 first takes the focus from the grid.
+                form.Controls.Find("Cmd_Enter", true)[0].Select();
+                TestDB.CloseDialogs(() => TestDB.Click(form, "Cmd_Enter"));
+                Assert.Equal(4, grid.Rows.Count);
+            }
+
+            DataTable rows = TestDB.Query("SELECT quote(ID) || '=' || quote(Class) FROM ClassMaster ORDER BY ID");
+            Assert.Equal(new[] { "'1'='A'", "'2'='B'", "'3'='C'" }, rows.Rows.Cast<DataRow>().Select(r => r[0]));
+        }
     }
 }

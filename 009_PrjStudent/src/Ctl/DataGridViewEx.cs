@@ -4,15 +4,12 @@ namespace PrjStudent.Ctl
     {
         /// <summary>
         /// Mono commits neither the cell nor the row being edited when the grid loses the focus (to a
-        /// button that saves), as Windows does through validation; they are committed here.
+        /// button that saves), as Windows does through validation; they are committed here, and an
+        /// untouched new row is dropped.
         /// </summary>
         protected override void OnLeave(System.EventArgs e)
         {
-            EndEdit();
-            if (DataSource != null && BindingContext != null)
-            {
-                BindingContext[DataSource, DataMember].EndCurrentEdit();
-            }
+            EndEditRow();
             base.OnLeave(e);
         }
     }
