@@ -173,25 +173,30 @@ namespace PrjStaff2.Tests
             Assert.Equal(DBNull.Value, row["Saiyouday"]);
         }
 
-        [Fact]
-        public void Dependants_DeleteTakesTheRowChosenByItsHeader_AndKeepsTheEditOnItsRow()
+        [Theory]
+        [InlineData(0, true)]
+        [InlineData(1, false)]
+        [InlineData(1, true)]
+        [InlineData(2, false)]
+        public void Dependants_DeleteTakesTheRowClickedByItsNameOrHeader_AndChangesNoOther(int chosen, bool byHeader)
         {
             TestDB.Seed();
-            TestDB.Execute("INSERT INTO HuyouDaityou (SyokuinID, HuyouID, Name, Birthday, ZokugaraID, Huyouteate) VALUES ('900002', 1, '田中 一郎', '2015-06-01', 1, 1), ('900002', 2, '田中 花', '2017-02-01', 2, 1)");
-            TestDB.OnForm(new FormHuyou(), f =>
+            TestDB.Execute("INSERT INTO HuyouDaityou (SyokuinID, HuyouID, Name, Birthday, ZokugaraID, Huyouteate) VALUES ('900002', 1, '田中 一郎', '2015-06-01', 1, 1), ('900002', 2, '田中 花', '2017-02-01', 2, 1), ('900002', 3, '田中 三郎', '2020-03-03', 1, 1)");
+            var (messages, _) = TestDB.OnForm(new FormHuyou(), f =>
             {
-                var staff = TestDB.Control<DataGridView>(f, "dataGridViewEx1");
-                TestDB.ClickCell(staff, 0, 1);
+                // pressed and released on the button, as the pointer does: the focus leaves the grid first
+                void ClickButton(string name) { var b = TestDB.Control<Button>(f, name); TestDB.MouseClick(b, new System.Drawing.Point(b.Width / 2, b.Height / 2)); }
+                TestDB.ClickCell(TestDB.Control<DataGridView>(f, "dataGridViewEx1"), 0, 1);
                 var grid = TestDB.Control<DataGridView>(f, "customHeaderDataGridView1");
-                grid.CurrentCell = grid["Name", 0];
-                TestDB.Type(grid.EditingControl, "田中 太郎");
-                TestDB.ClickCell(grid, -1, 1);
-                TestDB.Click(f, "Cmd_Delete");
-                TestDB.Click(f, "Cmd_Enter");
+                TestDB.Type(grid.EditingControl, "田中 太郎");   // the first one's name, open for editing since the staff click
+                TestDB.ClickCell(grid, byHeader ? -1 : grid.Columns["Name"].Index, chosen);
+                ClickButton("Cmd_Delete");
+                ClickButton("Cmd_Enter");
             }, null, DialogResult.Yes);
 
-            var rows = TestDB.Query("SELECT HuyouID, Name FROM HuyouDaityou").Rows.Cast<DataRow>().Select(r => $"{r[0]} {r[1]}");
-            Assert.Equal(new[] { "1 田中 太郎" }, rows);
+            Assert.Equal(new[] { "質問 扶養家族を削除しますか。", "情報 扶養家族を削除しました。", "情報 登録しました。" }, messages.Select(m => m.Trim()));
+            var kept = new[] { "1 田中 太郎 2015-06-01", "2 田中 花 2017-02-01", "3 田中 三郎 2020-03-03" }.Where((r, i) => i != chosen);
+            Assert.Equal(kept, TestDB.Query("SELECT HuyouID, Name, Birthday FROM HuyouDaityou ORDER BY HuyouID").Rows.Cast<DataRow>().Select(r => $"{r[0]} {r[1]} {r[2]:yyyy-MM-dd}"));
         }
 
         [Fact]

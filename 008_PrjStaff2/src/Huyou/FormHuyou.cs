@@ -723,6 +723,8 @@ namespace PrjStaff2.Huyou
             customHeaderDataGridView1.EndEdit();
             DataGridViewRow selected = customHeaderDataGridView1.SelectedRows.Cast<DataGridViewRow>().FirstOrDefault(r => !r.IsNewRow);
             if (selected != null) Child_bindingSource.Position = selected.Index;
+            // Monoは現在の行を消すとき、消す前の番号で次の行へ移って編集を始める（その次の行の値で開き、終えるとその値を次の行へ書く。最後の行では新しい行を足す）ので、現在のセルを外してから消す
+            customHeaderDataGridView1.CurrentCell = null;
             if (Child_bindingSource.Current == null)
             {
                 return;
