@@ -7,7 +7,7 @@ namespace Converter.Ctl
     internal partial class DataGridViewEx
     {
         private static readonly bool blnMono = Type.GetType("Mono.Runtime") != null;
-        private bool blnUserAddingRow, blnNewRowEdited;
+        private bool blnUserAddingRow, blnNewRowEdited, blnRowEdited;
 
         /// <summary>
         /// Monoは変えていないセルの編集も書き戻し、空の文字を数値に直せないので、変えていない編集は取り消し、空にした数値はDBNullにし、手を付けていない新しい行は取り消す
@@ -28,7 +28,7 @@ namespace Converter.Ctl
                 CurrentCell.Value = DBNull.Value;
             }
             BindingManagerBase manager = BindingContext[DataSource, DataMember];
-            if (!blnLeaveRow || blnNewRowEdited || manager.Position < 0 || !(manager.Current is System.Data.DataRowView view) || !view.IsNew)
+            if (!blnLeaveRow || blnNewRowEdited || IsCurrentCellInEditMode && EditingControl != null && EditingControl.Text != Convert.ToString(CurrentCell.FormattedValue) || manager.Position < 0 || !(manager.Current is System.Data.DataRowView view) || !view.IsNew)
             {
                 return false;
             }
@@ -49,12 +49,29 @@ namespace Converter.Ctl
             {
                 rowIndex--;
             }
-            return base.SetCurrentCellAddressCore(columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick);
+            bool blnSet = base.SetCurrentCellAddressCore(columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick);
+            blnRowEdited &= CurrentCellAddress.Y == intRow;
+            return blnSet;
         }
 
+        // Mono's IsCurrentRowDirty is always false (out of virtual mode): a row with a committed cell is dirty until the cursor leaves it, as on Windows.
+        public new bool IsCurrentRowDirty => base.IsCurrentRowDirty || blnRowEdited;
+
+        // Mono raises no RowValidating: the current row is validated when the focus leaves the grid, as on Windows, and a cancel
+        // keeps the focus in the grid (Mono leaves it with the editing control its own leave closed).
         protected override void OnValidating(CancelEventArgs e)
         {
             Mono_LeaveCell(true);
+            if (blnMono && CurrentCell != null)
+            {
+                DataGridViewCellCancelEventArgs row = new DataGridViewCellCancelEventArgs(CurrentCell.ColumnIndex, CurrentCell.RowIndex);
+                OnRowValidating(row);
+                e.Cancel = row.Cancel;
+                if (e.Cancel)
+                {
+                    Focus();
+                }
+            }
             base.OnValidating(e);
         }
 
@@ -94,7 +111,7 @@ namespace Converter.Ctl
 
         protected override void OnCellValueChanged(DataGridViewCellEventArgs e)
         {
-            blnNewRowEdited = true;
+            blnNewRowEdited = blnRowEdited = true;
             base.OnCellValueChanged(e);
         }
 

@@ -223,7 +223,7 @@ namespace PrjStudent.Tests
         }
 
         [Fact]
-        public void ClassMasterScreen_StoresNoEmptyRow_WhenTheFocusGoesFromTheNewRowToTheButton()
+        public void ClassMasterScreen_HoldsARowWithNoName_AndStoresNoEmptyRow_WhenTheFocusGoesFromTheGridToTheButton()
         {
             TestDB.Create();
             TestDB.Execute("INSERT INTO ClassMaster VALUES ('1', 'A'), ('2', 'B')");
@@ -231,6 +231,7 @@ namespace PrjStudent.Tests
             {
                 form.Show();
                 var grid = (System.Windows.Forms.DataGridView)form.Controls.Find("dataGridViewEx1", true)[0];
+                var button = form.Controls.Find("Cmd_Enter", true)[0];
                 grid.Select();
                 foreach (var (column, text) in new[] { (0, "3"), (1, "C") })
                 {
@@ -238,9 +239,11 @@ namespace PrjStudent.Tests
                     grid.BeginEdit(true);
                     grid.EditingControl.Text = text;
                     typeof(System.Windows.Forms.DataGridView).GetMethod("ProcessDialogKey", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(grid, new object[] { System.Windows.Forms.Keys.Enter });
+                    // A mouse click on 登録 first takes the focus from the grid: the row with no name keeps it (RowValidating);
+                    // after C the cursor is on the untouched new row.
+                    button.Select();
+                    Assert.Equal(column == 1, button.Focused);
                 }
-                // The cursor is on the untouched new row; a mouse click on 登録 first takes the focus from the grid.
-                form.Controls.Find("Cmd_Enter", true)[0].Select();
                 TestDB.CloseDialogs(() => TestDB.Click(form, "Cmd_Enter"));
                 Assert.Equal(4, grid.Rows.Count);
             }

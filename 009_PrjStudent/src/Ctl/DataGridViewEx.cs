@@ -4,13 +4,16 @@ namespace PrjStudent.Ctl
     {
         /// <summary>
         /// Mono commits neither the cell nor the row being edited when the grid loses the focus (to a
-        /// button that saves), as Windows does through validation; they are committed here, and an
-        /// untouched new row is dropped.
+        /// button that saves), as Windows does through validation; they are committed here once the row
+        /// is valid, and an untouched new row is dropped.
         /// </summary>
-        protected override void OnLeave(System.EventArgs e)
+        protected override void OnValidating(System.ComponentModel.CancelEventArgs e)
         {
-            EndEditRow();
-            base.OnLeave(e);
+            base.OnValidating(e);
+            if (!e.Cancel)
+            {
+                EndEditRow();
+            }
         }
     }
 }
