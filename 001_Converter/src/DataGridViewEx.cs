@@ -10,7 +10,7 @@ namespace Converter.Ctl
         private bool blnUserAddingRow, blnNewRowEdited;
 
         /// <summary>
-        /// Monoは変えていないセルの編集も書き戻し、空の文字を数値に直せないので、変えていない編集は取り消し、空にした数値はDBNullにし、手を付けていない新しい行は取り消す
+        /// Monoは変えていないセルの編集も書き戻し、空の文字を数値に直せないので、変えていない編集は取り消し、空にした数値はDBNullにし、手を付けていない新しい行は取り消し、入力した新しい行は確定する
         /// </summary>
         private bool Mono_LeaveCell(bool blnLeaveRow)
         {
@@ -28,13 +28,27 @@ namespace Converter.Ctl
                 CurrentCell.Value = DBNull.Value;
             }
             BindingManagerBase manager = BindingContext[DataSource, DataMember];
-            if (!blnLeaveRow || blnNewRowEdited || manager.Position < 0 || !(manager.Current is System.Data.DataRowView view) || !view.IsNew)
+            if (!blnLeaveRow || manager.Position < 0 || !(manager.Current is System.Data.DataRowView view) || !view.IsNew)
             {
                 return false;
             }
             blnUserAddingRow = true;
             try
             {
+                // A row typed in (its first cell still being typed, too) is committed here: Mono's grid adds a second
+                // row for it on the commit (clicked, it edits the row above or throws), so the rows are read again.
+                if (blnNewRowEdited || (IsCurrentCellInEditMode && EditingControl != null))
+                {
+                    EndEdit();
+                    manager.EndCurrentEdit();
+                    if (Rows.Count > manager.Count + 1)
+                    {
+                        int intColumn = CurrentCellAddress.X, intCurrentRow = CurrentCellAddress.Y;
+                        ((CurrencyManager)manager).Refresh();
+                        CurrentCell = this[intColumn, intCurrentRow];
+                    }
+                    return false;
+                }
                 CancelEdit();
                 manager.CancelCurrentEdit();
             }

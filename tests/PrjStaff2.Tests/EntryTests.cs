@@ -200,6 +200,44 @@ namespace PrjStaff2.Tests
         }
 
         [Fact]
+        public void Dependants_TypedIntoTheNewRow_AreStoredWithTheNextID_AndARowLeftWithAnErrorIsDroppedOnClosing()
+        {
+            TestDB.Seed();
+            TestDB.Execute("INSERT INTO HuyouDaityou (SyokuinID, HuyouID, Name, Birthday, ZokugaraID, Huyouteate) VALUES ('900002', 1, '田中 一郎', '2015-06-01', 1, 1)");
+            bool closed = false;
+            var (messages, _) = TestDB.OnForm(new FormHuyou(), f =>
+            {
+                void ClickButton(string name) { var b = TestDB.Control<Button>(f, name); TestDB.MouseClick(b, new System.Drawing.Point(b.Width / 2, b.Height / 2)); }
+                f.FormClosed += (s, e) => closed = true;
+                TestDB.ClickCell(TestDB.Control<DataGridView>(f, "dataGridViewEx1"), 0, 1);
+                var grid = TestDB.Control<DataGridView>(f, "customHeaderDataGridView1");
+                void TypeDependant(int row, string name)
+                {
+                    TestDB.ClickCell(grid, grid.Columns["Name"].Index, row);
+                    TestDB.Type(grid.EditingControl, name);
+                    TestDB.Press(grid.EditingControl, Keys.Tab);
+                    TestDB.Press(grid.EditingControl, Keys.Down);   // 令和
+                    foreach (string text in new[] { "2", "5", "3" })
+                    {
+                        TestDB.Press(grid.EditingControl, Keys.Tab);
+                        TestDB.Type(grid.EditingControl, text);
+                    }
+                    TestDB.ClickCell(grid, grid.Columns["Name"].Index, 0);   // another row
+                }
+                TypeDependant(1, "田中 太郎");   // the new row
+                TypeDependant(2, "田中 次郎");   // the blank row under it
+                ClickButton("Cmd_Enter");
+                TestDB.ClickCell(grid, grid.Columns["Name"].Index, 3);
+                TestDB.Type(grid.EditingControl, "taro");   // no birthday
+                ClickButton("Cmd_Close");
+            }, null, DialogResult.OK, DialogResult.Yes);
+
+            Assert.Equal(new[] { "情報 登録しました。", "確認 データの変更がありますが、データエラーのため登録できません。\n\nデータを破棄して終了しますか？" }, messages.Select(m => m.Trim()));
+            Assert.True(closed);
+            Assert.Equal(new[] { "1 田中 一郎 2015-06-01", "2 田中 太郎 2020-05-03", "3 田中 次郎 2020-05-03" }, TestDB.Query("SELECT HuyouID, Name, Birthday FROM HuyouDaityou ORDER BY HuyouID").Rows.Cast<DataRow>().Select(r => $"{r[0]} {r[1]} {r[2]:yyyy-MM-dd}"));
+        }
+
+        [Fact]
         public void Dependants_NameBeingTyped_StaysOnItsStaff_WhenAnotherStaffIsClicked()
         {
             TestDB.Seed();

@@ -10,7 +10,7 @@ namespace PrjStaff2.Ctl
     /// <summary>
     /// 列ヘッダーを複数行にし、HeaderCellでセルを結合して表示するデータ グリッド ビュー
     /// </summary>
-    class CustomHeaderDataGridView : DataGridView
+    class CustomHeaderDataGridView : Converter.Ctl.DataGridViewEx
     {
         /// <summary>
         /// ヘッダーセルの罫線
