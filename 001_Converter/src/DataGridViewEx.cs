@@ -28,7 +28,7 @@ namespace Converter.Ctl
                 CurrentCell.Value = DBNull.Value;
             }
             BindingManagerBase manager = BindingContext[DataSource, DataMember];
-            if (!blnLeaveRow || blnNewRowEdited || IsCurrentCellInEditMode && EditingControl != null && EditingControl.Text != Convert.ToString(CurrentCell.FormattedValue) || manager.Position < 0 || !(manager.Current is System.Data.DataRowView view) || !view.IsNew)
+            if (!blnLeaveRow || blnNewRowEdited || IsCurrentCellInEditMode && EditingControl != null && EditingControl.Text != Convert.ToString(CurrentCell.FormattedValue) || manager.Position < 0 || manager.Position != CurrentCellAddress.Y || !(manager.Current is System.Data.DataRowView view) || !view.IsNew)
             {
                 return false;
             }

@@ -159,6 +159,38 @@ namespace PrjStudent.Tests
         }
 
         [Fact]
+        public void GraduateBook_StoresAGraduateTypedOnTheRowThatNewAdds_AndDropsABlankOneWhenTheFocusLeavesTheGrid()
+        {
+            TestDB.Create();
+            TestDB.Execute("INSERT INTO Sotugyo (Seq, SeitoCode, Name, SyosyoNo, SotugyoYMDSeireki) VALUES (1, '0001', '山田', 10, '2026/03/01')");
+            using (var form = new FormSotugyou2(DBName.卒業台帳))
+            {
+                form.Show();
+                System.Windows.Forms.Control Find(string name) => form.Controls.Find(name, true)[0];
+                var grid = (System.Windows.Forms.DataGridView)Find("dataGridViewEx1");
+                Find("Cmd_New").Select();
+                TestDB.Click(form, "Cmd_New");
+                Assert.Equal(1, grid.CurrentCellAddress.Y);
+                foreach (var (name, text) in new[] { ("Cmb_Genkou", "令和"), ("tb_Year", "8"), ("tb_Month", "3"), ("tb_Day", "1"), ("tbName", "田中") })
+                {
+                    Find(name).Select();
+                    Find(name).Text = text;
+                    if (Find(name) is System.Windows.Forms.TextBox box)
+                        box.Modified = true;
+                }
+                Find("Cmd_Enter").Select();
+                TestDB.CloseDialogs(() => TestDB.Click(form, "Cmd_Enter"));
+                TestDB.Click(form, "Cmd_New");
+                grid.Select();
+                Find("Cmd_Enter").Select();
+                Assert.Equal(2, grid.Rows.Count);
+            }
+
+            DataTable rows = TestDB.Query("SELECT Name, SotugyoYMDSeireki FROM Sotugyo ORDER BY Seq");
+            Assert.Equal(new[] { "山田 2026/03/01", "田中 2026/03/01" }, rows.Rows.Cast<DataRow>().Select(r => $"{r[0]} {r[1]}"));
+        }
+
+        [Fact]
         public void ClassMaster_SavesAddedChangedAndDeletedClasses()
         {
             TestDB.Create();

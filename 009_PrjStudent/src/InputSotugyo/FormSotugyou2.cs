@@ -1403,8 +1403,8 @@ namespace PrjStudent.InputSotugyo
                 //検証時処理を一時止める
                 dataGridViewEx1.RowValidating -= dataGridViewEx1_RowValidating;
 
-                // 入力テーブルにデータテーブルを追加する。
-                bindingSource.AddNew();
+                // 入力テーブルにデータテーブルを追加する。Monoは追加した行へ位置を移さないので移す
+                bindingSource.Position = bindingSource.IndexOf(bindingSource.AddNew());
 
                 Cmb_Genkou.Select();
                 Cmb_Katei.SelectedIndex = -1;
