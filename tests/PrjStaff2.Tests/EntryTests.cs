@@ -430,6 +430,7 @@ namespace PrjStaff2.Tests
                 }, answer);
 
                 Assert.StartsWith("確認 データの変更がありますが、登録されていません。\n\n" + question, messages.FirstOrDefault()?.Trim());
+                Assert.Equal(answer == DialogResult.Yes ? 2 : 1, messages.Count);   // asked once; はい adds 登録しました
                 Assert.Equal(stored, Stored());
             }
         }

@@ -487,6 +487,8 @@ namespace PrjStaff2.DataMaster
                         Close();
                         break;
                     case DialogResult.No:
+                        // Monoは行を取り除いても現在のセルを残し、閉じるときの確定でその値を別の行に書くので、先に外す
+                        dataGridViewEx1.CurrentCell = null;
                         dataTable.RejectChanges();
                         Close();
                         break;
