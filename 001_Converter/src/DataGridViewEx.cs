@@ -92,10 +92,15 @@ namespace Converter.Ctl
         }
 
         // Mono's own OnLeave commits the cell being edited, also the empty cell of an untouched new row (a number cell
-        // then fails to parse): that row is dropped first, as on leaving it within the grid.
+        // then fails to parse): that row is dropped first, as on leaving it within the grid, and the cursor goes to the
+        // list's current row (Mono leaves it past the blank row, where a click then starts no new row).
         protected override void OnLeave(EventArgs e)
         {
-            Mono_LeaveCell(true);
+            if (Mono_LeaveCell(true))
+            {
+                int intPosition = BindingContext[DataSource, DataMember].Position;
+                CurrentCell = intPosition < 0 ? null : this[CurrentCellAddress.X, intPosition];
+            }
             base.OnLeave(e);
         }
 

@@ -264,24 +264,24 @@ namespace PrjStudent.Tests
                 form.Show();
                 var grid = (System.Windows.Forms.DataGridView)form.Controls.Find("dataGridViewEx1", true)[0];
                 var button = form.Controls.Find("Cmd_Enter", true)[0];
-                grid.Select();
-                foreach (var (column, text) in new[] { (0, "3"), (1, "C") })
+                foreach (var (column, row, text) in new[] { (0, 2, "3"), (1, 2, "C"), (0, 3, "4"), (1, 3, "D") })
                 {
-                    grid.CurrentCell = grid[column, 2];
+                    grid.Select();
+                    grid.CurrentCell = grid[column, row];
                     grid.BeginEdit(true);
                     grid.EditingControl.Text = text;
                     typeof(System.Windows.Forms.DataGridView).GetMethod("ProcessDialogKey", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(grid, new object[] { System.Windows.Forms.Keys.Enter });
                     // A mouse click on 登録 first takes the focus from the grid: the row with no name keeps it (RowValidating);
-                    // after C the cursor is on the untouched new row.
+                    // after C the cursor is on the untouched new row, dropped then, and the blank row below still adds the next one.
                     button.Select();
                     Assert.Equal(column == 1, button.Focused);
                 }
                 TestDB.CloseDialogs(() => TestDB.Click(form, "Cmd_Enter"));
-                Assert.Equal(4, grid.Rows.Count);
+                Assert.Equal(5, grid.Rows.Count);
             }
 
             DataTable rows = TestDB.Query("SELECT quote(ID) || '=' || quote(Class) FROM ClassMaster ORDER BY ID");
-            Assert.Equal(new[] { "'1'='A'", "'2'='B'", "'3'='C'" }, rows.Rows.Cast<DataRow>().Select(r => r[0]));
+            Assert.Equal(new[] { "'1'='A'", "'2'='B'", "'3'='C'", "'4'='D'" }, rows.Rows.Cast<DataRow>().Select(r => r[0]));
         }
     }
 }
