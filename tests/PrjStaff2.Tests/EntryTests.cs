@@ -184,14 +184,12 @@ namespace PrjStaff2.Tests
             TestDB.Execute("INSERT INTO HuyouDaityou (SyokuinID, HuyouID, Name, Birthday, ZokugaraID, Huyouteate) VALUES ('900002', 1, '田中 一郎', '2015-06-01', 1, 1), ('900002', 2, '田中 花', '2017-02-01', 2, 1), ('900002', 3, '田中 三郎', '2020-03-03', 1, 1)");
             var (messages, _) = TestDB.OnForm(new FormHuyou(), f =>
             {
-                // pressed and released on the button, as the pointer does: the focus leaves the grid first
-                void ClickButton(string name) { var b = TestDB.Control<Button>(f, name); TestDB.MouseClick(b, new System.Drawing.Point(b.Width / 2, b.Height / 2)); }
                 TestDB.ClickCell(TestDB.Control<DataGridView>(f, "dataGridViewEx1"), 0, 1);
                 var grid = TestDB.Control<DataGridView>(f, "customHeaderDataGridView1");
                 TestDB.Type(grid.EditingControl, "田中 太郎");   // the first one's name, open for editing since the staff click
                 TestDB.ClickCell(grid, byHeader ? -1 : grid.Columns["Name"].Index, chosen);
-                ClickButton("Cmd_Delete");
-                ClickButton("Cmd_Enter");
+                TestDB.MouseClick(f, "Cmd_Delete");
+                TestDB.MouseClick(f, "Cmd_Enter");
             }, null, DialogResult.Yes);
 
             Assert.Equal(new[] { "質問 扶養家族を削除しますか。", "情報 扶養家族を削除しました。", "情報 登録しました。" }, messages.Select(m => m.Trim()));
@@ -207,7 +205,6 @@ namespace PrjStaff2.Tests
             bool closed = false;
             var (messages, _) = TestDB.OnForm(new FormHuyou(), f =>
             {
-                void ClickButton(string name) { var b = TestDB.Control<Button>(f, name); TestDB.MouseClick(b, new System.Drawing.Point(b.Width / 2, b.Height / 2)); }
                 f.FormClosed += (s, e) => closed = true;
                 TestDB.ClickCell(TestDB.Control<DataGridView>(f, "dataGridViewEx1"), 0, 1);
                 var grid = TestDB.Control<DataGridView>(f, "customHeaderDataGridView1");
@@ -226,10 +223,10 @@ namespace PrjStaff2.Tests
                 }
                 TypeDependant(1, "田中 太郎");   // the new row
                 TypeDependant(2, "田中 次郎");   // the blank row under it
-                ClickButton("Cmd_Enter");
+                TestDB.MouseClick(f, "Cmd_Enter");
                 TestDB.ClickCell(grid, grid.Columns["Name"].Index, 3);
                 TestDB.Type(grid.EditingControl, "taro");   // no birthday
-                ClickButton("Cmd_Close");
+                TestDB.MouseClick(f, "Cmd_Close");
             }, null, DialogResult.OK, DialogResult.Yes);
 
             Assert.Equal(new[] { "情報 登録しました。", "確認 データの変更がありますが、データエラーのため登録できません。\n\nデータを破棄して終了しますか？" }, messages.Select(m => m.Trim()));

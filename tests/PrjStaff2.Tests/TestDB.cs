@@ -180,6 +180,13 @@ namespace PrjStaff2.Tests
                 wndProc.Invoke(control, new object[] { Message.Create(control.Handle, msg, (IntPtr)(msg == 0x0201 ? 1 : 0), (IntPtr)((p.Y << 16) | p.X)) });
         }
 
+        /// <summary>Presses and releases the left button on the form's button, as the pointer does (the focus leaves the grid first).</summary>
+        public static void MouseClick(Form form, string buttonName)
+        {
+            var button = Control<Button>(form, buttonName);
+            MouseClick(button, new System.Drawing.Point(button.Width / 2, button.Height / 2));
+        }
+
         /// <summary>Clicks the left button inside a cell of the grid (column -1: the row header).</summary>
         public static void ClickCell(DataGridView grid, int column, int row)
         {

@@ -226,6 +226,15 @@ namespace PrjStudent.Tests
             Assert.Equal("三組", TestDB.Query("SELECT Class FROM ClassMaster WHERE ID = '3'").Rows[0][0]);
         }
 
+        /// <summary>Opens the cell for editing, types the text and ends it with the key, as the grid's editing control does.</summary>
+        private static void TypeIntoCell(System.Windows.Forms.DataGridView grid, int column, int row, string text, System.Windows.Forms.Keys key)
+        {
+            grid.CurrentCell = grid[column, row];
+            grid.BeginEdit(true);
+            grid.EditingControl.Text = text;
+            typeof(System.Windows.Forms.DataGridView).GetMethod("ProcessDialogKey", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(grid, new object[] { key });
+        }
+
         [Fact]
         public void ClassMasterScreen_StoresRowsTypedWithEnterAndTab_AndAnEditedName()
         {
@@ -235,18 +244,11 @@ namespace PrjStudent.Tests
             {
                 form.Show();
                 var grid = (System.Windows.Forms.DataGridView)form.Controls.Find("dataGridViewEx1", true)[0];
-                void Type(int column, int row, string text, System.Windows.Forms.Keys key)
-                {
-                    grid.CurrentCell = grid[column, row];
-                    grid.BeginEdit(true);
-                    grid.EditingControl.Text = text;
-                    typeof(System.Windows.Forms.DataGridView).GetMethod("ProcessDialogKey", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(grid, new object[] { key });
-                }
-                Type(0, 2, "3", System.Windows.Forms.Keys.Enter);
-                Type(1, 2, "C", System.Windows.Forms.Keys.Enter);
-                Type(0, 3, "4", System.Windows.Forms.Keys.Tab);
-                Type(1, 3, "D", System.Windows.Forms.Keys.Tab);
-                Type(1, 1, "Bx", System.Windows.Forms.Keys.Enter);
+                TypeIntoCell(grid, 0, 2, "3", System.Windows.Forms.Keys.Enter);
+                TypeIntoCell(grid, 1, 2, "C", System.Windows.Forms.Keys.Enter);
+                TypeIntoCell(grid, 0, 3, "4", System.Windows.Forms.Keys.Tab);
+                TypeIntoCell(grid, 1, 3, "D", System.Windows.Forms.Keys.Tab);
+                TypeIntoCell(grid, 1, 1, "Bx", System.Windows.Forms.Keys.Enter);
                 TestDB.CloseDialogs(() => TestDB.Click(form, "Cmd_Enter"));
             }
 
@@ -267,10 +269,7 @@ namespace PrjStudent.Tests
                 foreach (var (column, row, text) in new[] { (0, 2, "3"), (1, 2, "C"), (0, 3, "4"), (1, 3, "D") })
                 {
                     grid.Select();
-                    grid.CurrentCell = grid[column, row];
-                    grid.BeginEdit(true);
-                    grid.EditingControl.Text = text;
-                    typeof(System.Windows.Forms.DataGridView).GetMethod("ProcessDialogKey", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(grid, new object[] { System.Windows.Forms.Keys.Enter });
+                    TypeIntoCell(grid, column, row, text, System.Windows.Forms.Keys.Enter);
                     // A mouse click on 登録 first takes the focus from the grid: the row with no name keeps it (RowValidating);
                     // after C the cursor is on the untouched new row, dropped then, and the blank row below still adds the next one.
                     button.Select();
