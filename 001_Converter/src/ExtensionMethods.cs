@@ -7,10 +7,10 @@ namespace Converter
     public static class ExtensionMethods
     {
         /// <summary>
-        /// Indexed by era number minus one, so M, T, S and H cover eras 1 to 4. Eras 5 to 8 all map
+        /// Indexed by era number minus one, so M, T, S, H and R cover eras 1 to 5. Eras 6 to 8 all map
         /// to "?", and any era above 8 makes the callers return null.
         /// </summary>
-        private static string[] Gengou_Alpha = { "M", "T", "S", "H", "?", "?", "?", "?" };
+        private static string[] Gengou_Alpha = { "M", "T", "S", "H", "R", "?", "?", "?" };
         private static CultureInfo ci = new System.Globalization.CultureInfo("ja-JP");
         private static DateTime minDateTime;
         private static DateTime maxDateTime;
