@@ -270,7 +270,7 @@ namespace Converter
                         File.Delete(tb_Folder.Text + "\\DbStaff2018cnv.bak");
                         File.Move(tb_Folder.Text + "\\DbStaff.db", tb_Folder.Text + "\\DbStaff2018cnv.bak");
                     }
-                    catch (System.IO.IOException ex)
+                    catch (Exception ex)
                     {
                         bResult_1 = true;
                         listBox1.Items.Add(ex.Message);
@@ -306,9 +306,9 @@ namespace Converter
                 {
                     listBox1.Items.Add("ファイル [ " + tb_Filename_New.Text + " ] を");
                     listBox1.Items.Add(tb_Folder.Text + "\\DbStaff.db　にコピーします。");
-                    // Runs whether or not the rename succeeded. Overwrite is true, so a DbStaff.db
-                    // already in the folder is replaced.
-                    File.Copy(tb_Filename_New.Text, tb_Folder.Text + "\\DbStaff.db", true);
+                    // Runs whether or not the rename succeeded. Overwrite is true only when the
+                    // rename did not fail, so a DbStaff.db left by a failed rename is kept.
+                    File.Copy(tb_Filename_New.Text, tb_Folder.Text + "\\DbStaff.db", bResult_1 == false);
                 }
                 catch (System.IO.IOException ex)
                 {
