@@ -25,51 +25,48 @@ namespace FeeEldeniaToDotNetConvert.Convert
             _sb.Append("Insert into " + this._param.TableName + " ( ");
             _sb.Append("  Seito1 ");
             _sb.Append(" ,SeitoTogle1 ");
-            _sb.Append("  Seito2 ");
+            _sb.Append(" ,Seito2 ");
             _sb.Append(" ,SeitoTogle2 ");
-            _sb.Append("  Seito3 ");
+            _sb.Append(" ,Seito3 ");
             _sb.Append(" ,SeitoTogle3 ");
-            _sb.Append("  Seito4 ");
+            _sb.Append(" ,Seito4 ");
             _sb.Append(" ,SeitoTogle4 ");
-            _sb.Append("  Seito5 ");
+            _sb.Append(" ,Seito5 ");
             _sb.Append(" ,SeitoTogle5 ");
-            _sb.Append("  Seito6 ");
+            _sb.Append(" ,Seito6 ");
             _sb.Append(" ,SeitoTogle6 ");
             _sb.Append(" ,SeitoOrderby ");
-            _sb.Append("  Gakka1 ");
-            _sb.Append("  Gakka2 ");
-            _sb.Append("  Gakka3 ");
-            _sb.Append("  Gakka4 ");
-            _sb.Append("  Gakka5 ");
-            _sb.Append("  Gakka6 ");
-            _sb.Append("  Gakka7 ");
-            _sb.Append("  Gakka8 ");
-            _sb.Append("  Gakka9 ");
-            _sb.Append("  Gakka10 ");
+            _sb.Append(" ,Gakka1 ");
+            _sb.Append(" ,Gakka2 ");
+            _sb.Append(" ,Gakka3 ");
+            _sb.Append(" ,Gakka4 ");
+            _sb.Append(" ,Gakka5 ");
+            _sb.Append(" ,Gakka6 ");
+            _sb.Append(" ,Gakka7 ");
+            _sb.Append(" ,Gakka8 ");
+            _sb.Append(" ,Gakka9 ");
+            _sb.Append(" ,Gakka10 ");
             _sb.Append(" ,Key ");
             _sb.Append("    )Values( ");
 
-            _sb.Append("," + ClsDbSql.SqlEescape(line[1]));
-            _sb.Append(ClsCommon.NullOrInt(line[0]));
+            _sb.Append(ClsDbSql.SqlEescape(line[0]));
+            _sb.Append("," + ClsCommon.NullOrInt(line[1]));
 
-            _sb.Append("," + ClsDbSql.SqlEescape(line[1]));
-            _sb.Append(ClsCommon.NullOrInt(line[0]));
+            _sb.Append("," + ClsDbSql.SqlEescape(line[2]));
+            _sb.Append("," + ClsCommon.NullOrInt(line[3]));
 
-            _sb.Append("," + ClsDbSql.SqlEescape(line[1]));
-            _sb.Append(ClsCommon.NullOrInt(line[0]));
+            _sb.Append("," + ClsDbSql.SqlEescape(line[4]));
+            _sb.Append("," + ClsCommon.NullOrInt(line[5]));
 
-            _sb.Append("," + ClsDbSql.SqlEescape(line[1]));
-            _sb.Append(ClsCommon.NullOrInt(line[0]));
+            _sb.Append("," + ClsDbSql.SqlEescape(line[6]));
+            _sb.Append("," + ClsCommon.NullOrInt(line[7]));
 
-            _sb.Append("," + ClsDbSql.SqlEescape(line[1]));
-            _sb.Append(ClsCommon.NullOrInt(line[0]));
+            _sb.Append("," + ClsDbSql.SqlEescape(line[8]));
+            _sb.Append("," + ClsCommon.NullOrInt(line[9]));
 
-            _sb.Append("," + ClsDbSql.SqlEescape(line[1]));
-            _sb.Append(ClsCommon.NullOrInt(line[0]));
+            _sb.Append("," + ClsDbSql.SqlEescape(line[10]));
+            _sb.Append("," + ClsCommon.NullOrInt(line[11]));
 
-            _sb.Append("," + ClsDbSql.SqlEescape(line[1]));
-            _sb.Append("," + ClsDbSql.SqlEescape(line[1]));
-            _sb.Append("," + ClsDbSql.SqlEescape(line[1]));
             _sb.Append("," + ClsDbSql.SqlEescape(line[1]));
             _sb.Append("," + ClsDbSql.SqlEescape(line[1]));
             _sb.Append("," + ClsDbSql.SqlEescape(line[1]));
