@@ -73,10 +73,10 @@ namespace FeeEldeniaToDotNetConvert.Convert
 
         protected override void CreateColumn()
         {
-            // There are seventeen header entries. CreateSQL reads positions 0 to 17, with the
+            // There are eighteen header entries. CreateSQL reads positions 0 to 17, with the
             // month amounts starting at position 3.
             this.columns = new string[] {
-                "年度", "学科", "授業料",  "4",   "5",   "6",   "7",   "8",   "9",   "10",  "11",  "1",   "2",   "3", "私費合計", "FLAG", "キー"
+                "年度", "学科", "授業料",  "4",   "5",   "6",   "7",   "8",   "9",   "10",  "11",  "12",  "1",   "2",   "3", "私費合計", "FLAG", "キー"
             };
         }
 
