@@ -116,6 +116,11 @@ namespace TalvaTia.BackUp
                 fLst = GetF.GetFileList(strDataPath);
             }
 
+            if (String.IsNullOrEmpty(strBkupPath))
+            {
+                return;
+            }
+
             //■バックアップフォルダーがなければ作成
             if (!Directory.Exists(strBkupPath))
             {
