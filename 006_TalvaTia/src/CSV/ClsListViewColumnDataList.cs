@@ -186,7 +186,8 @@ namespace TalvaTia.CSV
             string[] stA = str.Split(',');
             int ct = stA.Length;
             if (ct > Count) ct = Count;
-            // Only indexes both in the string and in the list are changed.
+            // Only indexes both in the string and in the list are changed. Column 0 is the "No"
+            // column, which has no combo box, so its flag is not read.
             for (int n=1; n<ct; n++)
             {
                 int flg = ClsValue.StrToInt(stA[n]);
@@ -226,6 +227,7 @@ namespace TalvaTia.CSV
             string[] stA = str.Split(',');
             int ct = stA.Length;
             int no = this.Count;
+            if (ct > 0 && stA[ct - 1].Length == 0) ct--;
             for (int n = 0; n < ct; n++)
             {
                 if (n < no)
