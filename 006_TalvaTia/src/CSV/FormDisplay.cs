@@ -122,10 +122,10 @@ namespace TalvaTia.CSV
                 MArray[0] = ii.ToString();
                 LvcdList.Set(0, MArray[0]);
 
-                // Each data line needs at least cel fields. Fields past cel are not shown.
+                // Missing trailing fields are shown empty. Fields past cel are not shown.
                 for (int k = 0; k < cel; k++)
                 {
-                    MArray[k + 1] = csvTmp[k];
+                    MArray[k + 1] = k < csvTmp.Length ? csvTmp[k] : "";
                     LvcdList.Set(k + 1, MArray[k + 1]);
                 }
 
