@@ -68,8 +68,8 @@ namespace TalvaTia.CSV
                 LvcdList.Init();
                 listView1.Columns.Add("No");
                 LvcdList.SetTitle("No");
-                // Every data row is read up to this many fields. A shorter row fails when its
-                // fields are copied, and extra fields are dropped.
+                // Every data row is read up to this many fields. A shorter row gets empty cells
+                // for its missing fields, and extra fields are dropped.
                 Borders = getRevue.Length;  //  区切文字数
                 for (int j = 0; j < Borders; j++)
                 {
@@ -110,7 +110,7 @@ namespace TalvaTia.CSV
                 LvcdList.Set(0, strL[0]);
                 for (int j = 0; j < Borders; j++)
                 {
-                    strL[j + 1] = getReviue[j];
+                    strL[j + 1] = j < getReviue.Length ? getReviue[j] : "";
                     LvcdList.Set(j + 1, strL[j + 1]);
                 }
                 ListViewItem listItem = new ListViewItem(strL);
