@@ -108,10 +108,11 @@ namespace TalvaTia.CSV {
 		}
 		private void CmdINS_Click(object sender, EventArgs e) {
 			ListViewItem dat = GetTextData();
-			// Inserts at the selected index. SelNo is not moved, so it now indexes the inserted
-			// row, and the pink row sits one below it.
+			// Inserts at the selected index. SelNo is moved down one, so it still indexes the
+			// pink row, which now sits below the inserted row.
 			if(SelNo != -1) {
 				Lvd.Items.Insert(SelNo,dat);
+				SelNo++;
 			} else {
 				Lvd.Items.Add(dat);
 			}
@@ -129,9 +130,8 @@ namespace TalvaTia.CSV {
 		private void CmdDEL_Click(object sender, EventArgs e) {
 			if(SelNo != -1) {
 				Lvd.Items.RemoveAt(SelNo);
-				// After removal, SelNo indexes the row that moved up into its place. It is cleared
-				// only when the removed row was the last one.
-				if(SelNo >= Lvd.Items.Count) SelNo = -1;
+				// After removal no row is highlighted, so SelNo is cleared.
+				SelNo = -1;
 			}
 			Renum();
 		}
