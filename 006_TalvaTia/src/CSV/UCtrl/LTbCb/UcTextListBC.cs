@@ -27,6 +27,13 @@ namespace TalvaTia.CSV.UCtrl.LTbCb
         public void Init()
         {
             // After Clear the list is empty, so Init always leaves exactly one row.
+            foreach (UcLTbCbList old in TbCList)
+            {
+                old.KeyDown -= new KeyEventHandler(this.TbC_KeyDown);
+                old.KeyPress -= new KeyPressEventHandler(this.TbC_KeyPress);
+                Controls.Remove(old);
+                old.Dispose();
+            }
             TbCList.Clear();
             if (TbCList.Count == 0)
             {
