@@ -32,6 +32,7 @@ namespace TalvaTia.CSV.UCtrl {
         //表示データリストを設定する
         public void SetRotPList(ClsXYZList PtList) {
             LvR.Items.Clear();
+            SelNoC = -1;
             // Numbers start at 1 to match ReNumC.
             int no = 1;
             foreach (ClsXYZL obj in PtList) {
