@@ -101,6 +101,7 @@ namespace TalvaTia.CSV.UCtrl
         public void SetRotPList(ClsAngXyzRotList PtList)
         {
             LvR.Items.Clear();
+            SelNoC = -1;
             int i = 1;
             foreach (ClsAngXyzRot agr in PtList)
             {
@@ -378,6 +379,10 @@ namespace TalvaTia.CSV.UCtrl
 
             // The current row moves down to SelNoC + 1, so its pink is cleared first. The new row
             // at SelNoC becomes the current row.
+            if (SelNoC < 0)
+            {
+                return;
+            }
             LvR.Items[SelNoC].BackColor = System.Drawing.Color.White;
             LvR.Items.Insert(SelNoC, itm_);
             LvR.Items[SelNoC].BackColor = System.Drawing.Color.Pink;
@@ -386,6 +391,10 @@ namespace TalvaTia.CSV.UCtrl
 
         private void CmdDEL3_Click(object sender, EventArgs e)
         {
+            if (SelNoC < 0)
+            {
+                return;
+            }
             LvR.Items.RemoveAt(SelNoC);
             int iC = LvR.Items.Count;
             // If the last row was deleted, the mark moves to the new last row. If the list is now
@@ -407,6 +416,10 @@ namespace TalvaTia.CSV.UCtrl
             // The whole item is replaced, so the highlight has to be set on the new item. Its
             // number comes from tb09, because no renumbering is done here.
             itm_.BackColor = System.Drawing.Color.Pink;
+            if (SelNoC < 0)
+            {
+                return;
+            }
             LvR.Items[SelNoC] = itm_;
         }
 
