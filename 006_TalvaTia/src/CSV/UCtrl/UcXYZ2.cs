@@ -92,6 +92,7 @@ namespace TalvaTia.CSV.UCtrl
         public void SetPtList(ClsXYZList PtList)
         {
             LvOrgP.Items.Clear();
+            SelNoA = -1;
 
             // Numbering starts at 1 to match ReNumA, and "0.00" matches StrFormat.
             int No = 1;
