@@ -172,6 +172,10 @@ namespace TalvaTia.ClsASC
 			}
 
 			int cnt = rem.Count;
+			if(cnt == 0)
+			{
+				return rem;
+			}
 			int ene = rem.GetNb(cnt-1);
 			int i = 0;
 			for(i=cnt-2; i>=0; i--)
