@@ -749,14 +749,15 @@ namespace TalvaTia.ClsASC
                 }
                 else
                 {
-                    A1 = (ClsXYZ)PbList[NoXY0.Na];
-                    A2 = (ClsXYZ)PbList[NoXY1.Na];
-                    A3 = (ClsXYZ)PaList[NoXY1.Nb];
+                    A1 = (ClsXYZ)PaList[NoXY0.Na];
+                    A2 = (ClsXYZ)PaList[NoXY1.Na];
+                    A3 = (ClsXYZ)PbList[NoXY1.Nb];
                 }
 
                 ClsTriAngle vTri = new ClsTriAngle();
                 vTri.Set(A1, A2, A3);
                 vFigList.Add(vTri);
+                NoXY0 = NoXY1;
             }
             return vFigList;
         }
