@@ -113,13 +113,13 @@ public class ClsAffine{
 		} AngleY = th;
     }
 	/// <summary>
-	/// Same as SetRotateY except the sign of the sine term in column 2.
+	/// Same as SetRotateY except the signs of the sine terms, so it rotates the opposite way.
 	/// </summary>
 	public void SetRotateYn(double th){ // ロボットの回転方向に設定　
 		Copyff2ft();
 		double c=Math.Cos(th),s=Math.Sin(th);
 		for(int i=0;i<4;i++){
-			ff[i,0]=ft[i,0]*c+ft[i,2]*s;
+			ff[i,0]=ft[i,0]*c-ft[i,2]*s;
 			ff[i,1]=ft[i,1];
 			ff[i,2]=ft[i,0]*s+ft[i,2]*c; // ロボットの回転向きに合わせて反転方向に変更（－＞＋）
 			ff[i,3]=ft[i,3];
