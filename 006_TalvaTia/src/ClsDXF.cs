@@ -1436,7 +1436,7 @@ namespace TalvaTia
 					// skipped.
 					if (aa == 0)
 					{
-						if (strB.Equals("DIMENSION")) //文字列比較を使う場合
+						while (strB.Equals("DIMENSION")) //文字列比較を使う場合
 						{
 							ClsDxfDimension c01 = new ClsDxfDimension();
 							do
