@@ -673,17 +673,17 @@ namespace TalvaTia.ClsDateTime
 			string strBegin = GetStrYMD(date.Year, date.Month, 1);
 			DateTime dStart = DateTime.Parse(strBegin);
 			int ikosu = 0;
-			// Offset = days from the 1st to the first Saturday, with Sunday 6 down to Saturday 0.
-			if (dStart.DayOfWeek == DayOfWeek.Sunday) { ikosu += 6; }
-			if (dStart.DayOfWeek == DayOfWeek.Monday) {ikosu += 5;}
-			if (dStart.DayOfWeek == DayOfWeek.Tuesday) {ikosu += 4;}
+			// Offset = days from the Sunday of the first week to the 1st, with Sunday 0 up to Saturday 6.
+			if (dStart.DayOfWeek == DayOfWeek.Sunday) { ikosu += 0; }
+			if (dStart.DayOfWeek == DayOfWeek.Monday) {ikosu += 1;}
+			if (dStart.DayOfWeek == DayOfWeek.Tuesday) {ikosu += 2;}
 			if (dStart.DayOfWeek == DayOfWeek.Wednesday) {ikosu += 3;}
-			if (dStart.DayOfWeek == DayOfWeek.Thursday) {ikosu += 2;}
-			if (dStart.DayOfWeek == DayOfWeek.Friday) {ikosu += 1;}
-			if (dStart.DayOfWeek == DayOfWeek.Saturday) {ikosu += 0;}
-			ikosu += date.Day;
-			// Week number = (offset + day) / 7 + 1. For a month that starts on a Wednesday, day 10
-			// gives (3 + 10) / 7 + 1 = 2.
+			if (dStart.DayOfWeek == DayOfWeek.Thursday) {ikosu += 4;}
+			if (dStart.DayOfWeek == DayOfWeek.Friday) {ikosu += 5;}
+			if (dStart.DayOfWeek == DayOfWeek.Saturday) {ikosu += 6;}
+			ikosu += date.Day - 1;
+			// Week number = (offset + day - 1) / 7 + 1. For a month that starts on a Wednesday, day 10
+			// gives (3 + 10 - 1) / 7 + 1 = 2.
 			int istart = (ikosu / 7) + 1; 
 			return istart;
 		}
@@ -747,7 +747,7 @@ namespace TalvaTia.ClsDateTime
 		/// constant.
 		/// </summary>
 		private const int mYear = 1867;
-		private const int tYear = 1908;
+		private const int tYear = 1911;
 		private const int sYear = 1925;
 		private const int hYear = 1988;
 		#endregion
