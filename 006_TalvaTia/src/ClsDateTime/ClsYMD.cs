@@ -171,7 +171,7 @@ namespace TalvaTia.ClsDateTime
                     }
                     else
                     {
-                        if (ii > 31) break;
+                        if (ii > DataMax) break;
                         string [] split = strData.Split(',');
                         int hh = ClsValue.StrToInt(split[0]);
                         Day[hh] = ClsValue.StrToInt(split[1]);
@@ -261,13 +261,13 @@ namespace TalvaTia.ClsDateTime
             return str;
         }
         /// <summary>
-        /// This uses the flag value in Day[ii] as the day field, not ii.
+        /// This uses ii as the day field.
         /// </summary>
         public string GetDate(int ii)
         {
             string str = year.ToString("0000");
             str = str + "/" + month.ToString("00");
-            str = str + "/" + Day[ii].ToString("00");
+            str = str + "/" + ii.ToString("00");
             return str;
         }
         /// <summary>
