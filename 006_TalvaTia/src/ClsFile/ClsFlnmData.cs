@@ -30,7 +30,7 @@ namespace TalvaTia.ClsFile
         {
             DirPath = GetPath(str);
             strFlnm = GetFlnm(str);
-            strExt = GetFlnmExt(str);
+            strExt = GetFlnmExt(strFlnm);
             strName = GetFlnmNonExt(strFlnm);
         }
 //--- data get --------------------
