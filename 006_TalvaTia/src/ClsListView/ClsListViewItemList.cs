@@ -205,9 +205,9 @@ namespace TalvaTia.ClsListView
                 {
                     Item.BackColor = ClsColorSet.colDelete;
                  }
-                // Adds the raw ListViewItem, not a ClsListViewItem, so GetDat and the other casts
-                // fail on these entries.
-                Add(Item);
+                // Wraps the ListViewItem in a ClsListViewItem, so GetDat and the other casts
+                // work on these entries.
+                Add(ii, Item);
                 ii++;
             }
             return this;
@@ -233,7 +233,7 @@ namespace TalvaTia.ClsListView
                 {
                     Item.BackColor = ClsColorSet.colDelete;
                 }
-                Add(Item);
+                Add(ii, Item);
                 ii++;
             }
             return this;
