@@ -75,7 +75,7 @@ namespace TalvaTia.ClsNC.WjFlow
             InList.DataCount();
             // The inch header line carries two counts after the header text, for example 10
             // records with 3 arcs give "... 6 3".
-            strList.Add(Header + InList.cta.ToString() + " " + InList.ctb.ToString());
+            strList.Add(HeaderWithoutCounts(Header) + InList.cta.ToString() + " " + InList.ctb.ToString());
             strList.Add(Version);
             foreach (ClsFlowFig data in InList)
             {
@@ -83,6 +83,22 @@ namespace TalvaTia.ClsNC.WjFlow
                 strList.Add(str);
             }
             return strList;
+        }
+        //'-------------------------------------------------------------------------
+        /// <summary>
+        /// Returns the header text without two trailing count values, if it has them.
+        /// </summary>
+        private static string HeaderWithoutCounts(string h)
+        {
+            string t = h.TrimEnd();
+            for (int k = 0; k < 2; k++)
+            {
+                int p = t.LastIndexOf(' ');
+                int n;
+                if (p < 0 || !int.TryParse(t.Substring(p + 1), out n)) return h;
+                t = t.Substring(0, p);
+            }
+            return t + " ";
         }
         //'-------------------------------------------------------------------------
         /// <summary>
