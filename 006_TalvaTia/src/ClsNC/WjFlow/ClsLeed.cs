@@ -99,7 +99,8 @@ namespace TalvaTia.ClsNC.WjFlow
                 else
                 {
                     // For an arc the centre lies len away along ang, so the path point is on the
-                    // circle; Sp is left as it was before this call.
+                    // circle; as in SetArc, the arc starts there.
+                    Sp.Set(pp);
                     Cp = pp.polarToRect(len, ang);
                     double ang1 = ang - Math.PI / 2.0;
                     // The other end is a quarter turn clockwise around the centre, e.g. with ang 0
@@ -250,10 +251,10 @@ namespace TalvaTia.ClsNC.WjFlow
             obj.Sp.Set(Affine.Cvt(Sp));
             obj.Ep.Set(Affine.Cvt(Ep));
             obj.Cp.Set(Affine.Cvt(Cp));
-            // The inner line and arc are rebuilt from this lead's own Sp, Ep and Cp, not from the
-            // converted points just set on obj.
-            obj.Line.Set(Sp, Ep);
-            obj.Arc.Set(Cp, rl, Sp, Ep);
+            // The inner line and arc are rebuilt from the converted points just set on obj.
+            obj.Line.Set(obj.Sp, obj.Ep);
+            obj.Arc.Set(obj.Cp, rl, obj.Sp, obj.Ep);
+            if (io == 0) obj.Arc.Set(obj.Cp, rl, obj.Ep, obj.Sp);
             return obj;
         }
 
@@ -507,8 +508,8 @@ namespace TalvaTia.ClsNC.WjFlow
             Line += Sp.toString() + ",";
             Line += Ep.toString() + ",";
             Line += Cp.toString() + ",";
-            // Only the exact type name picks the arc branch; every other FigObj is cast to
-            // ClsLine.
+            // Only the exact type name picks the arc or line branch; any other FigObj writes
+            // empty points.
             if (FigObj.GetType().ToString() == ClsFigType.strClsArc)
             {
                 ClsArc Obj = (ClsArc)FigObj;
@@ -516,7 +517,7 @@ namespace TalvaTia.ClsNC.WjFlow
                 Line += Obj.Ep.toString() + ",";
                 Line += Obj.Cp.toString() + ",";
             }
-            else
+            else if (FigObj.GetType().ToString() == ClsFigType.strClsLine)
             {
                 ClsLine Obj = (ClsLine)FigObj;
                 Line += Obj.Sp.toString() + ",";
@@ -524,6 +525,13 @@ namespace TalvaTia.ClsNC.WjFlow
                 // A line writes its start point again as the centre, so on loading the
                 // start-to-centre distance is 0 and the line is rebuilt.
                 Line += Obj.Sp.toString() + ",";
+            }
+            else
+            {
+                ClsXYZ Xyz = new ClsXYZ();
+                Line += Xyz.toString() + ",";
+                Line += Xyz.toString() + ",";
+                Line += Xyz.toString() + ",";
             }
             return Line;
         }
