@@ -159,7 +159,8 @@ namespace TalvaTia.ClsStr
                 strq += ch.ToString();
                 if (fg == 1)
                 {
-                    // Reads one char ahead here, so the for loop's own ii++ then moves past it.
+                    // Reads one char ahead here, so the for loop's own ii++ then moves past it;
+                    // another cc is stepped back over so it gets a piece of its own.
                     ii++;
                     if (ii < str.Length)
                     {
@@ -169,6 +170,10 @@ namespace TalvaTia.ClsStr
                             strq += ch.ToString();
                             rList.Add(strq);
                             strq = "";
+                        }
+                        else if (ch == cc)
+                        {
+                            ii--;
                         }
                         else
                         {
@@ -301,7 +306,7 @@ namespace TalvaTia.ClsStr
                 fnd = StrInSTr(str, "for");
                 if (fnd > 0)
                 {
-                    if (str.EndsWith(";"))
+                    if (str.EndsWith(";") && (ii + 2) < Max && HasWord(str, "for"))
                     {
                         // Needs two more entries after this one, or indexing past Count throws.
                         string str2 = (string)strList[ii + 1];
@@ -322,6 +327,20 @@ namespace TalvaTia.ClsStr
                 }
             }
             return rList;
+        }
+
+        private static bool HasWord(string str, string word)
+        {
+            int pos = str.IndexOf(word, StringComparison.Ordinal);
+            while (pos >= 0)
+            {
+                int end = pos + word.Length;
+                bool pre = pos == 0 || !(char.IsLetterOrDigit(str[pos - 1]) || str[pos - 1] == '_');
+                bool post = end == str.Length || !(char.IsLetterOrDigit(str[end]) || str[end] == '_');
+                if (pre && post) return true;
+                pos = str.IndexOf(word, pos + 1, StringComparison.Ordinal);
+            }
+            return false;
         }
 
         //インデント追加
@@ -369,8 +388,8 @@ namespace TalvaTia.ClsStr
         }
 
         /// <summary>
-        /// Gives 1 or 0, set by the last place where chkStr[0] was found. The bound check compares
-        /// against chkStr's length, not str's.
+        /// Gives 1 if chkStr is found in str, else 0. The bound check compares
+        /// against str's length.
         /// </summary>
         public int StrInSTr(string str, string chkStr)
         {
@@ -385,7 +404,7 @@ namespace TalvaTia.ClsStr
                     cnt = 1;
                     for (int jj = 1; jj < ccc; jj++)
                     {
-                        if ((ii + jj) < ccc)
+                        if ((ii + jj) < Max)
                         {
                             if (str[ii + jj] != wc[jj])
                             {
@@ -399,6 +418,7 @@ namespace TalvaTia.ClsStr
                             break;
                         }
                     }
+                    if (cnt == 1) break;
                 }
             }
             return cnt;
