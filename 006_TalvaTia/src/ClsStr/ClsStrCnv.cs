@@ -102,8 +102,6 @@ namespace TalvaTia.ClsStr
         public string StrCnvtZenHira2Hankaku(string str)
         {
             string rslt = str;
-            // Replacements run in table order, so a plain half-width kana is replaced before the
-            // voiced pair that starts with it. "ｶﾞ" to full-width gives "カﾞ", not "ガ".
             foreach(ClsChar ccc in this)
             {
                 rslt = ccc.ZenHira2Han(rslt);
@@ -122,6 +120,15 @@ namespace TalvaTia.ClsStr
         public string StrCnvtHankaku2ZenHira(string str)
         {
             string rslt = str;
+            // Two-char half-width forms go first, so a voiced pair is not split by its plain kana.
+            foreach (ClsChar ccc in this)
+            {
+                string tmp = ccc.Han2ZenHira(rslt);
+                if (tmp.Length < rslt.Length)
+                {
+                    rslt = tmp;
+                }
+            }
             foreach (ClsChar ccc in this)
             {
                 rslt = ccc.Han2ZenHira(rslt);
@@ -131,6 +138,15 @@ namespace TalvaTia.ClsStr
         public string StrCnvtHankaku2ZenKana(string str)
         {
             string rslt = str;
+            // Two-char half-width forms go first, so a voiced pair is not split by its plain kana.
+            foreach (ClsChar ccc in this)
+            {
+                string tmp = ccc.Han2ZenKana(rslt);
+                if (tmp.Length < rslt.Length)
+                {
+                    rslt = tmp;
+                }
+            }
             foreach (ClsChar ccc in this)
             {
                 rslt = ccc.Han2ZenKana(rslt);
