@@ -632,9 +632,9 @@ namespace TalvaTia.ClsStr
         {
             string str2 = "";
             int ipos = ChkStrInChar(str, cc);
-            if (cc >= 0)
+            if (ipos >= 0)
             {
-                // With cc absent the tail is empty, so the result is cc alone.
+                // With no number after cc the tail is empty, so the result is cc alone.
                 string wstr = ClsString.GetStrNumber(cc, str);
                 str2 = cc.ToString() + wstr;
             }
