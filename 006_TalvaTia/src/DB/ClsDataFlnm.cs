@@ -17,9 +17,8 @@ namespace TalvaTia.DB
         public string GetDataPath()
         {
             string wPath = "";
-            // Returns an empty string unless the list has at least two lines, even though only the
-            // first line is returned.
-            if (dList.Count > 1)
+            // Returns an empty string when the list has no lines; otherwise the first line.
+            if (dList.Count > 0)
             {
                 wPath = (string)dList[0];
             }
