@@ -48,13 +48,14 @@ namespace TalvaTia.DB
 
         /// <summary>
         /// Opens for writing only when no .CHK flag exists. Mode "R" reads even while the file is
-        /// flagged, but it still sets Status and rewrites the flag.
+        /// flagged, but then it neither sets Status nor rewrites the flag.
         /// </summary>
         public ArrayList OpenChk(string strFlnm, string strState)
         {
             string wChkFile = strFlnm + ".CHK";
             int iSts = 0;
-            if( System.IO.File.Exists(wChkFile) == false) iSts = 1;
+            bool wLocked = System.IO.File.Exists(wChkFile);
+            if( wLocked == false) iSts = 1;
 
             //ロックされており 読込み専用なら読込みOK
             if (strState.Equals(strR)) iSts = 1;
@@ -63,14 +64,18 @@ namespace TalvaTia.DB
             if (iSts==1)
             {
                 wList = ClsSystem.GetStringData(0, strFlnm);
-                Status = 1;
+                if (!wLocked)
+                {
+                    Status = 1;
 
-                //使用中フラグ作成
-                //ヘッダーのみ
-                ArrayList wTtl = PickUp(wList, 2);
-                // The flag file contains the first two lines of the data file; PickUp pads it with
-                // single spaces if the file is shorter.
-                ClsSystem.PutStringData(wChkFile, wTtl);
+                    //使用中フラグ作成
+                    //ヘッダーのみ
+                    ArrayList wTtl = PickUp(wList, 2);
+                    // The flag file contains the first two lines of the data file; PickUp pads it with
+                    // single spaces if the file is shorter.
+                    ClsSystem.PutStringData(wChkFile, wTtl);
+                    if (!wChkList.Contains(wChkFile)) wChkList.Add(wChkFile);
+                }
             }
             else
             {
@@ -81,20 +86,22 @@ namespace TalvaTia.DB
             return wList;
         }
 
+        private static ArrayList wChkList = new ArrayList();
         /// <summary>
-        /// Deletes the flag only when Status is 1. Status is shared, so a Close for any file can
-        /// reset permission for all of them.
+        /// Deletes the flag only when OpenChk created it. Status is reset only when no flag created
+        /// by OpenChk remains open.
         /// </summary>
         public void Close(string strFlnm)
         {
             string wChkFile = strFlnm + ".CHK";
             if (System.IO.File.Exists(wChkFile))
             { 
-                if (Status == 1)
+                if (wChkList.Contains(wChkFile))
                 { 
                    //使用中フラグ削除
                    System.IO.File.Delete(wChkFile);
-                   Status = 0;
+                   wChkList.Remove(wChkFile);
+                   Status = (wChkList.Count > 0) ? 1 : 0;
                 }
             }               
         }
