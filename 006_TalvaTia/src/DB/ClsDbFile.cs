@@ -31,6 +31,7 @@ namespace TalvaTia.DB
         public string strFln = "";
         public string strExt = "CSV";
         public string strChk = "CHK";
+        private bool bChkOwn = false;
 
         /// <summary>
         /// Expects exactly "yyyymmdd.code.ext". Fewer than three dot-separated parts throws
@@ -135,7 +136,7 @@ namespace TalvaTia.DB
 
         /// <summary>
         /// Same locking rule as ClsDbCSV.OpenChk: opens when there is no flag, or in mode "R" even
-        /// if a flag exists, and then writes a two-line flag.
+        /// if a flag exists; only an open that finds no flag writes a two-line flag and sets Status.
         /// </summary>
         public ArrayList OpenChk(string strState)
         {
@@ -153,12 +154,16 @@ namespace TalvaTia.DB
             if (iSts == 1)
             {
                 wList = ClsSystem.GetStringData(0, wFln);
-                Status = 1;
 
                 //使用中フラグ作成
                 //ヘッダーのみ
                 ArrayList wTtl = PickUp(wList, 2);
-                ClsSystem.PutStringData(wChkFile, wTtl);
+                if (System.IO.File.Exists(wChkFile) == false)
+                {
+                    Status = 1;
+                    ClsSystem.PutStringData(wChkFile, wTtl);
+                    bChkOwn = true;
+                }
             }
             else
             {
@@ -180,10 +185,11 @@ namespace TalvaTia.DB
             string wChkFile = wFln + "." + strChk;
             if (System.IO.File.Exists(wChkFile))
             {
-                if (Status == 1)
+                if (bChkOwn)
                 {
                     //使用中フラグ削除
                     System.IO.File.Delete(wChkFile);
+                    bChkOwn = false;
                     Status = 0;
                 }
             }
