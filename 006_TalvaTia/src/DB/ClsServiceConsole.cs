@@ -82,8 +82,8 @@ namespace TalvaTia.DB
 				if(ctrl.Status==ServiceControllerStatus.Stopped)
 				{
 					ctrl.Start();
-					// With no timeout, this waits until Running.
-					ctrl.WaitForStatus(ServiceControllerStatus.Running);
+					// Waits until Running, giving up with an error after the timeout.
+					ctrl.WaitForStatus(ServiceControllerStatus.Running,TimeSpan.FromMilliseconds(30000));
 				}
 				else if(ctrl.Status==ServiceControllerStatus.Paused)
 				{
@@ -91,7 +91,7 @@ namespace TalvaTia.DB
 					ctrl.Stop();
 					ctrl.WaitForStatus(ServiceControllerStatus.Stopped);
 					ctrl.Start();
-					ctrl.WaitForStatus(ServiceControllerStatus.Running);
+					ctrl.WaitForStatus(ServiceControllerStatus.Running,TimeSpan.FromMilliseconds(30000));
 				}
 			}
 			catch (Exception ex)
