@@ -166,6 +166,7 @@ namespace TalvaTia.DB
             ClsDataBase02 dat = new ClsDataBase02();
             dat.Set(lvi);
             Db02List.Insert(SelPos1, dat);
+            SelPos1++;
 
         }
 
@@ -181,7 +182,7 @@ namespace TalvaTia.DB
             listView1.Items[SelPos1] = lvi;
             Renum1();
 
-            ClsDataBase02 dat = new ClsDataBase02();
+            ClsDataBase02 dat = (ClsDataBase02)Db02List[SelPos1];
             dat.Set(lvi);
             Db02List[SelPos1] = dat;
 
@@ -253,6 +254,7 @@ namespace TalvaTia.DB
 
             ClsDataBase02 s = (ClsDataBase02)Db02List[SelPos1];
             s.dList.Insert(SelPos2, dat);
+            SelPos2++;
         }
 
 
@@ -278,6 +280,10 @@ namespace TalvaTia.DB
         private void CmdAdd02_Click(object sender, System.EventArgs e)
         {
             int itmcnt = listView2.Items.Count;
+            if (SelPos1 < 0 || SelPos1 >= listView1.Items.Count)
+            {
+                return;
+            }
 
             ListViewItem lvi = GetData2();
 
