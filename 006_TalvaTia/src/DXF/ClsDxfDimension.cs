@@ -85,9 +85,10 @@ namespace TalvaTia.DXF
                 // The angle is kept in the file's units and passed to the text unchanged.
                 case 50: th = val; break;         // Angle
 
-                // The full code 70 value is used, so flag bits above the type change which branch
-                // GetVectorFig takes.
-                case 70: vs = (int)val; break;      // Dimension Type
+                // Only the low bits of code 70 give the type; flag bits above it are dropped before
+                // GetVectorFig uses it, except on a linear type (0), whose flagged value keeps
+                // taking the default (linear) branch.
+                case 70: vs = ((int)val & 0x07) == 0 ? (int)val : (int)val & 0x07; break;      // Dimension Type
                 case 17: break;    //::: Point
                 case 18: break;
                 case 19: break;
