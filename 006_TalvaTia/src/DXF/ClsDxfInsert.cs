@@ -22,9 +22,13 @@ namespace TalvaTia.DXF
         // Initialize
         public void Init()
         {
-            // Scale and angle are not reset, so a reused object keeps earlier values.
+            // Scale and angle are reset to their defaults as well.
             Name = "";
             Sp.Init();
+            Angl = 0;
+            SclX = 1.0;
+            SclY = 1.0;
+            SclZ = 1.0;
         }
 
         // Set Dxf Data
