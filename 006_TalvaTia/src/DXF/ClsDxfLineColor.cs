@@ -111,10 +111,8 @@ namespace TalvaTia.DXF
 
             int ret = 0;
 
-            // Only indexes below the table size are searched, so an index equal to or above Count
-            // returns 0 even when an entry holds that number. Example: with 8 entries, index 8
-            // gives 0.
-            if (ColorIndex < ct)
+            // Every entry is searched by DXF colour; 0 is returned when none matches.
+            if (ct > 0)
             {
                 for (int n = 0; n < ct; n++)
                 {
