@@ -86,7 +86,7 @@ namespace TalvaTia.DXF
 						xyz.z = dat;
 						zc++;
 						break;
-					// Only vs equal to 1 adds the closing segment in GetVectorFig.
+					// Only vs with bit 1 set adds the closing segment in GetVectorFig.
 					case  70: vs = (int)dat; break;
 					// The bulge goes to the vertex of the latest code 10, so it must follow that
 					// 10; before any 10, xc-1 is -1 and the index throws. The bulge is the tangent
@@ -102,7 +102,7 @@ namespace TalvaTia.DXF
 		}
 		/// <summary>
 		/// n vertices give n-1 segments, plus a closing segment from the last vertex to the first
-		/// when vs is 1. In that case an empty vertex list throws at index 0.
+		/// when bit 1 of vs is set. In that case an empty vertex list throws at index 0.
 		/// </summary>
 		public ClsFigList GetVectorFig() {
 			ClsFigList fList = new ClsFigList();
@@ -121,7 +121,7 @@ namespace TalvaTia.DXF
 			}
 			
 			
-			if(vs == 1) {
+			if((vs & 1) == 1) {
 				ClsXYZL pA = new ClsXYZL();
 				ClsXYZL pB = new ClsXYZL();
 				
@@ -178,6 +178,9 @@ namespace TalvaTia.DXF
 				}
 
 				ClsArc oArc = new ClsArc();
+				var arcType = oArc.Em.FigType;
+				oArc.Em.Set(Em);
+				oArc.Em.FigType = arcType;
 				oArc.Cp = Cp;
 				oArc.rr = l;
 				
