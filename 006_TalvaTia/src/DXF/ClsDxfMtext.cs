@@ -113,7 +113,7 @@ namespace TalvaTia.DXF
 				}
 				int tes = hPos;
 				
-				switch(yi) {
+				switch(no == 73 ? yi : 0) {
 					case 2: Sp.y -= Height * 0.5; break;
 					case 3: Sp.y -= Height; break;
 				}
