@@ -51,13 +51,13 @@ namespace TalvaTia.DXF
             solidList.Add(sl);
             //Line 2
             ClsLine l2 = new ClsLine();
-            // Edges run Sp-Ep, Lp-Ep, Sp-Mp and Lp-Mp, so the outline goes Sp, Ep, Lp, Mp rather
+            // Edges run Sp-Ep, Mp-Ep, Sp-Lp and Lp-Mp, so the outline goes Sp, Ep, Mp, Lp rather
             // than in field order.
-            l2.Em = Em; l2.Sp = Lp; l2.Ep = Ep;
+            l2.Em = Em; l2.Sp = Mp; l2.Ep = Ep;
             solidList.Add(l2);
             //Line 3
             ClsLine l3 = new ClsLine();
-            l3.Em = Em; l3.Sp = Sp; l3.Ep = Mp;
+            l3.Em = Em; l3.Sp = Sp; l3.Ep = Lp;
             solidList.Add(l3);
             // Line 4 joins the third and fourth corners and is added only when they differ,
             // because a three-cornered solid repeats its third corner as the fourth and the edge
