@@ -143,22 +143,21 @@ namespace TalvaTia.DXF
                         this.yi = ClsValue.StrToInt(str);
                         break;
                 }
-                // Alignment is applied again after every group code, so Sp can shift several times
-                // while one entity is being read.
+                // Center alignment is applied again after every group code; the right and vertical
+                // shifts are applied once, when their group code is read.
                 switch (hPos)
                 {
                     case 1: //0:Left 1:Center 2:Right
                         Sp.Set(Cp);
                         break;
                     case 2:
-                        // Right alignment moves left by width times the length of this call's raw
-                        // value string, not the stored text.
-                        Sp.x = Sp.x - (Width * str.Length);
+                        // Right alignment moves left by width times the length of the stored text.
+                        if (no == 72) Sp.x = Sp.x - (Width * this.str.Length);
                         break;
                 }
                 // 2 lowers by half the height and 3 by the full height, so the text is placed by
                 // its base corner.
-                switch (this.yi)
+                switch (no == 73 ? this.yi : 0)
                 {
                     case 2:
                         this.Sp.y = this.Sp.y - this.Height * 0.5;
