@@ -336,7 +336,7 @@ namespace TalvaTia.DpDevelop
 						if(lMat[i+1]==0){
 							tAng2.Set(m1,n,n1);
 						}else{
-							ClsXYZ q=pList.Get(tNo+2);
+							ClsXYZ q=pList.Get(tNo+1);
 							tAng2.Set(q,m1,n);
 						}
 						// With Sw equal to 1, a fold line is always drawn; otherwise a fold line
@@ -393,7 +393,7 @@ namespace TalvaTia.DpDevelop
 						if(lMat[i+1]==1){
 							tAng2.Set(m1,m,n1);
 						}else{
-							ClsXYZ q=qList.Get(uNo+2);
+							ClsXYZ q=qList.Get(uNo+1);
 							tAng2.Set(n1,q,m);
 						}
 						
