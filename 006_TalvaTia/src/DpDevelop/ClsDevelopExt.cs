@@ -45,7 +45,7 @@ namespace TalvaTia.DpDevelop
 			
 			// Points after the last split point form a final segment; when there are no split
 			// points, the whole list is returned as one segment.
-			if(dum.Count > 0) dd.Add(dum);
+			if(dum.Count > 1 || (dd.Count == 0 && dum.Count > 0)) dd.Add(dum);
 		
 			return dd;
 		}
