@@ -444,7 +444,7 @@ namespace TalvaTia.DpDevelop
                         }
                         else
                         {
-                            ClsXYZ qz = pList.Get(pn + 2);
+                            ClsXYZ qz = pList.Get(pn + 1);
                             tb.Set(qz, pb, qa);
                         }
                         // With Sw 1 every inner edge is drawn as a fold. Otherwise an edge is
@@ -513,7 +513,7 @@ namespace TalvaTia.DpDevelop
                         }
                         else
                         {
-                            ClsXYZ pz = qList.Get(qn + 2);
+                            ClsXYZ pz = qList.Get(qn + 1);
                             tb.Set(qb, pz, pa);
                         }
                         if (Sw == 1)
