@@ -135,7 +135,7 @@ namespace TalvaTia.DpDevelop
         }
         /// <summary>
         /// Copies this candidate with its no-th '0', counting from 0, turned into '1'. The loop
-        /// range in GetList1CharSet1 comes from ct1, the count of 1s.
+        /// range in GetList1CharSet1 comes from the count of 0s.
         /// </summary>
         public ClsDpEstimation Set1(int no)
         {
@@ -181,7 +181,8 @@ namespace TalvaTia.DpDevelop
         public ClsDpEstimationList GetList1CharSet1()
         {
             ClsDpEstimationList wList = new ClsDpEstimationList();
-            for (int i = 0; i < ct1; i++)
+            int ct0 = lMat.Length - GetCt();
+            for (int i = 0; i < ct0; i++)
             {
                 ClsDpEstimation lmat = Set1(i);
                 wList.Add(lmat);
