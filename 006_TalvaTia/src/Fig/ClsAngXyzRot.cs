@@ -99,9 +99,8 @@ namespace TalvaTia.Fig
 		public string GetData()
 		{
 			string st = "";
-			// There is no separator after Tha, so its digits run into the position text; GetCsv
-			// adds the comma that Set(string) needs.
-			st += Tha.ToString("0.000");
+			// A comma follows Tha so the text splits into the fields that Set(string) reads.
+			st += Tha.ToString("0.000") + ",";
 			st += Pos.toStringFmtCSV("0.000");
 			st += Ang.toStringFmtCSV("0.000");
 			return(st);
