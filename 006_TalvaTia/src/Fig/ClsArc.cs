@@ -2283,7 +2283,7 @@ namespace TalvaTia.Fig {
             double rr2 = 2.0 * rr + otTor - inTor;
             double td = (otTor + inTor) * (rr2);
             double tt = Math.Sqrt( td );
-            double th = Math.Abs( 2.0 * ClsXYZ.aTan3( td, rr - inTor ) );
+            double th = Math.Abs( 2.0 * ClsXYZ.aTan3( tt, rr - inTor ) );
             if (inTor > rr || th > Math.PI / 2.0) {
                 th = 30.0 * Math.PI / 180.0;
             }
@@ -2651,7 +2651,7 @@ namespace TalvaTia.Fig {
             if (Arc1.Sp.Distance3D( CrossP ) < ClsCrossPoints.EPSS) {
                 Arc1.Sp.Set( pp );
             } else if (Arc1.Ep.Distance3D( CrossP ) < ClsCrossPoints.EPSS) {
-                Arc1.Sp.Set( pp );
+                Arc1.Ep.Set( pp );
             } else {
                 double aa1 = Arc1.getAngle( CrossP );
                 double aa2 = Arc1.getAngle( pp );
@@ -2665,7 +2665,8 @@ namespace TalvaTia.Fig {
         }
         //
         public ClsArc DivideArc( ClsXYZ op ) {
-            ClsArc Arc1 = new ClsArc( this );
+            ClsArc Arc1 = new ClsArc();
+            Arc1.Set( this );
 
             if (Arc1.IsCircle()) {
                 double rr = Arc1.Cp.aTan3( op );
