@@ -66,6 +66,10 @@ namespace TalvaTia.Fig
             // modeにより動作を切り分ける
             if (mode == Mode_LINE)
                 Figlist = GetDataLine();
+            else if (mode == Mode_ARC1)
+                Figlist = GetDataArc1();
+            else if (mode == Mode_ARC2)
+                Figlist = GetDataArc2();
 
             return Figlist;
         }
@@ -106,6 +110,7 @@ namespace TalvaTia.Fig
                 ClsElm Elm = new ClsElm();
                 Elm.Set(Em);
                 Elm.FigType = 200;
+                Line.Set(Elm);
                 Figlist.Add(Line);
             }
 
@@ -148,6 +153,7 @@ namespace TalvaTia.Fig
                 Elm.Set(Em);
                 Elm.FigType = 300;
                 Arc.Arc3p(sp, mp, ep);
+                Arc.Set(Elm);
                 Figlist.Add(Arc);
             }
 
@@ -228,15 +234,18 @@ namespace TalvaTia.Fig
             double th3 = th2 + Math.PI;
             pp1 = cp3.polarToRect(rr1, th3);
             ClsArc Arc2 = new ClsArc(cp2, rr2, pa, pp1);
+            Arc2.Set(Elm);
 
 
             th5 += Math.PI;
             pa = cp3.polarToRect(rr1, th5);
             ClsArc Arc3 = new ClsArc(cp3, rr1, pp1, pa);
+            Arc3.Set(Elm);
 
             th2 += 2 * Math.PI;
             if (th2 - th5 > Math.PI * 2) th2 -= Math.PI * 2;
             ClsArc Arc4 = new ClsArc(cross2.pa, rr2, pa, pb);
+            Arc4.Set(Elm);
 
             Figlist.Add(Arc1);
             Figlist.Add(Arc2);
