@@ -1982,7 +1982,7 @@ namespace TalvaTia.Fig
             double x = Angle();
             double y = obj.Angle();
             x = x - y;
-            x = Math.Abs(x);
+            x = Math.Abs(x) % Math.PI;
             // The angle is folded into 0..π/2, so opposite directions count as parallel.
             if (x > Math.PI / 2.0) x = Math.Abs(Math.PI - x);
             return x;
@@ -1992,7 +1992,7 @@ namespace TalvaTia.Fig
         {
             double x = Angle();
             x = x - th2;
-            x = Math.Abs(x);
+            x = Math.Abs(x) % Math.PI;
             if (x > Math.PI / 2.0) x = Math.Abs(Math.PI - x);
             return x;
         }
