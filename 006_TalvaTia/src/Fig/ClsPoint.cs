@@ -138,6 +138,7 @@ namespace TalvaTia.Fig
             Em.FigType = 100;
             Sp.Set(Dat.Sp);
             tp = Dat.tp;
+            NcStr = Dat.NcStr;
             Nokosi = Dat.Nokosi;
             Modori = Dat.Modori;
         }
@@ -380,15 +381,15 @@ namespace TalvaTia.Fig
                 case NCPoint2:
                     Gp.DrawLine(wkPen, (float)(yy), (float)(wkXYZ.y + Haba), (float)(wkXYZ.x + Haba), (float)(xx));
                     Gp.DrawLine(wkPen, (float)(yy), (float)(xx), (float)(wkXYZ.x + Haba), (float)(wkXYZ.y + Haba));
-                    Gp.DrawLine(wkPen, (float)Sp.x, (float)(Sp.y+Haba),(float)Sp.x, (float)(Sp.y-Haba));
-                    Gp.DrawLine(wkPen, (float)(Sp.x - Haba),(float) Sp.y, (float)(Sp.x + Haba), (float)Sp.y);
+                    Gp.DrawLine(wkPen, (float)wkXYZ.x, (float)(wkXYZ.y+Haba),(float)wkXYZ.x, (float)(wkXYZ.y-Haba));
+                    Gp.DrawLine(wkPen, (float)(wkXYZ.x - Haba),(float) wkXYZ.y, (float)(wkXYZ.x + Haba), (float)wkXYZ.y);
                     Gp.DrawArc(wkPen, (float)(yy), (float)(xx), (float)(hh2), (float)(hh2), (float)0, (float)(-360));
                     break;
                 case NCTaper:
                     Gp.DrawLine(wkPen, (float)(yy), (float)(wkXYZ.y + Haba), (float)(wkXYZ.x + Haba), (float)(xx));
                     Gp.DrawLine(wkPen, (float)(yy), (float)(xx), (float)(wkXYZ.x + Haba), (float)(wkXYZ.y + Haba));
-                    Gp.DrawLine(wkPen, (float)Sp.x, (float)(Sp.y + Haba), (float)Sp.x, (float)(Sp.y - Haba));
-                    Gp.DrawLine(wkPen, (float)(Sp.x - Haba), (float)Sp.y, (float)(Sp.x + Haba), (float)Sp.y);
+                    Gp.DrawLine(wkPen, (float)wkXYZ.x, (float)(wkXYZ.y + Haba), (float)wkXYZ.x, (float)(wkXYZ.y - Haba));
+                    Gp.DrawLine(wkPen, (float)(wkXYZ.x - Haba), (float)wkXYZ.y, (float)(wkXYZ.x + Haba), (float)wkXYZ.y);
                     Gp.DrawArc(wkPen, (float)(yy), (float)(xx), (float)(hh2), (float)(hh2), (float)0, (float)(-360));
                     Gp.DrawRectangle(wkPen, (float)(yy), (float)(xx), (float)(hh2), (float)(hh2));
                     break;
@@ -398,8 +399,8 @@ namespace TalvaTia.Fig
                     Gp.DrawRectangle(wkPen, (float)(yy), (float)(xx), (float)(hh2), (float)(hh2));
                     break;
                 case NCRepeat:
-                    Gp.DrawLine(wkPen, (float)Sp.x, (float)(Sp.y + Haba), (float)Sp.x, (float)(Sp.y - Haba));
-                    Gp.DrawLine(wkPen, (float)(Sp.x - Haba), (float)Sp.y, (float)(Sp.x + Haba), (float)Sp.y);
+                    Gp.DrawLine(wkPen, (float)wkXYZ.x, (float)(wkXYZ.y + Haba), (float)wkXYZ.x, (float)(wkXYZ.y - Haba));
+                    Gp.DrawLine(wkPen, (float)(wkXYZ.x - Haba), (float)wkXYZ.y, (float)(wkXYZ.x + Haba), (float)wkXYZ.y);
                     Gp.DrawArc(wkPen, (float)(yy), (float)(xx), (float)(hh2), (float)(hh2), (float)0, (float)(-360));
                     break;
                 case Marker:
