@@ -114,8 +114,12 @@ namespace TalvaTia.Fig
         public void Set(ClsElm em, ClsXYZ cp, double lx, double ly, double th)
         {
             // Centre-based form: lx and ly are used as half-lengths, so the result spans 2*lx by
-            // 2*ly; e.g. lx=5, ly=3 gives a 10 by 6 rectangle. Sp, Ep and Em are left unchanged
-            // here, so the edges take whatever Em already holds.
+            // 2*ly; e.g. lx=5, ly=3 gives a 10 by 6 rectangle. Em is taken from em, and Sp and Ep
+            // are set to two opposite corners.
+            Em.Init();
+            Em.Set(em);
+            Em.FigType = 250;
+
             double th1 = th + Math.PI / 2;
 
             // A and B are the midpoints of the two short sides, lx away from cp along th and
@@ -129,6 +133,9 @@ namespace TalvaTia.Fig
 
             ClsXYZ E = B.polarToRect(ly, th1 + Math.PI);
             ClsXYZ F = A.polarToRect(ly, th1 + Math.PI);
+
+            Sp.Set(C);
+            Ep.Set(E);
 
             // Corners are joined in the order C, D, E, F back to C, so the four lines form a
             // closed loop.
@@ -158,6 +165,9 @@ namespace TalvaTia.Fig
 
             ClsXYZ E = B.polarToRect(ly, th1 + Math.PI);
             ClsXYZ F = A.polarToRect(ly, th1 + Math.PI);
+
+            Sp.Set(C);
+            Ep.Set(E);
 
             LineA = new ClsLine(Em, C, D);
             LineB = new ClsLine(Em, D, E);
@@ -251,8 +261,8 @@ namespace TalvaTia.Fig
         public ClsMaxMin GetMaxMin()
         {
             // A deleted shape gives no box and returns null, so callers must handle null. Sp and
-            // Ep are included along with all corners, so the centre-based setters still count
-            // them.
+            // Ep are included along with all corners; the centre-based setters place them on
+            // opposite corners.
             if (Em.Del == 0)
             {
                 ClsMaxMin OutData = new ClsMaxMin();
