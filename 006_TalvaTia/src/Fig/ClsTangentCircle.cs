@@ -603,6 +603,8 @@ namespace TalvaTia.Fig
         public FigList.ClsFigList SubTanCircRFFll(double rr, ClsLine Obj1, ClsLine Obj2)
         {
             FigList.ClsFigList TanCircRLL = new FigList.ClsFigList ();
+            // Parallel lines give no crossing and so no circle.
+            if (Obj1.crsll(Obj2).cf == 0) return TanCircRLL;
 
             TanCircRLL.Add(this.SubTanCircRFFll2(1, 1, rr, Obj1, Obj2));
             TanCircRLL.AddChk(this.SubTanCircRFFll2(1, -1, rr, Obj1, Obj2));
