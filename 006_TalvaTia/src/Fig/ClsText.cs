@@ -247,7 +247,7 @@ namespace TalvaTia.Fig{
         }
         /// <summary>
         /// Expects the comma-separated record from Save: text in field 8, font and format inside
-        /// the first and second bracket groups; Angle is not restored here.
+        /// the first and second bracket groups; Angle is taken from the last field.
         /// </summary>
         public ClsText Load(string str) {
             Em.Load(str);
@@ -255,6 +255,8 @@ namespace TalvaTia.Fig{
             this.str = ClsValue.GetStrCommaPos(str, 8);
             Ft = GetFont(ClsValue.GetKagiKakkoData(0, str));
             Df = GetStringFormat(ClsValue.GetKagiKakkoData(1, str));
+            string[] flds = str.Split(',');
+            if (flds.Length >= 2) Angle = ClsValue.StrToDouble(flds[flds.Length - 2]);
             Bs = new SolidBrush(ClsColor.DefColor[Em.FigColor]);
             return this;
         }
