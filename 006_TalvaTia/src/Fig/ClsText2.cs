@@ -291,6 +291,7 @@ namespace TalvaTia.Fig
 
             Bs = new SolidBrush(ClsColor.DefColor[Em.FigColor]);
 
+            Angle = ClsValue.GetDoubleCommaPos(str, 16);
             mh = ClsValue.GetDoubleCommaPos(str, 17);
             mw = ClsValue.GetDoubleCommaPos(str, 18);
 
