@@ -61,11 +61,11 @@ namespace TalvaTia.Fig
             double Ln = P3.Distance3D(P1);
 
             // Heron's formula: sides 3, 4 and 5 give t = 6, s = 6·3·2·1 = 36 and area 6. Collinear
-            // points give 0. Rounding can make s slightly negative, and Math.Sqrt then returns
-            // NaN.
+            // points give 0. Rounding can make s slightly negative, so it is clamped to zero
+            // before Math.Sqrt.
             double t = (Ls + Le + Ln) * 0.5;
             double s = t * (t - Ls) * (t - Le) * (t - Ln);
-            s = Math.Sqrt(s);
+            s = Math.Sqrt(Math.Max(0.0, s));
             return s;
         }
         /// <summary>重心</summary>
