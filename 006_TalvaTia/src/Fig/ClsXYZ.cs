@@ -257,7 +257,7 @@ namespace TalvaTia.Fig
                 if (str[i] == ',')
                     comma_cnt++;
             }
-            if (comma_cnt > 1)
+            if (comma_cnt > 2)
             {
                 // The first comma-separated field is skipped: "5,1,2,3" gives x=1, y=2, z=3.
                 string[] zz = str.Split(',');
@@ -1048,7 +1048,7 @@ namespace TalvaTia.Fig
         public ClsXYZ GetMiddlePoint(ClsXYZ pp)
         {
             ClsXYZ Px = new ClsXYZ();
-            Px = this;
+            Px.Set(this);
             Px.plus(pp);
             Px = Px.Divide(2.0);
             return Px;
@@ -1078,7 +1078,7 @@ namespace TalvaTia.Fig
             ClsXYZ Wyz = new ClsXYZ();
             ClsXYZ Wxz = new ClsXYZ();
             ClsXYZ Wvx = new ClsXYZ();
-            Wvx = this.normal();
+            Wvx = this.GetNormalVector();
             if (Math.Abs(Wvx.x) < ClsCrossPoints.EPSS)
             {
                 ClsXYZ TT = new ClsXYZ();
@@ -1214,7 +1214,7 @@ namespace TalvaTia.Fig
             Pg.z = Math.Atan2(y, x);
             double dd = Math.Sqrt(x * x + y * y);
             double ds = this.Distance3D();
-            Pg.y = Math.Atan2(ds, dd);
+            Pg.y = Math.Atan2(z, dd);
             return Pg;
         }
 
@@ -1681,8 +1681,8 @@ namespace TalvaTia.Fig
         /// <returns></returns>
         public double GetAngle(ClsXYZ obj)
         {
-            ClsXYZ p1 = this.normal();
-            ClsXYZ p2 = obj.normal();
+            ClsXYZ p1 = this.GetNormalVector();
+            ClsXYZ p2 = obj.GetNormalVector();
             ClsXYZ p3 = p1 * p2;
             double angle = p3.x + p3.y + p3.z;
             double Pi = Math.Abs(angle) - 1.0;
@@ -1690,7 +1690,7 @@ namespace TalvaTia.Fig
             double val = 0;
             if (Pi < 0.00000002)
             {
-                val = 0;
+                val = (angle < 0) ? Math.PI : 0;
             }
             else
             {
