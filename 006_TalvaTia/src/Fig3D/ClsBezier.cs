@@ -120,11 +120,11 @@ namespace TalvaTia.Fig3D
         {
             //パラメータ
             double tt = 0.0;
-            // With CtDiv = 20 the step is 0.05 and tt runs 0 to 0.95, so the end point at tt = 1
-            // is never produced.
+            // The step is 1 / CtDiv and tt runs 0 to 1; the end point at tt = 1 is taken from the
+            // last control point.
             double dd = 1.0 / CtDiv;
             //速度パスの算出と表示
-            for (int i = 1; i <= CtDiv; i++)
+            for (int i = 0; i <= CtDiv; i++)
             {
                 double xx = 0.0;
                 double yy = 0.0;
@@ -137,6 +137,12 @@ namespace TalvaTia.Fig3D
                     xx = xx + BN(j, 4, tt) * ControlPoints[j, 0];
                     yy = yy + BN(j, 4, tt) * ControlPoints[j, 1];
                     zz = zz + BN(j, 4, tt) * ControlPoints[j, 2];
+                }
+                if (i == CtDiv)
+                {
+                    xx = ControlPoints[3, 0];
+                    yy = ControlPoints[3, 1];
+                    zz = ControlPoints[3, 2];
                 }
                 //ベジェ曲線群の作成
                 var pp = new ClsPoint(6, xx, yy, zz);
