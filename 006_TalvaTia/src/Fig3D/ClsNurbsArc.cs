@@ -127,7 +127,8 @@ namespace TalvaTia.Fig3D {
             w2.Set( cp[1] );
             w2.Multiple( 2.0 * ww[1] / ( ww[0] + 2.0 * ww[1] ) );
             ClsXYZ w3 = new ClsXYZ();
-            w3 = w3.average( w1 , w2 );
+            w3.Set( w1 );
+            w3.plus( w2 );
             cPoints.Add( w3 );
 
             w2.Set( cp[1] );
@@ -135,7 +136,9 @@ namespace TalvaTia.Fig3D {
             ClsXYZ w4 = new ClsXYZ();
             w4.Set( cp[2] );
             w4.Multiple( ww[2] / ( 2.0 * ww[1] + ww[2] ) );
-            w3 = w3.average( w2 , w4 );
+            w3 = new ClsXYZ();
+            w3.Set( w2 );
+            w3.plus( w4 );
             cPoints.Add( w3 );
 
             cPoints.Add( cp[2] );
