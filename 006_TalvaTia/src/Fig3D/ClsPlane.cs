@@ -26,7 +26,7 @@ namespace TalvaTia.Fig3D {
             ClsXYZ pw = new ClsXYZ();
             pw.Set( pp );
             pw.minus( this.pC );
-            double r1 = pw.Distance3D();
+            double r1 = this.vN.Distance3D();
             double r2 = pw.iprod( this.vN );
             double rr = (double)Math.Abs( r2 ) / ( double )r1;
             return rr;
@@ -57,6 +57,11 @@ namespace TalvaTia.Fig3D {
         // 平面へ投影する
         public ClsXYZ Projection( ClsXYZ pp ) {
             double ll = this.Length( pp );
+            if ( ll == 0.0 ) {
+                ClsXYZ pq = new ClsXYZ();
+                pq.Set( pp );
+                return pq;
+            }
             ClsXYZ pa = new ClsXYZ();
             pa = pp.Vector( this.vN , -ll );
             ClsXYZ pb = new ClsXYZ();
