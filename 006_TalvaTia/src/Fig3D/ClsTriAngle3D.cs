@@ -357,6 +357,9 @@ namespace TalvaTia.Fig3D {
                 double r2 = pw.Distance3D( cp );
                 double r3 = this.Distance( cp );
                 double r4 = r3 - rr;
+                if ( r1 < dd ) {
+                    break;
+                }
                 if ( r4 > dd ) {
                     pz.Set( cp );
                 } else if ( r4 < ( -dd ) ) {
