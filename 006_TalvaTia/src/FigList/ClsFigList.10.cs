@@ -245,7 +245,7 @@ namespace TalvaTia.FigList
 					ClsFigList fListList =(ClsFigList)obj;
 					ClsFigList fL =fListList.IsNotSameDelete(vecFig);
 					foreach(object oo in fL)	{
-						a.Add(obj);
+						a.Add(oo);
 					}
 				}
 				else	{
