@@ -549,8 +549,7 @@ namespace TalvaTia.FigList {
                 }
                 else if (value.GetType().ToString() ==
                     ClsFigType.strClsWjFjLeed) {
-                    ClsNC.WjFlow.ClsLeed aa = new ClsNC.WjFlow.ClsLeed();
-                    aa.Set((ClsNC.WjFlow.ClsLeed)value);
+                    ClsNC.WjFlow.ClsLeed aa = (ClsNC.WjFlow.ClsLeed)value;
                     aa.Move(mv);
                 }
                 else if (value.GetType().ToString() == ClsFigType.strClsFigList) {
@@ -779,9 +778,9 @@ namespace TalvaTia.FigList {
                 }
                 else if (value.GetType().ToString() == ClsFigType.strClsFigList) {
                     ClsFigList fc = (ClsFigList)value;
-                    // The same figNum is used as the index inside the nested group, and res stays
-                    // at 2000 for this branch.
-                    fc.DistanceLP(pp, figNum);
+                    // The same figNum is used as the index inside the nested group, and res takes
+                    // its result.
+                    res = fc.DistanceLP(pp, figNum);
                 }
                 else {
                 }
@@ -817,7 +816,7 @@ namespace TalvaTia.FigList {
                 }
                 else if (value.GetType().ToString() == ClsFigType.strClsFigList) {
                     ClsFigList fc = (ClsFigList)value;
-                    fc.DistanceLP(pp, figNum);
+                    res = fc.DistanceLPB(pp, figNum);
                 }
                 else {
                 }
