@@ -380,9 +380,8 @@ namespace TalvaTia.FigList
                     }
                 } else if(ob.GetType().ToString() == ClsFigType.strClsFigList) {  //<ClsFigList>
                     ClsFigList ws = (ClsFigList)ob;
-                    // Nested lists go through the four-argument overload, which takes its distance
-                    // from getL(cp) and draws nothing.
-                    wk.AddList(ws.getSrchFigLC(Gp, cp, CLayer, pp));
+                    // Nested lists are searched with the same distance and draw their misses too.
+                    wk.AddList(ws.getSrchFigLC(Gp, cp, CLayer, pp, ll));
                 }
             }
 
@@ -720,8 +719,8 @@ namespace TalvaTia.FigList
 		public ClsFigList getSrchFigLC(ClsXYZ pp, int no) {
             int i;
             int ct;
-            // dist[k] holds the distance for wk[k]; only lines and arcs found directly in this
-            // list add a distance entry.
+            // dist[k] holds the distance for wk[k]; every line and arc added to wk, including
+            // those from nested lists, adds a distance entry.
             System.Collections.ArrayList dist = new System.Collections.ArrayList();
             ClsFigList wk = new ClsFigList();
             ct = Count;
@@ -744,7 +743,15 @@ namespace TalvaTia.FigList
                     wk.Add(ob);
                 } else if(ob.GetType().ToString() == ClsFigType.strClsFigList) {  //<ClsFigList>
                     ClsFigList ws = (ClsFigList)ob;
-                    wk.AddList(ws.getSrchFigLC(pp, no));
+                    ClsFigList sub = ws.getSrchFigLC(pp, no);
+                    foreach(object so in sub) {
+                        if(so.GetType().ToString() == ClsFigType.strClsLine) {
+                            dist.Add(((ClsLine)so).DistanceLP(pp));
+                        } else {
+                            dist.Add(((ClsArc)so).DistanceLP(pp));
+                        }
+                        wk.Add(so);
+                    }
                 }
             }
 
