@@ -208,6 +208,13 @@ namespace TalvaTia.FigList
                     Ret = pp.Load(0, br);
                     if (Ret == 0) this.Add(pp);
                 }
+                else if (elm1.FigType == ClsFigType.eDimAng)
+                {
+                    ClsDimension pp = new ClsDimension();
+                    pp.Em.Set(elm1);
+                    Ret = pp.Load(0, br);
+                    if (Ret == 0) this.Add(pp);
+                }
                 else if (elm1.FigType == ClsFigType.eVectorFig)
                 {
                     ClsFigList pp = new ClsFigList();
@@ -454,11 +461,11 @@ namespace TalvaTia.FigList
             if (sw == 1)
             {
                 Em.Save(bw);
-                bw.Write(this.Count);
+                bw.Write(this.DataSeiri().Count);
             }
             int i = 0;
-            // Deleted figures are skipped here, while a nested header written with sw 1 still
-            // counts them.
+            // Deleted figures are skipped here, and a nested header written with sw 1 counts
+            // only the figures that are written.
             int icnt = this.Count;
             for (i = 0; i < icnt; i++)
             {
