@@ -13,6 +13,9 @@ namespace TalvaTia.FigList
 
     public partial class ClsFigList : ArrayList
     {
+        [System.NonSerialized]
+        private int maxMinFound;
+
         public ClsMaxMin GetMaxMin()
         {
             ArrayList trace = new ArrayList();
@@ -165,16 +168,25 @@ namespace TalvaTia.FigList
                         }
                     }
                 }
-                // A nested figure list is measured recursively, and its box is merged without
-                // changing the cf flag.
+                // A nested figure list is measured recursively, and its box counts only when the
+                // sub-list found a figure with an extent.
                 if (objA.GetType().ToString() == ClsFigType.strClsFigList)
                 {
                     ClsFigList subList;
                     subList = (ClsFigList)objA;
                     ClsMaxMin mmSub = subList.GetMaxMin();
-                    mx.ChkMaxMin(mmSub);
+                    if (subList.maxMinFound > 0)
+                    {
+                        if (cf == 0)
+                        {
+                            mx.Set(mmSub);
+                            cf += 1;
+                        }
+                        mx.ChkMaxMin(mmSub);
+                    }
                 }
             }
+            maxMinFound = cf;
             return mx;
         }
 
