@@ -521,7 +521,7 @@ namespace TalvaTia.FigList
                 }
             }
             cnt = this.Count;
-            this.Insert(cnt - 1, obj);
+            this.Insert(cnt, obj);
         }
 
         /// <summary>
@@ -543,13 +543,13 @@ namespace TalvaTia.FigList
                     // 始点終点が重なる?
                     if (Atmp.Sp.Distance3D(Atmp.Ep) > ClsCrossPoints.EPSS)
                     {
-                        if (ChkSearchEdge(i, Atmp.Sp) == 0)
+                        if (ChkSearchEdge(i, Atmp.Sp) == 0 && !ChkEdgeTop(i, Atmp.Sp))
                         {
                             Ftmp.Add(Etmp);
                         }
                         else
                         {
-                            if (ChkSearchEdge(i, Atmp.Ep) == 0)
+                            if (ChkSearchEdge(i, Atmp.Ep) == 0 && !ChkEdgeTop(i, Atmp.Ep))
                             {
                                 Ftmp.Add(Etmp);
                             }
@@ -563,6 +563,32 @@ namespace TalvaTia.FigList
                 }
             }
             return Ftmp;
+        }
+
+        /// <summary>
+        /// 先頭図形の始終点とppが一致するか
+        /// </summary>
+        /// <param name="no"></param>
+        /// <param name="pp"></param>
+        /// <returns></returns>
+        private bool ChkEdgeTop(int no, ClsXYZ pp)
+        {
+            if (no == 0 || this.Count == 0)
+            {
+                return false;
+            }
+            object Etmp = (object)this[0];
+            if (Etmp.GetType().ToString() == ClsFigType.strClsArc) // ClsArc
+            {
+                ClsArc Atmp = (ClsArc)Etmp;
+                return Atmp.Sp.Distance3D(pp) < ClsCrossPoints.EPSS || Atmp.Ep.Distance3D(pp) < ClsCrossPoints.EPSS;
+            }
+            if (Etmp.GetType().ToString() == ClsFigType.strClsLine) // ClsLine
+            {
+                ClsLine Ltmp = (ClsLine)Etmp;
+                return Ltmp.Sp.Distance3D(pp) < ClsCrossPoints.EPSS || Ltmp.Ep.Distance3D(pp) < ClsCrossPoints.EPSS;
+            }
+            return false;
         }
 
         /// <summary>
@@ -643,14 +669,14 @@ namespace TalvaTia.FigList
                         {
                             ClsLine Ltmp = (ClsLine)Itmp;
                             ClsLine Mtmp = (ClsLine)Jtmp;
-                            if (Ltmp.IsSame(Mtmp))
+                            if (Ltmp.IsSame(Mtmp) && !FigNoList.Contains(j))
                                 FigNoList.Add(j);
                         }
                         if (Itmp.GetType().ToString() == ClsFigType.strClsArc) // ClsArc
                         {
                             ClsArc Atmp = (ClsArc)Itmp;
                             ClsArc Btmp = (ClsArc)Jtmp;
-                            if (Atmp.IsSame(Btmp))
+                            if (Atmp.IsSame(Btmp) && !FigNoList.Contains(j))
                                 FigNoList.Add(j);
                         }
                     }
