@@ -104,6 +104,7 @@ namespace TalvaTia.FigList
 		{
 			ClsFigList list = new ClsFigList();
 			double zz = Obj1.Sp.Distance3D(Obj2.Cp);
+			if(!(zz > Obj2.rr))	return list;
 			// Tangent length from an external point: sqrt((d+r)(d-r)) = sqrt(d^2 - r^2), e.g. d=5,
 			// r=3 gives 4. A circle of this radius about the point crosses the given circle
 			// exactly at the two tangent points.
@@ -303,6 +304,7 @@ namespace TalvaTia.FigList
 				{
 					var WObj = new  TalvaTia.ClsNC.WjFlow.ClsLeed();
 					WObj.Load(str);
+					Add(WObj);
 				}
 				else if(str.StartsWith("TriAngle"))
 				{
