@@ -164,9 +164,9 @@ public partial class ClsFigList : ArrayList
             else if (data.GetType().ToString() == ClsFigType.strClsFigList)
             {
                 ClsFigList w = new ClsFigList();
-                // A nested sketch is flattened here. AddList copies the inner items by reference,
-                // and any empty sketch is dropped.
-                w.AddList((ClsFigList)data);
+                // A nested sketch is copied recursively and keeps its nesting, and any empty
+                // sketch is dropped.
+                w.Set((ClsFigList)data);
                 if (w.Count > 0) this.Add(w);
             }
             else if (data.GetType().ToString() == ClsFigType.strClsWjFjLeed)
@@ -273,7 +273,7 @@ public partial class ClsFigList : ArrayList
             else if (data.GetType().ToString() == ClsFigType.strClsFigList)
             {
                 ClsFigList w = new ClsFigList();
-                // Unlike the plain Set, this recursion keeps the nesting and rescales every level
+                // Like the plain Set, this recursion keeps the nesting; it rescales every level
                 // with the same cSetData. Empty sketches are still left out.
                 w.Set(cSetData, (ClsFigList)data);
                 if (w.Count > 0) this.Add(w);
@@ -307,7 +307,7 @@ public partial class ClsFigList : ArrayList
             if (lsT.Count > 0)
             {
                 ClsFigList lsT2 = new ClsFigList();
-                // The sketch is copied through Set, which flattens any inner sketches before the
+                // The sketch is copied through Set, which copies any inner sketches before the
                 // count is checked.
                 lsT2.Set(lsT);
                 if (lsT2.Count == 1)
