@@ -124,6 +124,7 @@ namespace TalvaTia.FigList
                         else
                         {
                             ClsLine Lin1 = new ClsLine();
+                            Lin1.Set(Lin);
                             Lin1.Sp.Set(XyzLs.GetClsXYZ(1));
                             Lin1.Ep.Set(XyzLs.GetClsXYZ(2));
                             vecFig2.Add(Lin1);
