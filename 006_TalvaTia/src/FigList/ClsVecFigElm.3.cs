@@ -750,10 +750,9 @@ namespace TalvaTia.FigList
             // Every figure in no, including the base, is drawn in the background colour when the
             // preview clears.
             no.DrawCol(Gp, Csd, CLayer, ClsEm.eCOLID.eBACK);
-            if (cf == 1)
+            if (cf == 1 && vec1.Count > 0)
             {
-                // vec1[0] is read here without a count check. When no base was found and cf is 1,
-                // this index throws.
+                // vec1[0] is read here only when a base was found.
                 object st = vec1[0];  // ベース図形
                 // Only the base is deleted. The figures that bound the cut stay in the drawing.
                 vecFigElm.UndoDelCmd(st);
