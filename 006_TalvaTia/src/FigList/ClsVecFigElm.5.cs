@@ -848,10 +848,10 @@ namespace TalvaTia.FigList
                 sub4 = (TalvaTia.Fig.ClsArc)vv;
                 rr = sub4.Cp.Distance3D(sub1.Sp);
                 // With distance d from the centre of the point's circle to the arc centre and arc
-                // radius r, the tangent circles have radii d+r and d-r. For d = 10 and r = 3 they
+                // radius r, the tangent circles have radii d+r and |d-r|. For d = 10 and r = 3 they
                 // are 13 and 7.
                 double R1 = rr + sub4.rr;
-                double R2 = rr - sub4.rr;
+                double R2 = Math.Abs(rr - sub4.rr);
                 TalvaTia.Fig.ClsArc sub5 = new TalvaTia.Fig.ClsArc();
                 sub5.Set(sub1.Sp, R1);
                 TalvaTia.Fig.ClsArc sub6 = new TalvaTia.Fig.ClsArc();
