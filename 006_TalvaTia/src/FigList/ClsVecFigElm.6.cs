@@ -983,10 +983,21 @@ namespace TalvaTia.FigList
         {
             var vecDst = new ClsFigList();
             var arc = new F.ClsArc();
-            // With chk > 0 and a full circle, nothing is produced and the list comes back empty.
+            // With chk > 0, a full circle keeps the same pieces as an open arc.
             if (chk > 0)
             {
                 if (!obj.IsCircle())
+                {
+                    arc = new F.ClsArc();
+                    arc.Set(obj);
+                    arc.Ep.Set(Dat.GetClsXYZ(1));
+                    vecDst.Add(arc);
+                    arc = new F.ClsArc();
+                    arc.Set(obj);
+                    arc.Set(Dat.GetClsXYZ(2), Dat.GetClsXYZ(3));
+                    vecDst.Add(arc);
+                }
+                else
                 {
                     arc = new F.ClsArc();
                     arc.Set(obj);
@@ -1265,8 +1276,9 @@ namespace TalvaTia.FigList
             }
             else
             {
-                // This first piece is not copied from obj with Set(obj), unlike the second, so
-                // only its endpoints are set.
+                // This first piece is copied from obj with Set(obj), like the second, before
+                // its endpoints are set.
+                line.Set(obj);
                 line.Set(obj.Sp, Dat.GetClsXYZ(1));
                 vecDst.Add(line);
                 line = new F.ClsLine();
