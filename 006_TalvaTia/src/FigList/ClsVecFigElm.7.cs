@@ -459,12 +459,12 @@ namespace TalvaTia.FigList
                             if (cf > 0)
                             {
                                 vecFigElm.Add(we);
-                                vecFigElm.Add(we2);
+                                if (wkL.Count > 0) vecFigElm.Add(we2);
                             }
                             else
                             {
                                 vecDrF.Add(we);
-                                vecDrF.Add(we2);
+                                if (wkL.Count > 0) vecDrF.Add(we2);
                             }
                         }
 
@@ -540,10 +540,10 @@ namespace TalvaTia.FigList
                                 else
                                 {
                                     ClsArc dd = (ClsArc)bb[1];
-                                    Lnd.Add(dd.OrdOutSp(1, 40, 1, -2));
+                                    Lnd.Add(dd.OrdOutSp(-1, 40, 1, 2));
                                     //
                                     ClsArc cc = (ClsArc)bb[0];
-                                    Lnd.Add(cc.OrdOutSp(1, 40, 1, -2));
+                                    Lnd.Add(cc.OrdOutSp(-1, 40, 1, 2));
                                     pp_st.Set(cc.Ep);
                                 }
                             }
