@@ -684,6 +684,7 @@ namespace TalvaTia.FigList
                 {
                     vecTri欲.Add(vv);
                     ((ArrayList)vec).Remove(vv);
+                    k = vec.Count;
                     // Whichever endpoint is away from the current search point becomes the next
                     // one, so the chain walks along the outline rather than back over it.
                     if (vv.Sp.Distance2D(np) > ClsCrossPoints.EPSS)
@@ -830,7 +831,8 @@ namespace TalvaTia.FigList
                 {
                     // Steps outward from the centre, one pitch per pass, perpendicular to th1.
                     // With pit1 = 5 the offsets are 0, 5, 10 and so on. The loop ends on the first
-                    // line that getCrossPoint reports as not crossing the boundary (null), and a
+                    // line that getCrossPoint reports as not crossing the boundary (null), or after
+                    // one pass when the pitch is zero, and a
                     // zero-length result is skipped but does not end the loop.
                     do
                     {
@@ -844,10 +846,10 @@ namespace TalvaTia.FigList
                             if (kk.Length() > 0) vecNew.Add(kk);
                         }
                         ++pp;
-                    } while (kk != null);
+                    } while (kk != null && pit1 != 0);
                     // The same stepping on the opposite side of the centre, so the hatch covers
                     // both halves of the boundary.
-                    pp = 0;
+                    pp = 1;
                     do
                     {
                         ClsXYZ Center1 = new ClsXYZ();
@@ -855,12 +857,12 @@ namespace TalvaTia.FigList
                         vv.Sp = Center1.polarToRect(len, th1);
                         vv.Ep = Center1.polarToRect(len, th1 + Math.PI);
                         kk = vecNe.getCrossPoint(vv);
-                        if (kk != null)
+                        if (kk != null && pit1 != 0)
                         {
                             if (kk.Length() > 0) vecNew.Add(kk);
                         }
                         ++pp;
-                    } while (kk != null);
+                    } while (kk != null && pit1 != 0);
                 }
                 // The second hatch direction, built the same way with th2 and pit2. The two sets
                 // are independent, so setting both bits gives a cross-hatch.
@@ -879,8 +881,8 @@ namespace TalvaTia.FigList
                             if (kk.Length() > 0) vecNew.Add(kk);
                         }
                         ++pp;
-                    } while (kk != null);
-                    pp = 0;
+                    } while (kk != null && pit2 != 0);
+                    pp = 1;
                     do
                     {
                         ClsXYZ Center1 = new ClsXYZ();
@@ -888,12 +890,12 @@ namespace TalvaTia.FigList
                         vv.Sp = Center1.polarToRect(len, th2);
                         vv.Ep = Center1.polarToRect(len, th2 + Math.PI);
                         kk = vecNe.getCrossPoint(vv);
-                        if (kk != null)
+                        if (kk != null && pit2 != 0)
                         {
                             if (kk.Length() > 0) vecNew.Add(kk);
                         }
                         ++pp;
-                    } while (kk != null);
+                    } while (kk != null && pit2 != 0);
                 }
 
                 // All hatch lines are added in one call, and nothing is added when no line crossed
