@@ -287,10 +287,9 @@ namespace TalvaTia.FigList
             int maxZ = 0;
             //コピーして返す
             var vecRet = new ClsVectorNcData();
-            // Set adds the same element objects, so writing StrNc below also changes the elements
-            // of this list.
-            vecRet.Set(this);
-            foreach (ClsNcEditData dd in vecRet)
+            // New elements carry the converted text, so the elements of this list keep their
+            // text.
+            foreach (ClsNcEditData dd in this)
             {
                 string aa = dd.StrNc;
                 // Only the G90 mode word is swapped; the coordinate words are rewritten below from
@@ -333,7 +332,12 @@ namespace TalvaTia.FigList
                     aa = strPro.MakeNcStr('Z', aa, outZ);
                 }
                 //文字リスト設定
-                dd.StrNc = aa;
+                var dd_new = new ClsNcEditData();
+                dd_new.stat = dd.stat;
+                dd_new.StrNc = aa;
+                dd_new.Gtype = dd.Gtype;
+                dd_new.obj = dd.obj;
+                vecRet.Add(dd_new);
             }
             return vecRet;
         }
@@ -363,8 +367,7 @@ namespace TalvaTia.FigList
             int maxZ = 0;
 
             var vecRet = new ClsVectorNcData();
-            vecRet.Set(this);
-            foreach (ClsNcEditData dd in vecRet)
+            foreach (ClsNcEditData dd in this)
             {
                 string aa = dd.StrNc;
                 int j = ClsStr.ClsString.ChkInStr(aa, "G91");
@@ -403,7 +406,12 @@ namespace TalvaTia.FigList
                     var strPro = new ClsStr.ClsString();
                     aa = strPro.MakeNcStr('Z', aa, outZ);
                 }
-                dd.StrNc = aa;
+                var dd_new = new ClsNcEditData();
+                dd_new.stat = dd.stat;
+                dd_new.StrNc = aa;
+                dd_new.Gtype = dd.Gtype;
+                dd_new.obj = dd.obj;
+                vecRet.Add(dd_new);
             }
             return vecRet;
         }
@@ -421,8 +429,7 @@ namespace TalvaTia.FigList
             int maxZ = 0;
 
             var vecRet = new ClsVectorNcData();
-            vecRet.Set(this);
-            foreach (ClsNcEditData dd in vecRet)
+            foreach (ClsNcEditData dd in this)
             {
                 string aa = dd.StrNc;
                 //増分指令
@@ -471,7 +478,12 @@ namespace TalvaTia.FigList
                     var strPro = new ClsStr.ClsString();
                     aa = strPro.MakeNcStr('Z', aa, outZ);
                 }
-                dd.StrNc = aa;
+                var dd_new = new ClsNcEditData();
+                dd_new.stat = dd.stat;
+                dd_new.StrNc = aa;
+                dd_new.Gtype = dd.Gtype;
+                dd_new.obj = dd.obj;
+                vecRet.Add(dd_new);
             }
             return vecRet;
         }
