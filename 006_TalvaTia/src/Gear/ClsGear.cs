@@ -508,8 +508,8 @@ namespace TalvaTia.Gear
 			//歯幅角度
 			double ss = GetTenniKeisuHaatu();
 			//当り歯幅角度
-			tcs = GetSx(tcr , bsr , pcr , alf , ss , bkl * 0.5);
-			bcs = GetSx(bcr , bsr , pcr , alf , ss , bkl * 0.5);
+			tcs = GetSx(tcr , bsr , pcr , alf , ss , bkl);
+			bcs = GetSx(bcr , bsr , pcr , alf , ss , bkl);
 		}
 		public double GetPit()
 		{
