@@ -441,6 +441,10 @@ namespace TalvaTia.IGES
             object nObj = null;
             foreach (object p in this)
             {
+                if (p == null)
+                {
+                    continue;
+                }
                 if (p.GetType().ToString() == ClsIGESType.strIgesData100)
                 {
                     Cls100 pobj = (Cls100)p;
