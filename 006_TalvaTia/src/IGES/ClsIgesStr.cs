@@ -17,9 +17,8 @@ namespace TalvaTia.IGES
         /// <param name="strA"></param>
         public void Set(string strA)
         {
-            // Splitting on 'H' also breaks text that contains an H; the pieces are joined back
-            // without it.
-            string[] strH = strA.Split('H');
+            // Split only on the first 'H', so any H inside the text is kept.
+            string[] strH = strA.Split(new char[] { 'H' }, 2);
             ln = ClsValue.StrToInt(strH[0]);
             int n = strH.Length;
             for (int ii = 1; ii < n; ii++)
