@@ -18,9 +18,18 @@ namespace TalvaTia.IGES.Data
         public void Set(string[] strA)
         {
             ClsXYZ xyz = new ClsXYZ();
-            xyz.x = ClsValue.StrToDouble(strA[1]);
-            xyz.y = ClsValue.StrToDouble(strA[2]);
-            xyz.z = ClsValue.StrToDouble(strA[3]);
+            if (ClsValue.StrToDouble(strA[1]) == 1)
+            {
+                xyz.x = ClsValue.StrToDouble(strA[4]);
+                xyz.y = ClsValue.StrToDouble(strA[5]);
+                xyz.z = ClsValue.StrToDouble(strA[3]);
+            }
+            else
+            {
+                xyz.x = ClsValue.StrToDouble(strA[3]);
+                xyz.y = ClsValue.StrToDouble(strA[4]);
+                xyz.z = ClsValue.StrToDouble(strA[5]);
+            }
             this.point.Set(xyz);
         }
     }
