@@ -44,14 +44,14 @@ namespace TalvaTia.IGES.Data
                 wList.Add(ww);
             }
             ArrayList cpList = new ArrayList();
-            // The bound 4*k1+1 in steps of 3 does not match the k1+1 control points; with k1 3 it
-            // reads 5 points and may run past the data.
-            for (int ii = 0; ii < (4 * k1 + 1); ii += 3)
+            // The k1+1 control points start at 9 + P + k1, directly after the weights, with three
+            // values each.
+            for (int ii = 0; ii < 3 * (k1 + 1); ii += 3)
             {
                 ClsXYZ xyz = new ClsXYZ();
-                xyz.x = ClsValue.StrToDouble(strA[9 + P + ii]);
-                xyz.y = ClsValue.StrToDouble(strA[9 + P + ii + 1]);
-                xyz.z = ClsValue.StrToDouble(strA[9 + P + ii + 2]);
+                xyz.x = ClsValue.StrToDouble(strA[9 + P + k1 + ii]);
+                xyz.y = ClsValue.StrToDouble(strA[9 + P + k1 + ii + 1]);
+                xyz.z = ClsValue.StrToDouble(strA[9 + P + k1 + ii + 2]);
                 cpList.Add(xyz);
             }
             // Parameter range, unit normal and other trailing values are read but not used in the
