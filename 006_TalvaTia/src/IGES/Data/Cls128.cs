@@ -74,16 +74,15 @@ namespace TalvaTia.IGES.Data
                 ArrayList muLists = new ArrayList();
                 for (int jj = 0; jj < k1 + 1; jj++)
                 {
-                    // Each weight is read by ii alone, so every entry in a row gets the same
-                    // value.
-                    double ww = ClsValue.StrToDouble(strA[12 + aa + bb + ii]);
+                    // Each weight is read by row ii and column jj, with k1+1 entries per row.
+                    double ww = ClsValue.StrToDouble(strA[12 + aa + bb + ii * (k1 + 1) + jj]);
                     muLists.Add(ww);
                 }
                 this.wList.Add(muLists);
             }
             // Points start at 12+aa+bb+cc, after the cc weights, and are read three values at a
             // time.
-            for (int ii = 0; ii < (3 * cc + 1); ii += 3)
+            for (int ii = 0; ii < (3 * cc); ii += 3)
             {
                 ClsXYZ p = new ClsXYZ();
                 p.x = ClsValue.StrToDouble(strA[12 + aa + bb + cc + ii + 0]);
