@@ -680,7 +680,7 @@ namespace TalvaTia.JALMEVEL
                     cTipC.SetSArcDt(0.5 * frn, htr, led);
                     cTipC.MakeFig(hno, 0.5 * rod, 0.5 * frn, htr, se1, se2, se3, led);
 
-                    cTipD.Set(cTipA);
+                    cTipD.Set(cTipC);
                     cTipD = cTipD.Move(pos);
                     cTipD.SetSeLine(hno, se4, 0.5 * rid);
                     ClsTip cbk = new ClsTip();
