@@ -194,7 +194,7 @@ namespace TalvaTia.NC {
             try {
 
                 if (sw > 0) this.Em.Load(br);
-                double ovcut = br.ReadDouble();
+                this.NcDef.OvCut = br.ReadDouble();
                 this.Org.Load(br);
                 this.Sp.Load(br);
                 this.Op.Load(br);
@@ -776,7 +776,7 @@ namespace TalvaTia.NC {
                 object obj4 = new object();
                 obj4 = ClsFigA.GetEndObj(obj3, sp, pO, NcDef.Offset);
 
-                strListWk = this.strListNcOutTmp(obj3, sp, VecNcp);
+                strListWk = this.strListNcOutTmp(obj4, sp, VecNcp);
                 ClsFigA.ListAdd(strRetData, strListWk);
 
                 if (this.NcDef.ApproachFig == 0) {
@@ -925,7 +925,7 @@ namespace TalvaTia.NC {
             ClsXYZ wp = new ClsXYZ();
             // Without a closing figure (ii is 0), ED10 goes to Op. Otherwise it goes to the
             // shortened end point.
-            wp = Op;
+            wp.Set(Op);
 
             if (ii > 0) {
 
@@ -1451,6 +1451,41 @@ namespace TalvaTia.NC {
                                 apwk.Sp = cp.pb;
                             }
                         }
+                        if (pp2.tp == 3) {
+                            if (apwk.Sp.Distance2D(pp2.Sp) > 0.0) {
+                                apwk.Ep = pp2.Sp;
+                                ClsCrossPoints cp;
+                                cp = apwk.GetMicroJointPoint(pp2.Sp, pp2.Nokosi * 0.5);
+                                double t1 = apwk.Cp.aTan3(pp2.Sp);
+                                if (NcDef.Offset == 1)//右ｵﾌｾｯﾄ
+                        {
+                                    t1 = t1 + Math.PI;
+                                }
+                                ClsCrossPoints c2 = new ClsCrossPoints();
+                                c2.pa = cp.pa.polarToRect(pp2.Modori, t1);
+                                c2.pb = cp.pb.polarToRect(pp2.Modori, t1);
+                                /////
+                                apwk.Ep = cp.pa;
+                                strRet = NcTmpOutSub(apwk, apwk.Sp);
+                                strList.Add(strRet);
+
+                                strRet = NcTmpOutMes("ME20", "", c2.pa);
+                                strList.Add(strRet);
+
+                                if (pp2.Nokosi > 0) {
+
+                                    strRet = NcTmpOutMes("ME21", "", c2.pa);
+                                    strList.Add(strRet);
+
+                                    strRet = NcTmpOutMes("MS20", "", c2.pb);
+                                    strList.Add(strRet);
+                                }
+
+                                strRet = NcTmpOutMes("MS21", "", cp.pb);
+                                strList.Add(strRet);
+                                apwk.Sp = cp.pb;
+                            }
+                        }
 
                     }
                     apwk.Ep = ap.Ep;
@@ -1464,7 +1499,7 @@ namespace TalvaTia.NC {
                         if (pp2.tp == 1) {
                             apwk.Sp = pp2.Sp;
                             if (apwk.Ep.Distance2D(pp2.Sp) > 0.0) {
-                                strRet = NcTmpOutSub(apwk, apwk.Sp);
+                                strRet = NcTmpOutSub(apwk, apwk.Ep);
                                 strList.Add(strRet);
                                 strRet = NcTmpOutMes("NCP", pp2.NcStr, pp2.Sp);
                                 strList.Add(strRet);
@@ -1474,7 +1509,7 @@ namespace TalvaTia.NC {
                         if (pp2.tp == 5) {
                             apwk.Sp = pp2.Sp;
                             if (apwk.Ep.Distance2D(pp2.Sp) > 0.0) {
-                                strRet = NcTmpOutSub(apwk, apwk.Sp);
+                                strRet = NcTmpOutSub(apwk, apwk.Ep);
                                 strList.Add(strRet);
                                 strRet = NcTmpOutMes("NCP2", pp2.NcStr, pp2.Sp);
                                 strList.Add(strRet);
@@ -1484,7 +1519,7 @@ namespace TalvaTia.NC {
                         if (pp2.tp == 6) {
                             apwk.Sp = pp2.Sp;
                             if (apwk.Ep.Distance2D(pp2.Sp) > 0.0) {
-                                strRet = NcTmpOutSub(apwk, apwk.Sp);
+                                strRet = NcTmpOutSub(apwk, apwk.Ep);
                                 strList.Add(strRet);
                                 strRet = NcTmpOutMes("NCTP", pp2.NcStr, pp2.Sp);
                                 strList.Add(strRet);
@@ -1610,6 +1645,7 @@ namespace TalvaTia.NC {
                         // With a single intersection, both candidates are the same point, so the
                         // choice below is trivial.
                         cp.pb = cp.pa;
+                        wip = cp.pa;
                     }
                     if (cp.pa.Distance3D(cp.pb) > 0.0) {
                         double la = op.Distance2D(cp.pa) - rr;
@@ -1848,6 +1884,8 @@ namespace TalvaTia.NC {
             obj1 = obj;
             ClsNcData nd = new ClsNcData();
             nd.Set(this);
+            nd.NcDef = new ClsNcDef();
+            nd.NcDef.Set(NcDef);
             int io = NcDef.Offset;
             io++;
             if (io > 2) io = 1;
@@ -2174,6 +2212,8 @@ namespace TalvaTia.NC {
                     }
                 }
                 else if (st1.StartsWith("NCP2")) {
+                    // The marker records keep their tags (the results of Replace are not stored):
+                    // NcMakeTaper's convertTp sends NCP, NCP2 and NCTP records to their template blocks.
                     st1.Replace("NCP2", "G01");
                     if (st2.StartsWith("NCP2")) {
                         st2.Replace("NCP2", "G01");
@@ -2436,7 +2476,7 @@ namespace TalvaTia.NC {
                     divNo_1 = arcWk.GetDivNo(inTor, otTor);
                     if (st2.StartsWith("NCP2")) {
                         st2.Replace("NCP2", "G01");
-                        data_1 = arcWk.GetTaperDataG02(divNo_1);
+                        data_1 = arcWk.GetTaperDataG03(divNo_1);
                         divNo_1 = data_1.Count;
                         for (int jj = 0; jj < divNo_1; jj++) {
                             retsData_1.Add(data_1[jj]);
@@ -2445,7 +2485,7 @@ namespace TalvaTia.NC {
                     }
                     else if (st2.StartsWith("NCP")) {
                         st2.Replace("NCP", "G01");
-                        data_1 = arcWk.GetTaperDataG02(divNo_1);
+                        data_1 = arcWk.GetTaperDataG03(divNo_1);
                         divNo_1 = data_1.Count;
                         for (int jj = 0; jj < divNo_1; jj++) {
                             retsData_1.Add(data_1[jj]);
@@ -2454,7 +2494,7 @@ namespace TalvaTia.NC {
                     }
                     else if (st2.StartsWith("NCTP")) {
                         st2.Replace("NCTP", "G01");
-                        data_1 = arcWk.GetTaperDataG02(divNo_1);
+                        data_1 = arcWk.GetTaperDataG03(divNo_1);
                         divNo_1 = data_1.Count;
                         for (int jj = 0; jj < divNo_1; jj++) {
                             retsData_1.Add(data_1[jj]);
