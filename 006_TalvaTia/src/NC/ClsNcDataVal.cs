@@ -1,5 +1,6 @@
 using System;
 using System.Collections;
+using System.Text.RegularExpressions;
 using TalvaTia.SYS;
 
 namespace TalvaTia.NC
@@ -314,9 +315,8 @@ namespace TalvaTia.NC
         {
             string tmp = str;
             int pos = ChkKakko(tmp);
-            // Loops while a '[' is left. pos > 0 means a '[' at the very first character stops the
-            // loop, and nothing inside that bracket is worked out.
-            while (pos > 0)
+            // Loops while a '[' is left, including one at the very first character.
+            while (pos >= 0)
             {
                 ClsMathFormula mv = new ClsMathFormula();
                 string sw = mv.GetKakkoString2(tmp);
@@ -356,17 +356,17 @@ namespace TalvaTia.NC
             string tmp = str.ToUpper();
             int pos = ValCheck(tmp);
             if (pos < 0) return tmp;
-            // pos - 1 throws when '#' is the first character (pos 0). sw is never used afterwards.
-            string sw = tmp.Substring(0, pos - 1);
+            // sw is the text before the '#'. sw is never used afterwards.
+            string sw = tmp.Substring(0, pos);
             string strv = tmp.Substring(pos);
             // Digits are collected up to the first '[', ']' or space, so "#12]" turns into "#12".
             strv = ChkDigitNo(strv);
             int no = GetValNo(strv);
 
             string ss = val[no].ToString();
-            // Replace changes every copy of this variable's text. "#1" also matches the start of
-            // "#12", so the other variable gets damaged.
-            string newstr = tmp.Replace(strv, ss);
+            // Replace changes every copy of this variable's text that is not followed by another
+            // digit, so "#1" leaves "#12" alone.
+            string newstr = Regex.Replace(tmp, Regex.Escape(strv) + "(?![0-9])", ss);
             return newstr;
         }
 
