@@ -161,9 +161,9 @@ namespace TalvaTia.NC
 
             NcType = ClsValue.GetIntCommaPos(str, 33);
             SwNcCircle = ClsValue.GetIntCommaPos(str, 34);
-            // Read as an int, so a fractional overcut such as 0.5 saved as "0.5" loses its
+            // Read as a double, so a fractional overcut such as 0.5 saved as "0.5" keeps its
             // fraction here.
-            OvCut = ClsValue.GetIntCommaPos(str, 35);
+            OvCut = ClsValue.GetDoubleCommaPos(str, 35);
             return this;
         }
 
