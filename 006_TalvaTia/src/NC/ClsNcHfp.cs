@@ -519,11 +519,14 @@ namespace TalvaTia.NC
 		/// <summary>
 		/// Returns -1 if the file is missing and 0 if it is empty, otherwise the line count. Each
 		/// line after a condition header goes to that header's list, including other tagged lines,
-		/// until another condition header appears. The lists are appended to, not cleared.
+		/// until another condition header appears. The lists are cleared before loading.
 		/// </summary>
 		public int InitCondition()
 		{
 			ArrayList strAry = new ArrayList();
+			strCa.Clear();
+			strCb.Clear();
+			strCc.Clear();
 			if(!System.IO.File.Exists(strHfp))
 			{
 				MessageBox.Show("File Not Foud " + strHfp);
