@@ -634,7 +634,7 @@ namespace TalvaTia.NC
             }
             else if (Type == 34)
             {
-                UzList = NcTmp2DRpt1Last(NcData.NcDef.CutNo, strTmp);
+                UzList = NcTmp2DRpt2Last(StNo, NcData.NcDef.CutNo, strTmp);
                 for (int i = 0; i < UzList.Count; i++)
                 {
                     NcListLast.Add((string)UzList[i]);
