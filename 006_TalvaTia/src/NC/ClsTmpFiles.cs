@@ -594,9 +594,8 @@ namespace TalvaTia.NC
 			// chain ends at Op.
 			int edge		= TalvaTia.SET.ClsFigA.chkEdge( Obj, p_p );
 			TalvaTia.Fig.ClsXYZ pt2 = new TalvaTia.Fig.ClsXYZ();
-			// pt2 refers to the same object as NcDat.Op. The plus() below then changes it in
-			// place, and Op with it.
-			pt2 = NcDat.Op;
+			// pt2 starts as a separate copy of Op, so the shift below does not move NcDat.Op.
+			pt2 = new TalvaTia.Fig.ClsXYZ( NcDat.Op );
 
 			if( edge > 0 ) {
 				//________________________________________
@@ -1163,7 +1162,7 @@ namespace TalvaTia.NC
 					// The final segment spans from the original Sp to the last cut position held
 					// in arcbf.Ep.
 					arcbf.Sp = arc.Sp;
-					str1 = NcTmpOutSub( arcbf, arc.Ep );
+					str1 = NcTmpOutSub( arcbf, arcbf.Ep );
 					strLs.Add( str1 );
 				}
 			}
