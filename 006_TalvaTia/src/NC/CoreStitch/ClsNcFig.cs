@@ -337,10 +337,10 @@ namespace TalvaTia.NC.CoreStitch
                 xyzij.Set(xyz0);
                 for (i = 0; i < length; i++)
                 {
-                    c = buf[i];
+                    c = buf1[i];
                     if (c == 73 || c == 74 || c == 75)
                     {
-                        string sc = ClsString.GetNumData(i, buf);
+                        string sc = ClsString.GetNumData(i, buf1);
                         if (sc.Length > 0)
                         {
                             // I, J and K are always relative to the start point, whatever the
@@ -352,7 +352,7 @@ namespace TalvaTia.NC.CoreStitch
                     }
                     if (c == 82)
                     {
-                        string sc = ClsString.GetNumData(i, buf);
+                        string sc = ClsString.GetNumData(i, buf1);
                         if (sc.Length > 0)
                         {
                             // With R, the centre is one of the two intersection points of circles
@@ -817,9 +817,11 @@ namespace TalvaTia.NC.CoreStitch
                 int n = ClsString.ChkInStr(fig.strNC, StrSrc);
                 if (n < 0)
                 {
-                    ls.Add(i);
+                    i++;
                     continue;
                 }
+                ls.Add(i);
+                i++;
             }
             return ls;
         }
@@ -856,6 +858,11 @@ namespace TalvaTia.NC.CoreStitch
                 }
                 if (ns > 1)
                 {
+                    if (swds == 1)
+                    {
+                        lists.Add(list);
+                        list = new ClsNcFigList();
+                    }
                     swds = 0;
                 }
                 // Lines outside a section are dropped from the result.
@@ -1171,6 +1178,12 @@ namespace TalvaTia.NC.CoreStitch
                 }
                 if (ns > 1)
                 {
+                    if (swds == 1)
+                    {
+                        D1S1List.Add(list1);
+                        NextList.Add(list1);
+                        list1 = new ClsNcFigList();
+                    }
                     swds = 0;
                 }
                 if (swds == 1)
