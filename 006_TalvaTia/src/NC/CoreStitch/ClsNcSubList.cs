@@ -35,9 +35,8 @@ namespace TalvaTia.NC.CoreStitch
 			ClsNcSub Qs = (ClsNcSub)this[0];
 			foreach(ClsNcSub Obj in this){
 				if(Qs.No > Obj.No){
-					// Set copies the smaller item into the first element in place, so the first
-					// stored object is changed and not just picked.
-					Qs.Set(Obj);
+					// Picks the smaller item without changing any stored object.
+					Qs = Obj;
 				}
 			}
 			return Qs;
