@@ -130,8 +130,9 @@ namespace TalvaTia.NC
             return pos;
         }
         /// <summary>
-        /// The text after the last 'L', with square brackets removed, is the repeat count; with no
-        /// 'L' the count is 1. int.Parse throws if that text is not a plain integer.
+        /// The text after the last 'L', up to any 'Q' word and with square brackets removed, is the
+        /// repeat count; with no 'L' the count is 1. int.Parse throws if that text is not a plain
+        /// integer.
         /// </summary>
         public int GetSubLNo(string str)
         {
@@ -140,6 +141,8 @@ namespace TalvaTia.NC
             if (posL != -1)
             {
                 string str1 = str.Substring(posL + 1);
+                int posQ = str1.IndexOf('Q');
+                if (posQ >= 0) str1 = str1.Substring(0, posQ);
                 str1 = str1.Replace("[", "");
                 str1 = str1.Replace("]", "");
                 lNo = int.Parse(str1);
@@ -1012,8 +1015,8 @@ namespace TalvaTia.NC
         }
 
         /// <summary>
-        /// Writes nothing unless the mode was opened. It clears SwGCode but keeps TpAng, so after
-        /// reopening, the same angle is not written again.
+        /// Writes nothing unless the mode was opened. It clears SwGCode and resets TpAng to zero,
+        /// so after reopening, any non-zero angle is written again.
         /// </summary>
         public string TaperCancel()
         {
@@ -1033,6 +1036,7 @@ namespace TalvaTia.NC
                         break;
                 }
                 SwGCode = 0;
+                TpAng = 0;
             }
             return str;
         }
@@ -1104,8 +1108,8 @@ namespace TalvaTia.NC
             return str;
         }
         /// <summary>
-        /// The result has no brackets, so a caller that puts it in place of a bracketed group drops
-        /// the brackets unless toString adds them.
+        /// The result keeps the brackets that toString writes, so a caller can put it in place of a
+        /// bracketed group.
         /// </summary>
         public string ChangePos(string str , double zz)
         {
