@@ -77,16 +77,15 @@ namespace TalvaTia.NCANA {
 				foreach(ClsData col in ColList)		{
 					foreach(ClsData rr in RrList)		{
 						int f =0;
-						// Layer, colour and radius are parsed back from strings. Radius uses exact
-						// double equality, so a value that changes in the ToString round trip will
-						// not match.
+						// Layer and colour are parsed back from strings. Radius is matched by the
+						// same string form that DataCheck stored.
 						foreach(ClsArc Q in FigList)		{
 							int L = ClsValue.StrToInt(lay.Data);
 							if(Q.Em.Layer == L)		{
 								int C = ClsValue.StrToInt(col.Data);
 								if(Q.Em.FigColor == C) {// Color data 
 									double R = ClsValue.StrToDouble(rr.Data);
-									if(Q.rr == R)	{					// Radius data 
+									if(Q.rr.ToString() == rr.Data)	{					// Radius data 
 										string str="";
 										// The comment line is written once for each
 										// layer/colour/radius group, before its first position.
