@@ -283,9 +283,10 @@ namespace TalvaTia.Offset {
 			int pCnt = this.Count;
 			int rCnt = vecDat.Count;
 			if( pCnt != rCnt) return vecDat;
+			if( chk == 0 && pCnt < 3) return vecDat;
 			ClsOffset retVec = new ClsOffset();
 
-			int i_s = 0;
+			int i_s = 1;
 			int i_e = pCnt - 1;
 			// chk 1 (closed chain) tests every edge. chk 0 stops before the last one.
 			if( chk == 1){
@@ -330,7 +331,7 @@ namespace TalvaTia.Offset {
 				if( dTmp < 1.41421356)
 					retVec.Add( o2);
 				if( chk == 0){
-					if( i == i_e)
+					if( i == i_e - 1)
 						retVec.Add( o3);
 				}
 			}
