@@ -25,9 +25,9 @@ namespace TalvaTia.Parasolid
 		public const string strGroup = "TalvaTia.Parasolid.AssociatedData.Group";
 		public const string strGroupMember = "TalvaTia.Parasolid.AssociatedData.GroupMember";
 		public const string strIntValues = "TalvaTia.Parasolid.AssociatedData.IntValues";
-		public const string strLisBlock = "TalvaTia.Parasolid.AssociatedData.LisBlock";
+		public const string strLisBlock = "TalvaTia.Parasolid.AssociatedData.LisBlockU";
 		public const string strList = "TalvaTia.Parasolid.AssociatedData.List";
-		public const string strListOwner = "TalvaTia.Parasolid.AssociatedData.ListOwner";
+		public const string strListOwner = "TalvaTia.Parasolid.AssociatedData.ListOwnerU";
 		public const string strLisType = "TalvaTia.Parasolid.AssociatedData.LisType";
 		public const string strMemberOfGroup = "TalvaTia.Parasolid.AssociatedData.MemberOfGroup";
 		public const string strPointerLisBlock = "TalvaTia.Parasolid.AssociatedData.PointerLisBlock";
@@ -52,7 +52,7 @@ namespace TalvaTia.Parasolid
 		public const string strEllipse = "TalvaTia.Parasolid.Geometry.Ellipse";
 		public const string strExtPeData = "TalvaTia.Parasolid.Geometry.ExtPeData";
 		public const string strGeometricOwner = "TalvaTia.Parasolid.Geometry.GeometricOwner";
-		public const string strGeometry = "TalvaTia.Parasolid.Geometry.Geometry";
+		public const string strGeometry = "TalvaTia.Parasolid.Geometry.GeometryU";
 		public const string strHelixCuForm = "TalvaTia.Parasolid.Geometry.HelixCuForm";
 		public const string strHerixSuForm = "TalvaTia.Parasolid.Geometry.HerixSuForm";
 		public const string strHvec = "TalvaTia.Parasolid.Geometry.Hvec";
@@ -82,9 +82,9 @@ namespace TalvaTia.Parasolid
 		public const string strTransForm = "TalvaTia.Parasolid.Geometry.TransForm";
 		public const string strTransFormOwner = "TalvaTia.Parasolid.Geometry.TransFormOwner";
 		public const string strTrimmedCurve = "TalvaTia.Parasolid.Geometry.TrimmedCurve";
-		public const string strAttribGroup = "TalvaTia.Parasolid.SchemaDefinition.AttribGroup";
-		public const string strCurveOwner = "TalvaTia.Parasolid.SchemaDefinition.CurveOwner";
-		public const string strSurfaceOwner = "TalvaTia.Parasolid.SchemaDefinition.SurfaceOwner";
+		public const string strAttribGroup = "TalvaTia.Parasolid.SchemaDefinition.AttribGroupU";
+		public const string strCurveOwner = "TalvaTia.Parasolid.SchemaDefinition.CurveOwnerU";
+		public const string strSurfaceOwner = "TalvaTia.Parasolid.SchemaDefinition.SurfaceOwnerU";
 		public const string strAssembly = "TalvaTia.Parasolid.Topology.Assembly";
 		public const string strBody = "TalvaTia.Parasolid.Topology.Body";
 		public const string strEdge = "TalvaTia.Parasolid.Topology.Edge";
@@ -249,8 +249,8 @@ namespace TalvaTia.Parasolid
 					}
 					else if (strDataType.Equals(strLisBlock)) 
 					{
-						// The class cast here has a different name from the one held in its
-						// constant. This branch runs only when the runtime type name and the
+						// The class cast here is the one named in its constant, including the
+						// trailing U. This branch runs only when the runtime type name and the
 						// constant value are equal.
 						AssociatedData.LisBlockU element = (AssociatedData.LisBlockU) entry;
 						if (element.Index == no) 
@@ -500,8 +500,8 @@ namespace TalvaTia.Parasolid
 					}
 					else if (strDataType.Equals(strGeometry)) 
 					{
-						// The cast type here has a different name from the one held in its
-						// constant. It is reached only if the two names agree at runtime.
+						// The cast type here is the one named in its constant, including the
+						// trailing U. It is reached only if the two names agree at runtime.
 						Geometry.GeometryU element = (Geometry.GeometryU) entry;
 						if (element.Index == no) 
 						{
@@ -772,8 +772,8 @@ namespace TalvaTia.Parasolid
 					}
 					else if (strDataType.Equals(strAttribGroup)) 
 					{
-						// Schema-definition entries are cast to classes with a trailing U, while
-						// their constant values omit it.
+						// Schema-definition entries are cast to classes with a trailing U, and
+						// their constant values include it.
 						SchemaDefinition.AttribGroupU element = (SchemaDefinition.AttribGroupU) entry;
 						if (element.Index == no) 
 						{
