@@ -21,6 +21,7 @@ namespace TalvaTia.Parasolid.Geometry
             for (int i = 4; i < nCount; i++)
             {
                 double t = ClsValue.StrToDouble(a[i]);
+                Add(t);
             }
         }
     }
