@@ -22,7 +22,7 @@ namespace TalvaTia.Parasolid.Geometry
         public void Set(string str)
         {
             string[] a = str.Split(',');
-            Index = ClsValue.StrToInt(a[3]);
+            Index = ClsValue.StrToInt(a[2]);
             Id = ClsValue.StrToInt(a[3]);
             BaseParameter = ClsValue.StrToDouble(a[4]);
             BaseScale = ClsValue.StrToDouble(a[5]);
