@@ -129,14 +129,14 @@ namespace TalvaTia.Parasolid.Geometry
         {
             String[] val = str.Split(',');
             this.Index = TalvaTia.SYS.ClsValue.StrToInt(val[2]);
-            this.OriginalUintH = TalvaTia.SYS.ClsValue.StrToInt(val[3]);
-            this.OriginalUintL = TalvaTia.SYS.ClsValue.StrToInt(val[4]);
-            this.OriginalVintH = TalvaTia.SYS.ClsValue.StrToInt(val[5]);
-            this.OriginalVintL = TalvaTia.SYS.ClsValue.StrToInt(val[6]);
-            this.ExtendedUintH = TalvaTia.SYS.ClsValue.StrToInt(val[7]);
-            this.ExtendedUintL = TalvaTia.SYS.ClsValue.StrToInt(val[8]);
-            this.ExtendedVintH = TalvaTia.SYS.ClsValue.StrToInt(val[9]);
-            this.ExtendedVintL = TalvaTia.SYS.ClsValue.StrToInt(val[10]);
+            this.OriginalUintH = TalvaTia.SYS.ClsValue.StrToDouble(val[3]);
+            this.OriginalUintL = TalvaTia.SYS.ClsValue.StrToDouble(val[4]);
+            this.OriginalVintH = TalvaTia.SYS.ClsValue.StrToDouble(val[5]);
+            this.OriginalVintL = TalvaTia.SYS.ClsValue.StrToDouble(val[6]);
+            this.ExtendedUintH = TalvaTia.SYS.ClsValue.StrToDouble(val[7]);
+            this.ExtendedUintL = TalvaTia.SYS.ClsValue.StrToDouble(val[8]);
+            this.ExtendedVintH = TalvaTia.SYS.ClsValue.StrToDouble(val[9]);
+            this.ExtendedVintL = TalvaTia.SYS.ClsValue.StrToDouble(val[10]);
             this.SelfInt = TalvaTia.SYS.ClsValue.StrToInt(val[11]);
             this.OriginUstart = ConvertDPBC(val[12]);
             this.OriginUend = ConvertDPBC(val[13]);
