@@ -121,7 +121,8 @@ namespace TalvaTia.Parasolid
                             if (strt[i].StartsWith("S"))
                             {
                                 // Replace removes every S in the token, not just the leading one,
-                                // so "S1S" gives "1". The same holds for V, + and -.
+                                // so "S1S" gives "1". The same holds for V and +; for - only the
+                                // leading dash is removed.
                                 string strp = strt[i].Replace("S", "");
                                 str.Add("S");
                                 str.Add(strp);
@@ -140,7 +141,7 @@ namespace TalvaTia.Parasolid
                             }
                             else if (strt[i].StartsWith("-"))
                             {
-                                string strp = strt[i].Replace("-", "");
+                                string strp = strt[i].Substring(1);
                                 str.Add("-");
                                 str.Add(strp);
                             }
@@ -518,7 +519,7 @@ namespace TalvaTia.Parasolid
                             if (strT.StartsWith("-"))
                             {
                                 str.Add("-");
-                                strT = strT.Replace("-", "");
+                                strT = strT.Substring(1);
                             }
                         }
                         if (logicTF == j)
@@ -667,7 +668,7 @@ namespace TalvaTia.Parasolid
                             else if (strCheckE2.StartsWith("-"))
                             {
                                 str.Add("-");
-                                strCheckE2 = strCheckE2.Replace("-", "");
+                                strCheckE2 = strCheckE2.Substring(1);
                                 boo++;
                             }
                         }
