@@ -352,8 +352,8 @@ namespace TalvaTia.Plotter
                 // Only the low byte of each char is examined, so the input string is expected to
                 // carry one byte per char.
                 int num5 = ch & 0xFF;
-                // The first control character ends the text; the terminator built for it is not
-                // added to the list.
+                // The first control character ends the text; the terminator is added after the
+                // loop.
                 if (num5 < 0x20)
                 {
                     item = string.Format("\x0003\n", new object[0]);
@@ -401,6 +401,10 @@ namespace TalvaTia.Plotter
                     num2 = 0;
                 }
                 list.Add(item);
+            }
+            if (num2 != -1)
+            {
+                list.Add(string.Format("\x0003\n", new object[0]));
             }
             return list;
         }
