@@ -270,7 +270,7 @@ namespace TalvaTia.Pocket {
                 if (iBefore < 0) iBefore += Ct;
                 object bFig = this[iBefore];
                 int EdgeFlg = ClsFigA.ChkEdge(tFig, nFig);
-                if (EdgeFlg == 0) {
+                if (EdgeFlg == 0 && HasOffsetCrossPoint(tFig, nFig)) {
                     cCenter = GetOffsetCrossPoint(tFig, nFig);
                     if (first == 0) {
                         tFig = ClsFigA.EditEdgePoint(tFig, cCenter, StPoint);
@@ -309,7 +309,7 @@ namespace TalvaTia.Pocket {
 
         /// <summary>
         /// Open contour: the last figure is never joined to the first. Both branches do the same
-        /// work, so every neighbouring pair is trimmed whether or not ChkEdge reports an edge.
+        /// work, so every neighbouring pair that crosses is trimmed whether or not ChkEdge reports an edge.
         /// </summary>
         public ClsPocket GetOffsetFigCrossCalcExceptStEd() {
             int Ct = this.Count;
@@ -318,6 +318,7 @@ namespace TalvaTia.Pocket {
                 object Fig1 =this[i];
                 int inext = i + 1;
                 object Fig2 = this[inext];
+                if (!HasOffsetCrossPoint(Fig1, Fig2)) continue;
                 int EdgeFlg = ClsFigA.ChkEdge(Fig1, Fig2);
                 if (EdgeFlg == 0) {
                     EdgePoint = GetOffsetCrossPoint(Fig1, Fig2);
@@ -351,6 +352,11 @@ namespace TalvaTia.Pocket {
                 }
             }
             return walkp;
+        }
+
+        private bool HasOffsetCrossPoint(object objA, object objB) {
+            ClsCrossPoints crsPn = ClsFigA.GetFigCrossPoint(objA, objB);
+            return crsPn.cf > 0;
         }
 
         public void Draw(Graphics Gp , ClsSetData Csd , ClsLayer CLayer ,int col , int width) {
@@ -689,12 +695,11 @@ namespace TalvaTia.Pocket {
                     strLine = "G01,"+G01.Ep.toString6()+Buffz ;
                 }else if (strType == strClsG02) {
                     ClsG02 G02 = (ClsG02)obj;
-                    // The G02 line writes Sp where G01 and G03 write Ep, and it puts rr right
-                    // after Cp with no comma between them.
-                    strLine = "G02,"+G02.Sp.toString6() + "," + G02.Cp.toString6()+G02.rr.ToString("0.000000")+Buffz;
+                    // The G02 line writes Sp where G01 and G03 write Ep.
+                    strLine = "G02,"+G02.Sp.toString6() + "," + G02.Cp.toString6()+","+G02.rr.ToString("0.000000")+Buffz;
                 }else if (strType == strClsG03) {
                     ClsG03 G03 = (ClsG03)obj;
-                    strLine = "G03," + G03.Ep.toString6() + "," + G03.Cp.toString6() + G03.rr.ToString("0.000000") + Buffz;
+                    strLine = "G03," + G03.Ep.toString6() + "," + G03.Cp.toString6() + "," + G03.rr.ToString("0.000000") + Buffz;
                 }
                 LineList.Add(strLine);
            }
