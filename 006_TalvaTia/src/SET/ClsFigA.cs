@@ -2501,10 +2501,10 @@ namespace TalvaTia.SET
                         num = num + 1;
                         double ll = ((aa.y - aa.x) / num);
                         double th = aa.x;
-                        // With num = 4 the loop adds only i = 1 and 2, at aa.x + 0.3927 and aa.x +
-                        // 0.7854. Ep is then added explicitly, so the list does not start with the
-                        // picked end. When num is 1 or 2 only the far end point is added.
-                        for (int i = 1; i < num - 1; i++)
+                        // With num = 4 the loop adds i = 1 to 3, at aa.x + 0.3927, aa.x + 0.7854
+                        // and aa.x + 1.1781. Ep is then added explicitly, so the list does not start
+                        // with the picked end. When num is 1 only the far end point is added.
+                        for (int i = 1; i < num; i++)
                         {
                             th = th + ll;
                             ClsXYZ cc = arc.Cp.polarToRect(arc.rr, th);
@@ -2531,7 +2531,7 @@ namespace TalvaTia.SET
                         // This mirrors the sw == 1 branch but walks down from aa.y and finishes at
                         // Sp.
                         double th = aa.y;
-                        for (int i = 1; i < num - 1; i++)
+                        for (int i = 1; i < num; i++)
                         {
                             th = th - ll;
                             ClsXYZ cc = arc.Cp.polarToRect(arc.rr, th);
