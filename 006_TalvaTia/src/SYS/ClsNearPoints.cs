@@ -837,13 +837,13 @@ namespace TalvaTia.SYS
             // this from a real hit.
             if (n > 0)
             {
-                Objp.Set(((ClsXYZ)VecPit[0]));
+                Objp.Set(((ClsPoint)VecPit[0]).Sp);
 
                 double dist = Objp.Distance3D(pp);
 
                 for (ic = 1; ic < n; ic++)
                 {
-                    ClsXYZ Xp = new ClsXYZ(((ClsXYZ)VecPit[ic]));
+                    ClsXYZ Xp = new ClsXYZ(((ClsPoint)VecPit[ic]).Sp);
                     double dis = Xp.Distance3D(pp);
 
                     // The strict comparison keeps the earliest candidate when several lie at equal
