@@ -862,9 +862,9 @@ namespace TalvaTia.SYS
         {
             int retPp = stPos;
             int ii = 0;
-            // Scans back from stPos down to index 1, so index 0 is not examined. When no '(' is
+            // Scans back from stPos down to index 0. When no '(' is
             // found, stPos itself is returned.
-            for (ii = stPos; ii > 0; ii--)
+            for (ii = stPos; ii >= 0; ii--)
             {
                 char lc = str[ii];
                 if (lc == '(')
