@@ -186,6 +186,7 @@ namespace TalvaTia.SolidWorks.Tanzo
             double c = tb07.Text.StrToDouble();
             // With the defaults, 50 - 10 - 30 = 10, the same value tb08 starts with.
             double d = a - c - b;
+            tb08.Text = d.ToString();
         }
         #endregion
 
