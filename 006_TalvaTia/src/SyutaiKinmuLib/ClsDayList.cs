@@ -43,8 +43,8 @@ namespace TalvaTia.SyutaiKinmuLib
         }
 
         /// <summary>
-        /// Unlike GetYM, this does not call ChkDate, so a date still written with 年/月 has no '/'
-        /// and the strs[1] lookup throws.
+        /// Unlike GetYM, this does not call ChkDate, so a date still written with 年/月 is split
+        /// on those characters as well as on '/'.
         /// </summary>
         public string GetYMS()
         {
@@ -53,7 +53,7 @@ namespace TalvaTia.SyutaiKinmuLib
             {
                 ClsDay wDay = (ClsDay)this[0];
                 string wStrDate = wDay.strDate;
-                string[] strs = wStrDate.Split('/');
+                string[] strs = wStrDate.Split(new char[] { '/', '年', '月' });
                 strDate = strs[0] + "/" + strs[1];
             }
             return strDate;
