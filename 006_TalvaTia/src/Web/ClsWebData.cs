@@ -46,9 +46,9 @@ namespace TalvaTia.Web
         public void WebSave(string strFlnm, ArrayList strList)
         {
             WebRequest webRequest = WebRequest.Create(strFlnm);
+            webRequest.Method = "PUT";
 
-            WebResponse webResponse = webRequest.GetResponse();
-            Stream stream = webResponse.GetResponseStream();
+            Stream stream = webRequest.GetRequestStream();
             if (stream != null)
             {
                 StreamWriter streamWriter = new StreamWriter(stream, Encoding.GetEncoding("Shift_JIS"));
@@ -57,7 +57,9 @@ namespace TalvaTia.Web
                 {
                     streamWriter.Write(str);
                 }
+                streamWriter.Close();
             }
+            WebResponse webResponse = webRequest.GetResponse();
             webResponse.Close();
         }
 
@@ -74,19 +76,25 @@ namespace TalvaTia.Web
         }
 
         /// <summary>
-        /// Writes str as one line followed by a line ending, in Shift_JIS.
+        /// Writes str as one line followed by a line ending, in Shift_JIS, after the lines the
+        /// resource already holds (a PUT replaces the whole resource).
         /// </summary>
         public void WebAppend(string strFlnm, string str)
         {
+            ArrayList strList = new ArrayList();
+            try { strList = WebLoad(0, strFlnm); } catch (WebException) { }
             WebRequest webRequest = WebRequest.Create(strFlnm);
+            webRequest.Method = "PUT";
 
-            WebResponse webResponse = webRequest.GetResponse();
-            Stream stream = webResponse.GetResponseStream();
+            Stream stream = webRequest.GetRequestStream();
             if (stream != null)
             {
                 StreamWriter streamWriter = new StreamWriter(stream, Encoding.GetEncoding("Shift_JIS"));
+                foreach (string s in strList) streamWriter.WriteLine(s);
                 streamWriter.WriteLine(str);
+                streamWriter.Close();
             }
+            WebResponse webResponse = webRequest.GetResponse();
             webResponse.Close();
         }
     }
