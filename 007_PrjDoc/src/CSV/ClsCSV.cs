@@ -51,6 +51,8 @@ namespace PrjDoc.CSV
                 // always stays first.
                 foreach (DataRow r in dataTable.Rows)
                 {
+                    if (r.RowState == DataRowState.Deleted)
+                        continue;
                     var row = new List<string>();
                     foreach (DataColumn column in dataTable.Columns)
                     {
