@@ -426,7 +426,7 @@ namespace PrjDoc.Forms
                 foreach (DataGridViewColumn cn in DataGridVIewColumns)
                 {
                     System.Console.WriteLine("{0}", cn.Name);
-                    dataGridView1.Columns.Add(cn);
+                    dataGridView1.Columns.Add((DataGridViewColumn)cn.Clone());
                 }
             }
             catch (AggregateException)
@@ -962,7 +962,7 @@ namespace PrjDoc.Forms
 
             foreach (var item in JyoukenList)
             {
-                if (e.Value.ToString().ContainsIgnoreCaseWidth(item))
+                if (e.Value != null && e.Value.ToString().ContainsIgnoreCaseWidth(item))
                 {
                     e.CellStyle = HighlightCellStyle;
                     e.CellStyle.Alignment = gridView.Columns[e.ColumnIndex].InheritedStyle.Alignment;
@@ -1125,7 +1125,11 @@ namespace PrjDoc.Forms
             /// 更新処理
             try
             {
-                await DB_ProcAsync(DBName.文書, DataTable.GetChanges());
+                if (!await DB_ProcAsync(DBName.文書, DataTable.GetChanges()))
+                {
+                    System.Windows.Forms.MessageBox.Show("登録に失敗しました。", "エラー", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Asterisk);
+                    return;
+                }
             }
             catch (Exception x)
             {
@@ -1732,7 +1736,11 @@ namespace PrjDoc.Forms
         }
         private Color GetColor(object? sender, DataGridViewRowPostPaintEventArgs e)
         {
-            var dtRow = ((DataRowView)dataGridView1.Rows[e.RowIndex].DataBoundItem).Row;
+            if (dataGridView1.Rows[e.RowIndex].DataBoundItem is not DataRowView dataRowView)
+            {
+                return Color.Empty;
+            }
+            var dtRow = dataRowView.Row;
             var dtRow2 = ((DataRowView)dataGridView1.Rows[e.RowIndex - 1].DataBoundItem).Row;
             DateTime.TryParse(dtRow["受付日付"].ToString(), out DateTime date);
             DateTime.TryParse(dtRow2["受付日付"].ToString(), out DateTime date2);
