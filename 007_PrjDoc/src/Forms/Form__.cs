@@ -185,8 +185,13 @@ namespace PrjDoc.Forms
             ClsDB.ExecuteNonQuery("DELETE FROM 大分類", null);
             ClsDB.ExecuteNonQuery("DELETE FROM 中分類", null);
 
-            await ClsDataMasterDB.DB_Proc(DBName.大分類, 大分類.GetChanges());
-            await ClsDataMasterDB.DB_Proc(DBName.中分類, 中分類.GetChanges());
+            bool 大分類Ok = 大分類.GetChanges() == null || await ClsDataMasterDB.DB_Proc(DBName.大分類, 大分類.GetChanges());
+            bool 中分類Ok = 中分類.GetChanges() == null || await ClsDataMasterDB.DB_Proc(DBName.中分類, 中分類.GetChanges());
+
+            if (!大分類Ok || !中分類Ok)
+            {
+                throw new InvalidOperationException("大分類・中分類の登録に失敗しました。");
+            }
 
         }
 
@@ -397,7 +402,15 @@ namespace PrjDoc.Forms
             }
 
             // The masters are rewritten before 小分類 is saved, whatever that save then returns.
-            await MakeDataTable();
+            try
+            {
+                await MakeDataTable();
+            }
+            catch (InvalidOperationException)
+            {
+                MessageBox.Show("登録に失敗しました。", "情報", MessageBoxButtons.OK, MessageBoxIcon.Information);
+                return;
+            }
 
             //DB更新
             if (await ClsDataMasterDB.DB_Proc(DBName.小分類, DataTable.GetChanges()))
