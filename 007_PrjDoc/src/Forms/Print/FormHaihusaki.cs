@@ -370,6 +370,8 @@ namespace PrjDoc.Forms.Print
                 }
 
                 // 処理対象の行データ
+                Invoke(new Action(() =>
+                {
                 HashSet<DataGridViewRow> SelectRows = [];
                 // "すべて" takes every row the current filter shows; otherwise only the selected rows
                 // are taken.
@@ -398,6 +400,7 @@ namespace PrjDoc.Forms.Print
                         PrintList.Add((年, 文書番号, 枝番));
                     }
                 }
+                }));
 
                 foreach (var item in PrintList)
                 {
