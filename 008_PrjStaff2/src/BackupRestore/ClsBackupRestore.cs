@@ -72,12 +72,14 @@ namespace PrjStaff2.BackupRestore
                 return false ;
             }
 
+            string strTmpFlnm = ClsCommon.NetworkPathCovert(strDbFlnm) + ".tmp";
+            File.Copy(ClsCommon.NetworkPathCovert(strFlnm), strTmpFlnm, true);
             if (File.Exists(ClsCommon.NetworkPathCovert(strDbFlnm)))
             {
                 if (MessageBox.Show("現在のデータは全て消去されます。よろしいですか?", "確認", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) == DialogResult.Yes)
                 {
-                    // The current database is deleted before the copy; if the copy then throws, no
-                    // database file is left at this path.
+                    // The current database is deleted only after the backup has been copied beside
+                    // it, so a failed copy leaves the database file in place.
                     File.Delete(ClsCommon.NetworkPathCovert(strDbFlnm));
                 }
                 else
@@ -87,12 +89,13 @@ namespace PrjStaff2.BackupRestore
             }
             if (e)
             {
-                File.Copy(ClsCommon.NetworkPathCovert(strFlnm), ClsCommon.NetworkPathCovert(strDbFlnm));
+                File.Move(strTmpFlnm, ClsCommon.NetworkPathCovert(strDbFlnm));
                 MessageBox.Show("リストアは終了しました", "確認", MessageBoxButtons.OK, MessageBoxIcon.Information);
             }
             else
             {
                 //リストアを中断しました。
+                File.Delete(strTmpFlnm);
                 MessageBox.Show("リストアを中断しました", "確認", MessageBoxButtons.OK, MessageBoxIcon.Information);
             }
             return e;
