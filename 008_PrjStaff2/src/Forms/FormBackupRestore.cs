@@ -478,7 +478,7 @@ namespace PrjStaff2.Forms
             {
                 return;
             }
-            string DBFilePathName = $"{TxtFolderName.Text}\\{listView1.SelectedItems[0].Text}";
+            string DBFilePathName = $"{FolderName}\\{listView1.SelectedItems[0].Text}";
             string DBFileName = listView1.SelectedItems[0].Text;
             string DBPathName = null;
             // If the selected file no longer exists, the list is refreshed instead of restoring.
