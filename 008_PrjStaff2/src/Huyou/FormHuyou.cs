@@ -116,9 +116,12 @@ namespace PrjStaff2.Huyou
 
         private void DataTable_Huyou_TableNewRow(object sender, DataTableNewRowEventArgs e)
         {
-            // This needs a selected employee. The new dependent belongs to whoever is current in
+            // When an employee is selected, the new dependent belongs to whoever is current in
             // the employee list.
-            e.Row["SyokuinID"] = ((DataRowView)bindingSource.Current).Row["SyokuinID"];
+            if (bindingSource.Current != null)
+            {
+                e.Row["SyokuinID"] = ((DataRowView)bindingSource.Current).Row["SyokuinID"];
+            }
             // The ID is the largest HuyouID in memory plus one, including added rows not yet
             // saved. For example, if the maximum is 41, the new row gets 42.
             e.Row["HuyouID"] = Max_HuyouID();
@@ -173,7 +176,7 @@ namespace PrjStaff2.Huyou
                 return;
             }
 
-            // The handler unsubscribes itself while it writes Birthday, Nenrei and grid cells.
+            // The handler unsubscribes itself while it writes Birthday and Nenrei.
             // Without this, those writes would raise ColumnChanged again and run this handler
             // recursively. It subscribes again at the end.
             dataTable_Huyou.ColumnChanged -= DataTable_Huyou_ColumnChanged;
@@ -214,11 +217,14 @@ namespace PrjStaff2.Huyou
 
             // When several cells are selected, the value just entered is copied into every other
             // editable selected cell of the same column.
-            if (customHeaderDataGridView1.SelectedCells.Count > 1)
+            if ((customHeaderDataGridView1.SelectedCells.Count > 1) && (Child_bindingSource.Current is DataRowView currentView) && (currentView.Row == e.Row))
             {
+                // Attached while copying so each other row recalculates and validates itself.
+                // Only the row being edited copies, so those nested calls do not copy again.
+                dataTable_Huyou.ColumnChanged += DataTable_Huyou_ColumnChanged;
                 foreach (DataGridViewCell cell in customHeaderDataGridView1.SelectedCells)
                 {
-                    if (!cell.ReadOnly)
+                    if (!cell.ReadOnly && !((cell.OwningRow.DataBoundItem is DataRowView cellView) && (cellView.Row == e.Row)))
                     {
                         if (e.Column.ColumnName == customHeaderDataGridView1.Columns[cell.ColumnIndex].Name)
                         {
@@ -226,6 +232,7 @@ namespace PrjStaff2.Huyou
                         }
                     }
                 }
+                dataTable_Huyou.ColumnChanged -= DataTable_Huyou_ColumnChanged;
             }
 
             Error_Chk(e.Row);
@@ -1055,6 +1062,10 @@ namespace PrjStaff2.Huyou
 
             foreach (DataRow row in huyouTable.Rows)
             {
+                if (row.RowState == DataRowState.Deleted)
+                {
+                    continue;
+                }
                 huyouDict[(
                     row["SyokuinID"].ToString(),
                     row["Name"].ToString())] = row;
@@ -1128,6 +1139,10 @@ namespace PrjStaff2.Huyou
 
             foreach (DataRow row in huyouTable.Rows)
             {
+                if (row.RowState == DataRowState.Deleted)
+                {
+                    continue;
+                }
                 Error_Chk(row);
             }
 
