@@ -162,7 +162,7 @@ namespace PrjStaff2.Jidouteate
             // バインドする
             data_Binding();
             // 今年の登録がない場合は作成する
-            if (ClsDB.SelectDB_Where(DBName.児童手当,$"Year = {DateTime.Today.Year}" , null).Rows.Count == 0)
+            if (ClsDB.SelectDB_Where(DBName.児童手当,$"Year = {Year}" , null).Rows.Count == 0)
             {
                 DB_Update(false);
             }
