@@ -219,6 +219,11 @@ namespace PrjStaff2.Tuukin
                 }
                 // An empty ID turns into "''" and is dropped here, so it never matches blank IDs.
                 sList.RemoveAll(s => s == "''" || s == "");
+                if (sList.Count == 0)
+                {
+                    MessageBox.Show("印刷データが選ありません。", "確認", MessageBoxButtons.OK, MessageBoxIcon.Information);
+                    return;
+                }
 
                 string strTmp =
                     "SyokuinID In (" +
