@@ -125,15 +125,15 @@ namespace PrjStudent.InputSotugyo
             {
                 using (SQLiteCommand cmd = new SQLiteCommand(cn))
                 {
-                    if (!string.IsNullOrWhiteSpace(row["SeitoCode"].ToString()))
+                    if (!string.IsNullOrWhiteSpace(row.Row["SeitoCode", DataRowVersion.Original].ToString()))
                     {
                         cmd.CommandText = "UPDATE Sotugyo SET " + DB.ClsDB.Get_Values(row.Row, true) + " WHERE SeitoCode = @SeitoCode";
-                        cmd.Parameters.AddWithValue("@SeitoCode", row["SeitoCode"]?.ToString());
+                        cmd.Parameters.AddWithValue("@SeitoCode", row.Row["SeitoCode", DataRowVersion.Original]?.ToString());
                     }
-                    else if (!string.IsNullOrWhiteSpace(row["Seq"].ToString()))
+                    else if (!string.IsNullOrWhiteSpace(row.Row["Seq", DataRowVersion.Original].ToString()))
                     {
                         cmd.CommandText = "UPDATE Sotugyo SET " + DB.ClsDB.Get_Values(row.Row, true) + " WHERE (SeitoCode Is Null OR SeitoCode = '') And Seq = @Seq";
-                        cmd.Parameters.AddWithValue("@Seq", row["Seq"]);
+                        cmd.Parameters.AddWithValue("@Seq", row.Row["Seq", DataRowVersion.Original]);
                     }
                     else continue;
                     try
