@@ -1371,7 +1371,10 @@ namespace PrjStudent.InputSotugyo
                     {
                         case DialogResult.Yes:
                             DB_Update();
-                            Close();
+                            if (dataTable.GetChanges() is null)
+                            {
+                                Close();
+                            }
                             break;
 
                         case DialogResult.No:
