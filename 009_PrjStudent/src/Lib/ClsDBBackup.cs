@@ -56,9 +56,8 @@ namespace PrjStudent.Lib
 
                 if (result == DialogResult.Yes)
                 {
-                    // The current file is deleted before the copy; if the copy then fails, no
-                    // database file is left.
-                    File.Delete(this._sourceFileName);
+                    // The current file is overwritten by the copy below; if the copy fails, it
+                    // is left in place.
                 }
                 else
                 {
@@ -69,7 +68,7 @@ namespace PrjStudent.Lib
             if (blResult)
             {
                 //ファイルのコピー（リストア）実行
-                File.Copy(strFlnm, _sourceFileName);
+                File.Copy(strFlnm, _sourceFileName, true);
 
                 MessageBox.Show("リストアは終了しました", "確認",
                     MessageBoxButtons.OK, MessageBoxIcon.Information);
