@@ -275,8 +275,9 @@ namespace PrjStudent.Lib
                 {
                     try
                     {
-                        // Only a failed delete is caught here; a failed copy below throws to the
-                        // caller.
+                        // A missing or unreadable backup or a failed delete is caught here; a
+                        // failed copy below throws to the caller.
+                        using (File.OpenRead(strFlnm)) { }
                         File.Delete(strDbFlnm);
                     }
                     catch (Exception ex)
@@ -395,6 +396,7 @@ namespace PrjStudent.Lib
             pConn = _con;
 
             //SQLを実行する
+            pTable = new DataTable();
             read();
             // MAX of no rows gives one row with NULL, so the first number of a year is 1.
             if (!pTable.Rows[0].IsNull(0))
@@ -429,9 +431,15 @@ namespace PrjStudent.Lib
                 //Connectionオブジェクトを設定する
                 pConn = _con;
 
-                // Only exceptions thrown before ExecuteNonQuery reach the catch; SQL errors go to
-                // ErrList and return 0.
-                if (intDbUpdate(strList) > 0)
+                // SQL errors go to ErrList and return 0, so a new ErrList entry is raised to the
+                // catch below.
+                int iErrCnt = ErrList.Count;
+                int iCnt = intDbUpdate(strList);
+                if (ErrList.Count > iErrCnt)
+                {
+                    throw new InvalidOperationException(Convert.ToString(ErrList[iErrCnt]));
+                }
+                if (iCnt > 0)
                 {
                     MessageBox.Show("登録しました", "", MessageBoxButtons.OK, MessageBoxIcon.Information);
                 }
@@ -468,7 +476,13 @@ namespace PrjStudent.Lib
                 //Connectionオブジェクトを設定する
                 pConn = _con;
 
-                if (intDbEdit(strList) > 0)
+                int iErrCnt = ErrList.Count;
+                int iCnt = intDbEdit(strList);
+                if (ErrList.Count > iErrCnt)
+                {
+                    throw new InvalidOperationException(Convert.ToString(ErrList[iErrCnt]));
+                }
+                if (iCnt > 0)
                 {
                     MessageBox.Show("修正登録しました", "", MessageBoxButtons.OK, MessageBoxIcon.Information);
                 }
