@@ -122,15 +122,12 @@ namespace PrjStudent.Lib
             //ファイルが存在しているか確認を行う
             if (File.Exists(strDbFlnm))
             {
-                //上書きの場合、サーバー上のファイルはいったん削除してからバックアップ
+                //上書きの場合、サーバー上のファイルは上書きコピーで置き換える
                 DialogResult result = MessageBox.Show("現在のデータは全て消去されます。よろしいですか?",
                     "確認", MessageBoxButtons.YesNo, MessageBoxIcon.Warning);
 
                 if (result == DialogResult.Yes)
                 {
-                    // No catch here: a locked file throws to the caller before any message is
-                    // shown.
-                    File.Delete(strDbFlnm);
                 }
                 else
                 {
@@ -141,7 +138,7 @@ namespace PrjStudent.Lib
             if (blResult)
             {
                 //ファイルのコピー
-                File.Copy(strFlnm, strDbFlnm);
+                File.Copy(strFlnm, strDbFlnm, true);
 
                 MessageBox.Show("リストアは終了しました", "確認", MessageBoxButtons.OK, MessageBoxIcon.Information);
             }
