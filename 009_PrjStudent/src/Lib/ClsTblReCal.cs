@@ -130,6 +130,7 @@ namespace PrjStudent.Lib
         /// <param name="PpType"></param>
         public void DataUpdateSotugyo(int PpType)
         {
+            bool blnCommit = true;
             using (SQLiteConnection Pc = new SQLiteConnection())
             {
                 Pc.ConnectionString = "Data Source = " + StaticDB.DBPathName;
@@ -178,10 +179,15 @@ namespace PrjStudent.Lib
                 }
                 catch (Exception Ex)
                 {
+                    blnCommit = false;
+                    throw;
                 }
                 finally
                 {
-                    Prsql.Transaction.Commit();
+                    if (blnCommit)
+                    {
+                        Prsql.Transaction.Commit();
+                    }
                 }
             }
         }
@@ -293,6 +299,7 @@ namespace PrjStudent.Lib
         /// </summary>
         public void DataUpdateSeitoBirthday(int Tuki, int Hiduke)
         {
+            bool blnCommit = true;
             var kijyunDate = ClsUtility.KijyunYYMMDD(Tuki.ToString(), Hiduke.ToString());
 
             using (SQLiteConnection Pc = new SQLiteConnection())
@@ -328,10 +335,15 @@ namespace PrjStudent.Lib
                 }
                 catch (Exception Ex)
                 {
+                    blnCommit = false;
+                    throw;
                 }
                 finally
                 {
-                    Prsql.Transaction.Commit();
+                    if (blnCommit)
+                    {
+                        Prsql.Transaction.Commit();
+                    }
                 }
             }
         }
@@ -340,6 +352,7 @@ namespace PrjStudent.Lib
         /// </summary>
         public void DataUpdateSeitoBirthday(string Nengo, int Nen, int Tuki, int Hiduke)
         {
+            bool blnCommit = true;
             string warekiDate = Nengo + Nen.ToString() + "/" + Tuki.ToString() + "/" + Hiduke.ToString();
             string seirekiDate = cUtil.FncWaToSei200(warekiDate);
             var kijyunDate = DateTime.Parse(seirekiDate);
@@ -377,10 +390,15 @@ namespace PrjStudent.Lib
                 }
                 catch (Exception Ex)
                 {
+                    blnCommit = false;
+                    throw;
                 }
                 finally
                 {
-                    Prsql.Transaction.Commit();
+                    if (blnCommit)
+                    {
+                        Prsql.Transaction.Commit();
+                    }
                 }
             }
         }
