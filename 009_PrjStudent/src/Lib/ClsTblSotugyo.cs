@@ -620,7 +620,7 @@ namespace PrjStudent.Lib
         }
 
         /// <summary>
-        /// This filters on SeiriNo, not Seq, using the value of _Seq. The returned table is the
+        /// This filters on Seq, using the value of _Seq. The returned table is the
         /// read result and stays usable after the connection is closed.
         /// </summary>
         public DataTable DataSelect()
@@ -632,7 +632,7 @@ namespace PrjStudent.Lib
                 cnn.ConnectionString = _Conn;
                 cnn.Open();
                 _StrSql = "select * from Sotugyo";
-                _StrSql = _StrSql + " where SeiriNo=" + FncSqlNum(_Seq);
+                _StrSql = _StrSql + " where Seq=" + FncSqlNum(_Seq);
                 _cDbW = new ClsDbSql2(_StrSql);
                 _cDbW.pConn = cnn;
                 _cDbW.read();
