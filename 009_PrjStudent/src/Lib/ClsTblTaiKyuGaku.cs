@@ -263,9 +263,8 @@ namespace PrjStudent.Lib
                 {
                     _StrSql = "select max(SeiriNo) as mm from TaigakuKyugaku where NendoKubun=@NendoKubun";
                     _StrSql = _StrSql + " and NendoWareki=@NendoWareki";
-                    // This lookup passes the year and era exactly as set, while the statements
-                    // below trim them first.
-                    DataTable tblMax = FncRead(cn, _StrSql, _Nendo, _NendoWareki, null);
+                    // The era is trimmed here, as the statements below trim it.
+                    DataTable tblMax = FncRead(cn, _StrSql, _Nendo, _NendoWareki.Trim(), null);
                     // MAX over no rows still returns one row holding NULL, so Rows[0] always
                     // exists here. That NULL means no record yet for this school year, and
                     // numbering starts at 1.
@@ -287,7 +286,7 @@ namespace PrjStudent.Lib
                 _StrSql = _StrSql + " and SeiriNo=@SeiriNo";
                 // _Nendo and _SeiriNo must not be null here, since Trim on null throws. By this
                 // point _SeiriNo has been assigned if it was empty.
-                DataTable tblExist = FncRead(cn, _StrSql, _Nendo.Trim(), _NendoWareki, _SeiriNo.Trim());
+                DataTable tblExist = FncRead(cn, _StrSql, _Nendo.Trim(), _NendoWareki.Trim(), _SeiriNo.Trim());
                 // A missing record is first inserted with only its key columns. The update below
                 // then fills every other column, so new and existing records share one write path.
                 if (tblExist.Rows.Count == 0)
