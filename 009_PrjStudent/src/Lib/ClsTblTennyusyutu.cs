@@ -477,10 +477,8 @@ namespace PrjStudent.Lib
                     // Numbering is per year and era. With SeiriNo 1 to 4 already in that pair, the
                     // next is 5. A pair with no rows starts at 1.
                     _StrSql = "select max(SeiriNo) as mm from TennyuTensyutu where NendoKubun=" + FncSqlNum(_Nendo);
-                    // Here NendoWareki is not trimmed, but the insert, update and delete below
-                    // trim it. A value with trailing spaces would match no rows here and restart
-                    // numbering at 1.
-                    _StrSql = _StrSql + " and NendoWareki=" + cUtil.FncAddCortStr( _NendoWareki);
+                    // Here NendoWareki is trimmed, as the insert, update and delete below trim it.
+                    _StrSql = _StrSql + " and NendoWareki=" + cUtil.FncAddCortStr( _NendoWareki.Trim());
                     _cDbW = new ClsDbSql2(_StrSql);
                     _cDbW.pConn = cnn;
                     _cDbW.read();
@@ -501,7 +499,7 @@ namespace PrjStudent.Lib
 
                 //ﾚｺｰﾄﾞ存在確認
                 _StrSql = "select * from TennyuTensyutu where NendoKubun=" + FncSqlNum(_Nendo);
-                _StrSql = _StrSql + " and NendoWareki=" + cUtil.FncAddCortStr( _NendoWareki);
+                _StrSql = _StrSql + " and NendoWareki=" + cUtil.FncAddCortStr( _NendoWareki.Trim());
                 _StrSql = _StrSql + " and SeiriNo=" + FncSqlNum(_SeiriNo);
                 _cDbW = new ClsDbSql2(_StrSql);
                 _cDbW.pConn = cnn;
