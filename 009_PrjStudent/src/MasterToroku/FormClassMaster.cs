@@ -151,7 +151,10 @@ namespace PrjStudent.MasterToroku
                 {
                     case DialogResult.Yes:
                         DB_Update();
-                        this.Close();
+                        if (dataTable.GetChanges() == null)
+                        {
+                            this.Close();
+                        }
                         break;
                     case DialogResult.No:
                         this.Close();
