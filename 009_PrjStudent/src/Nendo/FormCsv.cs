@@ -204,6 +204,11 @@ namespace PrjStudent.Nendo
         }
         #endregion
         #region 実行
+        private static string CsvField(string s)
+        {
+            if (s.IndexOfAny(new[] { ',', '"', '\r', '\n' }) < 0) { return s; }
+            return "\"" + s.Replace("\"", "\"\"") + "\"";
+        }
         /// <summary>
         /// Runs StrSql and writes a header line plus one line per row. With zero rows no file is
         /// created or overwritten and no message appears.
@@ -357,7 +362,8 @@ namespace PrjStudent.Nendo
                             prnStm.WriteLine(CSVPrnStr);
 
                             // Each data line holds every result column in query order as
-                            // ToString() text joined by commas; DBNull gives an empty field.
+                            // ToString() text joined by commas, quoted when it holds a comma,
+                            // quote or line break; DBNull gives an empty field.
                             for (int i = 0; i < CDbW.pTable.Rows.Count; i++)
                             {
                                 CSVPrnStr = "";
@@ -365,11 +371,11 @@ namespace PrjStudent.Nendo
                                 {
                                     if (j == 0)
                                     {
-                                        CSVPrnStr = CDbW.pTable.Rows[i][j].ToString();
+                                        CSVPrnStr = CsvField(CDbW.pTable.Rows[i][j].ToString());
                                     }
                                     else
                                     {
-                                        CSVPrnStr = CSVPrnStr + "," + CDbW.pTable.Rows[i][j].ToString();
+                                        CSVPrnStr = CSVPrnStr + "," + CsvField(CDbW.pTable.Rows[i][j].ToString());
                                     }
                                 }
                                 prnStm.WriteLine(CSVPrnStr);
