@@ -115,7 +115,15 @@ namespace PrjStudent.Print
                 {
                     // The class condition uses the class combo's Value column, the raw class code,
                     // or '' for students with no class.
-                    ClsPUtil.DbSetuzokusi(" Class = '" + Cmb_Class.SelectedValue.ToString().Trim().Replace("'", "''") + "'");
+                    string wClass = Cmb_Class.SelectedValue.ToString().Trim().Replace("'", "''");
+                    if (wClass == "")
+                    {
+                        ClsPUtil.DbSetuzokusi(" (Class = '' OR Class Is Null)");
+                    }
+                    else
+                    {
+                        ClsPUtil.DbSetuzokusi(" Class = '" + wClass + "'");
+                    }
                 }
                 strSql += ClsPUtil.GetWhere();
 
@@ -186,6 +194,9 @@ namespace PrjStudent.Print
                 FormM031MdCheck frm = new FormM031MdCheck("MiDaicyo");
                 wPrintData.Ninzu = wTable.Rows.Count;
                 frm._printData = wPrintData;
+                // The check screen lists the students found here, so the empty class entry keeps
+                // to the students with no class.
+                frm.pTable = wTable;
                 // This blocks until the preview closes. The SQLite connection stays open until
                 // then, because the call is inside the using block.
                 frm.ShowDialog();
