@@ -545,6 +545,8 @@ namespace PrjStudent.Print
             this.msk01SotugyoYoteiDate.Name = "msk01SotugyoYoteiDate";
             this.msk01SotugyoYoteiDate.Size = new Size(79, 22);
             this.msk01SotugyoYoteiDate.TabIndex = 219;
+            this.msk01SotugyoYoteiDate.Enter += new EventHandler(this.msk01SotugyoYoteiDate_Enter);
+            this.msk01SotugyoYoteiDate.Validating += new CancelEventHandler(this.msk01SotugyoYoteiDate_Validating);
             // 
             // label5
             // 
@@ -674,6 +676,8 @@ namespace PrjStudent.Print
             this.msk00HakkoDate.Name = "msk00HakkoDate";
             this.msk00HakkoDate.Size = new Size(79, 22);
             this.msk00HakkoDate.TabIndex = 216;
+            this.msk00HakkoDate.Enter += new EventHandler(this.msk00HakkoDate_Enter);
+            this.msk00HakkoDate.Validating += new CancelEventHandler(this.msk00HakkoDate_Validating);
             // 
             // lblHakkoDate
             // 
@@ -985,7 +989,10 @@ namespace PrjStudent.Print
             this.Name = "FormZ071EnglishPrint";
             this.StartPosition = FormStartPosition.CenterScreen;
             this.Text = "印刷条件入力画面（卒業証明書英字（個人別））";
+            this.KeyPreview = true;
             this.Load += new EventHandler(this.FormZ071EnglishPrint_Load);
+            this.KeyDown += new KeyEventHandler(this.FormZ071EnglishPrint_KeyDown);
+            this.KeyPress += new KeyPressEventHandler(this.FormZ071EnglishPrint_KeyPress);
             this.gb_SotugyouKubun.ResumeLayout(false);
             this.gb_SotugyouKubun.PerformLayout();
             this.ResumeLayout(false);
