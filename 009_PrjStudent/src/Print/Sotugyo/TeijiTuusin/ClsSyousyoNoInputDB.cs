@@ -50,14 +50,10 @@ namespace PrjStudent.Print.Sotugyo.TeijiTuusin
                 //SQL生成
                 var cmd = new SQLiteCommand(cn) {
                     CommandText = "DELETE FROM SeitoDaicyo " +
-                                   "WHERE Year = @Year" +
-                                   " And Month = @Month" +
-                                   " And SyokuinID = " +
-                                   "@SyokuinID;"
+                                   "WHERE SeitoCode = " +
+                                   "@SeitoCode;"
                 };
-                cmd.Parameters.AddWithValue("@Year", dr["Year"]);
-                cmd.Parameters.AddWithValue("@Month", dr["Month"]);
-                cmd.Parameters.AddWithValue("@SyokuinID", dr["SyokuinID"].ToString());
+                cmd.Parameters.AddWithValue("@SeitoCode", dr["SeitoCode"].ToString());
 
                 // SQLを実行
                 try {
