@@ -1342,8 +1342,8 @@ namespace PrjStudent.Search
                 return;
 
             // The 組/組名 mapping is done only for the 通信制 course, which is the only case in which a
-            // class list is prepared.
-            if (ClsGlobalVar._course != "通信制")
+            // class list is prepared, and only in the 組別 layout (5), the only one with 組名.
+            if (ClsGlobalVar._course != "通信制" || _IntDataType != 5)
                 return;
 
             // 2014/04/15 組情報（_DtClassNm）は無条件には削除しない
