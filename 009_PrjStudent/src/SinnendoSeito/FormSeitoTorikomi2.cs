@@ -100,6 +100,7 @@ namespace PrjStudent.SinnendoSeito
                     DtSeito.Columns.Add("NameKana", System.Type.GetType("System.String"));
                     DtSeito.Columns.Add("SortKey", System.Type.GetType("System.String"));
                     DtSeito.Columns.Add("Check", System.Type.GetType("System.String"));
+                    DtSeito.Columns.Add("Gakka", System.Type.GetType("System.String"));
 
                     DtSeitoGrp.Columns.Add("Gakunen", System.Type.GetType("System.String"));
                     DtSeitoGrp.Columns.Add("Class", System.Type.GetType("System.String"));
@@ -188,6 +189,10 @@ namespace PrjStudent.SinnendoSeito
                                 if (StrMidashi[i] == "ふりがな")
                                 {
                                     Dr1[6] = StrLine[i].ToString().Trim();
+                                }
+                                if (StrMidashi[i] == "学科")
+                                {
+                                    Dr1[9] = StrLine[i].ToString().Trim();
                                 }
                             }
                             // The sort key is grade and class, each left-padded with zeros to five
@@ -591,7 +596,7 @@ namespace PrjStudent.SinnendoSeito
                     }
 
                     // result message
-                    if (IntUpdKensuu > 0)
+                    if (IntUpdKensuu + IntTourokuKensuu > 0)
                     {
                         MessageBox.Show("(登録)：　" + IntTourokuKensuu.ToString("####0") + "  (更新)：　" + IntUpdKensuu.ToString("####0"), "終了");
                     }
