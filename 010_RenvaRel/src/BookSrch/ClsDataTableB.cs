@@ -70,16 +70,15 @@ namespace RenvaRel.BookSrch
             不明図書フラグ = this.GetChar(strs[12]);
             不明日 = DateTime.Parse(strs[13]);
             不明理由 = strs[14];
-            // Only the first character is kept, stored as its character code, e.g. "5" becomes 53,
-            // not 5.
-            不明図書回数 = this.GetChar(strs[15]);
+            // The whole field is parsed as a number, e.g. "5" becomes 5.
+            不明図書回数 = (float)double.Parse(strs[15]);
             除籍理由 = strs[16];
             除籍フラグ = this.GetChar(strs[17]);
             除籍年月日 = DateTime.Parse(strs[18]);
-            除籍番号 = this.GetChar(strs[19]);
+            除籍番号 = (float)double.Parse(strs[19]);
             バーコード印刷済フラグ = this.GetChar(strs[20]);
             背ラベル印刷済フラグ = this.GetChar(strs[21]);
-            ID = this.GetChar(strs[22]);
+            ID = Int32.Parse(strs[22]);
             選択 = this.GetChar(strs[23]);
             任意項目 = strs[24];
             付記事項 = strs[25];
