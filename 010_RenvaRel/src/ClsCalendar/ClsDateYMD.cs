@@ -1,4 +1,5 @@
 using System;
+using System.Globalization;
 
 namespace RenvaRel.ClsCalendar
 {
@@ -46,7 +47,7 @@ namespace RenvaRel.ClsCalendar
             // data を取得
             //--------------
             // 日付取得
-            string strDate = dDate.ToString("yyyy/MM/dd");
+            string strDate = dDate.ToString("yyyy'/'MM'/'dd", CultureInfo.InvariantCulture);
             // スプリットする
             string[] strs = strDate.Split('/');
             yy = Int32.Parse(strs[0]);
@@ -68,7 +69,7 @@ namespace RenvaRel.ClsCalendar
             if (nn == 1)
             {
                 // 平成は和暦とします
-                yy = 2000 + yy - 12;
+                yy = dDate.Year;
             }
             // 文字列にする
             string strB = yy.ToString("0000") + "/";
