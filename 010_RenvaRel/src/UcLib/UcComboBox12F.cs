@@ -83,10 +83,10 @@ namespace RenvaRel.UcLib
         /// <returns></returns>
         public string GetDataB()
         {
-            // Text must contain ':'. The part after the first ':' is returned: "12:abc" gives
+            // Text without ':' gives an empty string. The part after the first ':' is returned: "12:abc" gives
             // "abc", and "1:a:b" gives "a".
             string[] sa = cbBox.Text.Split(':');
-            return sa[1];
+            return sa.Length > 1 ? sa[1] : string.Empty;
         }
 		#endregion
         #region			//
