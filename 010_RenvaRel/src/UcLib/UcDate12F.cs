@@ -77,7 +77,7 @@ namespace RenvaRel.UcLib
 			int iDay = TalvaTia.SYS.ClsValue.StrToInt(tbDay.Text);
 			// Month 4, day 5 gives "04/05".
 			string str = iMonth.ToString("00") + "/" + iDay.ToString("00");
-			if (str.Equals("/"))
+			if (str.Equals("00/00"))
 				str = "";
 			return str;
 		}
