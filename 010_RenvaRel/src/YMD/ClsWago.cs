@@ -176,6 +176,10 @@ namespace RenvaRel.YMD
             string [] strList = strYear.Split( new char [] { '/' } );
             strYear = strList[0];
             int iWago = Index( strWago );
+            if( iWago == -1 )
+            {
+                iWago = 0;
+            }
             Year = 0;
             if( strYear.Length > 0 )
             {
