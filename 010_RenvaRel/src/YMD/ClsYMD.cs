@@ -548,11 +548,10 @@ namespace RenvaRel.YMD
         /// <returns>2002/10/10</returns>
         public string CvtHeiseiToSeireki(string strYmd)
         {
-            // Inputs shorter than 7 characters are replaced by today's Western date, which is then
-            // pushed 1988 years further on as if it were a Heisei year.
-            if (strYmd.Length < 7)	// もし、"yy年mm月dd日"以外であれば処理しない
+            // An empty input is not converted; today's Western date is returned as it is.
+            if (strYmd.Length < 1)	// もし、"yy年mm月dd日"以外であれば処理しない
             {
-                strYmd = DateTime.Today.ToString("yyyy/MM/dd");
+                return DateTime.Today.ToString("yyyy/MM/dd");
             }
             string[] str = strYmd.Split('/');
             int a = int.Parse(str[0]);
