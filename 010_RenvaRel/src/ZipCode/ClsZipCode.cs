@@ -100,7 +100,8 @@ namespace RenvaRel.ZipCode
 			bool flg = false;
 			int len = strC.Length;
 			// Prefix match on the postal code: "123" matches every strCode2 that starts with
-			// "123". A search string longer than strCode2 makes Substring throw.
+			// "123". A search string longer than strCode2 does not match.
+			if( len > strCode2.Length ) return flg;
 			string str2 = strCode2.Substring( 0 , len );
 			if( str2.Equals( strC ) )
             {
