@@ -121,7 +121,7 @@ namespace StaffEldeniaToDotNetConvert.Convert
             line[32] = tSeireki2;
             line[33] = tSeireki3;
 
-            // Emits line[1] to line[33], which with line[0] makes 34 values. Indices 2 to 8 and 12
+            // Emits line[1] to line[33], which with line[0] makes 34 values. Indices 2 to 8 and 10
             // to 13 are quoted as text; all others are written as unquoted integers.
             for (var index2 = 1; index2 < 34; index2++)
             {
@@ -130,7 +130,7 @@ namespace StaffEldeniaToDotNetConvert.Convert
                 {
                     tResult = 1;
                 }
-                if (index2 > 11 && index2 < 14)
+                if (index2 > 9 && index2 < 14)
                 {
                     tResult = 1;
                 }
