@@ -237,6 +237,13 @@ namespace StudentEldeniaToDotNetConvert.Convert
             }
 
             string sotsugyoGenKo = "";
+            if (!string.IsNullOrEmpty(line[14]) && !string.IsNullOrEmpty(line[15]))
+            {
+                if (DateTime.TryParse(line[14] + line[15] + "/04/02", out dt))
+                {
+                    sotsugyoGenKo = dt.Year.ToString();
+                }
+            }
             // Fields 14 to 46 map to columns in order, with three exceptions. Field 30 writes two
             // columns (era and date), field 31 writes two (era and year), and field 33 is numeric
             // with 0 on failure.
@@ -309,8 +316,7 @@ namespace StudentEldeniaToDotNetConvert.Convert
             }
             //10 西暦
             build.Append("," + ClsDbSql.SqlEescape(c.FncDateSpaceCheck(line[10])));
-            // sotsugyoGenKo is never assigned after its declaration, so this column is always an
-            // empty string.
+            // sotsugyoGenKo is empty when the graduation era and year do not form a date.
             build.Append("," + ClsDbSql.SqlEescape(sotsugyoGenKo));
             build.Append("," + ClsDbSql.SqlEescape(seirekiNendo));
             build.Append("," + ClsDbSql.SqlEescape(c.FncDateSpaceCheck(line[30])));
