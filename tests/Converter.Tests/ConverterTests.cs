@@ -159,6 +159,29 @@ namespace Converter.Tests
             Assert.True(ClsDB.DB_Check(DBVersion.新DB, Path.Combine(folder, "DbStaff.db")));
         }
 
+        /// <summary>The old DB can't be renamed (the backup's name is taken by a folder): the
+        /// conversion ends with the warning and the folder's old DB is kept.</summary>
+        [Fact]
+        public void ConvertKeepsTheFoldersDBWhenItCannotBeRenamed()
+        {
+            string oldDB = OldDB(), newDB = NewDB();
+            File.Copy(oldDB, Path.Combine(folder, "DbStaff.db"));
+            Directory.CreateDirectory(Path.Combine(folder, "DbStaff2018cnv.bak", "x"));
+            Pick(oldDB, newDB);
+            List<string> seen = Answer(() => Get<Button>("Cmd_Convert").PerformClick(), DialogResult.Yes);
+            Assert.Equal(new[] { "質問", "情報" }, seen);
+            Assert.Contains("ファイルのリネームに失敗しました。", Get<ListBox>("listBox1").Items.Cast<object>().Select(o => o.ToString()));
+            Assert.True(ClsDB.DB_Check(DBVersion.旧DB, Path.Combine(folder, "DbStaff.db")));
+            Assert.True(Get<Button>("Cmd_Close").Enabled);
+        }
+
+        [Fact]
+        public void DatesFromMay2019HaveTheReiwaLetter()
+        {
+            Assert.Equal("R06/05/01", new DateTime(2024, 5, 1).ToWarekiDateString());
+            Assert.Equal("H31/04/30", new DateTime(2019, 4, 30).ToWarekiDateString());
+        }
+
         [Fact]
         public void ConvertRefusesAnOldDatabaseAsTheNewOne()
         {
