@@ -84,8 +84,8 @@ namespace FeeEldeniaToDotNetConvert.Convert
             builder.Append("   ,Class ");
             builder.Append("   ,SyussekiNo ");
             builder.Append("   ,NAME ");
-            // ParentName takes line[10], the value under the "授業料" header, and the columns after
-            // it move one place against the CreateColumn order.
+            // ParentName has no source field and is stored as NULL; Fee onwards follow the
+            // CreateColumn order from "授業料".
             builder.Append("   ,ParentName ");
             builder.Append("   ,Fee ");
             builder.Append("   ,PTA ");
@@ -116,14 +116,14 @@ namespace FeeEldeniaToDotNetConvert.Convert
             builder.Append("  , " + ClsDbSql.SqlEescape(line[7]));
             builder.Append("  , " + ClsCommon.StrToInt(line[8]));
             builder.Append("  , " + ClsDbSql.SqlEescape(line[9]));
-            builder.Append("  , " + ClsDbSql.SqlEescape(line[10]));
+            builder.Append("  , NULL");
+            builder.Append("  , " + ClsCommon.NullOrInt(line[10]));
             builder.Append("  , " + ClsCommon.NullOrInt(line[11]));
             builder.Append("  , " + ClsCommon.NullOrInt(line[12]));
             builder.Append("  , " + ClsCommon.NullOrInt(line[13]));
             builder.Append("  , " + ClsCommon.NullOrInt(line[14]));
             builder.Append("  , " + ClsCommon.NullOrInt(line[15]));
             builder.Append("  , " + ClsCommon.NullOrInt(line[16]));
-            builder.Append("  , " + ClsCommon.NullOrInt(line[17]));
             builder.Append("  , " + ClsCommon.NullOrString(hokokuYMD));
             builder.Append("  , " + ClsCommon.NullOrInt(line[19]));
             builder.Append("  , " + ClsCommon.StrToInt(line[20]));
