@@ -75,7 +75,7 @@ namespace FeeEldeniaToDotNetConvert.Convert
             // The headers match the current-year class. CreateSQL reads positions 0 to 17, with
             // the monthly amounts from position 3.
             this.columns = new string[] {
-                "年度", "学科", "授業料",  "4",   "5",   "6",   "7",   "8",   "9",   "10",  "11",  "1",   "2",   "3", "私費合計", "FLAG", "キー"};
+                "年度", "学科", "授業料",  "4",   "5",   "6",   "7",   "8",   "9",   "10",  "11",  "12",  "1",   "2",   "3", "私費合計", "FLAG", "キー"};
         }
 
         protected override string CreateSQL(string[] line, int index = 0)
