@@ -99,6 +99,21 @@ namespace FeeEldeniaToDotNetConvert.Tests
             Assert.Equal((year - 1) + ":9:201," + year + ":9:101", Exec(ClsStaticDB.StaticDB, "select group_concat(Seireki || ':' || Gakunen || ':' || Fee) from (select * from NonyuSeito order by Seireki)"));
         }
 
+        /// <summary>The change notices, current and past year: each amount in the column of its header, no parent name.</summary>
+        [Fact]
+        public void ChangeNoticeAmountsKeepTheirColumns()
+        {
+            string csv = Path.Combine(folder, "k.csv");
+            File.WriteAllText(csv, "h\r\n6,6,5,1,S001,普通科,1,1,1,山田 太郎,9900,800,700,1,2,3,4,1,2024/05/01 10:00,0,2024,1,1\r\n", Encoding.GetEncoding(932));
+            foreach (string alias in new[] { "授業料等口座振替異動・修正通知書", "授業料等口座振替異動・修正通知書過年度" })
+            {
+                Exec(ClsStaticDB.StaticDB, "delete from KouzaFurikaeTuuchi");
+                var param = new ClsParameter { CsvPathAndFileName = csv, TableName = "KouzaFurikaeTuuchi", TableNameAlias = alias };
+                Assert.Equal("成功", new ConvertFactory().CreateInstance(param).EldeniaToDotNetConvert().StrKekka);
+                Assert.Equal("-|9900|800|700|1|4", Exec(ClsStaticDB.StaticDB, "select ifnull(ParentName, '-') || '|' || Fee || '|' || PTA || '|' || Seitokai || '|' || Nofu01 || '|' || Nofu04 from KouzaFurikaeTuuchi"));
+            }
+        }
+
         /// <summary>ConvKihon, cancelled at its first row, keeps that row and reports the cancel.</summary>
         private class CancelledKihon : ConvKihon
         {
