@@ -61,6 +61,7 @@ namespace StaffEldeniaToDotNetConvert.Tests
         [InlineData("KinmuJyokyoC", "28:0=令和6年;1=4;2=1;5=1001;8=20", "select Year || '/' || Month || '/' || SyokuNo from KinmuJyokyoC", "2024/4/1001")]
         [InlineData("FuyouDaichoC", "30:0=1;1=山田 一郎;2=1001;4=山田 花子;9=平成20年5月5日;15=有", "select BirthdayYMD from FuyouDaichoC", "2008/05/05")]
         [InlineData("JidoTeateCalcHozonC", "40:0=2024;1=1001;2=山田 一郎;31=令和;32=6;33=2/10", "select M02Ymd from JidoTeateCalcHozonC", "20240210")]
+        [InlineData("JidoTeateCalcHozonC", "40:0=2024;1=1001;10=中学生;11=第3子", "select NenreiInfo || Etc from JidoTeateCalcHozonC", "中学生第3子")]
         [InlineData("TuukinDaicyo", "39:1=1001;4=山田 一郎;7=駅前;37=12.5;38=9800", "select Kukan1 || LenTatal || MoneyTotal from TuukinDaicyo", "駅前12.59800")]
         [InlineData("Syokumei", "4:0=1;1=1;2=教諭", "select Name from Syokumei", "教諭")]
         [InlineData("Katei", "2:0=1;1=全日制", "select Katei from Katei", "全日制")]
