@@ -41,6 +41,24 @@ namespace StudentEldeniaToDotNetConvert.Tests
             Assert.Equal(expected, Db.Scalar(query).ToString());
         }
 
+        /// <summary>The graduation era and year give the Western graduation year, under the culture the program sets.</summary>
+        [Fact]
+        public void GraduationYearGetsItsWesternYear()
+        {
+            var culture = System.Threading.Thread.CurrentThread.CurrentCulture;
+            System.Threading.Thread.CurrentThread.CurrentCulture = new System.Globalization.CultureInfo("ja-JP");
+            try
+            {
+                Db.New();
+                Convert("SeitoDaicyo", Db.Csv("SE001.csv", "47:0=1001;14=平成;15=30"));
+                Assert.Equal("2018", Db.Scalar("select SeirekiSotugyoYear from SeitoDaicyo").ToString());
+            }
+            finally
+            {
+                System.Threading.Thread.CurrentThread.CurrentCulture = culture;
+            }
+        }
+
         [Fact]
         public void FailedRowIsLoggedAndTheOthersKept()
         {
