@@ -96,6 +96,10 @@ namespace PrjStaff2.CSV
             }
             foreach (DataRow row_csv in dataTable.Rows)
             {
+                if (row_csv.RowState == DataRowState.Deleted)
+                {
+                    continue;
+                }
                 var row_wk = table_wk.NewRow();
                 foreach (DataColumn column in table_wk.Columns)
                 {
