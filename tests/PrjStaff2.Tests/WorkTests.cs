@@ -153,5 +153,40 @@ namespace PrjStaff2.Tests
             });
             Assert.Equal(1, listed);
         }
+    
+
+        [Fact]
+        public void Restore_KeepsTheDB_WhenTheBackupIsTheDBItself_AndTakesTheListedFolderNotAnEditedOne()
+        {
+            TestDB.Seed();
+            string db = StaticDB.DBPathName;
+            string dir = Path.GetDirectoryName(db);
+            var (messages, _) = TestDB.OnForm(new BackupRestore.FormRestore(), f =>
+            {
+                TestDB.Control<TextBox>(f, "tb_FileName").Text = Path.Combine(dir, ".", Path.GetFileName(db));
+                TestDB.Click(f, "Cmd_Enter");
+            });
+            Assert.Contains("リストアは終了しました", messages.Last());
+            Assert.Equal(3L, TestDB.Scalar("SELECT COUNT(*) FROM SyokuinDaityou"));
+
+            string listed = Path.Combine(dir, "listed"), other = Path.Combine(dir, "other");
+            Directory.CreateDirectory(listed);
+            Directory.CreateDirectory(other);
+            File.Copy(db, Path.Combine(listed, "staff_1.bak"));
+            File.Copy(db, Path.Combine(other, "staff_1.bak"));
+            TestDB.Execute("DELETE FROM SyokuinDaityou WHERE SyokuinID <> '900001'", Path.Combine(other, "staff_1.bak"));
+            TestDB.Execute("DELETE FROM SyokuinDaityou WHERE SyokuinID = '900003'");
+            File.WriteAllText(ClsIni.GetXmlPath("BakupRestore"), $"<settings><option><自動バックアップ>false</自動バックアップ><バックアップフォルダ名>{listed}</バックアップフォルダ名></option></settings>");
+            (messages, _) = TestDB.OnForm(new FormBackupRestore(), f =>
+            {
+                var list = TestDB.Control<ListView>(f, "listView1");
+                for (int i = 0; i < 40 && list.Items.Count == 0; i++) { Application.DoEvents(); System.Threading.Thread.Sleep(50); }
+                list.Items[0].Selected = true;
+                TestDB.Control<TextBox>(f, "TxtFolderName").Text = other;
+                TestDB.Click(f, "CmdRestore");
+            });
+            Assert.Contains("データベースを復元しました", messages.Last());
+            Assert.Equal(3L, TestDB.Scalar("SELECT COUNT(*) FROM SyokuinDaityou"));
+        }
     }
 }
