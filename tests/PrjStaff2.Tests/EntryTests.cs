@@ -1,5 +1,7 @@
 using System;
+using System.Collections.Generic;
 using System.Data;
+using System.IO;
 using System.Linq;
 using System.Windows.Forms;
 using PrjStaff2.DataMaster;
@@ -431,5 +433,46 @@ namespace PrjStaff2.Tests
                 Assert.Equal(stored, Stored());
             }
         }
+    
+
+        [Fact]
+        public void Dependants_OneDeletedUnsaved_AndNoStaffShown_CsvImportAddsTheNewOne_AndExportRuns()
+        {
+            TestDB.Seed();
+            TestDB.Execute("INSERT INTO HuyouDaityou (SyokuinID, HuyouID, Name, Birthday, ZokugaraID, Huyouteate) VALUES ('900002', 1, '田中 一郎', '2015-06-01', 1, 1)");
+            string csv = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") + ".csv");
+            File.WriteAllLines(csv, new[] { "職員コード,被扶養者名,誕生日,続柄CD,扶養手当額", "900003,佐藤 花,2018/04/05,2,0" }, System.Text.Encoding.GetEncoding(932));
+            var (messages, _) = TestDB.OnForm(new FormHuyou(), f =>
+            {
+                TestDB.Field<DataSet>(f, "dataSet").Tables["Huyou"].Select("HuyouID = 1")[0].Delete();
+                TestDB.Control<TextBox>(f, "tbSYokuinSerch").Text = "999";   // no staff matches
+                TestDB.Click(f, "Cmd_CSV");
+                TestDB.Click(f, "Cmd_Csv_Out");
+            }, form =>
+            {
+                var name = AllControls(form).OfType<ComboBox>().FirstOrDefault(c => c.DropDownStyle == ComboBoxStyle.DropDown && c.Text.Contains("."));
+                if (form is PrjStaff2.Csv.csv_read dialog)
+                {
+                    foreach (string handler in new[] { "button1_Click", "btAddAll_Click", "bt_reg_Click" })
+                        typeof(PrjStudent.Csv.csv_read).GetMethod(handler, System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(dialog, new object[] { dialog, EventArgs.Empty });
+                }
+                else if (name != null && AllControls(form).OfType<Button>().Any(b => b.Text == "Open"))
+                {
+                    name.Text = csv;
+                    AllControls(form).OfType<Button>().First(b => b.Text == "Open").PerformClick();
+                }
+                else
+                {
+                    AllControls(form).OfType<Button>().FirstOrDefault(b => b.Text == "取込")?.PerformClick();
+                }
+            });
+            File.Delete(csv);
+
+            Assert.DoesNotContain(messages, m => m.StartsWith("EXCEPTION"));
+            Assert.Contains(messages, m => m.Contains("追加：1 件"));
+        }
+
+        static IEnumerable<Control> AllControls(Control control) =>
+            control.Controls.Cast<Control>().SelectMany(c => new[] { c }.Concat(AllControls(c)));
     }
 }
