@@ -472,6 +472,26 @@ namespace PrjStaff2.Tests
             Assert.Contains(messages, m => m.Contains("追加：1 件"));
         }
 
+        [Fact]
+        public void Dependants_YearTypedIntoSeveralSelectedRows_GivesEachItsOwnBirthday()
+        {
+            TestDB.Seed();
+            TestDB.Execute("INSERT INTO HuyouDaityou (SyokuinID, HuyouID, Name, Birthday, ZokugaraID, Huyouteate) VALUES ('900002', 1, '田中 一郎', '2015-06-01', 1, 1), ('900002', 2, '田中 花', '2017-02-01', 2, 1)");
+            var (messages, _) = TestDB.OnForm(new FormHuyou(), f =>
+            {
+                TestDB.ClickCell(TestDB.Control<DataGridView>(f, "dataGridViewEx1"), 0, 1);
+                var grid = TestDB.Control<DataGridView>(f, "customHeaderDataGridView1");
+                TestDB.ClickCell(grid, grid.Columns["BirthdayYear"].Index, 0);
+                grid["BirthdayYear", 1].Selected = true;
+                ((TextBox)grid.EditingControl).SelectAll();
+                TestDB.Type(grid.EditingControl, "28");
+                TestDB.MouseClick(f, "Cmd_Enter");
+            });
+
+            Assert.Contains("登録しました", messages[0]);
+            Assert.Equal(new[] { "1 2016-06-01", "2 2016-02-01" }, TestDB.Query("SELECT HuyouID, Birthday FROM HuyouDaityou ORDER BY HuyouID").Rows.Cast<DataRow>().Select(r => $"{r[0]} {r[1]:yyyy-MM-dd}"));
+        }
+
         static IEnumerable<Control> AllControls(Control control) =>
             control.Controls.Cast<Control>().SelectMany(c => new[] { c }.Concat(AllControls(c)));
     }
