@@ -101,6 +101,22 @@ namespace PrjStaff2.Tests
         }
 
         [Fact]
+        public void Commuting_ChosenStaffPrint_WithNoneChosen_SaysSo()
+        {
+            Seed();
+            TestDB.Execute("INSERT INTO TuukinDaityou (SyokuinID, Kukan1, Kyori1, Tuukin1, Kingaku1) VALUES ('900002', '駅前～学校', 2.5, 'バス', 4200)");
+            var (messages, previews) = TestDB.OnForm(new FormTuukin(), f => TestDB.Click(f, "Cmd_Print"), print =>
+            {
+                TestDB.Control<RadioButton>(print, "rb_Select").Checked = true;
+                TestDB.Control<DataGridView>(print, "dataGridViewEx1").ClearSelection();
+                try { TestDB.Click(print, "Cmd_Print_List"); } finally { print.Close(); }
+            });
+
+            Assert.Contains("印刷データが選ありません", messages.Single());
+            Assert.Empty(previews);
+        }
+
+        [Fact]
         public void StaffLists_AndAttendanceBooks_RefuseNoChoice_AndPrintTheChosenStaff()
         {
             Seed();
