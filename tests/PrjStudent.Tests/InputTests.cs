@@ -123,6 +123,20 @@ namespace PrjStudent.Tests
         }
 
         [Fact]
+        public void TransferAndWithdrawal_WithASpaceAfterTheEra_AreNumberedOnAfterTheStoredRows()
+        {
+            TestDB.Create();
+            var transfers = new[] { "令和", "令和 " }.Select((era, i) => new ClsTblTennyusyutu { PpConStr = TestDB.ConnectionString(), Pp01Nendo = "08", Pp23NendoWareki = era, Pp02SeiriNo = "",
+                Pp03Kubun = "転入", Pp07Name = "転入" + i, Pp04UketukeWareki = "令和", Pp04Uketukebi = "08/05/01", Pp15KyokaWareki = "", Pp16IdoWareki = "" }).ToList();
+            var withdrawals = new[] { "令和", "令和 " }.Select((era, i) => new ClsTblTaiKyuGaku { PpConStr = TestDB.ConnectionString(), Pp01Nendo = "08", Pp24NendoWareki = era, Pp02SeiriNo = "",
+                Pp03Kubun = "退学", Pp07Name = "退学" + i, Pp04UketukeWar = "令和", Pp04Uketukebi = "08/05/01", Pp14KyuugakuFrWar = "", Pp15KyuugakuToWa = "", Pp16KyokaWar = "", Pp17IdoWar = "" }).ToList();
+            TestDB.CloseDialogs(() => { transfers.ForEach(t => t.DataUpdate()); withdrawals.ForEach(t => t.DataUpdate()); });
+
+            Assert.Equal(new[] { "1 転入0", "2 転入1" }, TestDB.Query("SELECT SeiriNo, Name FROM TennyuTensyutu ORDER BY SeiriNo").Rows.Cast<DataRow>().Select(r => $"{r[0]} {r[1]}"));
+            Assert.Equal(new[] { "1 退学0", "2 退学1" }, TestDB.Query("SELECT SeiriNo, Name FROM TaigakuKyugaku ORDER BY SeiriNo").Rows.Cast<DataRow>().Select(r => $"{r[0]} {r[1]}"));
+        }
+
+        [Fact]
         public void Graduate_IsSavedUnderTheNextSeq()
         {
             TestDB.Create();
@@ -156,6 +170,22 @@ namespace PrjStudent.Tests
 
             DataTable rows = TestDB.Query("SELECT SeitoCode, Name, SyosyoNo FROM Sotugyo ORDER BY SeitoCode");
             Assert.Equal(new[] { "0001 山田花子 10", "0003 佐藤 12" }, rows.Rows.Cast<DataRow>().Select(r => $"{r[0]} {r[1]} {r[2]}"));
+        }
+
+        [Fact]
+        public void GraduateGrid_StoresAChangedStudentCode_AndOneTypedWhereThereWasNone()
+        {
+            TestDB.Create();
+            TestDB.Execute("INSERT INTO Sotugyo (Seq, SeitoCode, Name) VALUES (1, '0001', '山田'), (2, NULL, '田中')");
+            DataTable table = ClsDB.SelectDB(DBName.卒業台帳, "Seq ASC");
+            table.AcceptChanges();
+            table.Rows[0]["SeitoCode"] = "0011";
+            table.Rows[1]["SeitoCode"] = "0012";
+
+            Assert.True(ClsSotugyou2DB.DB_Proc(DBName.卒業台帳, table.GetChanges()));
+
+            DataTable rows = TestDB.Query("SELECT SeitoCode, Name FROM Sotugyo ORDER BY Seq");
+            Assert.Equal(new[] { "0011 山田", "0012 田中" }, rows.Rows.Cast<DataRow>().Select(r => $"{r[0]} {r[1]}"));
         }
 
         [Fact]

@@ -61,6 +61,24 @@ namespace PrjStudent.Tests
         }
 
         [Fact]
+        public void CsvExport_QuotesAFieldThatHoldsAComma()
+        {
+            string dir = TestDB.Create();
+            TestDB.Execute("INSERT INTO Sotugyo (Seq, SeitoCode, Name, RenrakuSaki) VALUES (1, '0001', '山田', '東京都千代田区1-1, 201号')");
+            string file = Path.Combine(dir, "sotugyo.csv");
+            using (var form = new FormCsv())
+            {
+                form.Show();
+                ((ComboBox)form.Controls.Find("CmbOTbl", true)[0]).SelectedIndex = 1;
+                form.Controls.Find("LblOPath", true)[0].Text = file;
+                TestDB.CloseDialogs(() => ((Button)form.Controls.Find("CmdEXE", true)[0]).PerformClick());
+            }
+
+            string[] lines = File.ReadAllLines(file, Encoding.GetEncoding("Shift_JIS"));
+            Assert.Contains(",\"東京都千代田区1-1, 201号\",", lines[1]);
+        }
+
+        [Fact]
         public void GraduateBackup_CopiesTheSharedGraduatesIntoTheStudentDB_AndRestoreCopiesBack()
         {
             string dir = TestDB.Create();

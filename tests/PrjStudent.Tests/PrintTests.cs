@@ -98,6 +98,24 @@ namespace PrjStudent.Tests
         }
 
         [Fact]
+        public void UnregisteredList_TheEmptyClassEntry_PrintsTheStudentsWithNoClass()
+        {
+            Seed();
+            TestDB.Execute("INSERT INTO SeitoDaicyo (SeitoCode, Gakka, Gakunen, Class, SyssekiNo, Name, NameKana, ZaigakuCD) VALUES ('0004', '普通科', '3', NULL, 3, '鈴木', 'すずき', '在学')");
+            using (var form = new FormM030MiDaicyoPrint())
+            {
+                form.Show();
+                ((ComboBox)form.Controls.Find("Cmb_Gakunen", true)[0]).SelectedValue = "3";
+                var classes = (ComboBox)form.Controls.Find("Cmb_Class", true)[0];
+                classes.SelectedIndex = classes.Items.Cast<DataRowView>().ToList().FindIndex(r => r["Display"].ToString() == "");
+                var (messages, previews) = TestDB.Drive(() => TestDB.Click(form, "btnKensaku"), f => ((FormCheckList)f).PrintChecked());
+
+                Assert.Empty(messages);
+                Assert.Equal(new[] { "鈴木" }, TestDB.Values(previews.Single(), "Name"));
+            }
+        }
+
+        [Fact]
         public void ClassNameSlips_FromTheMenu_PrintTheChosenClass()
         {
             Seed();
