@@ -141,10 +141,10 @@ namespace PrjStudent.Print
                     switch (tmpClass.Length)
                     {
                         case 1:
-                            strSql = strSql + " Where seito.Class = '" + tmpClass[0].Replace("'", "''") + "'";
+                            strSql = strSql + " Where IfNull(seito.Class, '') = '" + tmpClass[0].Replace("'", "''") + "'";
                             break;
                         case 2:
-                            strSql = strSql + " Where seito.Gakunen = '" + tmpClass[0].Replace("'", "''") + "' And seito.Class = '" + tmpClass[1].Replace("'", "''") + "'";
+                            strSql = strSql + " Where seito.Gakunen = '" + tmpClass[0].Replace("'", "''") + "' And IfNull(seito.Class, '') = '" + tmpClass[1].Replace("'", "''") + "'";
                             break;
                     }
                 }
