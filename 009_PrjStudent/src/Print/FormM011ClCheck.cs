@@ -19,7 +19,7 @@ namespace PrjStudent.Print
                 + ",SeirekiBirthDay,ZaigakuCD,Syussinkou,ParentName,ParentNamekana,PostNo,ParentAddress,Tel,KumiNo"
                 + ",Class.Tannin,Class.FukuTannin from SeitoDaicyo as seito"
                 + " Left join Class on seito.Gakunen = Class.Gakunen and seito.Class = Class.Class"
-                + " Where seito.Class = @Class";
+                + " Where IfNull(seito.Class, '') = @Class";
             if (_printData.Gakunen != null)
             {
                 strSql += " And seito.Gakunen = @Gakunen";
