@@ -23,7 +23,7 @@ namespace PrjStudent.Print
             {
                 util.DbSetuzokusi(" seito.Gakunen = '" + _printData.Gakunen.Replace("'", "''") + "'");
             }
-            util.DbSetuzokusi(" seito.Class = '" + _printData.Kumi.Replace("'", "''") + "'");
+            util.DbSetuzokusi(" IfNull(seito.Class, '') = '" + _printData.Kumi.Replace("'", "''") + "'");
             return Read(strSql + util.GetWhere() + (ClsGlobalVar._sortSqlKey ?? "").Replace("Length(Class)", "Length(seito.Class)"));
         }
 
