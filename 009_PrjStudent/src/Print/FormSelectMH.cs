@@ -133,7 +133,7 @@ namespace PrjStudent.Print
                     }
                 }
 
-                ocls.DbSetuzokusi(" seito.Class = '" + EscapeSql(Cmb_Class.SelectedValue == null ? "" : Cmb_Class.SelectedValue.ToString())
+                ocls.DbSetuzokusi(" IfNull(seito.Class, '') = '" + EscapeSql(Cmb_Class.SelectedValue == null ? "" : Cmb_Class.SelectedValue.ToString())
                     + "'");
 
                 strSql += ocls.GetWhere();
