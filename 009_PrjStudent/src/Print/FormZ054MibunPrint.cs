@@ -120,11 +120,11 @@ namespace PrjStudent.Print
                 switch (str.Length)
                 {
                     case 1:       //クラス入力あり
-                        strSql += " where Class = '" + str[0].Replace("'", "''") + "'";
+                        strSql += " where IfNull(Class, '') = '" + str[0].Replace("'", "''") + "'";
                         break;
                     case 2:       //学年・クラス入力あり
                         strSql += " where Gakunen = '" + str[0].Replace("'", "''") + "'";
-                        strSql += " and Class = '" + str[1].Replace("'", "''") + "'";
+                        strSql += " and IfNull(Class, '') = '" + str[1].Replace("'", "''") + "'";
                         break;
                 }
 
