@@ -79,9 +79,11 @@ namespace RenvaRel.UcLib
 		/// <returns></returns>
 		public string GetDataB()
 		{
-			// Text must contain ':'. The part after the first ':' is returned, so "12:abc" gives
+			// Without ':' an empty string is returned. The part after the first ':' is returned, so "12:abc" gives
 			// "abc" and "1:a:b" gives "a".
 			string[] sa = cbBox.Text.Split(':');
+			if (sa.Length < 2)
+				return string.Empty;
 			return sa[1];
 		}
 		#endregion
