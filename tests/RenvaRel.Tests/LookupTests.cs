@@ -41,6 +41,8 @@ namespace RenvaRel.Tests
             Assert.Equal(2, list.GetCodeSrch("10").Count);
             Assert.Equal(3, list.GetCodeSrch("").Count);
             Assert.Empty(list.GetCodeSrch("999"));
+            // A code longer than the stored ones, such as one typed with its hyphen, finds nothing.
+            Assert.Empty(list.GetCodeSrch("102-0072"));
             Assert.Equal("102-0072", ClsZipCode.CvtHifnAdd(hit.strCode2));
             Assert.Equal("540", ClsZipCode.CvtHifnAdd("540"));
         }

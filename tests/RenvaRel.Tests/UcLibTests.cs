@@ -111,5 +111,19 @@ namespace RenvaRel.Tests
                 }
             }
         }
+
+        [Fact]
+        public void ComboTextWithoutNumberGivesNoName()
+        {
+            foreach (UserControl box in new UserControl[] { new UcComboBox(), new UcComboBox12F(), new UcComboBoxB(), new UcComboBoxB12F() })
+            {
+                using (Show(box))
+                {
+                    box.GetType().GetMethod("Set").Invoke(box, new object[] { "担当", new ArrayList { "1:山田" } });
+                    Type(Child<ComboBox>(box, "cbBox"), "佐藤");
+                    Assert.Equal("", box.GetType().GetMethod("GetDataB").Invoke(box, null));
+                }
+            }
+        }
     }
 }

@@ -113,6 +113,8 @@ namespace RenvaRel.Tests
             Assert.Equal("1939/10/10", ymd.GetSeireki("昭和", "14/10/10"));
             Assert.Equal("0014/10/10", ymd.CvtSeirekiToHeise("2002/10/10"));
             Assert.Equal("2024/5/3", ymd.GetSeireki("西暦", "2024", "5", "3"));
+            // A one-digit Heisei year, month and day is converted too.
+            Assert.Equal("1989/2/3", ymd.GetSeireki("平成", "1", "2", "3"));
         }
 
         [Fact]
