@@ -150,8 +150,9 @@ namespace TalvaTia.CSV
                 if (SelNo != -1)
                 {
                     // The new row goes above the selected one. The selected row moves down one
-                    // place while SelNo keeps the same index.
+                    // place, and SelNo follows it.
                     Lvd.Items.Insert(SelNo, lv);
+                    SelNo++;
                 }
                 else
                 {
