@@ -1,0 +1,166 @@
+using System;
+using System.Collections;
+using System.IO;
+using System.Windows.Forms;
+using TalvaTia.BackUp;
+using TalvaTia.ClsDateTime;
+using TalvaTia.CSV;
+using TalvaTia.DB;
+using TalvaTia.SYS;
+using Xunit;
+
+namespace TalvaTia.Tests
+{
+    /// <summary>CSV viewers and editors, the two-level list, the backup and the era dates.</summary>
+    public class MendsETests : IDisposable
+    {
+        readonly string dir = Path.Combine(Path.GetTempPath(), "talvatia-e-" + Guid.NewGuid().ToString("N"));
+        readonly string oldDir = Environment.CurrentDirectory;
+
+        public MendsETests()
+        {
+            Directory.CreateDirectory(dir);
+            Environment.CurrentDirectory = dir;
+        }
+
+        public void Dispose()
+        {
+            Environment.CurrentDirectory = oldDir;
+            Directory.Delete(dir, true);
+        }
+
+        [Fact]
+        public void CsvViewersShowShortRowsWithEmptyCells()
+        {
+            string file = Path.Combine(dir, "short.csv");
+            ClsSystem.PutStringData(file, new ArrayList { "code,name,qty", "1,Sato,3", "2,Ito" });
+            FormDisplay view = new FormDisplay { strFlnm = file };
+            using (Ui.Shown(view))
+            {
+                ListView lv = Ui.Get<ListView>(view, "listView1");
+                Assert.Equal(2, lv.Items.Count);
+                Assert.Equal("", lv.Items[1].SubItems[3].Text);
+            }
+            FormDisplayA viewA = new FormDisplayA { strFlnm = file };
+            using (Ui.Shown(viewA))
+            {
+                ListView lv = Ui.Get<ListView>(viewA, "listView1");
+                Assert.Equal(2, lv.Items.Count);
+                Assert.Equal("Ito", lv.Items[1].SubItems[2].Text);
+            }
+        }
+
+        [Fact]
+        public void SecondCsvEditorOpensAgainWithItsSavedLayout()
+        {
+            string name = Path.Combine(dir, "staff");
+            FormDisplayInputA f = new FormDisplayInputA { dList = new ArrayList { "code,name,", "1,Sato," }, strFrmSizeColumnWidth = name };
+            using (Ui.Shown(f))
+            {
+                Ui.Get<ListView>(f, "Lvd").Columns[2].Width = 150;
+                Ui.Click(f, "MenuSetForm_Click");
+            }
+            FormDisplayInputA g = new FormDisplayInputA { dList = new ArrayList { "code,name,", "1,Sato," }, strFrmSizeColumnWidth = name };
+            using (Ui.Shown(g))
+            {
+                ListView lv = Ui.Get<ListView>(g, "Lvd");
+                Assert.Equal(3, lv.Columns.Count);
+                Assert.Equal(150, lv.Columns[2].Width);
+                Assert.Equal("Sato", lv.Items[0].SubItems[2].Text);
+            }
+        }
+
+        [Fact]
+        public void CsvEditorsInsertAboveAndDeleteOnlyTheHighlightedRow()
+        {
+            FormDisplayInput f = new FormDisplayInput { dList = new ArrayList { "code,name", "1,Sato", "2,Ito" }, strFrmSizeColumnWidth = Path.Combine(dir, "a") };
+            using (Ui.Shown(f))
+            {
+                Ui.Get<ListView>(f, "Lvd").Items[1].Selected = true;
+                Application.DoEvents();
+                Ui.Get<TextBox>(f, "tb02").Text = "3";
+                Ui.Get<TextBox>(f, "tb03").Text = "Kato";
+                Ui.Click(f, "CmdINS_Click");
+                Ui.Click(f, "CmdDEL_Click");   // the highlighted Ito, not the new Kato
+                Ui.Click(f, "CmdOK_Click");
+            }
+            Assert.Equal(new object[] { "code,name,", "1,Sato,", "3,Kato," }, f.dList.ToArray());
+
+            FormDisplayInputA g = new FormDisplayInputA { dList = new ArrayList { "code,name,", "1,Sato,", "2,Ito,", "3,Kato," }, strFrmSizeColumnWidth = Path.Combine(dir, "b") };
+            using (Ui.Shown(g))
+            {
+                ListView lv = Ui.Get<ListView>(g, "Lvd");
+                lv.Items[1].Selected = true;
+                Application.DoEvents();
+                Ui.Click(g, "CmdDEL_Click");
+                Ui.Click(g, "CmdDEL_Click");   // nothing is highlighted any more
+                lv.Items[0].Selected = true;
+                Application.DoEvents();
+                Ui.Get<TextBox>(g, "tb02").Text = "4";
+                Ui.Get<TextBox>(g, "tb03").Text = "Endo";
+                Ui.Click(g, "CmdINS_Click");
+                Ui.Click(g, "CmdDEL_Click");   // the highlighted Sato, not the new Endo
+                Ui.Click(g, "CmdOK_Click");
+            }
+            Assert.Equal(new object[] { "code,name,", "4,Endo,", "3,Kato," }, g.dList.ToArray());
+        }
+
+        [Fact]
+        public void TwoLevelListEditAfterInsertKeepsTheHighlightedEntryAndItsSubEntries()
+        {
+            File.WriteAllText(Path.Combine(dir, "db02.txt"), "");
+            FormDataBase02 f = new FormDataBase02 { strFlnm = "db02.txt", strPath = dir };
+            using (Ui.Shown(f))
+            {
+                Ui.Get<TextBox>(f, "tb02").Text = "A01";
+                Ui.Get<TextBox>(f, "tb03").Text = "Maker";
+                Ui.Click(f, "CmdADD_Click");
+                Ui.Get<ListView>(f, "listView1").Items[0].Selected = true;
+                Application.DoEvents();
+                Ui.Get<TextBox>(f, "tb05").Text = "P01";
+                Ui.Get<TextBox>(f, "tb06").Text = "Part";
+                Ui.Click(f, "CmdAdd02_Click");
+                Ui.Get<TextBox>(f, "tb02").Text = "B01";
+                Ui.Get<TextBox>(f, "tb03").Text = "Other";
+                Ui.Click(f, "CmdINS_Click");   // above the highlighted A01
+                Ui.Get<TextBox>(f, "tb02").Text = "A02";
+                Ui.Get<TextBox>(f, "tb03").Text = "Maker";
+                Ui.Click(f, "CmdEDIT_Click");  // A01 is still the highlighted row
+                Ui.Click(f, "CmdOK_Click");
+            }
+            ClsDataBase02List back = new ClsDataBase02List { strFlnm = "db02.txt" };
+            back.Load(dir);
+            // Only entries with sub-entries are written, so B01 is not in the file.
+            ClsDataBase02 entry = Assert.Single(back.Cast());
+            Assert.Equal("A02", entry.Code);
+            Assert.Single(entry.dList);
+        }
+
+        [Fact]
+        public void BackupWithoutABackupFolderEndsWithoutError()
+        {
+            string data = Path.Combine(dir, "data");
+            Directory.CreateDirectory(data);
+            File.WriteAllText(Path.Combine(data, "a.txt"), "a");
+            FormBackUp f = new FormBackUp();
+            Ui.Answer(DialogResult.OK);   // "File Not Found" for the missing BackUp.SET
+            using (Ui.Shown(f))
+            {
+                Ui.Get<TextBox>(f, "tbDataFolder").Text = data;
+                Ui.Get<TextBox>(f, "tbBkUpFolder").Text = "";
+                Ui.Click(f, "CmdOK_Click");
+            }
+            Assert.True(File.Exists(Path.Combine(data, "a.txt")));
+        }
+
+        [Fact]
+        public void EraYearsAndWeeksOfTheMonthAreCounted()
+        {
+            Assert.Equal("明治43年", ClsYMD.GetWagoYear(1910));
+            Assert.Equal("大正04年", ClsYMD.GetWagoYear(1915));
+            // March 2026 starts on a Sunday.
+            Assert.Equal(1, ClsYMD.GetWeeks(new DateTime(2026, 3, 1)));
+            Assert.Equal(2, ClsYMD.GetWeeks(new DateTime(2026, 3, 8)));
+        }
+    }
+}
