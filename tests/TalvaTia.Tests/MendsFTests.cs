@@ -1,0 +1,121 @@
+using System;
+using System.Collections;
+using System.IO;
+using System.Linq;
+using TalvaTia.DXF;
+using TalvaTia.Fig;
+using TalvaTia.FigList;
+using TalvaTia.SET;
+using Xunit;
+
+namespace TalvaTia.Tests
+{
+    /// <summary>DXF entities read as drawn, text angles kept through save and load, tangent circles.</summary>
+    public class MendsFTests : IDisposable
+    {
+        readonly string dir = Path.Combine(Path.GetTempPath(), "talvatia-" + Guid.NewGuid().ToString("N"));
+        readonly string oldDir = Environment.CurrentDirectory;
+
+        public MendsFTests()
+        {
+            Directory.CreateDirectory(dir);
+            Environment.CurrentDirectory = dir;   // the DXF reader leaves Tmp.TXT in the working folder
+        }
+
+        public void Dispose()
+        {
+            Environment.CurrentDirectory = oldDir;
+            Directory.Delete(dir, true);
+        }
+
+        static ClsXYZ P(double x, double y) { return new ClsXYZ(x, y, 0); }
+
+        static ClsFigList Read(params string[] entity)
+        {
+            ArrayList lines = new ArrayList { "  0", "SECTION", "  2", "ENTITIES" };
+            lines.AddRange(entity);
+            lines.AddRange(new[] { "  0", "ENDSEC", "  0", "EOF" });
+            return new ClsDXF().GetDxfData(1, 0, lines);
+        }
+
+        static ClsLine[] Lines(ClsFigList figs)
+        {
+            return figs.Cast<object>().SelectMany(o => o is ClsFigList l ? l.Cast<object>() : new[] { o }).OfType<ClsLine>().ToArray();
+        }
+
+        [Fact]
+        public void DxfPolylinesSolidsAndTextsAreReadAsDrawn()
+        {
+            // A closed LWPOLYLINE (flag 1) with linetype generation (128), and a bulge on its last side.
+            ClsFigList poly = Read("  0", "LWPOLYLINE", "  8", "0", " 62", "1", " 90", "3", " 70", "129",
+                " 10", "0", " 20", "0", " 10", "10", " 20", "0", " 10", "10", " 20", "10", " 42", "0.5");
+            Assert.Equal(2, Lines(poly).Length);
+            ClsArc arc = Assert.IsType<ClsArc>(poly[2]);
+            Assert.Equal(Lines(poly)[0].Em.FigColor, arc.Em.FigColor);
+            Assert.Equal(ClsFigType.Arc, arc.Em.FigType);
+
+            // A rectangle SOLID: corners 1, 2, 4, 3 go round its outline, so no edge is a diagonal.
+            ClsFigList solid = Read("  0", "SOLID", "  8", "0", " 10", "0", " 20", "0", " 11", "10", " 21", "0",
+                " 12", "0", " 22", "5", " 13", "10", " 23", "5");
+            ClsLine[] edges = Lines(solid);
+            Assert.Equal(4, edges.Length);
+            Assert.All(edges, l => Assert.True(l.Sp.x == l.Ep.x || l.Sp.y == l.Ep.y));
+
+            // Right-aligned (72 = 2) and top-aligned (73 = 3) text, with group codes after both.
+            ClsFigList text = Read("  0", "TEXT", "  8", "0", " 10", "100", " 20", "50", " 40", "10", "  1", "AB",
+                " 41", "0.8", " 72", "2", " 11", "100", " 21", "50", " 73", "3", "  7", "STANDARD", " 51", "0");
+            ClsText2 t = Assert.IsType<ClsText2>(text[0]);
+            Assert.Equal(100 - 8 * 2, t.Sp.x, 6);
+            Assert.Equal(50 - 10, t.Sp.y, 6);
+        }
+
+        [Fact]
+        public void RotatedTextsKeepTheirAngleThroughTextSaveAndLoad()
+        {
+            ClsText2 t2 = new ClsText2();
+            t2.Set(P(10, 20), "AB", 30, 6);
+            ClsText t1 = new ClsText();
+            t1.Sp.Set(P(5, 5));
+            t1.str = "CD";
+            t1.Angle = 45;
+            ClsFigList fl = new ClsFigList();
+            fl.Add(t2);
+            fl.Add(t1);
+            ArrayList lines = new ArrayList { "0", "texts" };
+            lines.AddRange(fl.Save());
+            ClsFigList back = new ClsFigList();
+            back.Load(0, lines);
+            Assert.Equal(30, Assert.IsType<ClsText2>(back[0]).Angle, 6);
+            Assert.Equal(45, Assert.IsType<ClsText>(back[1]).Angle, 6);
+        }
+
+        [Fact]
+        public void CirclesOfARadiusTouchCrossingLinesButNotParallelOnes()
+        {
+            ClsTangentCircle tc = new ClsTangentCircle();
+            ClsFigList crossing = new ClsFigList();
+            crossing.Add(new ClsLine(P(0, 0), P(10, 0)));
+            crossing.Add(new ClsLine(P(0, 0), P(0, 10)));
+            Assert.Equal(4, tc.CalcTanCircRFF(2, crossing).Count);
+
+            ClsFigList parallel = new ClsFigList();
+            parallel.Add(new ClsLine(P(0, 0), P(10, 0)));
+            parallel.Add(new ClsLine(P(0, 10), P(10, 10)));
+            Assert.Empty(tc.CalcTanCircRFF(2, parallel));
+        }
+
+        [Fact]
+        public void AnglesBetweenNearlyParallelAndOppositeDirections()
+        {
+            // Straight down is 1.5 pi, a hair to the right of it just above -0.5 pi: nearly parallel.
+            ClsLine a = new ClsLine(P(0, 0), P(0, -10));
+            ClsLine b = new ClsLine(P(0, 0), P(0.01, -10));
+            Assert.Equal(0.001, a.Angle(b), 4);
+            Assert.Equal(0.001, b.Angle(Math.PI * 1.5), 4);
+
+            ClsXYZ v = new ClsXYZ(3, 0, 0);
+            Assert.Equal(Math.PI, v.GetAngle(new ClsXYZ(-2, 0, 0)), 6);
+            Assert.Equal(3, v.x, 6);
+        }
+    }
+}
