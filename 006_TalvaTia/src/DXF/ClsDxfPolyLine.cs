@@ -188,6 +188,8 @@ namespace TalvaTia.DXF
                 if (vSp.fk > 0)
                 {
                     ClsArc Arc = new ClsArc();
+                    Arc.Em.Set(vSp.Em);
+                    Arc.Em.FigType = SET.ClsFigType.Arc;
                     Arc.Cp = Cp;
                     Arc.rr = SsEp;
                     Arc.Sp = SpWk;
@@ -197,6 +199,8 @@ namespace TalvaTia.DXF
                 else
                 {
                     ClsArc Arc = new ClsArc();
+                    Arc.Em.Set(vSp.Em);
+                    Arc.Em.FigType = SET.ClsFigType.Arc;
                     Arc.Cp = Cp;
                     Arc.rr = SsEp;
                     Arc.Sp = EpWk;
