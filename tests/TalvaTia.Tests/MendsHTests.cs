@@ -1,0 +1,55 @@
+using System;
+using System.Collections;
+using System.IO;
+using TalvaTia.NC;
+using TalvaTia.Pocket;
+using TalvaTia.SYS;
+using TalvaTia.Web;
+using Xunit;
+
+namespace TalvaTia.Tests
+{
+    /// <summary>NC text, web files and pocket rows after the mends of issue 36.</summary>
+    public class MendsHTests : IDisposable
+    {
+        readonly string dir = Path.Combine(Path.GetTempPath(), "talvatia-mendsh-" + Guid.NewGuid().ToString("N"));
+
+        public MendsHTests() { Directory.CreateDirectory(dir); }
+        public void Dispose() { Directory.Delete(dir, true); }
+
+        [Fact]
+        public void WebSaveAndAppendWriteTheFile()
+        {
+            string uri = new Uri(Path.Combine(dir, "w.txt")).AbsoluteUri;
+            ClsWebData web = new ClsWebData();
+            web.WebSave(uri, new ArrayList { "一\r\n" });
+            web.WebAppend(uri, "二");
+            Assert.Equal(new object[] { "一", "二" }, web.WebLoad(0, uri).ToArray());
+        }
+
+        [Fact]
+        public void NcVariablesRepeatCountsAndTaperAnglesComeOutRight()
+        {
+            ClsNcDataVal v = new ClsNcDataVal();
+            v.Set("#1", 5);
+            v.Set("#12", 7);
+            Assert.Equal("X5 Y7", v.StrCvt(v.StrCvt("X#1 Y#12")));
+            Assert.Equal("5", v.StrCvt("#1"));
+            Assert.Equal(3, new ClsNcStr().GetSubLNo("M98P100L3Q45."));
+            ClsNcTaper tp = new ClsNcTaper { SwTaperCode = 2 };
+            Assert.Equal("G52T1.5", tp.TaperOut(1.5));
+            Assert.Equal("G50T0", tp.TaperCancel());
+            Assert.Equal("G52T1.5", tp.TaperOut(1.5));
+            Assert.Equal("-6", new ClsMathFormula().CalcNonKakko("2*-3"));
+        }
+
+        [Fact]
+        public void PocketArcRowKeepsItsRadiusField()
+        {
+            ClsPocket outline = new ClsPocket();
+            outline.SetData(new ArrayList { "ST,(0,0,0)", "G01,(100,0,0)", "G03,(100,100,0),(100,50,0)", "G01,(0,100,0)", "G01,(0,0,0)" });
+            string row = (string)outline.MakeTmpList()[1];
+            Assert.EndsWith("),50.000000,0.000000,0.000000", row);
+        }
+    }
+}
