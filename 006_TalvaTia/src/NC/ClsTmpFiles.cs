@@ -1076,7 +1076,7 @@ namespace TalvaTia.NC
 							case 1:
 								arcbf.Sp = point.Sp;
 								if( arcbf.Ep.Distance2D( point.Sp ) > 0 ) {
-									str1 = NcTmpOutSub( arcbf, arcbf.Sp );
+									str1 = NcTmpOutSub( arcbf, arcbf.Ep );
 									strLs.Add( str1 );
 									str1 = NcTmpOutMes( "NCP"	, point.NcStr, point.Sp );
 									strLs.Add( str1 );
@@ -1086,7 +1086,7 @@ namespace TalvaTia.NC
 							case 5:
 								arcbf.Sp = point.Sp;
 								if( arcbf.Ep.Distance2D( point.Sp ) > 0 ) {
-									str1 = NcTmpOutSub( arcbf, arcbf.Sp );
+									str1 = NcTmpOutSub( arcbf, arcbf.Ep );
 									strLs.Add( str1 );
 									str1 = NcTmpOutMes( "NCP2"	, point.NcStr, point.Sp );
 									strLs.Add( str1 );
@@ -1096,7 +1096,7 @@ namespace TalvaTia.NC
 							case 6:
 								arcbf.Sp = point.Sp;
 								if( arcbf.Ep.Distance2D( point.Sp ) > 0 ) {
-									str1 = NcTmpOutSub( arcbf, arcbf.Sp );
+									str1 = NcTmpOutSub( arcbf, arcbf.Ep );
 									strLs.Add( str1 );
 									str1 = NcTmpOutMes( "NCTP"	, point.NcStr, point.Sp );
 									strLs.Add( str1 );
