@@ -1597,7 +1597,7 @@ namespace TalvaTia.NC {
 
                     }
                     apwk.Sp = ap.Sp;
-                    strRet = NcTmpOutSub(apwk, ap.Ep);
+                    strRet = NcTmpOutSub(apwk, apwk.Ep);
                     strList.Add(strRet);
                 }
             }
