@@ -400,6 +400,11 @@ namespace TalvaTia.SYS
 						iVal1 = Double.Parse(iStr1);
 					}
 					iStr2 = (string)strBList[j+1];
+					if (iStr2.Equals("-"))
+					{
+						strBList.RemoveAt(j+1);
+						iStr2 = "-" + (string)strBList[j+1];
+					}
 					iVal2 = Double.Parse(iStr2);
 
 					iVal3 = iVal1 + iVal2;
