@@ -41,6 +41,7 @@ namespace TalvaTia.Tests
             Assert.Equal("G50T0", tp.TaperCancel());
             Assert.Equal("G52T1.5", tp.TaperOut(1.5));
             Assert.Equal("-6", new ClsMathFormula().CalcNonKakko("2*-3"));
+            Assert.Equal("5", new ClsMathFormula().CalcNonKakko("2--3"));
         }
 
         [Fact]
