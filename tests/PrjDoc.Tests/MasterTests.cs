@@ -42,6 +42,29 @@ namespace PrjDoc.Tests
         }
 
         [Fact]
+        public void ClassificationDeleteRemovesTheRowTheGridMarksEachTime()
+        {
+            Ui.NewDB();
+            foreach (string n in new[] { "A", "B", "C", "D" })
+                Ui.Sql($"INSERT INTO 小分類 VALUES ('1', '1', '{n}', '総務', '庶務', 1, '文書{n}', '綴{n}', '5', '10', NULL, '総務係')");
+            Ui.Run(() =>
+            {
+                var form = new Form分類();
+                form.Show();
+                var grid = Ui.Get<DataGridView>(form, "dataGridView1");
+                Ui.WaitFor(() => Ui.Get<BindingSource>(form, "BindingSource").DataSource != null);
+                var delete = Ui.Get<Button>(form, "Cmd_Delete");
+                Ui.Answer(() => delete.PerformClick(), "削除します", DialogResult.Yes);   // 文書A, the first row
+                Ui.Answer(() => delete.PerformClick(), "削除します", DialogResult.Yes);   // 文書B, now the first row
+                grid.CurrentCell = grid["Name", 1];                                      // 文書D, the last row
+                Ui.Answer(() => delete.PerformClick(), "削除します", DialogResult.Yes);
+                Ui.Answer(() => Ui.Call(form, "Form分類_KeyDown", form, new KeyEventArgs(Keys.F5)), "登録しました");
+                form.Close();
+            });
+            Assert.Equal(new[] { "文書C|綴C" }, Rows("SELECT Name, 簿冊名 FROM 小分類"));
+        }
+
+        [Fact]
         public void SimpleMasterTakesRowsTypedIntoItsGridEmptyOrNotAndStillRefusesADuplicateCode()
         {
             Ui.NewDB();

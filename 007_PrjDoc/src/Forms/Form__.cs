@@ -506,6 +506,11 @@ namespace PrjDoc.Forms
                 return;
             }
 
+            // Mono's grid, when the current row is removed, moves its cursor by the row number from
+            // before the removal, so the marked row and BindingSource.Current part and the next delete
+            // hits the row after the marked one: the current cell is cleared first, as in 008's
+            // FormHuyou (not above, where leaving a detached new row would cancel it instead).
+            dataGridView1.CurrentCell = null;
             if (drs == System.Data.DataRowState.Added)
             {
                 BindingSource.RemoveCurrent();
