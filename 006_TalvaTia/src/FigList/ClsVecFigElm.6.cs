@@ -986,28 +986,14 @@ namespace TalvaTia.FigList
             // With chk > 0, a full circle keeps the same pieces as an open arc.
             if (chk > 0)
             {
-                if (!obj.IsCircle())
-                {
-                    arc = new F.ClsArc();
-                    arc.Set(obj);
-                    arc.Ep.Set(Dat.GetClsXYZ(1));
-                    vecDst.Add(arc);
-                    arc = new F.ClsArc();
-                    arc.Set(obj);
-                    arc.Set(Dat.GetClsXYZ(2), Dat.GetClsXYZ(3));
-                    vecDst.Add(arc);
-                }
-                else
-                {
-                    arc = new F.ClsArc();
-                    arc.Set(obj);
-                    arc.Ep.Set(Dat.GetClsXYZ(1));
-                    vecDst.Add(arc);
-                    arc = new F.ClsArc();
-                    arc.Set(obj);
-                    arc.Set(Dat.GetClsXYZ(2), Dat.GetClsXYZ(3));
-                    vecDst.Add(arc);
-                }
+                arc = new F.ClsArc();
+                arc.Set(obj);
+                arc.Ep.Set(Dat.GetClsXYZ(1));
+                vecDst.Add(arc);
+                arc = new F.ClsArc();
+                arc.Set(obj);
+                arc.Set(Dat.GetClsXYZ(2), Dat.GetClsXYZ(3));
+                vecDst.Add(arc);
             }
             else
             {
