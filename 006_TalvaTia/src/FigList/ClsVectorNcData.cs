@@ -277,6 +277,19 @@ namespace TalvaTia.FigList
             Clear();
         }
         /// <summary>
+        /// A new element with the converted text, so that the element of this list keeps its own.
+        /// Not Set: it throws on a null obj and does not copy stat.
+        /// </summary>
+        private static ClsNcEditData NewElement(ClsNcEditData dd, string aa)
+        {
+            var dd_new = new ClsNcEditData();
+            dd_new.stat = dd.stat;
+            dd_new.StrNc = aa;
+            dd_new.Gtype = dd.Gtype;
+            dd_new.obj = dd.obj;
+            return dd_new;
+        }
+        /// <summary>
         /// 絶対指定から　 増分指定
         /// </summary>
         /// <param name="keta">桁数</param>
@@ -332,12 +345,7 @@ namespace TalvaTia.FigList
                     aa = strPro.MakeNcStr('Z', aa, outZ);
                 }
                 //文字リスト設定
-                var dd_new = new ClsNcEditData();
-                dd_new.stat = dd.stat;
-                dd_new.StrNc = aa;
-                dd_new.Gtype = dd.Gtype;
-                dd_new.obj = dd.obj;
-                vecRet.Add(dd_new);
+                vecRet.Add(NewElement(dd, aa));
             }
             return vecRet;
         }
@@ -406,12 +414,7 @@ namespace TalvaTia.FigList
                     var strPro = new ClsStr.ClsString();
                     aa = strPro.MakeNcStr('Z', aa, outZ);
                 }
-                var dd_new = new ClsNcEditData();
-                dd_new.stat = dd.stat;
-                dd_new.StrNc = aa;
-                dd_new.Gtype = dd.Gtype;
-                dd_new.obj = dd.obj;
-                vecRet.Add(dd_new);
+                vecRet.Add(NewElement(dd, aa));
             }
             return vecRet;
         }
@@ -478,12 +481,7 @@ namespace TalvaTia.FigList
                     var strPro = new ClsStr.ClsString();
                     aa = strPro.MakeNcStr('Z', aa, outZ);
                 }
-                var dd_new = new ClsNcEditData();
-                dd_new.stat = dd.stat;
-                dd_new.StrNc = aa;
-                dd_new.Gtype = dd.Gtype;
-                dd_new.obj = dd.obj;
-                vecRet.Add(dd_new);
+                vecRet.Add(NewElement(dd, aa));
             }
             return vecRet;
         }
