@@ -13,7 +13,7 @@ using Xunit;
 namespace TalvaTia.Tests
 {
     /// <summary>The library's dialogs, driven through their own controls and handlers.</summary>
-    public class DialogTests : IDisposable
+    public partial class DialogTests : IDisposable
     {
         readonly string dir = Path.Combine(Path.GetTempPath(), "talvatia-ui-" + Guid.NewGuid().ToString("N"));
         readonly string oldDir = Environment.CurrentDirectory;

@@ -16,7 +16,7 @@ using Xunit;
 namespace TalvaTia.Tests
 {
     /// <summary>DXF, IGES, ASC text, HP-GL/2 and NC programs made from figures.</summary>
-    public class FileFormatTests : IDisposable
+    public partial class FileFormatTests : IDisposable
     {
         readonly string dir = Path.Combine(Path.GetTempPath(), "talvatia-" + Guid.NewGuid().ToString("N"));
         readonly string oldDir = Environment.CurrentDirectory;

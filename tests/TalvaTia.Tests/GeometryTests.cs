@@ -10,7 +10,7 @@ using Xunit;
 namespace TalvaTia.Tests
 {
     /// <summary>Figures and figure lists: crossings, tangents, offsets, transforms, bounds, save/load, drawing.</summary>
-    public class GeometryTests
+    public partial class GeometryTests
     {
         static ClsXYZ P(double x, double y) { return new ClsXYZ(x, y, 0); }
 

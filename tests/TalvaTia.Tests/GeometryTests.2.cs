@@ -4,23 +4,14 @@ using System.Drawing;
 using TalvaTia.Fig;
 using TalvaTia.FigList;
 using TalvaTia.Gear;
-using TalvaTia.IGES;
 using TalvaTia.SET;
 using Xunit;
 
 namespace TalvaTia.Tests
 {
-    /// <summary>Figure lists, trimming, hatching, gears and IGES entities.</summary>
-    public class MendsGTests
+    // Figure lists, trimming, hatching and gears.
+    public partial class GeometryTests
     {
-        static ClsXYZ P(double x, double y) { return new ClsXYZ(x, y, 0); }
-
-        static string Iges(string data, char section, int no, int back)
-        {
-            string left = back > 0 ? (data.PadRight(64) + back.ToString().PadLeft(8)) : data.PadRight(72);
-            return left + section + no.ToString().PadLeft(7);
-        }
-
         [Fact]
         public void ThreeSameLinesLeaveOne()
         {
@@ -101,34 +92,6 @@ namespace TalvaTia.Tests
                 foreach (ClsXYZ q in ends) if (p.Distance2D(q) < 1e-6) meet++;
                 Assert.True(meet >= 2, "open end at " + p.toString());
             }
-        }
-
-        [Fact]
-        public void IgesPointAndSplineReadTheirCoordinates()
-        {
-            ArrayList lines = new ArrayList
-            {
-                Iges("points", 'S', 1, 0),
-                // Interpretation 1 (x, y pairs on z 5), two points.
-                Iges("106,1,2,5.,10.,20.,30.,40.;", 'P', 1, 1),
-                // A straight spline: degree 1, knots 0 0 1 1, weights 1 1, from (0,0) to (100,0).
-                Iges("126,1,1,0,0,1,0,0.,0.,1.,1.,1.,1.,0.,0.,0.,100.,0.,0.,", 'P', 2, 3),
-                Iges("0.,1.,0.,0.,1.;", 'P', 3, 3),
-            };
-            ClsIgesDataList list = new ClsIgesDataList();
-            list.Set(lines);
-            ClsIgesDataLists sections = new ClsIgesDataLists();
-            sections.Divide(list);
-            ClsFigList figs = sections.ppList.Analyze();
-            ClsPoint point = Assert.IsType<ClsPoint>(figs[0]);
-            Assert.Equal(10, point.Sp.x, 6);
-            Assert.Equal(20, point.Sp.y, 6);
-            Assert.Equal(5, point.Sp.z, 6);
-            ClsFigList spline = Assert.IsType<ClsFigList>(figs[1]);
-            ClsLine segment = Assert.IsType<ClsLine>(Assert.Single(spline));
-            Assert.Equal(0, segment.Sp.x, 6);
-            Assert.Equal(100, segment.Ep.x, 6);
-            Assert.Equal(0, segment.Ep.y, 6);
         }
     }
 }

@@ -5,29 +5,15 @@ using System.Linq;
 using TalvaTia.DXF;
 using TalvaTia.Fig;
 using TalvaTia.FigList;
+using TalvaTia.IGES;
 using TalvaTia.SET;
 using Xunit;
 
 namespace TalvaTia.Tests
 {
-    /// <summary>DXF entities read as drawn, text angles kept through save and load, tangent circles.</summary>
-    public class MendsFTests : IDisposable
+    // DXF entities read as drawn, text angles kept through save and load, tangent circles, IGES points and splines.
+    public partial class FileFormatTests
     {
-        readonly string dir = Path.Combine(Path.GetTempPath(), "talvatia-" + Guid.NewGuid().ToString("N"));
-        readonly string oldDir = Environment.CurrentDirectory;
-
-        public MendsFTests()
-        {
-            Directory.CreateDirectory(dir);
-            Environment.CurrentDirectory = dir;   // the DXF reader leaves Tmp.TXT in the working folder
-        }
-
-        public void Dispose()
-        {
-            Environment.CurrentDirectory = oldDir;
-            Directory.Delete(dir, true);
-        }
-
         static ClsXYZ P(double x, double y) { return new ClsXYZ(x, y, 0); }
 
         static ClsFigList Read(params string[] entity)
@@ -120,6 +106,34 @@ namespace TalvaTia.Tests
             ClsXYZ v = new ClsXYZ(3, 0, 0);
             Assert.Equal(Math.PI, v.GetAngle(new ClsXYZ(-2, 0, 0)), 6);
             Assert.Equal(3, v.x, 6);
+        }
+
+        [Fact]
+        public void IgesPointAndSplineReadTheirCoordinates()
+        {
+            ArrayList lines = new ArrayList
+            {
+                Iges("points", 'S', 1, 0),
+                // Interpretation 1 (x, y pairs on z 5), two points.
+                Iges("106,1,2,5.,10.,20.,30.,40.;", 'P', 1, 1),
+                // A straight spline: degree 1, knots 0 0 1 1, weights 1 1, from (0,0) to (100,0).
+                Iges("126,1,1,0,0,1,0,0.,0.,1.,1.,1.,1.,0.,0.,0.,100.,0.,0.,", 'P', 2, 3),
+                Iges("0.,1.,0.,0.,1.;", 'P', 3, 3),
+            };
+            ClsIgesDataList list = new ClsIgesDataList();
+            list.Set(lines);
+            ClsIgesDataLists sections = new ClsIgesDataLists();
+            sections.Divide(list);
+            ClsFigList figs = sections.ppList.Analyze();
+            ClsPoint point = Assert.IsType<ClsPoint>(figs[0]);
+            Assert.Equal(10, point.Sp.x, 6);
+            Assert.Equal(20, point.Sp.y, 6);
+            Assert.Equal(5, point.Sp.z, 6);
+            ClsFigList spline = Assert.IsType<ClsFigList>(figs[1]);
+            ClsLine segment = Assert.IsType<ClsLine>(Assert.Single(spline));
+            Assert.Equal(0, segment.Sp.x, 6);
+            Assert.Equal(100, segment.Ep.x, 6);
+            Assert.Equal(0, segment.Ep.y, 6);
         }
     }
 }

@@ -11,24 +11,9 @@ using Xunit;
 
 namespace TalvaTia.Tests
 {
-    /// <summary>CSV viewers and editors, the two-level list, the backup and the era dates.</summary>
-    public class MendsETests : IDisposable
+    // CSV viewers and editors, the two-level list, the backup and the era dates.
+    public partial class DialogTests
     {
-        readonly string dir = Path.Combine(Path.GetTempPath(), "talvatia-e-" + Guid.NewGuid().ToString("N"));
-        readonly string oldDir = Environment.CurrentDirectory;
-
-        public MendsETests()
-        {
-            Directory.CreateDirectory(dir);
-            Environment.CurrentDirectory = dir;
-        }
-
-        public void Dispose()
-        {
-            Environment.CurrentDirectory = oldDir;
-            Directory.Delete(dir, true);
-        }
-
         [Fact]
         public void CsvViewersShowShortRowsWithEmptyCells()
         {
