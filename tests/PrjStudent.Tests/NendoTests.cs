@@ -41,27 +41,7 @@ namespace PrjStudent.Tests
         }
 
         [Fact]
-        public void CsvExport_WritesTheGraduatesInShiftJis()
-        {
-            string dir = TestDB.Create();
-            TestDB.Execute("INSERT INTO Sotugyo (Seq, SeitoCode, Name) VALUES (1, '0001', '山田')");
-            string file = Path.Combine(dir, "sotugyo.csv");
-            using (var form = new FormCsv())
-            {
-                form.Show();
-                ((ComboBox)form.Controls.Find("CmbOTbl", true)[0]).SelectedIndex = 1;
-                form.Controls.Find("LblOPath", true)[0].Text = file;
-                TestDB.CloseDialogs(() => ((Button)form.Controls.Find("CmdEXE", true)[0]).PerformClick());
-            }
-
-            string[] lines = File.ReadAllLines(file, Encoding.GetEncoding("Shift_JIS"));
-            Assert.StartsWith("生徒コード,学籍番号", lines[0]);
-            Assert.StartsWith("0001,", lines[1]);
-            Assert.Contains(",山田,", lines[1]);
-        }
-
-        [Fact]
-        public void CsvExport_QuotesAFieldThatHoldsAComma()
+        public void CsvExport_WritesTheGraduatesInShiftJis_QuotingAFieldThatHoldsAComma()
         {
             string dir = TestDB.Create();
             TestDB.Execute("INSERT INTO Sotugyo (Seq, SeitoCode, Name, RenrakuSaki) VALUES (1, '0001', '山田', '東京都千代田区1-1, 201号')");
@@ -75,6 +55,9 @@ namespace PrjStudent.Tests
             }
 
             string[] lines = File.ReadAllLines(file, Encoding.GetEncoding("Shift_JIS"));
+            Assert.StartsWith("生徒コード,学籍番号", lines[0]);
+            Assert.StartsWith("0001,", lines[1]);
+            Assert.Contains(",山田,", lines[1]);
             Assert.Contains(",\"東京都千代田区1-1, 201号\",", lines[1]);
         }
 
