@@ -543,13 +543,13 @@ namespace TalvaTia.FigList
                     // 始点終点が重なる?
                     if (Atmp.Sp.Distance3D(Atmp.Ep) > ClsCrossPoints.EPSS)
                     {
-                        if (ChkSearchEdge(i, Atmp.Sp) == 0 && !ChkEdgeTop(i, Atmp.Sp))
+                        if (ChkSearchEdge(i, Atmp.Sp) < 0)
                         {
                             Ftmp.Add(Etmp);
                         }
                         else
                         {
-                            if (ChkSearchEdge(i, Atmp.Ep) == 0 && !ChkEdgeTop(i, Atmp.Ep))
+                            if (ChkSearchEdge(i, Atmp.Ep) < 0)
                             {
                                 Ftmp.Add(Etmp);
                             }
@@ -566,41 +566,15 @@ namespace TalvaTia.FigList
         }
 
         /// <summary>
-        /// 先頭図形の始終点とppが一致するか
-        /// </summary>
-        /// <param name="no"></param>
-        /// <param name="pp"></param>
-        /// <returns></returns>
-        private bool ChkEdgeTop(int no, ClsXYZ pp)
-        {
-            if (no == 0 || this.Count == 0)
-            {
-                return false;
-            }
-            object Etmp = (object)this[0];
-            if (Etmp.GetType().ToString() == ClsFigType.strClsArc) // ClsArc
-            {
-                ClsArc Atmp = (ClsArc)Etmp;
-                return Atmp.Sp.Distance3D(pp) < ClsCrossPoints.EPSS || Atmp.Ep.Distance3D(pp) < ClsCrossPoints.EPSS;
-            }
-            if (Etmp.GetType().ToString() == ClsFigType.strClsLine) // ClsLine
-            {
-                ClsLine Ltmp = (ClsLine)Etmp;
-                return Ltmp.Sp.Distance3D(pp) < ClsCrossPoints.EPSS || Ltmp.Ep.Distance3D(pp) < ClsCrossPoints.EPSS;
-            }
-            return false;
-        }
-
-        /// <summary>
         /// ２次元上の点の一致する点を求める
         /// </summary>
         /// <param name="no"></param>
         /// <param name="pp"></param>
-        /// <returns></returns>
+        /// <returns>no 以外で端点が一致する図形の番号。無ければ -1 (0 は先頭の図形)</returns>
         public int ChkSearchEdge(int no, ClsXYZ pp)
         {
             int cnt = this.Count;
-            int flg = 0;
+            int flg = -1;
             int i = 0;
             for (; i < cnt; i++)
             {
@@ -628,7 +602,7 @@ namespace TalvaTia.FigList
                     if (Ltmp.Ep.Distance3D(pp) < ClsCrossPoints.EPSS)
                         flg = i;
                 }
-                if (flg != 0)
+                if (flg >= 0)
                 {
                     break;
                 }
