@@ -185,8 +185,8 @@ namespace PrjDoc.Forms
             ClsDB.ExecuteNonQuery("DELETE FROM 大分類", null);
             ClsDB.ExecuteNonQuery("DELETE FROM 中分類", null);
 
-            bool 大分類Ok = 大分類.GetChanges() == null || await ClsDataMasterDB.DB_Proc(DBName.大分類, 大分類.GetChanges());
-            bool 中分類Ok = 中分類.GetChanges() == null || await ClsDataMasterDB.DB_Proc(DBName.中分類, 中分類.GetChanges());
+            bool 大分類Ok = 大分類.Rows.Count == 0 || await ClsDataMasterDB.DB_Proc(DBName.大分類, 大分類.GetChanges());
+            bool 中分類Ok = 中分類.Rows.Count == 0 || await ClsDataMasterDB.DB_Proc(DBName.中分類, 中分類.GetChanges());
 
             if (!大分類Ok || !中分類Ok)
             {
