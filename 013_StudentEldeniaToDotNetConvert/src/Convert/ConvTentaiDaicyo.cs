@@ -104,9 +104,9 @@ namespace StudentEldeniaToDotNetConvert.Convert
                 cnvWareki = "";
                 cnvSeireki = "";
             }
-            // Kept so the birth year can be read back from it when the last column is written.
+            // Kept so the birth date can be read back from it when the last column is written.
             // When the date did not parse, this is empty and that column is empty too.
-            formattedDate = cnvWareki + cnvSeireki;
+            formattedDate = DateTime.TryParse(line[8], out cnvDate) ? cnvDate.ToString("yyyy/MM/dd") : "";
             sql.Append("," + ClsDbSql.SqlEescape(cnvWareki));
             sql.Append("," + ClsDbSql.SqlEescape(cnvSeireki));
 
@@ -203,10 +203,11 @@ namespace StudentEldeniaToDotNetConvert.Convert
 
             // 生年月日西暦
             string strNendo = "";
-            // Only the year part of the parsed value is stored, not the full date.
+            // The whole Western date, as the recalculation after the conversion and 009's own
+            // save write it.
             if (DateTime.TryParse(formattedDate, out cnvDate))
             {
-                strNendo = cnvDate.Year.ToString();
+                strNendo = cnvDate.ToString("yyyy/MM/dd");
             }
             else
             {
