@@ -22,7 +22,7 @@ namespace SystemRestore
             }
             string daihyoSaki = Path.Combine( System.Environment.GetFolderPath(Environment.SpecialFolder.Personal), "QSJBA" );
             // A missing backup folder also returns success; マイドキュメントに無し is never returned.
-            if ( FolderExists( daihyoSaki ) == false ) {
+            if ( FolderExists( daihyoSaki ) == false || FolderExists( Path.Combine( daihyoSaki, "DB" ) ) == false ) {
                 //保存先無しだった。終了。
                 return (int)KekkaEnum.成功;
             }
