@@ -27,7 +27,7 @@ namespace StudentEldeniaToDotNetConvert.Tests
         [InlineData("Syussinko", "1,第一中学校", "select Name from Syussinko where Code=1", "第一中学校")]
         [InlineData("Gakka", "1,普通科,0", "select Name from Gakka where Code=1", "普通科")]
         [InlineData("Sotugyo", "20:0=2001;2=2023/03/01;9=卒業 一郎;12=2004/06/01", "select SotugyoNendoSeireki from Sotugyo where SeitoCode='2001'", "2022")]
-        [InlineData("TentaiDaicyo", "18:0=3001;5=転出 三郎;15=2024/09/30;16=6", "select TentaiNendoSeireki from TentaiDaicyo where SeitoCode='3001'", "2024")]
+        [InlineData("TentaiDaicyo", "18:0=3001;5=転出 三郎;8=2008/05/01;15=2024/09/30;16=6", "select TentaiNendoSeireki || BirthdaySeireki from TentaiDaicyo where SeitoCode='3001'", "20242008/05/01")]
         [InlineData("TennyuTensyutu", "19:0=6;1=1;3=2024/08/01;4=4001;15=2024/09/01", "select SeirekiIdo from TennyuTensyutu where SeitoCode='4001'", "2024/09/01")]
         [InlineData("TaigakuKyugaku", "18:0=6;1=1;3=2024/05/01;4=5001;13=2024/05/10", "select KyugakuStSeireki from TaigakuKyugaku where SeitoCode='5001'", "2024/05/10")]
         public void ConvertsAnExport(string table, string row, string query, string expected)

@@ -66,6 +66,10 @@ namespace SystemRestore.Tests
             Sh("mkdir 'C:\\QSJBA2021'");
             Assert.Equal(0, Restore());
             Assert.Equal("", Sh("ls 'C:\\QSJBA2021'"));
+            // A backup folder without its DB folder: nothing to restore.
+            Sh("mkdir 'C:\\QSJBA2021/DB'");
+            Directory.Delete(Backup, true);
+            Assert.Equal(0, Restore());
         }
 
         [Fact]
