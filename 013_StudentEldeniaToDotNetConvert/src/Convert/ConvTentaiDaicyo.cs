@@ -98,15 +98,15 @@ namespace StudentEldeniaToDotNetConvert.Convert
             {
                 cnvWareki = ClsUtility.GetTodayGengoShortName(cnvDate.ToString("yyyy/MM/dd"));
                 cnvSeireki = ClsUtility.SeirekiToWarekiSlash(cnvDate.ToString("yyyy/MM/dd"));
+                // Kept so the birth date can be read back from it when the last column is written.
+                // When the date did not parse, this stays empty and that column is empty too.
+                formattedDate = cnvDate.ToString("yyyy/MM/dd");
             }
             else
             {
                 cnvWareki = "";
                 cnvSeireki = "";
             }
-            // Kept so the birth date can be read back from it when the last column is written.
-            // When the date did not parse, this is empty and that column is empty too.
-            formattedDate = DateTime.TryParse(line[8], out cnvDate) ? cnvDate.ToString("yyyy/MM/dd") : "";
             sql.Append("," + ClsDbSql.SqlEescape(cnvWareki));
             sql.Append("," + ClsDbSql.SqlEescape(cnvSeireki));
 
