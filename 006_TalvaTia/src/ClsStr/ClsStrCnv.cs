@@ -117,18 +117,23 @@ namespace TalvaTia.ClsStr
             }
             return rslt;
         }
-        public string StrCnvtHankaku2ZenHira(string str)
+        // Two-char half-width forms go first, so a voiced pair is not split by its plain kana.
+        private string VoicedPairsFirst(string rslt, Func<ClsChar, string, string> cnv)
         {
-            string rslt = str;
-            // Two-char half-width forms go first, so a voiced pair is not split by its plain kana.
             foreach (ClsChar ccc in this)
             {
-                string tmp = ccc.Han2ZenHira(rslt);
+                string tmp = cnv(ccc, rslt);
                 if (tmp.Length < rslt.Length)
                 {
                     rslt = tmp;
                 }
             }
+            return rslt;
+        }
+        public string StrCnvtHankaku2ZenHira(string str)
+        {
+            string rslt = str;
+            rslt = VoicedPairsFirst(rslt, (ccc, s) => ccc.Han2ZenHira(s));
             foreach (ClsChar ccc in this)
             {
                 rslt = ccc.Han2ZenHira(rslt);
@@ -138,15 +143,7 @@ namespace TalvaTia.ClsStr
         public string StrCnvtHankaku2ZenKana(string str)
         {
             string rslt = str;
-            // Two-char half-width forms go first, so a voiced pair is not split by its plain kana.
-            foreach (ClsChar ccc in this)
-            {
-                string tmp = ccc.Han2ZenKana(rslt);
-                if (tmp.Length < rslt.Length)
-                {
-                    rslt = tmp;
-                }
-            }
+            rslt = VoicedPairsFirst(rslt, (ccc, s) => ccc.Han2ZenKana(s));
             foreach (ClsChar ccc in this)
             {
                 rslt = ccc.Han2ZenKana(rslt);

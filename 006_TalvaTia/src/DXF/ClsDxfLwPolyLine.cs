@@ -178,9 +178,8 @@ namespace TalvaTia.DXF
 				}
 
 				ClsArc oArc = new ClsArc();
-				var arcType = oArc.Em.FigType;
 				oArc.Em.Set(Em);
-				oArc.Em.FigType = arcType;
+				oArc.Em.FigType = SET.ClsFigType.Arc;
 				oArc.Cp = Cp;
 				oArc.rr = l;
 				

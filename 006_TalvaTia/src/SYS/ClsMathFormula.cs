@@ -337,12 +337,7 @@ namespace TalvaTia.SYS
 					// range.
 					iStr1 = (string)strBList[j-1];
 					iVal1 = Double.Parse(iStr1);
-					iStr2 = (string)strBList[j+1];
-					if (iStr2.Equals("-"))
-					{
-						strBList.RemoveAt(j+1);
-						iStr2 = "-" + (string)strBList[j+1];
-					}
+					iStr2 = GetOperand(strBList, j+1);
 					iVal2 = Double.Parse(iStr2);
 
 					iVal3 = iVal1*iVal2;
@@ -360,6 +355,20 @@ namespace TalvaTia.SYS
 			}
 
 			return strBList;
+		}
+
+		/// <summary>
+		/// The operand at k, with a bare minus before it folded in: ["-","5"] gives "-5".
+		/// </summary>
+		private static string GetOperand(ArrayList strBList, int k)
+		{
+			string str = (string)strBList[k];
+			if (str.Equals("-"))
+			{
+				strBList.RemoveAt(k);
+				str = "-" + (string)strBList[k];
+			}
+			return str;
 		}
 
 		/// <summary>
@@ -399,12 +408,7 @@ namespace TalvaTia.SYS
 						iStr1 = (string)strBList[j-1];
 						iVal1 = Double.Parse(iStr1);
 					}
-					iStr2 = (string)strBList[j+1];
-					if (iStr2.Equals("-"))
-					{
-						strBList.RemoveAt(j+1);
-						iStr2 = "-" + (string)strBList[j+1];
-					}
+					iStr2 = GetOperand(strBList, j+1);
 					iVal2 = Double.Parse(iStr2);
 
 					iVal3 = iVal1 + iVal2;
