@@ -5,13 +5,12 @@ using System.Windows.Forms;
 using TalvaTia.BackUp;
 using TalvaTia.ClsDateTime;
 using TalvaTia.CSV;
-using TalvaTia.DB;
 using TalvaTia.SYS;
 using Xunit;
 
 namespace TalvaTia.Tests
 {
-    // CSV viewers and editors, the two-level list, the backup and the era dates.
+    // CSV viewers and editors, the backup and the era dates.
     public partial class DialogTests
     {
         [Fact]
@@ -58,16 +57,21 @@ namespace TalvaTia.Tests
         [Fact]
         public void CsvEditorsInsertAboveAndDeleteOnlyTheHighlightedRow()
         {
+            // The row is highlighted, a new one inserted above it, and the delete takes the highlighted row, not the new one.
+            void InsertAboveThenDelete(Form form, int row, string code, string name)
+            {
+                Ui.Get<ListView>(form, "Lvd").Items[row].Selected = true;
+                Application.DoEvents();
+                Ui.Get<TextBox>(form, "tb02").Text = code;
+                Ui.Get<TextBox>(form, "tb03").Text = name;
+                Ui.Click(form, "CmdINS_Click");
+                Ui.Click(form, "CmdDEL_Click");
+                Ui.Click(form, "CmdOK_Click");
+            }
             FormDisplayInput f = new FormDisplayInput { dList = new ArrayList { "code,name", "1,Sato", "2,Ito" }, strFrmSizeColumnWidth = Path.Combine(dir, "a") };
             using (Ui.Shown(f))
             {
-                Ui.Get<ListView>(f, "Lvd").Items[1].Selected = true;
-                Application.DoEvents();
-                Ui.Get<TextBox>(f, "tb02").Text = "3";
-                Ui.Get<TextBox>(f, "tb03").Text = "Kato";
-                Ui.Click(f, "CmdINS_Click");
-                Ui.Click(f, "CmdDEL_Click");   // the highlighted Ito, not the new Kato
-                Ui.Click(f, "CmdOK_Click");
+                InsertAboveThenDelete(f, 1, "3", "Kato");
             }
             Assert.Equal(new object[] { "code,name,", "1,Sato,", "3,Kato," }, f.dList.ToArray());
 
@@ -79,46 +83,9 @@ namespace TalvaTia.Tests
                 Application.DoEvents();
                 Ui.Click(g, "CmdDEL_Click");
                 Ui.Click(g, "CmdDEL_Click");   // nothing is highlighted any more
-                lv.Items[0].Selected = true;
-                Application.DoEvents();
-                Ui.Get<TextBox>(g, "tb02").Text = "4";
-                Ui.Get<TextBox>(g, "tb03").Text = "Endo";
-                Ui.Click(g, "CmdINS_Click");
-                Ui.Click(g, "CmdDEL_Click");   // the highlighted Sato, not the new Endo
-                Ui.Click(g, "CmdOK_Click");
+                InsertAboveThenDelete(g, 0, "4", "Endo");
             }
             Assert.Equal(new object[] { "code,name,", "4,Endo,", "3,Kato," }, g.dList.ToArray());
-        }
-
-        [Fact]
-        public void TwoLevelListEditAfterInsertKeepsTheHighlightedEntryAndItsSubEntries()
-        {
-            File.WriteAllText(Path.Combine(dir, "db02.txt"), "");
-            FormDataBase02 f = new FormDataBase02 { strFlnm = "db02.txt", strPath = dir };
-            using (Ui.Shown(f))
-            {
-                Ui.Get<TextBox>(f, "tb02").Text = "A01";
-                Ui.Get<TextBox>(f, "tb03").Text = "Maker";
-                Ui.Click(f, "CmdADD_Click");
-                Ui.Get<ListView>(f, "listView1").Items[0].Selected = true;
-                Application.DoEvents();
-                Ui.Get<TextBox>(f, "tb05").Text = "P01";
-                Ui.Get<TextBox>(f, "tb06").Text = "Part";
-                Ui.Click(f, "CmdAdd02_Click");
-                Ui.Get<TextBox>(f, "tb02").Text = "B01";
-                Ui.Get<TextBox>(f, "tb03").Text = "Other";
-                Ui.Click(f, "CmdINS_Click");   // above the highlighted A01
-                Ui.Get<TextBox>(f, "tb02").Text = "A02";
-                Ui.Get<TextBox>(f, "tb03").Text = "Maker";
-                Ui.Click(f, "CmdEDIT_Click");  // A01 is still the highlighted row
-                Ui.Click(f, "CmdOK_Click");
-            }
-            ClsDataBase02List back = new ClsDataBase02List { strFlnm = "db02.txt" };
-            back.Load(dir);
-            // Only entries with sub-entries are written, so B01 is not in the file.
-            ClsDataBase02 entry = Assert.Single(back.Cast());
-            Assert.Equal("A02", entry.Code);
-            Assert.Single(entry.dList);
         }
 
         [Fact]

@@ -111,20 +111,13 @@ namespace TalvaTia.Tests
         [Fact]
         public void IgesPointAndSplineReadTheirCoordinates()
         {
-            ArrayList lines = new ArrayList
-            {
+            ClsFigList figs = Analyze(
                 Iges("points", 'S', 1, 0),
                 // Interpretation 1 (x, y pairs on z 5), two points.
                 Iges("106,1,2,5.,10.,20.,30.,40.;", 'P', 1, 1),
                 // A straight spline: degree 1, knots 0 0 1 1, weights 1 1, from (0,0) to (100,0).
                 Iges("126,1,1,0,0,1,0,0.,0.,1.,1.,1.,1.,0.,0.,0.,100.,0.,0.,", 'P', 2, 3),
-                Iges("0.,1.,0.,0.,1.;", 'P', 3, 3),
-            };
-            ClsIgesDataList list = new ClsIgesDataList();
-            list.Set(lines);
-            ClsIgesDataLists sections = new ClsIgesDataLists();
-            sections.Divide(list);
-            ClsFigList figs = sections.ppList.Analyze();
+                Iges("0.,1.,0.,0.,1.;", 'P', 3, 3));
             ClsPoint point = Assert.IsType<ClsPoint>(figs[0]);
             Assert.Equal(10, point.Sp.x, 6);
             Assert.Equal(20, point.Sp.y, 6);

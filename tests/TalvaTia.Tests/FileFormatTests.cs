@@ -66,20 +66,22 @@ namespace TalvaTia.Tests
             return left + section + no.ToString().PadLeft(7);
         }
 
+        static ClsFigList Analyze(params string[] lines)
+        {
+            ClsIgesDataList list = new ClsIgesDataList();
+            list.Set(new ArrayList(lines));
+            ClsIgesDataLists sections = new ClsIgesDataLists();
+            sections.Divide(list);
+            return sections.ppList.Analyze();
+        }
+
         [Fact]
         public void IgesLinesAndArcsBecomeFigures()
         {
-            ArrayList lines = new ArrayList
-            {
+            ClsFigList figs = Analyze(
                 Iges("plate", 'S', 1, 0),
                 Iges("110,0.,0.,0.,100.,0.,0.;", 'P', 1, 1),
-                Iges("100,0.,75.,50.,100.,50.,50.,50.;", 'P', 2, 3),
-            };
-            ClsIgesDataList list = new ClsIgesDataList();
-            list.Set(lines);
-            ClsIgesDataLists sections = new ClsIgesDataLists();
-            sections.Divide(list);
-            ClsFigList figs = sections.ppList.Analyze();
+                Iges("100,0.,75.,50.,100.,50.,50.,50.;", 'P', 2, 3));
             ClsLine line = Assert.IsType<ClsLine>(figs[0]);
             Assert.Equal(100, line.Ep.x, 6);
             ClsArc arc = Assert.IsType<ClsArc>(figs[1]);

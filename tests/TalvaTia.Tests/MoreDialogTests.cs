@@ -91,6 +91,27 @@ namespace TalvaTia.Tests
             ClsDataBase02 entry = Assert.Single(back.Cast());
             Assert.Equal("A01", entry.Code);
             Assert.Single(entry.dList);
+
+            // Reopened: an entry inserted above the highlighted A01, then an edit, changes A01 and keeps its sub-entry.
+            f = new FormDataBase02 { strFlnm = "db02.txt", strPath = dir };
+            using (Ui.Shown(f))
+            {
+                Ui.Get<ListView>(f, "listView1").Items[0].Selected = true;
+                Application.DoEvents();
+                Ui.Get<TextBox>(f, "tb02").Text = "B01";
+                Ui.Get<TextBox>(f, "tb03").Text = "Other";
+                Ui.Click(f, "CmdINS_Click");
+                Ui.Get<TextBox>(f, "tb02").Text = "A02";
+                Ui.Get<TextBox>(f, "tb03").Text = "Maker";
+                Ui.Click(f, "CmdEDIT_Click");
+                Ui.Click(f, "CmdOK_Click");
+            }
+            back = new ClsDataBase02List { strFlnm = "db02.txt" };
+            back.Load(dir);
+            // Only entries with sub-entries are written, so B01 is not in the file.
+            entry = Assert.Single(back.Cast());
+            Assert.Equal("A02", entry.Code);
+            Assert.Single(entry.dList);
         }
 
         [Fact]
