@@ -9,12 +9,12 @@ using Xunit;
 
 namespace TalvaTia.Tests
 {
-    /// <summary>NC text, web files and pocket rows after the mends of issue 36.</summary>
-    public class MendsHTests : IDisposable
+    /// <summary>NC text (variables, repeat counts, taper codes), web files and pocket rows.</summary>
+    public class NcWebPocketTests : IDisposable
     {
-        readonly string dir = Path.Combine(Path.GetTempPath(), "talvatia-mendsh-" + Guid.NewGuid().ToString("N"));
+        readonly string dir = Path.Combine(Path.GetTempPath(), "talvatia-ncwebpocket-" + Guid.NewGuid().ToString("N"));
 
-        public MendsHTests() { Directory.CreateDirectory(dir); }
+        public NcWebPocketTests() { Directory.CreateDirectory(dir); }
         public void Dispose() { Directory.Delete(dir, true); }
 
         [Fact]
