@@ -16,12 +16,12 @@ using Xunit;
 namespace TalvaTia.Tests
 {
     /// <summary>List printing, the two-level list, dimension, steel-section and print-layout dialogs.</summary>
-    public class MoreDialogTests : IDisposable
+    public class ListAndDrawingDialogTests : IDisposable
     {
-        readonly string dir = Path.Combine(Path.GetTempPath(), "talvatia-ui2-" + Guid.NewGuid().ToString("N"));
+        readonly string dir = Path.Combine(Path.GetTempPath(), "talvatia-listdraw-" + Guid.NewGuid().ToString("N"));
         readonly string oldDir = Environment.CurrentDirectory;
 
-        public MoreDialogTests()
+        public ListAndDrawingDialogTests()
         {
             Directory.CreateDirectory(dir);
             Environment.CurrentDirectory = dir;
