@@ -157,10 +157,10 @@ namespace TalvaTia.Tests
             Assert.EndsWith(",1500", f.strRet);
             ClsSteelH h = new ClsSteelH();
             h.Set(f.strRet);
-            ClsTalvaBounds(h.GetFigList(), h.Vb, h.Va);
+            AssertWidthAndHeight(h.GetFigList(), h.Vb, h.Va);
         }
 
-        static void ClsTalvaBounds(ClsFigList figs, double w, double hgt)
+        static void AssertWidthAndHeight(ClsFigList figs, double w, double hgt)
         {
             TalvaTia.SET.ClsMaxMin mm = figs.GetMaxMin();
             Assert.Equal(w, mm.Max.x - mm.Min.x, 6);
