@@ -668,7 +668,7 @@ namespace TalvaTia.FigList
             // Only the figures returned for g_iFine are searched, and each element is cast to
             // ClsLine, so this list must hold lines only.
             ClsFigList vec = vecFigElm.GetSearchFig(g_iFine);
-            ClsFigList vecTri欲 = new ClsFigList();
+            ClsFigList vecTri = new ClsFigList();
 
             int n = vec.Count;
             for (int k = n - 1; k >= 0; k--)
@@ -682,7 +682,7 @@ namespace TalvaTia.FigList
 
                 if (j > 0)
                 {
-                    vecTri欲.Add(vv);
+                    vecTri.Add(vv);
                     ((ArrayList)vec).Remove(vv);
                     k = vec.Count;
                     // Whichever endpoint is away from the current search point becomes the next
@@ -703,21 +703,21 @@ namespace TalvaTia.FigList
                 }
             }
 
-            if (vecTri欲.Count > 0)
+            if (vecTri.Count > 0)
             {
-                vecTri欲.Draw(Gp, Csd, CLayer, -1);
+                vecTri.Draw(Gp, Csd, CLayer, -1);
                 vec.Draw(Gp, Csd, CLayer, 0);
             }
 
             if (cf > 0)
             {
-                n = vecTri欲.Count;
+                n = vecTri.Count;
                 // Exactly three chained lines are needed. Their endpoints are reduced by Seiri,
                 // and only three distinct corners are accepted.
                 if (n == 3)
                 {
                     ClsXYZList pPoList = new ClsXYZList();
-                    foreach (object o1 in vecTri欲)
+                    foreach (object o1 in vecTri)
                     {
                         ClsLine vv = (ClsLine)o1;
                         pPoList.Add(vv);
