@@ -132,7 +132,7 @@ namespace TalvaTia.ClsDateTime
         /// <summary>
         /// 32 slots so that index 31 is valid.
         /// </summary>
-        public int[] Day = new int[32];
+        public int[] Day = new int[DataMax];
 //-----
         public ClsDay()
         {
