@@ -36,13 +36,13 @@ namespace TalvaTia.AscText
                     clsEm.Load(strData);
                     switch( clsEm.FigType )
                     {
-                        case 200:
+                        case ClsElmType.Fig_LINE:
                             ClsAscTextLine clsLn = new ClsAscTextLine();
                             clsLn.Set(strData);
                             ClsLine line = clsLn.GetLine();
                             FigList.Add(line);
                             break;
-                        case 300:
+                        case ClsElmType.Fig_ARC:
                             ClsAscTextArc clsAc = new ClsAscTextArc();
                             clsAc.Set(strData);
                             ClsArc arc = clsAc.GetArc();

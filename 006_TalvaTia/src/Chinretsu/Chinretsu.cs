@@ -45,9 +45,9 @@ namespace TalvaTia.Chinretsu
 				public void Init()
 				{
 						Em.Init();
-						// 700 is the figure type every display fixture carries; Set and both
+						// Fig_Tana is the figure type every display fixture carries; Set and both
 						// loaders write it again after copying Em.
-						Em.FigType = 700;
+						Em.FigType = ClsElmType.Fig_Tana;
 						Depth = 0;
 						Width = 0;
 						Angle = 0;
@@ -71,7 +71,7 @@ namespace TalvaTia.Chinretsu
 						// Init clears TanaList, so a fixture set this way starts with no shelves.
 						Init();
 						Em.Set( em );
-						Em.FigType = 700;
+						Em.FigType = ClsElmType.Fig_Tana;
 						Pos.Set( pp );
 						Depth = ly;
 						Width = lx;
@@ -93,7 +93,7 @@ namespace TalvaTia.Chinretsu
 						// rather than adding to shelves already held.
 						Init();
 						Em.Set( obj.Em );
-						Em.FigType = 700;
+						Em.FigType = ClsElmType.Fig_Tana;
 						Pos.Set( obj.Pos );
 						Depth = obj.Depth;
 						Width = obj.Width;
@@ -189,7 +189,7 @@ namespace TalvaTia.Chinretsu
 						string str = (string)strList[0];
 						if( str.StartsWith( "TanaDai" ) ) {
 								Em.Init();
-								Em.FigType = 700;
+								Em.FigType = ClsElmType.Fig_Tana;
 								Pos.Load( 0, str );
 								// Position takes comma fields 2 to 4, so depth, width, angle and
 								// name sit at 5, 6, 7 and 8.

@@ -32,7 +32,7 @@ namespace TalvaTia.DXF
         public void Init()
         {
             Em.Init();
-            Em.FigType = 300;    // arc
+            Em.FigType = SET.ClsElmType.Fig_ARC;    // arc
             Cp.Init();
             Sp.Init();
             Ep.Init();

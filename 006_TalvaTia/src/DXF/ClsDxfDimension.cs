@@ -31,7 +31,7 @@ namespace TalvaTia.DXF
         {
             Name = "";
             Em.Init();                              // element
-            Em.FigType = 500;                       // Free Dimension
+            Em.FigType = ClsElmType.Fig_DIM;                       // Free Dimension
             vs = 0;                                 //
             th = 0;                                 // angle for linear dimension
             // Fresh points each time, so a repeat Init does not share points with earlier output.

@@ -94,8 +94,8 @@ namespace TalvaTia.DXF
                 Fig.ClsXYZ ep = (TalvaTia.Fig.ClsXYZ)pList[n + 1];
                 Fig.ClsLine line = new Fig.ClsLine();
                 line.Em.Set(this.Em);
-                // FigType is forced to 200 after copying Em, the same value ClsDxfLine.Init sets.
-                line.Em.FigType = 200;
+                // FigType is forced to Fig_LINE after copying Em, the same value ClsDxfLine.Init sets.
+                line.Em.FigType = SET.ClsElmType.Fig_LINE;
                 line.Set(sp, ep);
                 list.Add(line);
             }

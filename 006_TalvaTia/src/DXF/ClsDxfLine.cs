@@ -22,9 +22,9 @@ namespace TalvaTia.DXF
         public void Init()
         {
             this.Em.Init();
-            // Set to 200 after Em.Init, so every line read from the file carries the same figure
+            // Set to Fig_LINE after Em.Init, so every line read from the file carries the same figure
             // type as leader segments.
-            this.Em.FigType = 200;
+            this.Em.FigType = SET.ClsElmType.Fig_LINE;
             this.Sp.Init();
             this.Ep.Init();
         }

@@ -143,7 +143,7 @@ namespace TalvaTia.DXF
 			object obj =new object();
 			if(pA.l == 0) {
 				ClsLine oLine = new ClsLine();
-				Em.FigType = 200;
+				Em.FigType = SET.ClsElmType.Fig_LINE;
 				
 				oLine.Em.Set(Em);
 				oLine.Sp.Set(pA.getXYZ());

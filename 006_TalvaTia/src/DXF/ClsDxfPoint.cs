@@ -12,7 +12,7 @@ namespace TalvaTia.DXF
 		}
 		public void Init() {
 			Em.Init();
-			Em.FigType = 100;
+			Em.FigType = SET.ClsElmType.Fig_POINT;
 			Sp.Init();
 		}
 		public void Set(ClsDxfPoint obj) {

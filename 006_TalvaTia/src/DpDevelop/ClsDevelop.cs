@@ -267,11 +267,11 @@ namespace TalvaTia.DpDevelop
 			l2w.Set(o3);
 			// 設置したゼロ点から直線を見る
 			ClsElm cElm=new ClsElm();
-			cElm.FigType=200;
+			cElm.FigType=ClsElmType.Fig_LINE;
 			cElm.LineWidth=2;
 			cElm.LineType=0;
 			ClsElm cElmOut=new ClsElm();
-			cElmOut.FigType=200;
+			cElmOut.FigType=ClsElmType.Fig_LINE;
 			cElmOut.LineWidth=1;
 			cElmOut.LineType=2;
 			ClsLine dLine   = new ClsLine(cElm,o,o3);

@@ -358,12 +358,12 @@ namespace TalvaTia.DpDevelop
             ps.Set(o2);
 
             SET.ClsElm formElm = new SET.ClsElm();
-            formElm.FigType = 200;
+            formElm.FigType = ClsElmType.Fig_LINE;
             formElm.LineWidth = 2;
             formElm.LineType = 0;
 
             SET.ClsElm eFormElm = new SET.ClsElm();
-            eFormElm.FigType = 200;
+            eFormElm.FigType = ClsElmType.Fig_LINE;
             eFormElm.LineWidth = 1;
             eFormElm.LineType = 2;
 

@@ -24,8 +24,8 @@ namespace TalvaTia.Electric
         public void Init()
         {
             Em.Init();
-            // Type code 702 marks a branch, while ClsNode uses 701.
-            Em.FigType = 702;
+            // Type code Fig_Branch marks a branch, while ClsNode uses Fig_Node.
+            Em.FigType = SET.ClsElmType.Fig_Branch;
 
             Sp.Init();
             Ap.Init();
@@ -102,7 +102,7 @@ namespace TalvaTia.Electric
             Em.Init();
             // FigType is set here, not in Init, so a node built with the constructor alone keeps
             // the type code from Em.Init.
-            Em.FigType = 701;
+            Em.FigType = SET.ClsElmType.Fig_Node;
 
             Arc.Set(pp, rr);
 

@@ -109,7 +109,7 @@ namespace TalvaTia.Fig
                 ClsLine Line = new ClsLine(sp, ep);
                 ClsElm Elm = new ClsElm();
                 Elm.Set(Em);
-                Elm.FigType = 200;
+                Elm.FigType = ClsElmType.Fig_LINE;
                 Line.Set(Elm);
                 Figlist.Add(Line);
             }
@@ -151,7 +151,7 @@ namespace TalvaTia.Fig
                 ClsArc Arc = new ClsArc();
                 ClsElm Elm = new ClsElm();
                 Elm.Set(Em);
-                Elm.FigType = 300;
+                Elm.FigType = ClsElmType.Fig_ARC;
                 Arc.Arc3p(sp, mp, ep);
                 Arc.Set(Elm);
                 Figlist.Add(Arc);
@@ -180,7 +180,7 @@ namespace TalvaTia.Fig
             Affine.SetPararell(Cp);
             ClsElm Elm = new ClsElm();
             Elm.Set(Em);
-            Elm.FigType = 300;
+            Elm.FigType = ClsElmType.Fig_ARC;
 
             // Four-centre approximation: two small arcs at the major-axis ends and two large arcs
             // at the minor-axis ends, with centres mirrored through Cp.

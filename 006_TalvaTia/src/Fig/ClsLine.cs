@@ -63,7 +63,7 @@ namespace TalvaTia.Fig
         public void Init()
         {
             Em.Init();
-            Em.FigType = 200;
+            Em.FigType = ClsElmType.Fig_LINE;
             Sp.Init();
             Ep.Init();
             Ch = 0.0;
@@ -195,7 +195,7 @@ namespace TalvaTia.Fig
         }
         public void Set(ClsSetData obj)
         {
-            Em.FigType = 200;
+            Em.FigType = ClsElmType.Fig_LINE;
             Em.FigColor = obj.LineCol;
             Em.Layer = obj.Layer;
             Em.LineType = obj.LineType;
@@ -217,7 +217,7 @@ namespace TalvaTia.Fig
         }
         public string Save()
         {
-            Em.FigType = 200;
+            Em.FigType = ClsElmType.Fig_LINE;
             string stB3 = Em.ToString() + ",";
             stB3 += Sp.toString() + ",";
             stB3 += Ep.toString() + ",";
@@ -247,7 +247,7 @@ namespace TalvaTia.Fig
         /// </summary>
         public void Save(BinaryWriter obj)
         {
-            Em.FigType = 200;
+            Em.FigType = ClsElmType.Fig_LINE;
             Em.Save(obj);
             Sp.Save(obj);
             Ep.Save(obj);

@@ -68,8 +68,8 @@ namespace TalvaTia.Fig
         public void Init()
         {
             Em.Init();
-            // Type code 100 marks a point. Set(ClsPoint) forces it again after copying Em.
-            Em.FigType = 100;
+            // Type code Fig_POINT marks a point. Set(ClsPoint) forces it again after copying Em.
+            Em.FigType = ClsElmType.Fig_POINT;
             Sp.Init();
             tp = 0;
             NcStr = "";
@@ -135,7 +135,7 @@ namespace TalvaTia.Fig
         public void Set(ClsPoint Dat)
         {
             Em.Set(Dat.Em);
-            Em.FigType = 100;
+            Em.FigType = ClsElmType.Fig_POINT;
             Sp.Set(Dat.Sp);
             tp = Dat.tp;
             NcStr = Dat.NcStr;

@@ -42,8 +42,8 @@ namespace TalvaTia.Fig
         public void Init()
         {
             Em.Init();
-            // 250 marks this element as a rectangle; every setter that resets Em assigns it again.
-            Em.FigType = 250;
+            // Fig_SQUARE marks this element as a rectangle; every setter that resets Em assigns it again.
+            Em.FigType = ClsElmType.Fig_SQUARE;
 
             Sp.Init();
             Ep.Init();
@@ -61,7 +61,7 @@ namespace TalvaTia.Fig
         {
             Em.Init();
             Em.Set(em);
-            Em.FigType = 250;
+            Em.FigType = ClsElmType.Fig_SQUARE;
 
             Sp.Set(sp);
 
@@ -88,7 +88,7 @@ namespace TalvaTia.Fig
         public void Set(ClsXYZ sp, ClsXYZ ep, int col)
         {
             Em.Init();
-            Em.FigType = 250;
+            Em.FigType = ClsElmType.Fig_SQUARE;
             // Element settings are reset first, so only the colour comes from the caller and the
             // rest stay at their initial values.
             Em.FigColor = col;
@@ -118,7 +118,7 @@ namespace TalvaTia.Fig
             // are set to two opposite corners.
             Em.Init();
             Em.Set(em);
-            Em.FigType = 250;
+            Em.FigType = ClsElmType.Fig_SQUARE;
 
             double th1 = th + Math.PI / 2;
 

@@ -35,7 +35,7 @@ namespace TalvaTia.Fig{
         /// </summary>
         public void Init() {
             Em.Init();
-            Em.FigType = 400;
+            Em.FigType = ClsElmType.Fig_TEXT;
             Sp.Init();
             Ft = new Font("Arial", 11);
             Bs = new SolidBrush(Color.Black);

@@ -60,7 +60,7 @@ namespace TalvaTia.Fig
         public void Init()
         {
             Em.Init();
-            Em.FigType = 401;
+            Em.FigType = ClsElmType.Fig_TEXT2;
 
             Sp.Init();
             Ft = new Font("Arial", 11);

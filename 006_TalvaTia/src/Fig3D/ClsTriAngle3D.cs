@@ -41,9 +41,9 @@ namespace TalvaTia.Fig3D {
         }
         public String Save2() {
             this.Em.Init();
-            // 1100 is the figure type written for triangles in both the element-header text form
+            // Fig_TRIANGLE is the figure type written for triangles in both the element-header text form
             // and the binary form.
-            this.Em.FigType = 1100;
+            this.Em.FigType = ClsElmType.Fig_TRIANGLE;
             this.Em.FigColor = this.Col;
             String str = Em.Save() + ",";
             str += this.Pa.toString() + ",";
@@ -55,7 +55,7 @@ namespace TalvaTia.Fig3D {
         // Save
         public void Save( BinaryWriter obj ) {
             Em.Init();
-            Em.FigType = 1100;
+            Em.FigType = ClsElmType.Fig_TRIANGLE;
             Em.FigColor = Col;
 
             Em.Save( obj );

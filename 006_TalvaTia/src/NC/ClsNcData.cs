@@ -129,7 +129,7 @@ namespace TalvaTia.NC {
 
             Em.Init();
             Em.FigColor = 20;
-            Em.FigType = 600;
+            Em.FigType = ClsElmType.Fig_NCDT;
 
             Org.Init();
             Sp.Init();

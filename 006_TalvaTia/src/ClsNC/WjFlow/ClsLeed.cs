@@ -51,7 +51,7 @@ namespace TalvaTia.ClsNC.WjFlow
         public void Set(ClsLeed obj)
         {
             Em.Set(obj.Em);
-            Em.FigType = 710;
+            Em.FigType = ClsElmType.Fig_WjLeed;
             Em.FigColor = 2;
 
             Sp.Set(obj.Sp);
@@ -80,7 +80,7 @@ namespace TalvaTia.ClsNC.WjFlow
         /// </summary>
         public void Set(int CkIO, int CkLA, double ang, double len, ClsXYZ pp)
         {
-            Em.FigType = 710;
+            Em.FigType = ClsElmType.Fig_WjLeed;
             Em.FigColor = 2;
 
             io = CkIO;
@@ -134,14 +134,14 @@ namespace TalvaTia.ClsNC.WjFlow
         /// </summary>
         public void SetArc(int CkIO, ClsXYZ pa, ClsXYZ pb)
         {
-            Em.FigType = 710;
+            Em.FigType = ClsElmType.Fig_WjLeed;
             Em.FigColor = 2;
 
             io = CkIO;
             la = 0;
 
             Arc.Em.Set(Em);
-            Arc.Em.FigType = 300;
+            Arc.Em.FigType = ClsElmType.Fig_ARC;
             Sp.Set(pa);
             Cp.Set(pb);
             ClsLine Lp = new ClsLine(Sp, Cp);
@@ -163,7 +163,7 @@ namespace TalvaTia.ClsNC.WjFlow
         }
         public void SetLine(int CkIO, ClsXYZ pa, ClsXYZ pb)
         {
-            Em.FigType = 710;
+            Em.FigType = ClsElmType.Fig_WjLeed;
             Em.FigColor = 2;
 
             io = CkIO;
@@ -173,7 +173,7 @@ namespace TalvaTia.ClsNC.WjFlow
             Ep.Set(pb);
 
             Line.Em.Set(Em);
-            Line.Em.FigType = 200;
+            Line.Em.FigType = ClsElmType.Fig_LINE;
             Line.Set(Sp, Ep);
         }
         /// <summary>
@@ -185,13 +185,13 @@ namespace TalvaTia.ClsNC.WjFlow
             if (la == 1)
             {
                 Line.Em.Set(Em);
-                Line.Em.FigType = 200;
+                Line.Em.FigType = ClsElmType.Fig_LINE;
                 Line.Set(Sp, Ep);
             }
             else
             {
                 Arc.Em.Set(Em);
-                Arc.Em.FigType = 300;
+                Arc.Em.FigType = ClsElmType.Fig_ARC;
                 Arc.Set(Cp, rl, Sp, Ep);
                 // Lead-out arcs are built with their ends swapped to match how Set builds them.
                 if(io==0) Arc.Set(Cp, rl, Ep, Sp);
@@ -500,7 +500,7 @@ namespace TalvaTia.ClsNC.WjFlow
         public string Save()
         {
             string Line;
-            Em.FigType = 710;
+            Em.FigType = ClsElmType.Fig_WjLeed;
             Line = Em.ToString() + ",";
             Line += io.ToString() + ",";
             Line += la.ToString() + ",";
@@ -537,7 +537,7 @@ namespace TalvaTia.ClsNC.WjFlow
         }
         public void Save( BinaryWriter obj )
         {
-            Em.FigType = 710;
+            Em.FigType = ClsElmType.Fig_WjLeed;
             Em.Save( obj );
             obj.Write( io );
             obj.Write( la );
