@@ -355,8 +355,7 @@ namespace TalvaTia.Pocket {
         }
 
         private bool HasOffsetCrossPoint(object objA, object objB) {
-            ClsCrossPoints crsPn = ClsFigA.GetFigCrossPoint(objA, objB);
-            return crsPn.cf > 0;
+            return ClsFigA.GetFigCrossPoint(objA, objB).cf > 0;
         }
 
         public void Draw(Graphics Gp , ClsSetData Csd , ClsLayer CLayer ,int col , int width) {
