@@ -638,20 +638,17 @@ namespace PrjStaff2.Jidouteate
 			Set_SubRows(ChildRows, vScrollBar1.Value);
 		}
 
-		private async void Cmd_Print_Click(object sender, EventArgs e)
+		private void Cmd_Print_Click(object sender, EventArgs e)
 		{
 			// The print screen is made on the screen's own thread: under Mono a form made on a
 			// worker thread cannot be shown.
-			FormJidouteatePrint frm = null;
+			FormJidouteatePrint frm = new FormJidouteatePrint()
 			{
-				frm = new FormJidouteatePrint()
-				{
-					SyokuinID = bindingSource_Syokuin.Current == null ?  null : ((System.Data.DataRowView)bindingSource_Syokuin.Current).Row["SyokuinID"].ToString(),
-					dataTable_Syokuin = this.dataTable_Syokuin,
-					dataTable = this.dataTable,
-					Year = this.Year
-				};
-			}
+				SyokuinID = bindingSource_Syokuin.Current == null ?  null : ((System.Data.DataRowView)bindingSource_Syokuin.Current).Row["SyokuinID"].ToString(),
+				dataTable_Syokuin = this.dataTable_Syokuin,
+				dataTable = this.dataTable,
+				Year = this.Year
+			};
 			frm.ShowDialog();
 			frm.Dispose();
 
