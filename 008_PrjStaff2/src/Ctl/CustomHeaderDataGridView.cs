@@ -151,9 +151,9 @@ namespace PrjStaff2.Ctl
                 }
             }
             TextFormatFlags flags = TextFormatFlags.EndEllipsis | (wrap == DataGridViewTriState.True ? TextFormatFlags.WordBreak : TextFormatFlags.SingleLine);
-            string a = align.ToString();
-            flags |= a.StartsWith("Top") ? TextFormatFlags.Top : a.StartsWith("Bottom") ? TextFormatFlags.Bottom : TextFormatFlags.VerticalCenter;
-            flags |= a.EndsWith("Left") ? TextFormatFlags.Left : a.EndsWith("Right") ? TextFormatFlags.Right : TextFormatFlags.HorizontalCenter;
+            string alignName = align.ToString();
+            flags |= alignName.StartsWith("Top") ? TextFormatFlags.Top : alignName.StartsWith("Bottom") ? TextFormatFlags.Bottom : TextFormatFlags.VerticalCenter;
+            flags |= alignName.EndsWith("Left") ? TextFormatFlags.Left : alignName.EndsWith("Right") ? TextFormatFlags.Right : TextFormatFlags.HorizontalCenter;
             TextRenderer.DrawText(g, text, font ?? Font, rect, fore.IsEmpty ? ForeColor : fore, flags);
         }
     }
