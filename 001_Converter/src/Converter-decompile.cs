@@ -4,7 +4,6 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using System.Configuration;
 using System.Data;
-using System.Data.Common;
 using System.Data.SQLite;
 using System.Diagnostics;
 using System.Globalization;
@@ -75,7 +74,7 @@ namespace Converter.Properties
 	[CompilerGenerated]
 	internal sealed class Settings : ApplicationSettingsBase
 	{
-		private static Settings defaultInstance = (Settings)(object)SettingsBase.Synchronized((SettingsBase)(object)new Settings());
+		private static Settings defaultInstance = (Settings)SettingsBase.Synchronized(new Settings());
 
 		public static Settings Default => defaultInstance;
 	}
@@ -105,7 +104,7 @@ namespace Converter.Ini
 				XmlSerializer xmlSerializer = new XmlSerializer(typeof(ClsIniSettings));
 				FileStream fileStream = new FileStream(fileName, FileMode.Open);
 				appSettings = (ClsIniSettings)xmlSerializer.Deserialize(fileStream);
-				((Stream)fileStream).Close();
+				fileStream.Close();
 				appSettings.flg = true;
 			}
 			catch (Exception ex)
@@ -243,19 +242,19 @@ namespace Converter.DB
 				return true;
 			}
 			SQLiteCommand sQLiteCommand = new SQLiteCommand(ClsDB.cn_New);
-			((DbCommand)sQLiteCommand).CommandText = "DELETE FROM " + ((DataTable)dataTable).TableName + ";";
+			sQLiteCommand.CommandText = "DELETE FROM " + dataTable.TableName + ";";
 			using (SQLiteCommand sQLiteCommand2 = sQLiteCommand)
 			{
 				try
 				{
-					Console.WriteLine(((DbCommand)sQLiteCommand2).CommandText.ToString());
-					Console.WriteLine(((DbCommand)sQLiteCommand2).ExecuteNonQuery().ToString());
+					Console.WriteLine(sQLiteCommand2.CommandText.ToString());
+					Console.WriteLine(sQLiteCommand2.ExecuteNonQuery().ToString());
 				}
 				catch (SQLiteException ex)
 				{
-					bgWorker.ReportProgress(0, (object)"");
-					bgWorker.ReportProgress(0, (object)"--レコード削除処理--");
-					bgWorker.ReportProgress(0, (object)((Exception)ex).Message);
+					bgWorker.ReportProgress(0, "");
+					bgWorker.ReportProgress(0, "--レコード削除処理--");
+					bgWorker.ReportProgress(0, ex.Message);
 					return false;
 				}
 			}
@@ -270,22 +269,22 @@ namespace Converter.DB
 			}
 			using (SQLiteCommand sQLiteCommand = new SQLiteCommand(ClsDB.cn_New))
 			{
-				foreach (DataRow row in ((DataTable)dataTable).Rows)
+				foreach (DataRow row in dataTable.Rows)
 				{
 					if (row.RowState != DataRowState.Added)
 					{
 						continue;
 					}
-					((DbCommand)sQLiteCommand).CommandText = "INSERT INTO " + ((DataTable)dataTable).TableName + " (" + string.Join(",", ClsDB.Get_FieldNames((DataTable)dataTable)) + ") VALUES (" + ClsDB.Get_Values(row, Name_Flag: false, ClsDB.Get_FieldNames((DataTable)dataTable)) + ")";
+					sQLiteCommand.CommandText = "INSERT INTO " + dataTable.TableName + " (" + string.Join(",", ClsDB.Get_FieldNames(dataTable)) + ") VALUES (" + ClsDB.Get_Values(row, Name_Flag: false, ClsDB.Get_FieldNames(dataTable)) + ")";
 					try
 					{
-						((DbCommand)sQLiteCommand).ExecuteNonQuery();
+						sQLiteCommand.ExecuteNonQuery();
 					}
 					catch (SQLiteException ex)
 					{
-						bgWorker.ReportProgress(0, (object)"");
-						bgWorker.ReportProgress(0, (object)"--レコード登録処理--");
-						bgWorker.ReportProgress(0, (object)((Exception)ex).Message);
+						bgWorker.ReportProgress(0, "");
+						bgWorker.ReportProgress(0, "--レコード登録処理--");
+						bgWorker.ReportProgress(0, ex.Message);
 						return false;
 					}
 				}
@@ -393,8 +392,8 @@ namespace Converter.DB
 				sQLiteConnectionStringBuilder.DataSource = StaticDB.DBPathName;
 				break;
 			}
-			Console.WriteLine(((DbConnectionStringBuilder)sQLiteConnectionStringBuilder).ToString());
-			return ((object)sQLiteConnectionStringBuilder).ToString();
+			Console.WriteLine(sQLiteConnectionStringBuilder.ToString());
+			return sQLiteConnectionStringBuilder.ToString();
 		}
 
 		public static DataTable SelectDB_Schema(DBVersion dBVersion, DBName dBName, bool rowid_Flag = false)
@@ -416,19 +415,19 @@ namespace Converter.DB
 			};
 			try
 			{
-				using (SQLiteDataAdapter sQLiteDataAdapter = new SQLiteDataAdapter(((DbCommand)sQLiteCommand).CommandText, sQLiteConnection))
+				using (SQLiteDataAdapter sQLiteDataAdapter = new SQLiteDataAdapter(sQLiteCommand.CommandText, sQLiteConnection))
 				{
-					((DbDataAdapter)sQLiteDataAdapter).Fill(dataTable);
+					sQLiteDataAdapter.Fill(dataTable);
 				}
 			}
 			finally
 			{
 				if (sQLiteCommand != null)
 				{
-					((IDisposable)sQLiteCommand).Dispose();
+					sQLiteCommand.Dispose();
 				}
 			}
-			((DataTable)dataTable).TableName = DBName_Str[(int)dBName];
+			dataTable.TableName = DBName_Str[(int)dBName];
 			return dataTable;
 		}
 
@@ -458,12 +457,12 @@ namespace Converter.DB
 			}
 			DataTable dataTable = new DataTable();
 			SQLiteCommand sQLiteCommand = new SQLiteCommand();
-			((DbCommand)sQLiteCommand).CommandText = SQL;
+			sQLiteCommand.CommandText = SQL;
 			using (SQLiteCommand sQLiteCommand2 = sQLiteCommand)
 			{
-				using (SQLiteDataAdapter sQLiteDataAdapter = new SQLiteDataAdapter(((DbCommand)sQLiteCommand2).CommandText, sQLiteConnection))
+				using (SQLiteDataAdapter sQLiteDataAdapter = new SQLiteDataAdapter(sQLiteCommand2.CommandText, sQLiteConnection))
 				{
-					((DbDataAdapter)sQLiteDataAdapter).Fill(dataTable);
+					sQLiteDataAdapter.Fill(dataTable);
 				}
 			}
 			return dataTable;
@@ -493,15 +492,15 @@ namespace Converter.DB
 				SQLiteConnectionStringBuilder sQLiteConnectionStringBuilder = new SQLiteConnectionStringBuilder();
 				sQLiteConnectionStringBuilder.DataSource = File_Name;
 				DataTable dataTable = new DataTable();
-				using (SQLiteConnection sQLiteConnection = new SQLiteConnection(((object)sQLiteConnectionStringBuilder).ToString()))
+				using (SQLiteConnection sQLiteConnection = new SQLiteConnection(sQLiteConnectionStringBuilder.ToString()))
 				{
 					SQLiteCommand sQLiteCommand = new SQLiteCommand();
-					((DbCommand)sQLiteCommand).CommandText = "select name from sqlite_master where type='table';";
+					sQLiteCommand.CommandText = "select name from sqlite_master where type='table';";
 					using (SQLiteCommand sQLiteCommand2 = sQLiteCommand)
 					{
-						using (SQLiteDataAdapter sQLiteDataAdapter = new SQLiteDataAdapter(((DbCommand)sQLiteCommand2).CommandText, sQLiteConnection))
+						using (SQLiteDataAdapter sQLiteDataAdapter = new SQLiteDataAdapter(sQLiteCommand2.CommandText, sQLiteConnection))
 						{
-							((DbDataAdapter)sQLiteDataAdapter).Fill(dataTable);
+							sQLiteDataAdapter.Fill(dataTable);
 						}
 					}
 				}
@@ -512,7 +511,7 @@ namespace Converter.DB
 			}
 			catch (SQLiteException ex)
 			{
-				Console.WriteLine(((Exception)ex).ToString());
+				Console.WriteLine(ex.ToString());
 				return false;
 			}
 			return true;
@@ -525,7 +524,7 @@ namespace Converter.DB
 				return null;
 			}
 			List<string> list = new List<string>();
-			foreach (DataColumn column in ((DataTable)dataTable).Columns)
+			foreach (DataColumn column in dataTable.Columns)
 			{
 				list.Add(column.ColumnName);
 			}
