@@ -243,12 +243,12 @@ namespace Converter.DB
 			}
 			SQLiteCommand sQLiteCommand = new SQLiteCommand(ClsDB.cn_New);
 			sQLiteCommand.CommandText = "DELETE FROM " + dataTable.TableName + ";";
-			using (SQLiteCommand sQLiteCommand2 = sQLiteCommand)
+			using (sQLiteCommand)
 			{
 				try
 				{
-					Console.WriteLine(sQLiteCommand2.CommandText.ToString());
-					Console.WriteLine(sQLiteCommand2.ExecuteNonQuery().ToString());
+					Console.WriteLine(sQLiteCommand.CommandText.ToString());
+					Console.WriteLine(sQLiteCommand.ExecuteNonQuery().ToString());
 				}
 				catch (SQLiteException ex)
 				{
@@ -458,9 +458,9 @@ namespace Converter.DB
 			DataTable dataTable = new DataTable();
 			SQLiteCommand sQLiteCommand = new SQLiteCommand();
 			sQLiteCommand.CommandText = SQL;
-			using (SQLiteCommand sQLiteCommand2 = sQLiteCommand)
+			using (sQLiteCommand)
 			{
-				using (SQLiteDataAdapter sQLiteDataAdapter = new SQLiteDataAdapter(sQLiteCommand2.CommandText, sQLiteConnection))
+				using (SQLiteDataAdapter sQLiteDataAdapter = new SQLiteDataAdapter(sQLiteCommand.CommandText, sQLiteConnection))
 				{
 					sQLiteDataAdapter.Fill(dataTable);
 				}
@@ -496,9 +496,9 @@ namespace Converter.DB
 				{
 					SQLiteCommand sQLiteCommand = new SQLiteCommand();
 					sQLiteCommand.CommandText = "select name from sqlite_master where type='table';";
-					using (SQLiteCommand sQLiteCommand2 = sQLiteCommand)
+					using (sQLiteCommand)
 					{
-						using (SQLiteDataAdapter sQLiteDataAdapter = new SQLiteDataAdapter(sQLiteCommand2.CommandText, sQLiteConnection))
+						using (SQLiteDataAdapter sQLiteDataAdapter = new SQLiteDataAdapter(sQLiteCommand.CommandText, sQLiteConnection))
 						{
 							sQLiteDataAdapter.Fill(dataTable);
 						}
@@ -561,7 +561,6 @@ namespace Converter.DB
 				{
 				case "DateTime":
 				{
-					List<string> list3 = list2;
 					string text;
 					if (!Name_Flag)
 					{
@@ -572,12 +571,11 @@ namespace Converter.DB
 						string rowName = item.RowName;
 						text = rowName + " = ";
 					}
-					list3.Add(text + ((item.data == null) ? "null" : ("'" + ((DateTime)item.data).ToSQLiteDateString() + "'")));
+					list2.Add(text + ((item.data == null) ? "null" : ("'" + ((DateTime)item.data).ToSQLiteDateString() + "'")));
 					break;
 				}
 				case "String":
 				{
-					List<string> list5 = list2;
 					string text3;
 					if (!Name_Flag)
 					{
@@ -588,13 +586,12 @@ namespace Converter.DB
 						string rowName = item.RowName;
 						text3 = rowName + " = ";
 					}
-					list5.Add(text3 + ((item.data == null) ? "null" : ("'" + item.data.ToString().Replace("'", "''") + "'")));
+					list2.Add(text3 + ((item.data == null) ? "null" : ("'" + item.data.ToString().Replace("'", "''") + "'")));
 					break;
 				}
 				case "Int32":
 				case "Int64":
 				{
-					List<string> list7 = list2;
 					string text5;
 					if (!Name_Flag)
 					{
@@ -605,12 +602,11 @@ namespace Converter.DB
 						string rowName = item.RowName;
 						text5 = rowName + " = ";
 					}
-					list7.Add(text5 + ((item.data == null) ? "null" : item.data.ToString()));
+					list2.Add(text5 + ((item.data == null) ? "null" : item.data.ToString()));
 					break;
 				}
 				case "Double":
 				{
-					List<string> list9 = list2;
 					string text7;
 					if (!Name_Flag)
 					{
@@ -621,12 +617,11 @@ namespace Converter.DB
 						string rowName = item.RowName;
 						text7 = rowName + " = ";
 					}
-					list9.Add(text7 + ((item.data == null) ? "null" : item.data.ToString()));
+					list2.Add(text7 + ((item.data == null) ? "null" : item.data.ToString()));
 					break;
 				}
 				case "Boolean":
 				{
-					List<string> list6 = list2;
 					string text2;
 					if (!Name_Flag)
 					{
@@ -637,7 +632,7 @@ namespace Converter.DB
 						string rowName = item.RowName;
 						text2 = rowName + " = ";
 					}
-					list6.Add(text2 + ((item.data == null) ? "null" : (bool.Parse(item.data.ToString()) ? "1" : "0")));
+					list2.Add(text2 + ((item.data == null) ? "null" : (bool.Parse(item.data.ToString()) ? "1" : "0")));
 					break;
 				}
 				default:
