@@ -228,9 +228,9 @@ namespace Converter.DB
 		{
 			if (dataTable != null)
 			{
-				bool num = DB_Delete(dataTable, bgWorker);
-				bool flag = DB_Insert(dataTable, bgWorker);
-				return num && flag;
+				bool deleted = DB_Delete(dataTable, bgWorker);
+				bool inserted = DB_Insert(dataTable, bgWorker);
+				return deleted && inserted;
 			}
 			return true;
 		}
@@ -550,7 +550,7 @@ namespace Converter.DB
 					});
 				}
 			}
-			List<string> list2 = new List<string>();
+			List<string> values = new List<string>();
 			foreach (rowdata item in list)
 			{
 				if (string.IsNullOrWhiteSpace(item.data.ToString()))
@@ -561,78 +561,78 @@ namespace Converter.DB
 				{
 				case "DateTime":
 				{
-					string text;
+					string namePrefix;
 					if (!Name_Flag)
 					{
-						text = "";
+						namePrefix = "";
 					}
 					else
 					{
 						string rowName = item.RowName;
-						text = rowName + " = ";
+						namePrefix = rowName + " = ";
 					}
-					list2.Add(text + ((item.data == null) ? "null" : ("'" + ((DateTime)item.data).ToSQLiteDateString() + "'")));
+					values.Add(namePrefix + ((item.data == null) ? "null" : ("'" + ((DateTime)item.data).ToSQLiteDateString() + "'")));
 					break;
 				}
 				case "String":
 				{
-					string text3;
+					string namePrefix;
 					if (!Name_Flag)
 					{
-						text3 = "";
+						namePrefix = "";
 					}
 					else
 					{
 						string rowName = item.RowName;
-						text3 = rowName + " = ";
+						namePrefix = rowName + " = ";
 					}
-					list2.Add(text3 + ((item.data == null) ? "null" : ("'" + item.data.ToString().Replace("'", "''") + "'")));
+					values.Add(namePrefix + ((item.data == null) ? "null" : ("'" + item.data.ToString().Replace("'", "''") + "'")));
 					break;
 				}
 				case "Int32":
 				case "Int64":
 				{
-					string text5;
+					string namePrefix;
 					if (!Name_Flag)
 					{
-						text5 = "";
+						namePrefix = "";
 					}
 					else
 					{
 						string rowName = item.RowName;
-						text5 = rowName + " = ";
+						namePrefix = rowName + " = ";
 					}
-					list2.Add(text5 + ((item.data == null) ? "null" : item.data.ToString()));
+					values.Add(namePrefix + ((item.data == null) ? "null" : item.data.ToString()));
 					break;
 				}
 				case "Double":
 				{
-					string text7;
+					string namePrefix;
 					if (!Name_Flag)
 					{
-						text7 = "";
+						namePrefix = "";
 					}
 					else
 					{
 						string rowName = item.RowName;
-						text7 = rowName + " = ";
+						namePrefix = rowName + " = ";
 					}
-					list2.Add(text7 + ((item.data == null) ? "null" : item.data.ToString()));
+					values.Add(namePrefix + ((item.data == null) ? "null" : item.data.ToString()));
 					break;
 				}
 				case "Boolean":
 				{
-					string text2;
+					string namePrefix;
 					if (!Name_Flag)
 					{
-						text2 = "";
+						namePrefix = "";
 					}
 					else
 					{
 						string rowName = item.RowName;
-						text2 = rowName + " = ";
+						namePrefix = rowName + " = ";
 					}
-					list2.Add(text2 + ((item.data == null) ? "null" : (bool.Parse(item.data.ToString()) ? "1" : "0")));
+					values.Add(namePrefix + ((item.data == null) ? "null" : (bool.Parse(item.data.ToString()) ? "1" : "0")));
 					break;
 				}
 				default:
@@ -640,7 +640,7 @@ namespace Converter.DB
 					break;
 				}
 			}
-			return string.Join(",", list2);
+			return string.Join(",", values);
 		}
 	}
 	public enum DBName
