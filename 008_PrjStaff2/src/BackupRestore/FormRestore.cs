@@ -65,10 +65,10 @@ namespace PrjStaff2.BackupRestore
                 switch ( activeControl.Name )
                 {
                     case "Cmd_Enter":
-                        Cmd_Enter_Click( ( object ) activeControl, ( EventArgs ) null );
+                        Cmd_Enter_Click( activeControl, null );
                         return false;
                     case "Cmd_Close":
-                        Cmd_Close_Click( ( object ) activeControl, ( EventArgs ) null );
+                        Cmd_Close_Click( activeControl, null );
                         return false;
                     default:
                         this.ProcessTabKey( ( keyData & Keys.Shift ) != Keys.Shift );
@@ -88,8 +88,7 @@ namespace PrjStaff2.BackupRestore
         {
             if ( Regex.IsMatch( strVal, "^\\\\+" ) )
             {
-                string str1 = Regex.Replace( strVal, "^\\\\+", "" );
-                return "\\\\\\\\" + str1;
+                return "\\\\\\\\" + Regex.Replace( strVal, "^\\\\+", "" );
             }
             return strVal;
         }
@@ -111,8 +110,8 @@ namespace PrjStaff2.BackupRestore
             if ( File.Exists( filename ) )
             {
                 XmlSerializer xmlSerializer = new XmlSerializer( typeof( FormRestore.xmlFolderName ) );
-                StreamReader streamReader = new StreamReader( filename, ( Encoding ) new UTF8Encoding( false ) );
-                this.obj = ( FormRestore.xmlFolderName ) xmlSerializer.Deserialize( ( TextReader ) streamReader );
+                StreamReader streamReader = new StreamReader( filename, new UTF8Encoding( false ) );
+                this.obj = ( FormRestore.xmlFolderName ) xmlSerializer.Deserialize( streamReader );
                 streamReader.Close();
             }
         }
@@ -121,15 +120,15 @@ namespace PrjStaff2.BackupRestore
         {
             if ( string.IsNullOrWhiteSpace( this.tb_FileName.Text ) )
             {
-                int num1 = ( int ) MessageBox.Show( "ファイル名を指定してください。", "情報", MessageBoxButtons.OK, MessageBoxIcon.Asterisk );
+                MessageBox.Show( "ファイル名を指定してください。", "情報", MessageBoxButtons.OK, MessageBoxIcon.Asterisk );
             }
             else if ( !File.Exists( this.NetworkPathCovert( this.tb_FileName.Text ) ) )
             {
-                int num2 = ( int ) MessageBox.Show( "ファイルが見つかりません。", "情報", MessageBoxButtons.OK, MessageBoxIcon.Asterisk );
+                MessageBox.Show( "ファイルが見つかりません。", "情報", MessageBoxButtons.OK, MessageBoxIcon.Asterisk );
             }
             else if ( !ClsBackupRestore.DB_Check( this.tb_FileName.Text ) )
             {
-                int num3 = ( int ) MessageBox.Show( "指定されたファイルは、\n職員システムのデータベースとして有効ではありません。", "情報", MessageBoxButtons.OK, MessageBoxIcon.Asterisk );
+                MessageBox.Show( "指定されたファイルは、\n職員システムのデータベースとして有効ではありません。", "情報", MessageBoxButtons.OK, MessageBoxIcon.Asterisk );
             }
             else
                 ClsBackupRestore.Restore( PrjStaff2.Ini.StaticDB.DBPathName, this.tb_FileName.Text );

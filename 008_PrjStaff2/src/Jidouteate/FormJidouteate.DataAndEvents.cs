@@ -600,7 +600,7 @@ namespace PrjStaff2.Jidouteate
 		{
 			if ((e.KeyData & Keys.Enter) == Keys.Enter)
 			{
-				this.SelectNextControl((Control)dataGridViewEx1, true, true, true, true);
+				this.SelectNextControl(dataGridViewEx1, true, true, true, true);
 			}
 		}
 
