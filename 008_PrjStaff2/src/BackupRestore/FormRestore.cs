@@ -11,7 +11,7 @@ namespace PrjStaff2.BackupRestore
 {
     public class FormRestore : Form
     {
-        private FormRestore.xmlFolderName obj;
+        private FormRestore.xmlFolderName savedFolder;
         private IContainer components;
         private TableLayoutPanel tableLayoutPanel1;
         private Button Cmd_OpenFile;
@@ -105,13 +105,13 @@ namespace PrjStaff2.BackupRestore
 
             // XMLファイルからフォルダパス名を取得する
             string filename = Application.StartupPath + "\\FolderName.xml";
-            // Without the XML file obj stays null, and the file dialog opens in the Personal
+            // Without the XML file savedFolder stays null, and the file dialog opens in the Personal
             // folder.
             if ( File.Exists( filename ) )
             {
                 XmlSerializer xmlSerializer = new XmlSerializer( typeof( FormRestore.xmlFolderName ) );
                 StreamReader streamReader = new StreamReader( filename, new UTF8Encoding( false ) );
-                this.obj = ( FormRestore.xmlFolderName ) xmlSerializer.Deserialize( streamReader );
+                this.savedFolder = ( FormRestore.xmlFolderName ) xmlSerializer.Deserialize( streamReader );
                 streamReader.Close();
             }
         }
@@ -140,7 +140,7 @@ namespace PrjStaff2.BackupRestore
         {
             OpenFileDialog openFileDialog = new OpenFileDialog()
             {
-                InitialDirectory = this.obj == null ? Environment.GetFolderPath( Environment.SpecialFolder.Personal ) : this.obj.Folder_Path,
+                InitialDirectory = this.savedFolder == null ? Environment.GetFolderPath( Environment.SpecialFolder.Personal ) : this.savedFolder.Folder_Path,
                 Filter = "バックアップファイル(*.bak)|*.bak|ファイル(*.db)|*.db",
                 Title = "バックアップされたデータベースファイルを指定してください。",
                 CheckFileExists = true,
