@@ -46,10 +46,9 @@ namespace PrjStudent.DB
 
         public static DataTable SelectDB(DBName dBName, string where, string orderBy)
         {
-            string sql = "SELECT * FROM " + Get_DBName(dBName)
+            return SelectDB_SQL(dBName, "SELECT * FROM " + Get_DBName(dBName)
                 + (string.IsNullOrEmpty(where) ? "" : " WHERE " + where)
-                + (string.IsNullOrEmpty(orderBy) ? "" : " ORDER BY " + orderBy);
-            return SelectDB_SQL(dBName, sql);
+                + (string.IsNullOrEmpty(orderBy) ? "" : " ORDER BY " + orderBy));
         }
 
         public static DataTable SelectDB_SQL(DBName dBName, string sql, params SQLiteParameter[] parameters)

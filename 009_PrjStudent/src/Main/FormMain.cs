@@ -100,8 +100,7 @@ namespace PrjStudent.Main
             {
                 return;
             }
-            bool result = Nendo.ClsNendoKoushinDB.DB_Proc(DBName.生徒台帳, table);
-            MessageBox.Show(result ? "更新しました。" : "更新に失敗しました。", "年度更新");
+            MessageBox.Show(Nendo.ClsNendoKoushinDB.DB_Proc(DBName.生徒台帳, table) ? "更新しました。" : "更新に失敗しました。", "年度更新");
         }
 
         private void DBBackup()

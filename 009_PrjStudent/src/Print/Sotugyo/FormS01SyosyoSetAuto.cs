@@ -29,8 +29,7 @@ namespace PrjStudent.Print.Sotugyo
                     MessageBox.Show("開始番号を入力してください", "入力エラー", MessageBoxButtons.OK, MessageBoxIcon.Error);
                     return;
                 }
-                int count = SetSyosyoNo(startNo);
-                MessageBox.Show("終了しました\r\n更新件数 : " + count, "処理終了");
+                MessageBox.Show("終了しました\r\n更新件数 : " + SetSyosyoNo(startNo), "処理終了");
             };
             btnEnd.Click += (s, e) => Close();
         }
