@@ -66,10 +66,10 @@ Public Class ContentProperties
                 End If
                 ' The generation condition is edited in the context of the parent group, but
                 ' the visibility condition is edited in the context of this content.
-                Dim agdcloneFactory As New EditAnyContext(PropertyTable.Controller, Me.ContentDesign.ParentGroupDesign)
-                SetUpExpProperty(.AddRecord(), "existence_cond", "生成条件", agdcloneFactory)
-                Dim agdcnt As New EditContentContext(PropertyTable.Controller, Me.ContentDesign)
-                SetUpExpProperty(.AddRecord(), "visibility_cond", "表示条件", agdcnt)
+                Dim groupContext As New EditAnyContext(PropertyTable.Controller, Me.ContentDesign.ParentGroupDesign)
+                SetUpExpProperty(.AddRecord(), "existence_cond", "生成条件", groupContext)
+                Dim contentContext As New EditContentContext(PropertyTable.Controller, Me.ContentDesign)
+                SetUpExpProperty(.AddRecord(), "visibility_cond", "表示条件", contentContext)
                 SetUpCheckProperty(.AddRecord(), "aggregate_src", "集計対象")
                 If Not bSubContent Then
                     SetUpCheckProperty(.AddRecord(), "unbreakable", "改ページ禁止")
@@ -79,12 +79,12 @@ Public Class ContentProperties
                 ' 編集ビュー用
                 SetUpSubProperties(New SubContentLayoutProperties(.AddRecord(), "layout", "配置"))
                 SetUpCheckProperty(.AddRecord(), "background", "背景")
-                Dim agdcnt As New EditContentContext(PropertyTable.Controller, Me.ContentDesign)
-                SetUpExpProperty(.AddRecord(), "visibility_cond", "表示条件", agdcnt)
+                Dim contentContext As New EditContentContext(PropertyTable.Controller, Me.ContentDesign)
+                SetUpExpProperty(.AddRecord(), "visibility_cond", "表示条件", contentContext)
             End If
 
-            Dim agdpage As New EditPageContext(PropertyTable.Controller, Me.ContentDesign)
-            SetUpSubListProperties(New VariableListProperties(.AddRecord(), "variables", "変数", agdpage))
+            Dim pageContext As New EditPageContext(PropertyTable.Controller, Me.ContentDesign)
+            SetUpSubListProperties(New VariableListProperties(.AddRecord(), "variables", "変数", pageContext))
 
             SetUpProperty(.AddRecord(), "merge_content_id", "差込ｺﾝﾃﾝﾄID", MPropertyUtil.GetStringSchema())
 
@@ -180,9 +180,9 @@ Public Class ContentSizeProperties
             SetUpProperty(.AddRecord(), "initial", "初期", MPropertyUtil.GetNumSchema())
             SetUpProperty(.AddRecord(), "max", "最大", MPropertyUtil.GetNumSchema())
 
-            Dim agdcnt As New EditContentContext(PropertyTable.Controller, CType(GetParentProperties(), ContentProperties).ContentDesign)
-            SetUpExpProperty(.AddRecord(), "initial_exp", "初期(式)", agdcnt)
-            SetUpExpProperty(.AddRecord(), "max_exp", "最大(式)", agdcnt)
+            Dim contentContext As New EditContentContext(PropertyTable.Controller, CType(GetParentProperties(), ContentProperties).ContentDesign)
+            SetUpExpProperty(.AddRecord(), "initial_exp", "初期(式)", contentContext)
+            SetUpExpProperty(.AddRecord(), "max_exp", "最大(式)", contentContext)
 
             SetUpCheckProperty(.AddRecord(), "rev_initial", "初期逆向指定")
             SetUpCheckProperty(.AddRecord(), "rev_max", "最大逆向指定")
