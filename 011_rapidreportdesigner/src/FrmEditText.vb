@@ -22,8 +22,7 @@ Public Class FrmEditText
             TxtText.ImeMode = ImeMode.On
         End If
         Dim panel As New Panel()
-        Dim help As New EditExp() With {.TxtExp = TxtText, .Context = context, .Dock = DockStyle.Fill}
-        panel.Controls.Add(help)
+        panel.Controls.Add(New EditExp() With {.TxtExp = TxtText, .Context = context, .Dock = DockStyle.Fill})
         panel.Controls.Add(TxtText)
         DialogLayout.SetUp(Me, "テキストの編集", 640, 480, panel,
             DialogLayout.NewButton("OK", AddressOf _Ok),
