@@ -230,10 +230,10 @@ Public Class ContentDesigner
 		Dim b As Integer = Designer.ToDisplayY(region.Bottom)
 		' A 12x12 grip, centred horizontally, placed 10 below the bottom edge.
 		Return New Rectangle( _
-																		l + (r - l - 12) / 2, _
+																		l + (r - l - UDesigner.CONTENTSIZE_GRIP_SIZE) / 2, _
 																		b + 8 + 2, _
-																		12, _
-																		12)
+																		UDesigner.CONTENTSIZE_GRIP_SIZE, _
+																		UDesigner.CONTENTSIZE_GRIP_SIZE)
 	End Function
 
 	Public Function GetContentSizeHGripRect(ByVal region As jp.co.systembase.report.component.Region) As Rectangle
@@ -242,9 +242,9 @@ Public Class ContentDesigner
 		Dim b As Integer = Designer.ToDisplayY(region.Bottom)
 		Return New Rectangle( _
 																		r + 8 + 2, _
-																		t + (b - t - 12) / 2, _
-																		12, _
-																		12)
+																		t + (b - t - UDesigner.CONTENTSIZE_GRIP_SIZE) / 2, _
+																		UDesigner.CONTENTSIZE_GRIP_SIZE, _
+																		UDesigner.CONTENTSIZE_GRIP_SIZE)
 	End Function
 
 	Public Function GetMoveGripRect(ByVal region As jp.co.systembase.report.component.Region) As Rectangle
@@ -257,18 +257,18 @@ Public Class ContentDesigner
 		' Otherwise it is shifted 8 right and higher up so that it clears the X1Y1 corner grip. A
 		' display width of 40 gives (40 - 10) / 2 = 15, which is 13 or more, so the grip goes
 		' above the corner.
-		If (Math.Abs(r - l) - 8 - 2) / 2 >= 13 Then
+		If (Math.Abs(r - l) - 8 - 2) / 2 >= UDesigner.MOVE_GRIP_SIZE Then
 			d = New Rectangle( _
 																			IIf(l < r, l, r) + 1, _
-																			IIf(t < b, t, b) - 13 - 1, _
-																			13, _
-																			13)
+																			IIf(t < b, t, b) - UDesigner.MOVE_GRIP_SIZE - 1, _
+																			UDesigner.MOVE_GRIP_SIZE, _
+																			UDesigner.MOVE_GRIP_SIZE)
 		Else
 			d = New Rectangle( _
 																			IIf(l < r, l, r) + 8, _
-																			IIf(t < b, t, b) - 8 - 13, _
-																			13, _
-																			13)
+																			IIf(t < b, t, b) - 8 - UDesigner.MOVE_GRIP_SIZE, _
+																			UDesigner.MOVE_GRIP_SIZE, _
+																			UDesigner.MOVE_GRIP_SIZE)
 		End If
 		Return d
 	End Function
