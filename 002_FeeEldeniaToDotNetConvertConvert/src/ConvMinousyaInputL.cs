@@ -71,14 +71,14 @@ namespace FeeEldeniaToDotNetConvert.Convert
             // Field 42 is expected as "YYYY/MM/DD hh:nn:ss" and only the date half is kept. Any
             // other shape (date only, extra spaces) leaves ymd empty, which NullOrString then
             // writes.
-            var treis43 = line[42];
-            if (treis43 != "")
+            var ido_str = line[42];
+            if (ido_str != "")
             {
-                var treis43s = treis43.Split(' '); // スペースで分割し YYYY/MM/DD hh:nn:ss の YYYY/MM/DD だけを取得します
+                var ido_strs = ido_str.Split(' '); // スペースで分割し YYYY/MM/DD hh:nn:ss の YYYY/MM/DD だけを取得します
 
-                if (treis43s.Length == 2)
+                if (ido_strs.Length == 2)
                 {    // 正しくスペースで分割できた場合
-                    ymd = ClsCommon.GetYmd(treis43s[0]);
+                    ymd = ClsCommon.GetYmd(ido_strs[0]);
                 }
             }
 
@@ -229,7 +229,7 @@ namespace FeeEldeniaToDotNetConvert.Convert
             string sql = "Delete from " + _param.TableName;
             sql = sql + " where Seireki < " + todaySeireki;
 
-            bool returnReient = true;
+            bool result = true;
 
             ClsDbSql cls = new ClsDbSql(sql);
 
@@ -264,7 +264,7 @@ namespace FeeEldeniaToDotNetConvert.Convert
                 }
                 catch (Exception e)
                 {
-                    returnReient = false;
+                    result = false;
                     MessageBox.Show(_param.TableNameAlias + "削除中にエラーが発生しました。\n" + e.Message, "エラー",
                    MessageBoxButtons.OK, MessageBoxIcon.Error);
                 }
@@ -274,7 +274,7 @@ namespace FeeEldeniaToDotNetConvert.Convert
                 }
             }
 
-            return returnReient;
+            return result;
         }
     }
 }

@@ -23,7 +23,7 @@ namespace FeeEldeniaToDotNetConvert.Convert
             string sql = "Delete from " + _param.TableName;
             sql = sql + " where Gakunen <> 9 and Seireki=" + todaySeireki;
 
-            bool returnReient = true;
+            bool result = true;
 
             ClsDbSql cls = new ClsDbSql(sql);
 
@@ -57,7 +57,7 @@ namespace FeeEldeniaToDotNetConvert.Convert
                 }
                 catch (Exception e)
                 {
-                    returnReient = false;
+                    result = false;
                     MessageBox.Show(_param.TableNameAlias + "削除中にエラーが発生しました。\n" + e.Message, "エラー",
                    MessageBoxButtons.OK, MessageBoxIcon.Error);
                 }
@@ -67,7 +67,7 @@ namespace FeeEldeniaToDotNetConvert.Convert
                 }
             }
 
-            return returnReient;
+            return result;
         }
 
         protected override void CreateColumn()
