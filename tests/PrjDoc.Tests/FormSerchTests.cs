@@ -114,7 +114,7 @@ namespace PrjDoc.Tests
 
                 grid.CurrentCell = Cell(form, 3, "題名");
                 Ui.Call(form, "dataGridView1_KeyDown", grid, new KeyEventArgs(Keys.F1));
-                var panel = Ui.Get<PrjDoc.Ctr.UserControl1>(form, "Panel");
+                var panel = Ui.Get<PrjDoc.Ctr.PhrasePicker>(form, "Panel");
                 Ui.WaitFor(() => panel.Visible);
                 Ui.Call(panel, "ProcessDialogKey", Keys.Enter);
 

@@ -48,7 +48,7 @@ namespace PrjDoc.Forms
 
         private BindingSource BindingSource = new BindingSource();
 
-        private Ctr.UserControl1 Panel;
+        private Ctr.PhrasePicker Panel;
         private Ctr.SerchAssist PanelAssist;
 
         private Task? BackTask;
@@ -160,7 +160,7 @@ namespace PrjDoc.Forms
             ci.DateTimeFormat.Calendar = new JapaneseCalendar();
             MinimumSize = this.Size;
             SerchTitleUpdate();
-            Panel = new Ctr.UserControl1()
+            Panel = new Ctr.PhrasePicker()
             {
                 BorderStyle = BorderStyle.FixedSingle
             };

@@ -9,13 +9,13 @@ namespace PrjDoc.Ctr
     /// click or Enter writes the chosen one into the current cell of Sender and closes the panel,
     /// Escape closes it.
     /// </summary>
-    public class UserControl1 : UserControl
+    public class PhrasePicker : UserControl
     {
         private readonly Label LblTitle = new Label { Dock = DockStyle.Top, Height = 24, TextAlign = ContentAlignment.MiddleCenter, BackColor = SystemColors.ActiveCaption };
         private readonly ListBox List = new ListBox { Dock = DockStyle.Fill, IntegralHeight = false };
         private DataTable _DataTable;
 
-        public UserControl1()
+        public PhrasePicker()
         {
             Controls.Add(List);
             Controls.Add(LblTitle);
