@@ -153,7 +153,7 @@ namespace PrjDoc.Forms
         public FormSerch()
         {
             InitializeComponent();
-            // BtnFont_Click had no menu item to start it.
+            // The 表示 menu's フォント... item opens the font dialog (BtnFont_Click).
             表示VToolStripMenuItem.DropDownItems.Add("フォント...", null, BtnFont_Click);
             /// <summary>和暦用カルチャ</summary>
             ci = new CultureInfo("ja-JP");
