@@ -70,11 +70,11 @@ namespace TalvaTia.FigList
             // Point mode restricts picking to points; otherwise circles are searched for.
             if (HitMode.GetPointMode())
             {
-                chk = (int)S.ClsFigType.en_Point;
+                chk = S.ClsFigType.en_Point;
             }
             else
             {
-                chk = (int)S.ClsFigType.en_Circle;
+                chk = S.ClsFigType.en_Circle;
             }
 
             var pp = new F.ClsXYZ();
@@ -180,11 +180,11 @@ namespace TalvaTia.FigList
 
             if (HitMode.GetPointMode())
             {
-                chk = (int)S.ClsFigType.en_Point;
+                chk = S.ClsFigType.en_Point;
             }
             else
             {
-                chk = (int)S.ClsFigType.en_Circle;
+                chk = S.ClsFigType.en_Circle;
             }
 
             var ll = getL(Csd);
@@ -298,11 +298,11 @@ namespace TalvaTia.FigList
 
             if (HitMode.GetPointMode())
             {
-                chk = (int)S.ClsFigType.en_Point;
+                chk = S.ClsFigType.en_Point;
             }
             else
             {
-                chk = (int)S.ClsFigType.en_Circle;
+                chk = S.ClsFigType.en_Circle;
             }
 
             var pp = new F.ClsXYZ();
@@ -401,11 +401,11 @@ namespace TalvaTia.FigList
 
             if (HitMode.GetPointMode())
             {
-                chk = (int)S.ClsFigType.en_Point;
+                chk = S.ClsFigType.en_Point;
             }
             else
             {
-                chk = (int)S.ClsFigType.en_Circle;
+                chk = S.ClsFigType.en_Circle;
             }
 
             var pp = new F.ClsXYZ();
@@ -522,7 +522,7 @@ namespace TalvaTia.FigList
         public int figTangentLine(gdi.Graphics Gp, S.ClsSetData Csd, S.ClsLayer CLayer, F.ClsXYZ sp, int fieldNo, int cf)
         {
             var i = 0;
-            var chk = (int)S.ClsFigType.en_Line;
+            var chk = S.ClsFigType.en_Line;
 
             var ll = getL(Csd);
 
@@ -620,7 +620,7 @@ namespace TalvaTia.FigList
         public int figLineAngTan(gdi.Graphics Gp, S.ClsSetData Csd, S.ClsLayer CLayer, int fieldNo, double ang, double rl,
             F.ClsXYZ sp, int cf)
         {
-            var chk = (int)S.ClsFigType.en_Line;
+            var chk = S.ClsFigType.en_Line;
 
             var ll = getL(Csd);
 
@@ -673,7 +673,7 @@ namespace TalvaTia.FigList
         public int figTangentLinePC(gdi.Graphics Gp, S.ClsSetData Csd, S.ClsLayer CLayer, F.ClsXYZ sp, int fieldNo, int cf)
         {
             var i = 0;
-            var chk = (int)S.ClsFigType.en_Line;
+            var chk = S.ClsFigType.en_Line;
 
             var ll = getL(Csd);
 
