@@ -16,9 +16,9 @@ namespace TalvaTia.Parasolid.AssociatedData {
 		/// </summary>
 		public void Set(string str) {
 			string[] arr = str.Split(',');
-			this.Index = (int)TalvaTia.SYS.ClsValue.StrToInt(arr[3]);  		// Index
-			this.nEntries = (int)TalvaTia.SYS.ClsValue.StrToInt(arr[4]);		// nEntries
-			this.NextBlock = (int)TalvaTia.SYS.ClsValue.StrToInt(arr[5]);		// NextBlock
+			this.Index = TalvaTia.SYS.ClsValue.StrToInt(arr[3]);  		// Index
+			this.nEntries = TalvaTia.SYS.ClsValue.StrToInt(arr[4]);		// nEntries
+			this.NextBlock = TalvaTia.SYS.ClsValue.StrToInt(arr[5]);		// NextBlock
 			int len = arr.Length;
 			for( int i = 6; i<len; i++) {
 				// Entries are parsed as integers but stored as double.
@@ -62,7 +62,7 @@ namespace TalvaTia.Parasolid.AssociatedData {
 		/// </summary>
 		public void Set(string str) {
 			string[] arr = str.Split(',');
-			this.Index = (int)TalvaTia.SYS.ClsValue.StrToInt(arr[3]);  		// Index
+			this.Index = TalvaTia.SYS.ClsValue.StrToInt(arr[3]);  		// Index
 			int len = arr.Length;
 			for( int i = 4; i<len; i++) {
 				double pEntry = TalvaTia.SYS.ClsValue.StrToDouble(arr[i]);	
