@@ -28,7 +28,7 @@ namespace TalvaTia.Fig3D {
             pw.minus( this.pC );
             double r1 = this.vN.Distance3D();
             double r2 = pw.iprod( this.vN );
-            double rr = (double)Math.Abs( r2 ) / ( double )r1;
+            double rr = Math.Abs( r2 ) / r1;
             return rr;
         }
 

@@ -327,7 +327,7 @@ namespace TalvaTia.Fig3D {
             pw.minus( this.Pa );
             double r1 = vN.Distance3D();
             double r2 = vN.Scalar( pw );
-            double rr = (double)Math.Abs( r2 ) / ( double )r1;
+            double rr = Math.Abs( r2 ) / r1;
             return rr;
         }
 
