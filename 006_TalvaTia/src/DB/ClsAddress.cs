@@ -50,14 +50,14 @@ namespace TalvaTia.DB {
         public void SetCsv(int   StNo, string str) {
             string[]    strData = str.Split(',');
 
-            if (strData.Length > StNo) Post = (string)strData[StNo];
-            if (strData.Length > StNo + 1) AdrA = (string)strData[StNo + 1];
-            if (strData.Length > StNo + 2) AdrB = (string)strData[StNo + 2];
-            if (strData.Length > StNo + 3) Phon = (string)strData[StNo + 3];
-            if (strData.Length > StNo + 4) Faxx = (string)strData[StNo + 4];
-            if (strData.Length > StNo + 5) Urll = (string)strData[StNo + 5];
-            if (strData.Length > StNo + 6) Emai = (string)strData[StNo + 6];
-            if (strData.Length > StNo + 7) Mobl = (string)strData[StNo + 7];
+            if (strData.Length > StNo) Post = strData[StNo];
+            if (strData.Length > StNo + 1) AdrA = strData[StNo + 1];
+            if (strData.Length > StNo + 2) AdrB = strData[StNo + 2];
+            if (strData.Length > StNo + 3) Phon = strData[StNo + 3];
+            if (strData.Length > StNo + 4) Faxx = strData[StNo + 4];
+            if (strData.Length > StNo + 5) Urll = strData[StNo + 5];
+            if (strData.Length > StNo + 6) Emai = strData[StNo + 6];
+            if (strData.Length > StNo + 7) Mobl = strData[StNo + 7];
         }
 
         // コピー

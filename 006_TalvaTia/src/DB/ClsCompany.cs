@@ -36,30 +36,30 @@ namespace TalvaTia.DB {
         public  void SetCsv( string str ) {
             // The line needs at least nine comma fields, or indexing throws.
             string[]    strData = str.Split(',');
-            Code = (string)strData[0];
-            Name = (string)strData[1];
-            Post = (string)strData[2];
-            AdrA = (string)strData[3];
-            AdrB = (string)strData[4];
-            Phon = (string)strData[5];
-            Faxx = (string)strData[6];
-            Urll = (string)strData[7];
-            Emai = (string)strData[8];
+            Code = strData[0];
+            Name = strData[1];
+            Post = strData[2];
+            AdrA = strData[3];
+            AdrB = strData[4];
+            Phon = strData[5];
+            Faxx = strData[6];
+            Urll = strData[7];
+            Emai = strData[8];
         }
 
         //読み込み
         public void SetCsv(int   StNo, string str) {
             string[]   strData = str.Split(',');
 
-            if (strData.Length > StNo) Code = (string)strData[StNo];
-            if (strData.Length > StNo + 1) Name = (string)strData[StNo + 1];
-            if (strData.Length > StNo + 2) Post = (string)strData[StNo + 2];
-            if (strData.Length > StNo + 3) AdrA = (string)strData[StNo + 3];
-            if (strData.Length > StNo + 4) AdrB = (string)strData[StNo + 4];
-            if (strData.Length > StNo + 5) Phon = (string)strData[StNo + 5];
-            if (strData.Length > StNo + 6) Faxx = (string)strData[StNo + 6];
-            if (strData.Length > StNo + 7) Urll = (string)strData[StNo + 7];
-            if (strData.Length > StNo + 8) Emai = (string)strData[StNo + 8];
+            if (strData.Length > StNo) Code = strData[StNo];
+            if (strData.Length > StNo + 1) Name = strData[StNo + 1];
+            if (strData.Length > StNo + 2) Post = strData[StNo + 2];
+            if (strData.Length > StNo + 3) AdrA = strData[StNo + 3];
+            if (strData.Length > StNo + 4) AdrB = strData[StNo + 4];
+            if (strData.Length > StNo + 5) Phon = strData[StNo + 5];
+            if (strData.Length > StNo + 6) Faxx = strData[StNo + 6];
+            if (strData.Length > StNo + 7) Urll = strData[StNo + 7];
+            if (strData.Length > StNo + 8) Emai = strData[StNo + 8];
         }
 
         //設定　区切り文字 cc　ｉｎｔにしている理由はmdbからのデータを

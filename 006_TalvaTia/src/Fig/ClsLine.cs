@@ -291,8 +291,8 @@ namespace TalvaTia.Fig
         public ClsXYZList SavePointSt()
         {
             ClsXYZList lst1 = new ClsXYZList();
-            ((ArrayList)lst1).Add(Sp);
-            ((ArrayList)lst1).Add(Ep);
+            lst1.Add(Sp);
+            lst1.Add(Ep);
             return lst1;
         }
         /// <summary>
@@ -301,8 +301,8 @@ namespace TalvaTia.Fig
         public ClsXYZList SavePointEd()
         {
             ClsXYZList lst1 = new ClsXYZList();
-            ((ArrayList)lst1).Add(Ep);
-            ((ArrayList)lst1).Add(Sp);
+            lst1.Add(Ep);
+            lst1.Add(Sp);
             return lst1;
         }
         /// <summary>
@@ -2411,14 +2411,14 @@ namespace TalvaTia.Fig
             ClsXYZ p1 = new ClsXYZ();
             p1 = Sp.GetVector(Ep);
             ClsXYZList plst = new ClsXYZList();
-            ((ArrayList)plst).Add(Sp);
+            plst.Add(Sp);
             for (int i = 1; i < ct - 1; i++)
             {
                 ClsXYZ p2 = new ClsXYZ();
                 p2 = Sp.Vector(p1, i * ll);
-                ((ArrayList)plst).Add(p2);
+                plst.Add(p2);
             }
-            ((ArrayList)plst).Add(Ep);
+            plst.Add(Ep);
             return plst;
         }
         /// <summary>
@@ -2602,7 +2602,7 @@ namespace TalvaTia.Fig
         {
             ClsXYZ mm =getMiddlePoint();
             ClsXYZList plist= new ClsXYZList();
-            ((ArrayList)plist).Add(Sp);
+            plist.Add(Sp);
             plist.AddChk(Ep);
             plist.AddChk(mm);
             return plist;

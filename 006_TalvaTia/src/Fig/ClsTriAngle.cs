@@ -136,9 +136,9 @@ namespace TalvaTia.Fig
         public ClsXYZList GetXYZList()
         {
             ClsXYZList XYZList = new ClsXYZList();
-            ((ArrayList)XYZList).Add(P1);
-            ((ArrayList)XYZList).Add(P2);
-            ((ArrayList)XYZList).Add(P3);
+            XYZList.Add(P1);
+            XYZList.Add(P2);
+            XYZList.Add(P3);
             return XYZList;
         }
     }

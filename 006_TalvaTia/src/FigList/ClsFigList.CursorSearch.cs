@@ -28,7 +28,7 @@ namespace TalvaTia.FigList
 
             if(this.Count > 0) {
                 object cp = new object();
-                cp = (object)this[figNum];
+                cp = this[figNum];
 
                 if(cp.GetType().ToString() == ClsFigType.strClsLine) {      //<ClsLine>
                     ClsLine wk = new ClsLine();
@@ -67,7 +67,7 @@ namespace TalvaTia.FigList
             double Dt = 2000f;              // エッジまでの距離
             object wk = new object();
 
-            wk = (object)this[figNum];
+            wk = this[figNum];
             if(wk.GetType().ToString() == ClsFigType.strClsLine) {      //<ClsLine>
                 ClsLine wf = new ClsLine();
                 wf = (ClsLine)wk;
@@ -105,7 +105,7 @@ namespace TalvaTia.FigList
 		public object ReMake(int figNo, ClsXYZ CrossP, ClsXYZ pp) {
             // The stored figure is never changed here. A line or arc is copied with Set, and the
             // edited copy is returned. Any other kind is returned as the original object.
-            object wk = (object)this[figNo];
+            object wk = this[figNo];
 
             if(wk.GetType().ToString() == ClsFigType.strClsLine) {      //<ClsLine>
                 ClsLine wf = new ClsLine();
@@ -126,7 +126,7 @@ namespace TalvaTia.FigList
                         wf.Ep.Set(pp);
                     } else { wf.Sp.Set(pp); }
                 }
-                wk = (object)wf;
+                wk = wf;
             } else if(wk.GetType().ToString() == ClsFigType.strClsArc) {     //<ClsArc>
                 ClsArc wf = new ClsArc();
                 wf.Set((ClsArc)wk);
@@ -143,7 +143,7 @@ namespace TalvaTia.FigList
                         wf.Ep.Set(pp);
                     } else { wf.Sp.Set(pp); }
                 }
-                wk = (object)wf;
+                wk = wf;
             }
 
             return wk;
@@ -164,7 +164,7 @@ namespace TalvaTia.FigList
             ClsXYZ wg = new ClsXYZ();
             object wk = new object();
 
-            wk = (object)this[figNum];
+            wk = this[figNum];
             if(wk.GetType().ToString() == ClsFigType.strClsLine) {      //<ClsLine>
                 ClsLine wf = new ClsLine();
                 wf = (ClsLine)wk;
@@ -770,7 +770,7 @@ namespace TalvaTia.FigList
                     double d = (double)dist[j];
                     if(min > d) { min = d; mini = j; }
                 }
-                L2[i] = (object)wk[mini];
+                L2[i] = wk[mini];
                 // The chosen figure and its distance are removed together, so the next round
                 // searches only what is left.
                 wk.RemoveAt(mini);
@@ -866,7 +866,7 @@ namespace TalvaTia.FigList
                     if(buf[1].Equals("END")) {
                         // On END the finished group is added as one element of its parent, then
                         // filling returns to the parent.
-                        wk[No - 1].Add((object)wk[No]);
+                        wk[No - 1].Add(wk[No]);
                         No--;
                     } else {
                         // Opening a group starts a fresh list one level deeper; it is attached to

@@ -17,7 +17,7 @@ namespace TalvaTia.FigList {
             int rtn = 0;
 
             object obj = new object();
-            obj = (object)this[ii];
+            obj = this[ii];
             if (obj.GetType().ToString() == ClsFigType.strClsPoint) {
                 ClsPoint CPoint = (ClsPoint)obj;
                 if (CPoint.Em.ChkDel() == false) {
@@ -87,7 +87,7 @@ namespace TalvaTia.FigList {
                 ic = getSearchEdgeFig(ep);
                 if (ic != -1) {
                     Object ecb = new Object();
-                    ecb = (Object)this[ic];
+                    ecb = this[ic];
                     // The match is removed before the next search so each figure is used once; the
                     // loop ends when no remaining figure touches ep. A closed loop therefore ends
                     // after its last figure, not by revisiting the first.
@@ -114,7 +114,7 @@ namespace TalvaTia.FigList {
 
             for (int rr = 0; rr < this.Count; rr++) {
                 object obj = new object();
-                obj = (object)this[rr];
+                obj = this[rr];
                 int fsw = 0;
                 if (obj.GetType().ToString() == ClsFigType.strClsLine) {
                     TalvaTia.Fig.ClsLine CLine = new TalvaTia.Fig.ClsLine();
@@ -139,12 +139,12 @@ namespace TalvaTia.FigList {
             i = -1;
             fig = new object();
             if (VecFigTmp.Count > 0) {
-                fig = (object)VecFigTmp[0];
+                fig = VecFigTmp[0];
                 if (VecFigTmp.Count > 1) {
                     ClsSystem.Out(" 端点座標を共有する図形が複数\u3000存在します  " + VecFigTmp.Count.ToString());
                     for (int cc = 0; cc < VecFigTmp.Count; cc++) {
                         string fstr = VecFigTmp.toString(cc);
-                        Console.Out.WriteLine((string)(VecNum[cc]).ToString() + " " + fstr);
+                        Console.Out.WriteLine(VecNum[cc].ToString() + " " + fstr);
                     }
                 }
                 ww = (int)VecNum[0];
@@ -163,7 +163,7 @@ namespace TalvaTia.FigList {
             while (rc == -1) {
                 for (int ic = 0; ic < ll; ic++) {
                     object obj = new object();
-                    obj = (object)this[ic];
+                    obj = this[ic];
                     if (obj.GetType().ToString() == ClsFigType.strClsLine) {
                         TalvaTia.Fig.ClsLine L = (TalvaTia.Fig.ClsLine)obj;
                         L.Draw(Gp, cp, CLayer, 2, 5);
@@ -187,7 +187,7 @@ namespace TalvaTia.FigList {
 			int ic = this.Count;
 			for (int ii = ic - 1; ii >= 0; ii--) {
 				object obj = new object();
-				obj = (object)this[ii];
+				obj = this[ii];
 				if (obj.GetType().ToString() == ClsFigType.strClsLine) {
 					ClsLine CLine = new ClsLine();
 					CLine = (ClsLine)obj;
@@ -215,7 +215,7 @@ namespace TalvaTia.FigList {
 			// line or arc return a new default point.
 			if (ii < 0) return null;
 			object obj = new object();
-			obj = (object)this[ii];
+			obj = this[ii];
 			if (obj.GetType().ToString() == ClsFigType.strClsLine) {
 				ClsLine CLine = new ClsLine();
 				CLine = (ClsLine)obj;
@@ -235,7 +235,7 @@ namespace TalvaTia.FigList {
 		public string toString(int ii) {
 			string rr = "";
 			object obj = new object();
-			obj = (object)this[ii];
+			obj = this[ii];
 			if (obj.GetType().ToString() == ClsFigType.strClsPoint) {
 				ClsPoint cpp = new ClsPoint();
 				cpp = (ClsPoint)obj;
@@ -282,7 +282,7 @@ namespace TalvaTia.FigList {
 			int ii = 0;
 			for (int i = 0; i < icn; i++) {
 				object rtn = new object();
-				rtn = (object)this[i];
+				rtn = this[i];
 				ii = 0;
 				if (rtn.GetType().ToString() == obj.GetType().ToString()) {
 					if (rtn.GetType().ToString() == ClsFigType.strClsArc) {
@@ -318,7 +318,7 @@ namespace TalvaTia.FigList {
 			int ii = 0;
 			for (ii = 0; ii < icn; ii++) {
 				object obj = new object();
-				obj = (object)VecFigObj[ii];
+				obj = VecFigObj[ii];
 				int sw = this.AddChk(obj);
             }
 			return this;
@@ -359,11 +359,11 @@ namespace TalvaTia.FigList {
 					CtLine = CLine.getPararellLine(1, rr);
 					sw = Obj1.chkLineEdge(CtLine);
 					cd = Obj2.chkLineEdge(CtLine);
-					if (sw * cd == 2) this.AddChk((object)CtLine);
+					if (sw * cd == 2) this.AddChk(CtLine);
    					CaLine = CLine.getPararellLine(-1, rr);
 					sw = Obj1.chkLineEdge(CaLine);
 					cd = Obj2.chkLineEdge(CaLine);
-					if (sw * cd == 2) this.AddChk((object)CaLine);
+					if (sw * cd == 2) this.AddChk(CaLine);
 				}
 			}
 			return this;

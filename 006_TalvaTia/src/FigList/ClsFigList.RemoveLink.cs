@@ -322,7 +322,7 @@ namespace TalvaTia.FigList
 			for (i = 0; i < Count; i++)
 			{
 				object dat = new object();
-				dat = (object)this[i];
+				dat = this[i];
 				int ff = 0;
 				if (dat.GetType().ToString() == ClsFigType.strClsLine)
 				{
@@ -357,7 +357,7 @@ namespace TalvaTia.FigList
 			for (i = 0; i < Count; i++)
 			{
 				object dat = new object();
-				dat = (object)this[i];
+				dat = this[i];
 				int ff = 0;
 				if (dat.GetType().ToString() == ClsFigType.strClsPoint)
 				{
@@ -600,7 +600,7 @@ namespace TalvaTia.FigList
 				pp = getSearchEdgeFig(Tp);
 				if (pp != -1)
 				{
-					PoDs = (object)this[pp];
+					PoDs = this[pp];
 					OutList.Add(PoDs);
 					RemoveAt(pp);
 					if (PoDs.GetType().ToString() == ClsFigType.strClsLine)
@@ -650,7 +650,7 @@ namespace TalvaTia.FigList
 				pp = getSearchEdgeFig(Tp);
 				if (pp != -1)
 				{
-					PoDs = (object)this[pp];
+					PoDs = this[pp];
 					OutList.Add(PoDs);
 					RemoveAt(pp);
 					int ss = 0;
@@ -765,7 +765,7 @@ namespace TalvaTia.FigList
 			int pos = this.getNearFig(pp);
 			if (pos < 0) return null;
 			object dat = new object();
-			dat = (object)this[pos];
+			dat = this[pos];
 			dt.Add(dat);
 			this.RemoveAt(pos);
 			ClsXYZ pp02 = new ClsXYZ();

@@ -26,7 +26,7 @@ namespace TalvaTia.FigList
             int dcnt = this.Count;
             if (no >= 0 && no < dcnt)
             {
-                object Etmp = (object)this[no];
+                object Etmp = this[no];
                 if (Etmp.GetType().ToString() == ClsFigType.strClsPoint) // ClsPoint
                 {
                     ClsPoint Ptmp = new ClsPoint();
@@ -186,7 +186,7 @@ namespace TalvaTia.FigList
             {
                 int fg = 0;
                 object Etmp = new object();
-                Etmp = (object)this[i];
+                Etmp = this[i];
                 if (Etmp.GetType().ToString() == ClsFigType.strClsLine) // ClsLine
                 {
                     if ((srchFlg & 2) > 0)
@@ -221,7 +221,7 @@ namespace TalvaTia.FigList
             for (i = 0; i < this.Count; i++)
             {
                 object Etmp = new object();
-                Etmp = (object)this[i];
+                Etmp = this[i];
                 if (Etmp.GetType().ToString() == ClsFigType.strClsLine) // ClsLine 
                 {
                     ClsLine Ltmp = new ClsLine();
@@ -257,7 +257,7 @@ namespace TalvaTia.FigList
             for (i = 0; i < this.Count; i++)
             {
                 object Etmp = new object();
-                Etmp = (object)this[i];
+                Etmp = this[i];
                 if (Etmp.GetType().ToString() == ClsFigType.strClsFigList) // ClsFigList
                 {
                     ClsFigList Ft2 = (ClsFigList)Etmp;
@@ -303,7 +303,7 @@ namespace TalvaTia.FigList
             for (i = 0; i < this.Count; i++)
             {
                 object Etmp = new object();
-                Etmp = (object)this[i];
+                Etmp = this[i];
                 if (Etmp.GetType().ToString() == ClsFigType.strClsPoint) // ClsPoint
                 {
                     ClsPoint Ptmp = new ClsPoint();
@@ -359,7 +359,7 @@ namespace TalvaTia.FigList
             for (i = 0; i < this.Count; i++)
             {
                 object Etmp = new object();
-                Etmp = (object)this[i];
+                Etmp = this[i];
                 if (Etmp.GetType().ToString() == ClsFigType.strClsPoint) // ClsPoint
                 {
                     ClsPoint Ptmp = new ClsPoint();
@@ -413,7 +413,7 @@ namespace TalvaTia.FigList
             for (int i = 0; i < cnt; i++)
             {
                 object Etmp = new object();
-                Etmp = (object)this[i];
+                Etmp = this[i];
                 if (Etmp.GetType().ToString() == ClsFigType.strClsLine) // ClsLine
                 {
                     ClsLine Ltmp = new ClsLine();
@@ -535,7 +535,7 @@ namespace TalvaTia.FigList
             for (int i = 0; i < cnt; i++)
             {
                 object Etmp = new object();
-                Etmp = (object)this[i];
+                Etmp = this[i];
                 if (Etmp.GetType().ToString() == ClsFigType.strClsArc) // ClsArc
                 {
                     ClsArc Atmp = new ClsArc();
@@ -583,7 +583,7 @@ namespace TalvaTia.FigList
                     continue;
                 }
                 object Etmp = new object();
-                Etmp = (object)this[i];
+                Etmp = this[i];
                 if (Etmp.GetType().ToString() == ClsFigType.strClsArc) // ClsArc
                 {
                     ClsArc Atmp = new ClsArc();
@@ -618,7 +618,7 @@ namespace TalvaTia.FigList
         {
             int cnt = this.Count;
             if (cnt > 0) cnt--;
-            object Etmp = (object)this[cnt];
+            object Etmp = this[cnt];
             this.RemoveAt(cnt);
             return Etmp;
         }
@@ -889,7 +889,7 @@ namespace TalvaTia.FigList
                         ClsLine Ttmp = (ClsLine)Etmp;
                         if (Ttmp.chkOnline(Ltmp.pa) == 1)
                         {
-                            ((ArrayList)pList).Add(Ltmp.pa);
+                            pList.Add(Ltmp.pa);
                         }
                     }
                     if (Etmp.GetType().ToString() == ClsFigType.strClsArc)
@@ -897,7 +897,7 @@ namespace TalvaTia.FigList
                         ClsArc Ttmp = (ClsArc)Etmp;
                         if (Ttmp.chkOnline(Ltmp.pa) > 0)
                         {
-                            ((ArrayList)pList).Add(Ltmp.pa);
+                            pList.Add(Ltmp.pa);
                         }
                     }
                 }
@@ -908,7 +908,7 @@ namespace TalvaTia.FigList
                         ClsArc Ttmp = (ClsArc)Etmp;
                         if (Ttmp.chkOnline(Ltmp.pb) > 0)
                         {
-                            ((ArrayList)pList).Add(Ltmp.pb);
+                            pList.Add(Ltmp.pb);
                         }
                     }
                 }

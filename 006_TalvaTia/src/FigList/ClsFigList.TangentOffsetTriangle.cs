@@ -491,7 +491,7 @@ namespace TalvaTia.FigList
 				// than figures.
 				if(cp.cf == 1)
 				{
-					((System.Collections.ArrayList)pList).Add(cp.pa);
+					pList.Add(cp.pa);
 				}
 			}
 			return pList;

@@ -161,7 +161,7 @@ namespace TalvaTia.FigList
             // L is the search tolerance taken from the settings. Every figure lookup below uses it
             // as its pick distance.
             double L = getL(Csd);
-            ClsFigList _boxlist = (ClsFigList)vecFigElm.GetFigDataList();
+            ClsFigList _boxlist = vecFigElm.GetFigDataList();
             ClsCrossPoints cc = new ClsCrossPoints();
             // These are the figures within L of pick point pp. They are the only figures trimmed,
             // and on commit they are the ones deleted.
@@ -304,7 +304,7 @@ namespace TalvaTia.FigList
 
             double L = getL(Csd);
 
-            ClsFigList _boxlist = (ClsFigList)vecFigElm.GetFigDataList();
+            ClsFigList _boxlist = vecFigElm.GetFigDataList();
             ClsFigList vec = new ClsFigList();
             ClsCrossPoints cc = new ClsCrossPoints();
             // The first figure near BasePt becomes the base. Cuts are made only where figures
@@ -625,7 +625,7 @@ namespace TalvaTia.FigList
             // crossings cut the base.
             ClsFigList no = new ClsFigList();
             ClsFigList vec =new  ClsFigList();
-            ClsFigList _boxlist = (ClsFigList)vecFigElm.GetFigDataList();
+            ClsFigList _boxlist = vecFigElm.GetFigDataList();
             vecHoj.Clear();
             vecDrF.Clear();
             double L = getL(Csd);
@@ -918,7 +918,7 @@ namespace TalvaTia.FigList
             double L = getL(Csd);
             ClsCrossPoints cc = new ClsCrossPoints();
             
-            ClsFigList _boxlist = (ClsFigList)vecFigElm.GetFigDataList();
+            ClsFigList _boxlist = vecFigElm.GetFigDataList();
             // The search finds figures within EPSS of the path from pp to pa, rather than near a
             // single point.
             ClsFigList vec = _boxlist.GetSearchFigPLC(pp, pa,ClsCrossPoints.EPSS);

@@ -683,7 +683,7 @@ namespace TalvaTia.FigList
                 if (j > 0)
                 {
                     vecTri.Add(vv);
-                    ((ArrayList)vec).Remove(vv);
+                    vec.Remove(vv);
                     k = vec.Count;
                     // Whichever endpoint is away from the current search point becomes the next
                     // one, so the chain walks along the outline rather than back over it.

@@ -1077,21 +1077,21 @@ namespace TalvaTia.SET
             {
                 // pb is checked first. If pb is off either shape, cf becomes 1 and pa is kept as
                 // the only candidate.
-                int sw = ChkOnLine(objA, (ClsXYZ)cp3.pb);
+                int sw = ChkOnLine(objA, cp3.pb);
                 if (sw == 0)
                 {
                     cp3.cf = 1;
                 }
                 else
                 {
-                    sw = ChkOnLine(objB, (ClsXYZ)cp3.pb);
+                    sw = ChkOnLine(objB, cp3.pb);
                     if (sw == 0) cp3.cf = 1;
                 }
                 if (cp3.cf == 2)
                 {
                     // Here both shapes hold pb. If pa fails on either shape, pb is copied into pa,
                     // so the surviving point is always found in pa.
-                    sw = ClsFigA.ChkOnLine(objA, (ClsXYZ)cp3.pa);
+                    sw = ClsFigA.ChkOnLine(objA, cp3.pa);
                     if (sw == 0)
                     {
                         cp3.cf = 1;
@@ -1099,7 +1099,7 @@ namespace TalvaTia.SET
                     }
                     else
                     {
-                        sw = ChkOnLine(objB, (ClsXYZ)cp3.pa);
+                        sw = ChkOnLine(objB, cp3.pa);
                         if (sw == 0)
                         {
                             cp3.cf = 1;
@@ -1112,14 +1112,14 @@ namespace TalvaTia.SET
             // lie on both shapes. Otherwise cf becomes 0 and no intersection is reported.
             if (cp3.cf == 1)
             {
-                int sw2 = ChkOnLine(objA, (ClsXYZ)cp3.pa);
+                int sw2 = ChkOnLine(objA, cp3.pa);
                 if (sw2 == 0)
                 {
                     cp3.cf = 0;
                 }
                 else
                 {
-                    sw2 = ClsFigA.ChkOnLine(objB, (ClsXYZ)cp3.pa);
+                    sw2 = ClsFigA.ChkOnLine(objB, cp3.pa);
                     if (sw2 == 0) cp3.cf = 0;
                 }
             }

@@ -233,8 +233,8 @@ namespace TalvaTia.ClsNC.WjFlow
             // figure on either side of it.
             for (i1 = 0; i1 < ct - 1; i1++)
             {
-                object obj0 = (object)wFig[i1];
-                object obj1 = (object)wFig[i1 + 1];
+                object obj0 = wFig[i1];
+                object obj1 = wFig[i1 + 1];
                 if ((obj0.GetType().ToString()) == ClsFigType.strClsWjFjLeed)
                 {
                     ClsLeed fig = (ClsLeed)obj0;

@@ -514,7 +514,7 @@ namespace TalvaTia.Parasolid.AssociatedData
             for (int i = 4; i < end; i++)
             {
                 int temp = ClsValue.StrToInt(tokens[i]);
-                base.Add((object)temp);
+                base.Add(temp);
             }
 
         }
@@ -600,12 +600,12 @@ namespace TalvaTia.Parasolid.AssociatedData
                     // whose Index equals both Prev and Next counts twice.
                     if (li.Index == this.Prev)
                     {
-                        pPrev = (List)li;
+                        pPrev = li;
                         count++;
                     }
                     if (li.Index == this.Next)
                     {
-                        pNext = (List)li;
+                        pNext = li;
                         count++;
                     }
                 }

@@ -46,42 +46,42 @@ namespace TalvaTia.Parasolid.Geometry
         public void Set(Line obj)
         {
             Index = obj.Index;
-            pLine = (Line)obj;
+            pLine = obj;
         }
         public void Set(Circle obj)
         {
             Index = obj.Index;
-            pCircle = (Circle)obj;
+            pCircle = obj;
         }
         public void Set(Ellipse obj)
         {
             Index = obj.Index;
-            pEllipse = (Ellipse)obj;
+            pEllipse = obj;
         }
         public void Set(InterSection obj)
         {
             Index = obj.Index;
-            pIntersection = (InterSection)obj;
+            pIntersection = obj;
         }
         public void Set(TrimmedCurve obj)
         {
             Index = obj.Index;
-            pTrimmedCurve = (TrimmedCurve)obj;
+            pTrimmedCurve = obj;
         }
         public void Set(PeCurve obj)
         {
             Index = obj.Index;
-            pPeCurve = (PeCurve)obj;
+            pPeCurve = obj;
         }
         public void Set(BCurve obj)
         {
             Index = obj.Index;
-            pBCurve = (BCurve)obj;
+            pBCurve = obj;
         }
         public void Set(SpCurve obj)
         {
             Index = obj.Index;
-            pSpCurve = (SpCurve)obj;
+            pSpCurve = obj;
         }
     }
 }

@@ -64,25 +64,25 @@ namespace TalvaTia.Parasolid.Geometry
             if (Group == 0) c++;
             else
             {
-                pGroup = (AttribGroupU)dList.GetDataAttributeGroup(Group);
+                pGroup = dList.GetDataAttributeGroup(Group);
                 if (pGroup != null) c++;
             }
             if (Owner == 0) c++;
             else
             {
-                pOwner = (CurveOwnerU)dList.GetDataCurveOwnerU(Owner);
+                pOwner = dList.GetDataCurveOwnerU(Owner);
                 if (pOwner != null) c++;
             }
             if (Next == 0) c++;
             else
             {
-                pNext = (CurveU)dList.GetDataCurveU(Next);
+                pNext = dList.GetDataCurveU(Next);
                 if (pNext != null) c++;
             }
             if (Prev == 0) c++;
             else
             {
-                pPrev = (CurveU)dList.GetDataCurveU(Prev);
+                pPrev = dList.GetDataCurveU(Prev);
                 if (pPrev != null) c++;
             }
             if (GoOwner == 0) c++;
@@ -96,7 +96,7 @@ namespace TalvaTia.Parasolid.Geometry
             if (BasisCurve == 0) c++;
             else
             {
-                pBasisCurve = (CurveU)dList.GetDataCurveU(BasisCurve);
+                pBasisCurve = dList.GetDataCurveU(BasisCurve);
                 if (pBasisCurve != null) c++;
             }
             // Six references are checked, so a count below six means at least one could not be
