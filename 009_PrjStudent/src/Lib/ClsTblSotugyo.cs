@@ -507,7 +507,7 @@ namespace PrjStudent.Lib
                 }
                 else
                 {
-                    _MaxSeiriNo = (Int64)_cDbW.pTable.Rows[0].Field<Int64>("mm") + 1;
+                    _MaxSeiriNo = _cDbW.pTable.Rows[0].Field<Int64>("mm") + 1;
                 }
                 // The generated number is kept in _Seq, so a second call on the same object
                 // updates the same row instead of adding another.
@@ -558,7 +558,7 @@ namespace PrjStudent.Lib
             _StrSql = _StrSql + ",Gakka ="+ cUtil.FncAddCortStr(_Gakka);
             _StrSql = _StrSql + ",Gakunen ="+ cUtil.FncAddCortStr(_Gakunen);
             _StrSql = _StrSql + ",Class="+ cUtil.FncAddCortStr(_Class);
-            _StrSql = _StrSql + ",SyussekiNo ="+ cUtil.FncAddCortStr((object)_SyussekiNo);
+            _StrSql = _StrSql + ",SyussekiNo ="+ cUtil.FncAddCortStr(_SyussekiNo);
             _StrSql = _StrSql + ",Name ="+ cUtil.FncAddCortStr(_Name);
             _StrSql = _StrSql + ",NameKana ="+ cUtil.FncAddCortStr(_NameKana);
             _StrSql = _StrSql + ",Sex ="+ cUtil.FncAddCortStr(_Seibetu);
@@ -665,7 +665,7 @@ namespace PrjStudent.Lib
                 }
                 else
                 {
-                    _MaxSeiriNo = (Int64)_cDbW.pTable.Rows[0].Field<Int64>("mm") + 1;
+                    _MaxSeiriNo = _cDbW.pTable.Rows[0].Field<Int64>("mm") + 1;
                 }
             }  //using (SQLiteConnection cnn = new SQLiteConnection())
 

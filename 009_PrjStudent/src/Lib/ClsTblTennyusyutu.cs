@@ -489,7 +489,7 @@ namespace PrjStudent.Lib
                     }
                     else
                     {
-                        _MaxSeiriNo = (Int64)_cDbW.pTable.Rows[0].Field<Int64>("mm") + 1;
+                        _MaxSeiriNo = _cDbW.pTable.Rows[0].Field<Int64>("mm") + 1;
                     }
                     // The number is stored back so the object now points at the row it created. A
                     // later Select or DataDelete then finds the same row.

@@ -309,7 +309,7 @@ namespace PrjStudent.Print
             }
             finally
             {
-                if (sqlConnection != null) ((System.IDisposable)sqlConnection).Dispose();
+                if (sqlConnection != null) sqlConnection.Dispose();
             }
 
             // Binding a DataSource selects the first item, so the selection is cleared to force an
@@ -402,7 +402,7 @@ namespace PrjStudent.Print
             }
             finally
             {
-                if (sqlConnection != null) ((System.IDisposable)sqlConnection).Dispose();
+                if (sqlConnection != null) sqlConnection.Dispose();
             }
 
             // The class list stays disabled until a grade is chosen.

@@ -310,7 +310,7 @@ namespace PrjStudent.SinnendoSeito
                 if (DvSeitoGrp[i]["SortKey"].ToString() == PSortKey)
                 {
                     Lbl01Gakka.Text = Lbl01Gakka.Text = "  " + DvSeitoGrp[i]["Gakunen"].ToString() + " 年" + "  " + DvSeitoGrp[i]["Class"].ToString() + " 組";
-                    return (Int32)i;
+                    return i;
                 }
             }
             Lbl01Gakka.Text = "";
@@ -324,7 +324,7 @@ namespace PrjStudent.SinnendoSeito
         {
             if (DtSeitoGrp.Rows.Count > 0)
             {
-                Int32 iGrpIdx = (Int32)int.Parse(Lbl90Idx.Text);
+                Int32 iGrpIdx = int.Parse(Lbl90Idx.Text);
                 // Stops at the first class, and also when the index is the not-found value 5000.
                 if (0 >= iGrpIdx || iGrpIdx >= 5000) return;
                 {
@@ -343,7 +343,7 @@ namespace PrjStudent.SinnendoSeito
         {
             if (DtSeitoGrp.Rows.Count > 0)
             {
-                Int32 iGrpIdx = (Int32)int.Parse(Lbl90Idx.Text);
+                Int32 iGrpIdx = int.Parse(Lbl90Idx.Text);
                 // Stops at the last class. The not-found value 5000 is also stopped here as long
                 // as there are at most 5001 classes.
                 if (DvSeitoGrp.Table.Rows.Count - 1 <= iGrpIdx) return;

@@ -256,7 +256,7 @@ namespace PrjStudent.Print.Sotugyo {
                 wData.TeisyutuYMD = Lib.ClsUtility.WarekiToSeireki(sGengo + msk00TeisyutuDate.Text).ToString("yyyy/MM/dd");          //提出期限日西暦
 
                 //提出期限日の漢字表記を印刷用の領域にセットする
-                wData.Teisyutu = ((DateTime)DateTime.ParseExact(wData.TeisyutuYMD.ToString(), "yyyy/MM/dd", null)).ToWarekiKanjiString();            //提出期限日漢字
+                wData.Teisyutu = DateTime.ParseExact(wData.TeisyutuYMD.ToString(), "yyyy/MM/dd", null).ToWarekiKanjiString();            //提出期限日漢字
 
                 var fact = new ClsReportFactory();
                 IReport Rpt = fact.CreateReportInstance(wData.ReportNo);
