@@ -653,7 +653,7 @@ namespace TalvaTia.NC
 				pns.Set( NcDat.Sp );
 				pns.minus( NcDat.Op );
 				pns.normal();
-				pns.Multiple( (double)CNcDef.Modori );
+				pns.Multiple( CNcDef.Modori );
 				pt2.plus( pns );
 			}
 			//------------------------------------------
@@ -808,7 +808,7 @@ namespace TalvaTia.NC
 			pns.Set( NcDat.Sp );
 			pns.minus( p_p2 );
 			pns.normal();
-			pns.Multiple( (double)NcDat.NcDef.Modori );
+			pns.Multiple( NcDat.NcDef.Modori );
 			// Same shift as in NcTmpRptOut: Modori along Op->Sp, e.g. (0,2) for Op = (0,0), Sp =
 			// (0,10), Modori 2.
 			pt2.plus( pns );
