@@ -55,7 +55,7 @@ namespace PrjStaff2.BackupRestore
             // Plain Enter (Shift allowed, no Ctrl or Alt) on either button runs that button's
             // handler. Anywhere else it moves focus like Tab, and Shift+Enter moves backwards.
             // With no active control the key is consumed.
-            if ( ( keyData & Keys.KeyCode ) == Keys.Return && ( keyData & ( Keys.Control | Keys.Alt ) ) == ( Keys ) 0 )
+            if ( ( keyData & Keys.KeyCode ) == Keys.Return && ( keyData & ( Keys.Control | Keys.Alt ) ) == 0 )
             {
                 Control activeControl = this.ActiveControl;
                 if ( activeControl == null )
