@@ -540,7 +540,7 @@ namespace TalvaTia.FigList {
 			Add(Ca);
 
 			ClsElm emAs = new ClsElm();
-			emAs.FigColor = 6;
+			emAs.FigColor = ClsColor.LColor_RED;
 			emAs.LineType = 3;
 			emAs.LineWidth = 1;
 
@@ -563,7 +563,7 @@ namespace TalvaTia.FigList {
 			Add(Ca2);
 			
 			ClsElm emAs = new ClsElm();
-			emAs.FigColor = 6;
+			emAs.FigColor = ClsColor.LColor_RED;
 			emAs.LineType = 3;
 			emAs.LineWidth = 1;
 			

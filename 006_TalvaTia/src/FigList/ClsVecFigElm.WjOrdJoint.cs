@@ -94,10 +94,10 @@ namespace TalvaTia.FigList
                         // with the divided element.
                         aLine1.Sp.Set(pos1);
                         aLine2.Sp.Set(pos2);
-                        aLine1.Em.FigColor = 2;
-                        aLine2.Em.FigColor = 2;
+                        aLine1.Em.FigColor = ClsColor.LColor_BLUE;
+                        aLine2.Em.FigColor = ClsColor.LColor_BLUE;
                         ClsLine aLine3 = (ClsLine)v2[2];
-                        aLine3.Em.FigColor = 0;
+                        aLine3.Em.FigColor = ClsColor.LColor_BLACK;
 
                         //定義を極細リストへ移し変える
                         vecFigElm.Add(v2);

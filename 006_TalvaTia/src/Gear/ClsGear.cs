@@ -249,7 +249,7 @@ namespace TalvaTia.Gear
 			ClsXYZ p1 = new ClsXYZ(p0);
 			ClsArc arc = new ClsArc();
 			arc.Em.LineType = 3;
-			arc.Em.FigColor = 8;
+			arc.Em.FigColor = ClsColor.LColor_YELLOW;
 			arc.Set(Cp , pcr);
 			fl.Add(arc);
 

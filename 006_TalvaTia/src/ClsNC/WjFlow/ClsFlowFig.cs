@@ -153,14 +153,14 @@ namespace TalvaTia.ClsNC.WjFlow
             if (ca == 0)
             {
                 ClsLine dFig = new ClsLine();
-                dFig.Em.FigColor = 2;
+                dFig.Em.FigColor = SET.ClsColor.LColor_BLUE;
                 dFig.Set(Ep, pa);
                 figObj = dFig;
             }
             else
             {
                 ClsArc dFig = new ClsArc();
-                dFig.Em.FigColor = 2;
+                dFig.Em.FigColor = SET.ClsColor.LColor_BLUE;
                 // The arc radius is the 2D distance from the start point to the centre; Z is
                 // ignored.
                 double z1 = Ep.Distance2D(pb);

@@ -135,12 +135,11 @@ namespace TalvaTia.ClsNC.WjFlow
                 // Lead direction is read from the sign, so only the absolute value decides between
                 // lead and ordinary figure.
                 if (ldF < 0) ldF = -ldF;
-                int fColor = 2;
+                int fColor = ClsColor.LColor_BLUE;
                 if (ldF == 0)
                 {
-                    // Records with leed 0 are drawn in colour 0, while every other record uses
-                    // colour 2.
-                    fColor = 0;
+                    // Records with leed 0 are drawn in black, while every other record is blue.
+                    fColor = ClsColor.LColor_BLACK;
                 }
                 if (ldF == 1)
                 {

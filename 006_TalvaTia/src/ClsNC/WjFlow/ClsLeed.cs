@@ -52,7 +52,7 @@ namespace TalvaTia.ClsNC.WjFlow
         {
             Em.Set(obj.Em);
             Em.FigType = ClsElmType.Fig_WjLeed;
-            Em.FigColor = 2;
+            Em.FigColor = ClsColor.LColor_BLUE;
 
             Sp.Set(obj.Sp);
             Ep.Set(obj.Ep);
@@ -81,7 +81,7 @@ namespace TalvaTia.ClsNC.WjFlow
         public void Set(int CkIO, int CkLA, double ang, double len, ClsXYZ pp)
         {
             Em.FigType = ClsElmType.Fig_WjLeed;
-            Em.FigColor = 2;
+            Em.FigColor = ClsColor.LColor_BLUE;
 
             io = CkIO;
             la = CkLA;
@@ -135,7 +135,7 @@ namespace TalvaTia.ClsNC.WjFlow
         public void SetArc(int CkIO, ClsXYZ pa, ClsXYZ pb)
         {
             Em.FigType = ClsElmType.Fig_WjLeed;
-            Em.FigColor = 2;
+            Em.FigColor = ClsColor.LColor_BLUE;
 
             io = CkIO;
             la = 0;
@@ -164,7 +164,7 @@ namespace TalvaTia.ClsNC.WjFlow
         public void SetLine(int CkIO, ClsXYZ pa, ClsXYZ pb)
         {
             Em.FigType = ClsElmType.Fig_WjLeed;
-            Em.FigColor = 2;
+            Em.FigColor = ClsColor.LColor_BLUE;
 
             io = CkIO;
             la = 1;

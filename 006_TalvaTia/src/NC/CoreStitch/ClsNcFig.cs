@@ -418,7 +418,7 @@ namespace TalvaTia.NC.CoreStitch
                 // Rapid moves are built but never stored, so they add nothing to lengths or stitch
                 // positions.
                 ClsLine line = new ClsLine();
-                line.Em.FigColor = 6;
+                line.Em.FigColor = ClsColor.LColor_RED;
                 line.Set(xyz0, xyz);
                 if (xyz0.Distance3D(xyz) > 0.0)
                 {
