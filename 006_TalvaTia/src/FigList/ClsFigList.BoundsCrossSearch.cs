@@ -13,10 +13,13 @@ namespace TalvaTia.FigList
 
     public partial class ClsFigList : ArrayList
     {
-        [System.NonSerialized]
-        private int maxMinFound;
-
         public ClsMaxMin GetMaxMin()
+        {
+            int found;
+            return GetMaxMin(out found);
+        }
+
+        private ClsMaxMin GetMaxMin(out int found)
         {
             ArrayList trace = new ArrayList();
             ClsMaxMin mx = new ClsMaxMin();
@@ -174,8 +177,9 @@ namespace TalvaTia.FigList
                 {
                     ClsFigList subList;
                     subList = (ClsFigList)objA;
-                    ClsMaxMin mmSub = subList.GetMaxMin();
-                    if (subList.maxMinFound > 0)
+                    int subFound;
+                    ClsMaxMin mmSub = subList.GetMaxMin(out subFound);
+                    if (subFound > 0)
                     {
                         if (cf == 0)
                         {
@@ -186,7 +190,7 @@ namespace TalvaTia.FigList
                     }
                 }
             }
-            maxMinFound = cf;
+            found = cf;
             return mx;
         }
 
