@@ -848,21 +848,25 @@ namespace TalvaTia.FigList
                         ++pp;
                     } while (kk != null && pit1 != 0);
                     // The same stepping on the opposite side of the centre, so the hatch covers
-                    // both halves of the boundary.
-                    pp = 1;
-                    do
+                    // both halves of the boundary. A zero pitch has no other side: the one pass
+                    // above already drew the centre line.
+                    if (pit1 != 0)
                     {
-                        ClsXYZ Center1 = new ClsXYZ();
-                        Center1 = cCenter.polarToRect(pit1 * pp, th1 - Math.PI / 2.0);
-                        vv.Sp = Center1.polarToRect(len, th1);
-                        vv.Ep = Center1.polarToRect(len, th1 + Math.PI);
-                        kk = vecNe.getCrossPoint(vv);
-                        if (kk != null && pit1 != 0)
+                        pp = 1;
+                        do
                         {
-                            if (kk.Length() > 0) vecNew.Add(kk);
-                        }
-                        ++pp;
-                    } while (kk != null && pit1 != 0);
+                            ClsXYZ Center1 = new ClsXYZ();
+                            Center1 = cCenter.polarToRect(pit1 * pp, th1 - Math.PI / 2.0);
+                            vv.Sp = Center1.polarToRect(len, th1);
+                            vv.Ep = Center1.polarToRect(len, th1 + Math.PI);
+                            kk = vecNe.getCrossPoint(vv);
+                            if (kk != null)
+                            {
+                                if (kk.Length() > 0) vecNew.Add(kk);
+                            }
+                            ++pp;
+                        } while (kk != null);
+                    }
                 }
                 // The second hatch direction, built the same way with th2 and pit2. The two sets
                 // are independent, so setting both bits gives a cross-hatch.
@@ -882,20 +886,23 @@ namespace TalvaTia.FigList
                         }
                         ++pp;
                     } while (kk != null && pit2 != 0);
-                    pp = 1;
-                    do
+                    if (pit2 != 0)
                     {
-                        ClsXYZ Center1 = new ClsXYZ();
-                        Center1 = cCenter.polarToRect(pit2 * pp, th2 - Math.PI / 2.0);
-                        vv.Sp = Center1.polarToRect(len, th2);
-                        vv.Ep = Center1.polarToRect(len, th2 + Math.PI);
-                        kk = vecNe.getCrossPoint(vv);
-                        if (kk != null && pit2 != 0)
+                        pp = 1;
+                        do
                         {
-                            if (kk.Length() > 0) vecNew.Add(kk);
-                        }
-                        ++pp;
-                    } while (kk != null && pit2 != 0);
+                            ClsXYZ Center1 = new ClsXYZ();
+                            Center1 = cCenter.polarToRect(pit2 * pp, th2 - Math.PI / 2.0);
+                            vv.Sp = Center1.polarToRect(len, th2);
+                            vv.Ep = Center1.polarToRect(len, th2 + Math.PI);
+                            kk = vecNe.getCrossPoint(vv);
+                            if (kk != null)
+                            {
+                                if (kk.Length() > 0) vecNew.Add(kk);
+                            }
+                            ++pp;
+                        } while (kk != null);
+                    }
                 }
 
                 // All hatch lines are added in one call, and nothing is added when no line crossed
