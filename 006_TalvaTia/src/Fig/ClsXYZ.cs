@@ -1213,7 +1213,6 @@ namespace TalvaTia.Fig
             ClsXYZ Pg = new ClsXYZ();
             Pg.z = Math.Atan2(y, x);
             double dd = Math.Sqrt(x * x + y * y);
-            double ds = this.Distance3D();
             Pg.y = Math.Atan2(z, dd);
             return Pg;
         }
