@@ -942,11 +942,7 @@ namespace TalvaTia.SYS
             // 格納フォルダ名の連結
             string strTem = NcEnv.strTmpDir;
             int i = strTem.Length;
-            if (i == 0)
-            {
-                strTem = strTem + Flnm;
-            }
-            else if (strTem[i - 1] == '\\')
+            if (i == 0 || strTem[i - 1] == '\\')
             {
                 strTem = strTem + Flnm;
             }
