@@ -98,12 +98,8 @@ namespace TalvaTia.Fig
 		}
 		public string GetData()
 		{
-			string st = "";
-			// A comma follows Tha so the text splits into the fields that Set(string) reads.
-			st += Tha.ToString("0.000") + ",";
-			st += Pos.toStringFmtCSV("0.000");
-			st += Ang.toStringFmtCSV("0.000");
-			return(st);
+			// The same text as GetCsv: the fields that Set(string) reads.
+			return(GetCsv());
 		}
 		public ClsXyzVec CvtXyzVec()
 		{
