@@ -520,8 +520,7 @@ namespace TalvaTia.FigList
                     break;
                 }
             }
-            cnt = this.Count;
-            this.Insert(cnt, obj);
+            this.Add(obj);
         }
 
         /// <summary>
