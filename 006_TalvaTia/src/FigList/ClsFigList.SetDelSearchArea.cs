@@ -635,6 +635,7 @@ namespace TalvaTia.FigList
                 object Itmp = this[i];
                 for (int j = i + 1; j < cnt; j++)
                 {
+                    if (FigNoList.Contains(j)) continue;
                     object Jtmp = this[j];
                     if (Itmp.GetType().ToString() == Jtmp.GetType().ToString())
                     {
@@ -642,14 +643,14 @@ namespace TalvaTia.FigList
                         {
                             ClsLine Ltmp = (ClsLine)Itmp;
                             ClsLine Mtmp = (ClsLine)Jtmp;
-                            if (Ltmp.IsSame(Mtmp) && !FigNoList.Contains(j))
+                            if (Ltmp.IsSame(Mtmp))
                                 FigNoList.Add(j);
                         }
                         if (Itmp.GetType().ToString() == ClsFigType.strClsArc) // ClsArc
                         {
                             ClsArc Atmp = (ClsArc)Itmp;
                             ClsArc Btmp = (ClsArc)Jtmp;
-                            if (Atmp.IsSame(Btmp) && !FigNoList.Contains(j))
+                            if (Atmp.IsSame(Btmp))
                                 FigNoList.Add(j);
                         }
                     }
