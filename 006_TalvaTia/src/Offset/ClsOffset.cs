@@ -288,7 +288,8 @@ namespace TalvaTia.Offset {
 
 			int i_s = 1;
 			int i_e = pCnt - 1;
-			// chk 1 (closed chain) tests every edge. chk 0 stops before the last one.
+			// chk 1 (closed chain) tests every edge. chk 0 tests the inner edges only and keeps
+			// the first and the last edge as they are.
 			if( chk == 1){
 				i_s = 0;
 				i_e = pCnt;
@@ -296,7 +297,7 @@ namespace TalvaTia.Offset {
 
 			for( int i=i_s; i<i_e; i++){
 				int iPre = i - 1;
-				// For i 0 the previous edge is the last one.
+				// For i 0 (chk 1 only) the previous edge is the last one.
 				if( iPre < 0){
 					iPre += pCnt;
 				}
