@@ -177,11 +177,7 @@ namespace TalvaTia.DXF
 					Ep.Set(pA);
 				}
 
-				ClsArc oArc = new ClsArc();
-				oArc.Em.Set(Em);
-				oArc.Em.FigType = SET.ClsFigType.Arc;
-				oArc.Cp = Cp;
-				oArc.rr = l;
+				ClsArc oArc = new ClsArc(Em, Cp, l, Sp, Ep);
 				
 				if(pA.l > 0) {
 					oArc.Sp = Sp;

@@ -187,24 +187,12 @@ namespace TalvaTia.DXF
                 // is drawn on.
                 if (vSp.fk > 0)
                 {
-                    ClsArc Arc = new ClsArc();
-                    Arc.Em.Set(vSp.Em);
-                    Arc.Em.FigType = SET.ClsFigType.Arc;
-                    Arc.Cp = Cp;
-                    Arc.rr = SsEp;
-                    Arc.Sp = SpWk;
-                    Arc.Ep = EpWk;
+                    ClsArc Arc = new ClsArc(vSp.Em, Cp, SsEp, SpWk, EpWk);
                     Al.Add(Arc);
                 }
                 else
                 {
-                    ClsArc Arc = new ClsArc();
-                    Arc.Em.Set(vSp.Em);
-                    Arc.Em.FigType = SET.ClsFigType.Arc;
-                    Arc.Cp = Cp;
-                    Arc.rr = SsEp;
-                    Arc.Sp = EpWk;
-                    Arc.Ep = SpWk;
+                    ClsArc Arc = new ClsArc(vSp.Em, Cp, SsEp, EpWk, SpWk);
                     Al.Add(Arc);
                 }
             }
