@@ -106,25 +106,7 @@ namespace TalvaTia.DXF
 
         public int GetDxfColorNo(string str)
         {
-            int ColorIndex = SYS.ClsValue.StrToInt3(str);
-            int ct = this.Count;
-
-            int ret = 0;
-
-            // Every entry is searched by DXF colour; 0 is returned when none matches.
-            if (ct > 0)
-            {
-                for (int n = 0; n < ct; n++)
-                {
-                    ClsDxfLineColor ob = (ClsDxfLineColor)this[n];
-                    if (ob.ColorDXF == ColorIndex)
-                    {
-                        ret = ob.ColorCAD;
-                        break;
-                    }
-                }
-            }
-            return ret;
+            return GetLineColor(SYS.ClsValue.StrToInt3(str));
         }
     }
 }
