@@ -301,27 +301,18 @@ namespace TalvaTia.ClsStr
             int Max = strList.Count;
             for (int ii = 0; ii < Max; ii++)
             {
-                int fnd = 0;
                 string str = (string)strList[ii];
-                fnd = StrInSTr(str, "for");
-                if (fnd > 0)
+                if (str.EndsWith(";") && (ii + 2) < Max && HasWord(str, "for"))
                 {
-                    if (str.EndsWith(";") && (ii + 2) < Max && HasWord(str, "for"))
-                    {
-                        // Needs two more entries after this one, or indexing past Count throws.
-                        string str2 = (string)strList[ii + 1];
-                        string str3 = (string)strList[ii + 2];
-                        str = str + str2 + str3;
-                        rList.Add(str);
-                        ii++;
-                        ii++;
-                    }
-                    else
-                    {
-                        fnd = 0;
-                    }
+                    // Needs two more entries after this one, or indexing past Count throws.
+                    string str2 = (string)strList[ii + 1];
+                    string str3 = (string)strList[ii + 2];
+                    str = str + str2 + str3;
+                    rList.Add(str);
+                    ii++;
+                    ii++;
                 }
-                if (fnd == 0)
+                else
                 {
                     rList.Add(str);
                 }
