@@ -356,7 +356,6 @@ namespace TalvaTia.Plotter
                 // loop.
                 if (num5 < 0x20)
                 {
-                    item = string.Format("\x0003\n", new object[0]);
                     break;
                 }
 
