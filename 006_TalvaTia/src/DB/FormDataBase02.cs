@@ -184,7 +184,6 @@ namespace TalvaTia.DB
 
             ClsDataBase02 dat = (ClsDataBase02)Db02List[SelPos1];
             dat.Set(lvi);
-            Db02List[SelPos1] = dat;
 
         }
 
