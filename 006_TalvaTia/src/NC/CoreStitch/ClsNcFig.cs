@@ -815,12 +815,7 @@ namespace TalvaTia.NC.CoreStitch
             foreach (ClsNcFig fig in this)
             {
                 int n = ClsString.ChkInStr(fig.strNC, StrSrc);
-                if (n < 0)
-                {
-                    i++;
-                    continue;
-                }
-                ls.Add(i);
+                if (n >= 0) ls.Add(i);
                 i++;
             }
             return ls;
