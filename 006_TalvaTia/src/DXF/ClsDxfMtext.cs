@@ -102,6 +102,10 @@ namespace TalvaTia.DXF
 					case  50: th= ClsValue.StrToDouble(str); break;
 					case  73:
 						yi = ClsValue.StrToInt(str);
+						switch(yi) {
+							case 2: Sp.y -= Height * 0.5; break;
+							case 3: Sp.y -= Height; break;
+						}
 						break;
 					case   100: break;
 					case 330: break;
@@ -112,11 +116,6 @@ namespace TalvaTia.DXF
 					default:    break;
 				}
 				int tes = hPos;
-				
-				switch(no == 73 ? yi : 0) {
-					case 2: Sp.y -= Height * 0.5; break;
-					case 3: Sp.y -= Height; break;
-				}
 			}
 		}
 		/// <summary>

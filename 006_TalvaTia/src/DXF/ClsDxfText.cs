@@ -138,6 +138,8 @@ namespace TalvaTia.DXF
                         break;
                     case 72:  //水平方向
                         hPos = ClsValue.StrToInt(str);
+                        // Right alignment moves left by width times the length of the stored text.
+                        if (hPos == 2) Sp.x = Sp.x - (Width * this.str.Length);
                         break;
                     case 73:  //垂直方向
                         this.yi = ClsValue.StrToInt(str);
@@ -149,10 +151,6 @@ namespace TalvaTia.DXF
                 {
                     case 1: //0:Left 1:Center 2:Right
                         Sp.Set(Cp);
-                        break;
-                    case 2:
-                        // Right alignment moves left by width times the length of the stored text.
-                        if (no == 72) Sp.x = Sp.x - (Width * this.str.Length);
                         break;
                 }
                 // 2 lowers by half the height and 3 by the full height, so the text is placed by
