@@ -674,13 +674,7 @@ namespace TalvaTia.ClsDateTime
 			DateTime dStart = DateTime.Parse(strBegin);
 			int ikosu = 0;
 			// Offset = days from the Sunday of the first week to the 1st, with Sunday 0 up to Saturday 6.
-			if (dStart.DayOfWeek == DayOfWeek.Sunday) { ikosu += 0; }
-			if (dStart.DayOfWeek == DayOfWeek.Monday) {ikosu += 1;}
-			if (dStart.DayOfWeek == DayOfWeek.Tuesday) {ikosu += 2;}
-			if (dStart.DayOfWeek == DayOfWeek.Wednesday) {ikosu += 3;}
-			if (dStart.DayOfWeek == DayOfWeek.Thursday) {ikosu += 4;}
-			if (dStart.DayOfWeek == DayOfWeek.Friday) {ikosu += 5;}
-			if (dStart.DayOfWeek == DayOfWeek.Saturday) {ikosu += 6;}
+			ikosu += (int)dStart.DayOfWeek;
 			ikosu += date.Day - 1;
 			// Week number = (offset + day - 1) / 7 + 1. For a month that starts on a Wednesday, day 10
 			// gives (3 + 10 - 1) / 7 + 1 = 2.
