@@ -13,8 +13,8 @@ using TalvaTia.FigList;
 namespace TalvaTia.AscText
 {
     /// <summary>
-    /// Reads exported lines; lines starting with "VectorFig" are skipped, and only type 200 (line)
-    /// and 300 (arc) are kept; other types are dropped without notice.
+    /// Reads exported lines; lines starting with "VectorFig" are skipped, and only types
+    /// ClsElmType.Fig_LINE and Fig_ARC are kept; other types are dropped without notice.
     /// </summary>
     public class ClsAscText
     {

@@ -45,8 +45,9 @@ namespace TalvaTia.ClsNC.WjFlow
         private ClsLine Line = new ClsLine();
         private ClsArc Arc = new ClsArc();
         /// <summary>
-        /// Copies the figure type and colour as fixed values 710 and 2 rather than taking them from
-        /// obj, and shares obj's FigObj reference instead of copying it.
+        /// Sets the figure type and colour to the fixed values ClsElmType.Fig_WjLeed and
+        /// ClsColor.LColor_BLUE rather than taking them from obj, and shares obj's FigObj reference
+        /// instead of copying it.
         /// </summary>
         public void Set(ClsLeed obj)
         {
