@@ -73,19 +73,23 @@ namespace PrjStaff2.BackupRestore
             }
 
             string strTmpFlnm = ClsCommon.NetworkPathCovert(strDbFlnm) + ".tmp";
-            File.Copy(ClsCommon.NetworkPathCovert(strFlnm), strTmpFlnm, true);
             if (File.Exists(ClsCommon.NetworkPathCovert(strDbFlnm)))
             {
                 if (MessageBox.Show("現在のデータは全て消去されます。よろしいですか?", "確認", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) == DialogResult.Yes)
                 {
                     // The current database is deleted only after the backup has been copied beside
                     // it, so a failed copy leaves the database file in place.
+                    File.Copy(ClsCommon.NetworkPathCovert(strFlnm), strTmpFlnm, true);
                     File.Delete(ClsCommon.NetworkPathCovert(strDbFlnm));
                 }
                 else
                 {
                     e = false;
                 }
+            }
+            else
+            {
+                File.Copy(ClsCommon.NetworkPathCovert(strFlnm), strTmpFlnm, true);
             }
             if (e)
             {
@@ -95,7 +99,6 @@ namespace PrjStaff2.BackupRestore
             else
             {
                 //リストアを中断しました。
-                File.Delete(strTmpFlnm);
                 MessageBox.Show("リストアを中断しました", "確認", MessageBoxButtons.OK, MessageBoxIcon.Information);
             }
             return e;
