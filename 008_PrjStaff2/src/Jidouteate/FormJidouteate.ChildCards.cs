@@ -519,7 +519,7 @@ namespace PrjStaff2.Jidouteate
                 // Months are parsed only when the column text is an integer; a DBNull, empty or
                 // non-numeric value leaves the box blank.
                 // Values are formatted with thousands separators, so 10000 shows as "10,000".
-                this.ClearControlsText(this.ControlsDic.Where(x => x.Key.Item1 == num && ControlsDic[x.Key] is TextBox || x.Key.Item1 == num && x.Key.Item2.StartsWith("Total_")).Select(x => x.Value).ToList());
+                this.ClearControlsText(this.ControlsDic.Where(x => x.Key.Item1 == num && (x.Value is TextBox || x.Key.Item2.StartsWith("Total_"))).Select(x => x.Value));
                 if (int.TryParse(childRow["Teate2"].ToString(), out int value)) this.ControlsDic[(num, "2")].Text = int.Parse(childRow["Teate2"].ToString()).ToString("N0");
                 if (int.TryParse(childRow["Teate3"].ToString(), out value)) this.ControlsDic[(num, "3")].Text = int.Parse(childRow["Teate3"].ToString()).ToString("N0");
                 if (int.TryParse(childRow["Teate4"].ToString(), out value)) this.ControlsDic[(num, "4")].Text = int.Parse(childRow["Teate4"].ToString()).ToString("N0");
