@@ -12,20 +12,6 @@ namespace PrjStudent.Print
             Text = "身分証明書発行台帳 確認";
         }
 
-        protected override DataTable LoadTable()
-        {
-            ClsPrintUtility util = new ClsPrintUtility();
-            if (!(ClsGlobalVar._course == "通信制" && _printData.GakunenKanri))
-            {
-                util.DbSetuzokusi(" Gakunen = '" + _printData.Gakunen.Replace("'", "''") + "'");
-            }
-            if (!string.IsNullOrEmpty(_printData.Kumi))
-            {
-                util.DbSetuzokusi(" Class = '" + _printData.Kumi.Replace("'", "''") + "'");
-            }
-            return Read("select * from SeitoDaicyo" + util.GetWhere() + ClsGlobalVar._sortSqlKey);
-        }
-
         protected override void Print(DataTable table)
         {
             ClsPreview.Show(new ClsReportFactory().CreateReportInstance(_printData.ReportNo), _printData, table);
