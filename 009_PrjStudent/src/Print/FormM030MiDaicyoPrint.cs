@@ -115,15 +115,7 @@ namespace PrjStudent.Print
                 {
                     // The class condition uses the class combo's Value column, the raw class code,
                     // or '' for students with no class.
-                    string wClass = Cmb_Class.SelectedValue.ToString().Trim().Replace("'", "''");
-                    if (wClass == "")
-                    {
-                        ClsPUtil.DbSetuzokusi(" (Class = '' OR Class Is Null)");
-                    }
-                    else
-                    {
-                        ClsPUtil.DbSetuzokusi(" Class = '" + wClass + "'");
-                    }
+                    ClsPUtil.DbSetuzokusi(" IfNull(Class, '') = '" + Cmb_Class.SelectedValue.ToString().Trim().Replace("'", "''") + "'");
                 }
                 strSql += ClsPUtil.GetWhere();
 
