@@ -130,7 +130,6 @@ namespace PrjStudent.Lib
         /// <param name="PpType"></param>
         public void DataUpdateSotugyo(int PpType)
         {
-            bool blnCommit = true;
             using (SQLiteConnection Pc = new SQLiteConnection())
             {
                 Pc.ConnectionString = "Data Source = " + StaticDB.DBPathName;
@@ -176,18 +175,11 @@ namespace PrjStudent.Lib
                         Prsql.CommandText = _StrSql;
                         Prsql.ExecuteNonQuery();
                     }
+                    Prsql.Transaction.Commit();
                 }
                 catch (Exception Ex)
                 {
-                    blnCommit = false;
                     throw;
-                }
-                finally
-                {
-                    if (blnCommit)
-                    {
-                        Prsql.Transaction.Commit();
-                    }
                 }
             }
         }
@@ -299,7 +291,6 @@ namespace PrjStudent.Lib
         /// </summary>
         public void DataUpdateSeitoBirthday(int Tuki, int Hiduke)
         {
-            bool blnCommit = true;
             var kijyunDate = ClsUtility.KijyunYYMMDD(Tuki.ToString(), Hiduke.ToString());
 
             using (SQLiteConnection Pc = new SQLiteConnection())
@@ -332,18 +323,11 @@ namespace PrjStudent.Lib
                         Prsql.CommandText = _StrSql;
                         Prsql.ExecuteNonQuery();
                     }
+                    Prsql.Transaction.Commit();
                 }
                 catch (Exception Ex)
                 {
-                    blnCommit = false;
                     throw;
-                }
-                finally
-                {
-                    if (blnCommit)
-                    {
-                        Prsql.Transaction.Commit();
-                    }
                 }
             }
         }
@@ -352,7 +336,6 @@ namespace PrjStudent.Lib
         /// </summary>
         public void DataUpdateSeitoBirthday(string Nengo, int Nen, int Tuki, int Hiduke)
         {
-            bool blnCommit = true;
             string warekiDate = Nengo + Nen.ToString() + "/" + Tuki.ToString() + "/" + Hiduke.ToString();
             string seirekiDate = cUtil.FncWaToSei200(warekiDate);
             var kijyunDate = DateTime.Parse(seirekiDate);
@@ -387,18 +370,11 @@ namespace PrjStudent.Lib
                         Prsql.CommandText = _StrSql;
                         Prsql.ExecuteNonQuery();
                     }
+                    Prsql.Transaction.Commit();
                 }
                 catch (Exception Ex)
                 {
-                    blnCommit = false;
                     throw;
-                }
-                finally
-                {
-                    if (blnCommit)
-                    {
-                        Prsql.Transaction.Commit();
-                    }
                 }
             }
         }
