@@ -54,12 +54,9 @@ namespace PrjStudent.Lib
                 DialogResult result = MessageBox.Show("現在のデータは全て消去されます。よろしいですか?", "確認",
                     MessageBoxButtons.YesNo, MessageBoxIcon.Warning);
 
-                if (result == DialogResult.Yes)
-                {
-                    // The current file is overwritten by the copy below; if the copy fails, it
-                    // is left in place.
-                }
-                else
+                // The current file is overwritten by the copy below; if the copy fails, it
+                // is left in place.
+                if (result != DialogResult.Yes)
                 {
                     blResult = false;
                 }

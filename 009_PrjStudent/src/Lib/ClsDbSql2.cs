@@ -126,10 +126,7 @@ namespace PrjStudent.Lib
                 DialogResult result = MessageBox.Show("現在のデータは全て消去されます。よろしいですか?",
                     "確認", MessageBoxButtons.YesNo, MessageBoxIcon.Warning);
 
-                if (result == DialogResult.Yes)
-                {
-                }
-                else
+                if (result != DialogResult.Yes)
                 {
                     blResult = false;
                 }
