@@ -408,7 +408,7 @@ namespace PrjStudent.SinnendoSeito
                             {
                                 Tbs1.Pp02GakusekiNo = "";
                             }
-                            Tbs1.Pp03Gakka = "";   //読込CSVには無かった
+                            Tbs1.Pp03Gakka = "";   //新規登録では入れない（読込CSVの学科は更新時のみ使う）
 
                             //学年
                             if (SubSelectCk("学年") == "1")
