@@ -63,14 +63,6 @@ namespace RenvaRel.ClsCalendar
         {
             // 日付取得
             Set(dDate);
-            // どっち？
-            int nn = ClsDateYMD.ChkWareki(dDate);
-            // 和暦の場合は
-            if (nn == 1)
-            {
-                // 平成は和暦とします
-                yy = dDate.Year;
-            }
             // 文字列にする
             string strB = yy.ToString("0000") + "/";
             strB += mm.ToString("00") + "/";
