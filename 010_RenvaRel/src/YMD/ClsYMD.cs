@@ -549,7 +549,7 @@ namespace RenvaRel.YMD
         public string CvtHeiseiToSeireki(string strYmd)
         {
             // An empty input is not converted; today's Western date is returned as it is.
-            if (strYmd.Length < 1)	// もし、"yy年mm月dd日"以外であれば処理しない
+            if (strYmd.Length < 1)	// 空であれば処理しない
             {
                 return DateTime.Today.ToString("yyyy/MM/dd");
             }
