@@ -110,29 +110,27 @@ namespace PrjStudent.Tests
         public void Transfer_IsNumberedWithinItsYear()
         {
             TestDB.Create();
-            string Save(string name)
+            string Save(string name, string era)
             {
-                var tbl = new ClsTblTennyusyutu { PpConStr = TestDB.ConnectionString(), Pp01Nendo = "08", Pp23NendoWareki = "令和", Pp02SeiriNo = "", Pp03Kubun = "転入", Pp07Name = name,
+                var tbl = new ClsTblTennyusyutu { PpConStr = TestDB.ConnectionString(), Pp01Nendo = "08", Pp23NendoWareki = era, Pp02SeiriNo = "", Pp03Kubun = "転入", Pp07Name = name,
                     Pp04UketukeWareki = "令和", Pp04Uketukebi = "08/05/01", Pp15KyokaWareki = "", Pp16IdoWareki = "" };
-                tbl.DataUpdate();
+                TestDB.CloseDialogs(() => tbl.DataUpdate());
                 return tbl.Pp02SeiriNo;
             }
-            Assert.Equal("1", Save("山田"));
-            Assert.Equal("2", Save("田中"));
+            Assert.Equal("1", Save("山田", "令和"));
+            Assert.Equal("2", Save("田中", "令和 "));
             Assert.Equal(2, TestDB.Query("SELECT * FROM TennyuTensyutu WHERE NendoWareki = '令和'").Rows.Count);
+            Assert.Equal(new[] { "1 山田", "2 田中" }, TestDB.Query("SELECT SeiriNo, Name FROM TennyuTensyutu ORDER BY SeiriNo").Rows.Cast<DataRow>().Select(r => $"{r[0]} {r[1]}"));
         }
 
         [Fact]
-        public void TransferAndWithdrawal_WithASpaceAfterTheEra_AreNumberedOnAfterTheStoredRows()
+        public void Withdrawal_WithASpaceAfterTheEra_IsNumberedOnAfterTheStoredRows()
         {
             TestDB.Create();
-            var transfers = new[] { "令和", "令和 " }.Select((era, i) => new ClsTblTennyusyutu { PpConStr = TestDB.ConnectionString(), Pp01Nendo = "08", Pp23NendoWareki = era, Pp02SeiriNo = "",
-                Pp03Kubun = "転入", Pp07Name = "転入" + i, Pp04UketukeWareki = "令和", Pp04Uketukebi = "08/05/01", Pp15KyokaWareki = "", Pp16IdoWareki = "" }).ToList();
             var withdrawals = new[] { "令和", "令和 " }.Select((era, i) => new ClsTblTaiKyuGaku { PpConStr = TestDB.ConnectionString(), Pp01Nendo = "08", Pp24NendoWareki = era, Pp02SeiriNo = "",
                 Pp03Kubun = "退学", Pp07Name = "退学" + i, Pp04UketukeWar = "令和", Pp04Uketukebi = "08/05/01", Pp14KyuugakuFrWar = "", Pp15KyuugakuToWa = "", Pp16KyokaWar = "", Pp17IdoWar = "" }).ToList();
-            TestDB.CloseDialogs(() => { transfers.ForEach(t => t.DataUpdate()); withdrawals.ForEach(t => t.DataUpdate()); });
+            TestDB.CloseDialogs(() => withdrawals.ForEach(t => t.DataUpdate()));
 
-            Assert.Equal(new[] { "1 転入0", "2 転入1" }, TestDB.Query("SELECT SeiriNo, Name FROM TennyuTensyutu ORDER BY SeiriNo").Rows.Cast<DataRow>().Select(r => $"{r[0]} {r[1]}"));
             Assert.Equal(new[] { "1 退学0", "2 退学1" }, TestDB.Query("SELECT SeiriNo, Name FROM TaigakuKyugaku ORDER BY SeiriNo").Rows.Cast<DataRow>().Select(r => $"{r[0]} {r[1]}"));
         }
 
