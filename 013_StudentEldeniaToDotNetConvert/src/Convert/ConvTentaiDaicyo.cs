@@ -98,8 +98,8 @@ namespace StudentEldeniaToDotNetConvert.Convert
             {
                 cnvWareki = ClsUtility.GetTodayGengoShortName(cnvDate.ToString("yyyy/MM/dd"));
                 cnvSeireki = ClsUtility.SeirekiToWarekiSlash(cnvDate.ToString("yyyy/MM/dd"));
-                // Kept so the birth date can be read back from it when the last column is written.
-                // When the date did not parse, this stays empty and that column is empty too.
+                // Kept for the last column, which writes it as it is. When the date did not parse,
+                // this stays empty and that column is empty too.
                 formattedDate = cnvDate.ToString("yyyy/MM/dd");
             }
             else
@@ -202,18 +202,9 @@ namespace StudentEldeniaToDotNetConvert.Convert
             }
 
             // 生年月日西暦
-            string strNendo = "";
             // The whole Western date, as the recalculation after the conversion and 009's own
             // save write it.
-            if (DateTime.TryParse(formattedDate, out cnvDate))
-            {
-                strNendo = cnvDate.ToString("yyyy/MM/dd");
-            }
-            else
-            {
-                strNendo = "";
-            }
-            sql.Append("," + ClsDbSql.SqlEescape(strNendo));
+            sql.Append("," + ClsDbSql.SqlEescape(formattedDate));
 
             sql.Append(")");
 
