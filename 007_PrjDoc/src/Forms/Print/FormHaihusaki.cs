@@ -351,6 +351,36 @@ namespace PrjDoc.Forms.Print
                 return;
             }
 
+            // 処理対象の行データ
+            HashSet<DataGridViewRow> SelectRows = [];
+            // "すべて" takes every row the current filter shows; otherwise only the selected rows
+            // are taken.
+            if (RbAll.Checked)
+            {
+                foreach (DataGridViewRow row in dataGridView1.Rows)
+                {
+                    SelectRows.Add(row);
+                }
+            }
+            else
+            {
+                foreach (DataGridViewRow row in dataGridView1.SelectedRows)
+                {
+                    SelectRows.Add(row);
+                }
+            }
+
+            // データを印刷リストに追加
+            foreach (DataGridViewRow dataRow in SelectRows)
+            {
+                if (int.TryParse(dataRow.Cells["年度"].Value.ToString(), out var 年) && int.TryParse(dataRow.Cells["文書番号"].Value.ToString(), out var 文書番号))
+                {
+                    int.TryParse(dataRow.Cells["枝番"].Value.ToString(), out var 枝番);
+
+                    PrintList.Add((年, 文書番号, 枝番));
+                }
+            }
+
             // 印刷データ作成の処理
             await Task.Run(() =>
             {
@@ -360,7 +390,7 @@ namespace PrjDoc.Forms.Print
                 {
                     if (int.TryParse(dataRow["年度"].ToString(), out var 年) && int.TryParse(dataRow["文書番号"].ToString(), out var 文書番号))
                     {
-                        // A null or non-numeric 枝番 becomes 0. The grid loop below does the same,
+                        // A null or non-numeric 枝番 becomes 0. The grid loop above does the same,
                         // so both sides build the same key.
                         int.TryParse(dataRow["枝番"].ToString(), out var 枝番);
 
@@ -368,39 +398,6 @@ namespace PrjDoc.Forms.Print
                         DataDic[(年, 文書番号, 枝番)] = dataRow;
                     }
                 }
-
-                // 処理対象の行データ
-                Invoke(new Action(() =>
-                {
-                HashSet<DataGridViewRow> SelectRows = [];
-                // "すべて" takes every row the current filter shows; otherwise only the selected rows
-                // are taken.
-                if (RbAll.Checked)
-                {
-                    foreach (DataGridViewRow row in dataGridView1.Rows)
-                    {
-                        SelectRows.Add(row);
-                    }
-                }
-                else
-                {
-                    foreach (DataGridViewRow row in dataGridView1.SelectedRows)
-                    {
-                        SelectRows.Add(row);
-                    }
-                }
-
-                // データを印刷リストに追加
-                foreach (DataGridViewRow dataRow in SelectRows)
-                {
-                    if (int.TryParse(dataRow.Cells["年度"].Value.ToString(), out var 年) && int.TryParse(dataRow.Cells["文書番号"].Value.ToString(), out var 文書番号))
-                    {
-                        int.TryParse(dataRow.Cells["枝番"].Value.ToString(), out var 枝番);
-
-                        PrintList.Add((年, 文書番号, 枝番));
-                    }
-                }
-                }));
 
                 foreach (var item in PrintList)
                 {
