@@ -134,9 +134,9 @@ namespace PrjDoc.Forms
         /// <summary>
         /// Rebuilds the 大分類 and 中分類 masters from the 小分類 rows. The first live row for each ID, or
         /// each (ID, ID2) pair, supplies the name. For example, rows (1, "A") and (1, "B") give one
-        /// 大分類 row, 1/"A".
+        /// 大分類 row, 1/"A". Returns false when either master could not be saved.
         /// </summary>
-        private async Task MakeDataTable()
+        private async Task<bool> MakeDataTable()
         {
             Dictionary<string, string> 大分類Dic = new Dictionary<string, string>();
 
@@ -188,10 +188,7 @@ namespace PrjDoc.Forms
             bool 大分類Ok = 大分類.Rows.Count == 0 || await ClsDataMasterDB.DB_Proc(DBName.大分類, 大分類.GetChanges());
             bool 中分類Ok = 中分類.Rows.Count == 0 || await ClsDataMasterDB.DB_Proc(DBName.中分類, 中分類.GetChanges());
 
-            if (!大分類Ok || !中分類Ok)
-            {
-                throw new InvalidOperationException("大分類・中分類の登録に失敗しました。");
-            }
+            return 大分類Ok && 中分類Ok;
 
         }
 
@@ -401,19 +398,10 @@ namespace PrjDoc.Forms
                 return;
             }
 
-            // The masters are rewritten before 小分類 is saved, whatever that save then returns.
-            try
-            {
-                await MakeDataTable();
-            }
-            catch (InvalidOperationException)
-            {
-                MessageBox.Show("登録に失敗しました。", "情報", MessageBoxButtons.OK, MessageBoxIcon.Information);
-                return;
-            }
-
+            // The masters are rewritten before 小分類 is saved, whatever that save then returns;
+            // 小分類 is saved only when both masters were.
             //DB更新
-            if (await ClsDataMasterDB.DB_Proc(DBName.小分類, DataTable.GetChanges()))
+            if (await MakeDataTable() && await ClsDataMasterDB.DB_Proc(DBName.小分類, DataTable.GetChanges()))
             {
                 // Changes are accepted only on success, so after a failure they stay pending and
                 // can be saved again.
