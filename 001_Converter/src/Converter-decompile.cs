@@ -568,8 +568,7 @@ namespace Converter.DB
 					}
 					else
 					{
-						string rowName = item.RowName;
-						namePrefix = rowName + " = ";
+						namePrefix = item.RowName + " = ";
 					}
 					values.Add(namePrefix + ((item.data == null) ? "null" : ("'" + ((DateTime)item.data).ToSQLiteDateString() + "'")));
 					break;
@@ -583,8 +582,7 @@ namespace Converter.DB
 					}
 					else
 					{
-						string rowName = item.RowName;
-						namePrefix = rowName + " = ";
+						namePrefix = item.RowName + " = ";
 					}
 					values.Add(namePrefix + ((item.data == null) ? "null" : ("'" + item.data.ToString().Replace("'", "''") + "'")));
 					break;
@@ -599,8 +597,7 @@ namespace Converter.DB
 					}
 					else
 					{
-						string rowName = item.RowName;
-						namePrefix = rowName + " = ";
+						namePrefix = item.RowName + " = ";
 					}
 					values.Add(namePrefix + ((item.data == null) ? "null" : item.data.ToString()));
 					break;
@@ -614,8 +611,7 @@ namespace Converter.DB
 					}
 					else
 					{
-						string rowName = item.RowName;
-						namePrefix = rowName + " = ";
+						namePrefix = item.RowName + " = ";
 					}
 					values.Add(namePrefix + ((item.data == null) ? "null" : item.data.ToString()));
 					break;
@@ -629,8 +625,7 @@ namespace Converter.DB
 					}
 					else
 					{
-						string rowName = item.RowName;
-						namePrefix = rowName + " = ";
+						namePrefix = item.RowName + " = ";
 					}
 					values.Add(namePrefix + ((item.data == null) ? "null" : (bool.Parse(item.data.ToString()) ? "1" : "0")));
 					break;
