@@ -21,8 +21,9 @@ namespace SystemRestore
                 return (int)KekkaEnum.成功;
             }
             string daihyoSaki = Path.Combine( System.Environment.GetFolderPath(Environment.SpecialFolder.Personal), "QSJBA" );
-            // A missing backup folder also returns success; マイドキュメントに無し is never returned.
-            if ( FolderExists( daihyoSaki ) == false || FolderExists( Path.Combine( daihyoSaki, "DB" ) ) == false ) {
+            // A missing backup folder, or one without its DB folder, also returns success;
+            // マイドキュメントに無し is never returned.
+            if ( FolderExists( Path.Combine( daihyoSaki, "DB" ) ) == false ) {
                 //保存先無しだった。終了。
                 return (int)KekkaEnum.成功;
             }
