@@ -13,6 +13,7 @@ using TalvaTia.SolidWorks;
 using TalvaTia.Sprocket;
 using TalvaTia.SYS;
 using TalvaTia.SyutaiKinmuLib;
+using TalvaTia.Web;
 using TalvaTia.ZipCode;
 using Xunit;
 
@@ -222,6 +223,16 @@ namespace TalvaTia.Tests
             File.WriteAllText(file, "一\r\n二\r\n", Encoding.GetEncoding("Shift_JIS"));
             ArrayList lines = new TalvaTia.Web.ClsWebData().WebLoad(0, new Uri(file).AbsoluteUri);
             Assert.Equal(new object[] { "一", "二" }, lines.ToArray());
+        }
+
+        [Fact]
+        public void WebSaveAndAppendWriteTheFile()
+        {
+            string uri = new Uri(Path.Combine(dir, "w.txt")).AbsoluteUri;
+            ClsWebData web = new ClsWebData();
+            web.WebSave(uri, new ArrayList { "一\r\n" });
+            web.WebAppend(uri, "二");
+            Assert.Equal(new object[] { "一", "二" }, web.WebLoad(0, uri).ToArray());
         }
     }
 }

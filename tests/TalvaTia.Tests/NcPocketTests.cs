@@ -1,32 +1,14 @@
-using System;
 using System.Collections;
-using System.IO;
 using TalvaTia.NC;
 using TalvaTia.Pocket;
 using TalvaTia.SYS;
-using TalvaTia.Web;
 using Xunit;
 
 namespace TalvaTia.Tests
 {
-    /// <summary>NC text (variables, repeat counts, taper codes), web files and pocket rows.</summary>
-    public class NcWebPocketTests : IDisposable
+    /// <summary>NC text (variables, repeat counts, taper codes) and pocket rows.</summary>
+    public class NcPocketTests
     {
-        readonly string dir = Path.Combine(Path.GetTempPath(), "talvatia-ncwebpocket-" + Guid.NewGuid().ToString("N"));
-
-        public NcWebPocketTests() { Directory.CreateDirectory(dir); }
-        public void Dispose() { Directory.Delete(dir, true); }
-
-        [Fact]
-        public void WebSaveAndAppendWriteTheFile()
-        {
-            string uri = new Uri(Path.Combine(dir, "w.txt")).AbsoluteUri;
-            ClsWebData web = new ClsWebData();
-            web.WebSave(uri, new ArrayList { "一\r\n" });
-            web.WebAppend(uri, "二");
-            Assert.Equal(new object[] { "一", "二" }, web.WebLoad(0, uri).ToArray());
-        }
-
         [Fact]
         public void NcVariablesRepeatCountsAndTaperAnglesComeOutRight()
         {
