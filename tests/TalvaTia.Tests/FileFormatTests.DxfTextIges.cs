@@ -1,4 +1,3 @@
-using System;
 using System.Collections;
 using System.IO;
 using System.Linq;
@@ -11,11 +10,9 @@ using Xunit;
 
 namespace TalvaTia.Tests
 {
-    // DXF entities read as drawn, text angles kept through save and load, tangent circles, IGES points and splines.
+    // DXF entities read as drawn, IGES points and splines.
     public partial class FileFormatTests
     {
-        static ClsXYZ P(double x, double y) { return new ClsXYZ(x, y, 0); }
-
         static ClsFigList Read(params string[] entity)
         {
             ArrayList lines = new ArrayList { "  0", "SECTION", "  2", "ENTITIES" };
@@ -57,55 +54,6 @@ namespace TalvaTia.Tests
             ClsText2 t = Assert.IsType<ClsText2>(text[0]);
             Assert.Equal(100 - 8 * 2, t.Sp.x, 6);
             Assert.Equal(50 - 10, t.Sp.y, 6);
-        }
-
-        [Fact]
-        public void RotatedTextsKeepTheirAngleThroughTextSaveAndLoad()
-        {
-            ClsText2 t2 = new ClsText2();
-            t2.Set(P(10, 20), "AB", 30, 6);
-            ClsText t1 = new ClsText();
-            t1.Sp.Set(P(5, 5));
-            t1.str = "CD";
-            t1.Angle = 45;
-            ClsFigList fl = new ClsFigList();
-            fl.Add(t2);
-            fl.Add(t1);
-            ArrayList lines = new ArrayList { "0", "texts" };
-            lines.AddRange(fl.Save());
-            ClsFigList back = new ClsFigList();
-            back.Load(0, lines);
-            Assert.Equal(30, Assert.IsType<ClsText2>(back[0]).Angle, 6);
-            Assert.Equal(45, Assert.IsType<ClsText>(back[1]).Angle, 6);
-        }
-
-        [Fact]
-        public void CirclesOfARadiusTouchCrossingLinesButNotParallelOnes()
-        {
-            ClsTangentCircle tc = new ClsTangentCircle();
-            ClsFigList crossing = new ClsFigList();
-            crossing.Add(new ClsLine(P(0, 0), P(10, 0)));
-            crossing.Add(new ClsLine(P(0, 0), P(0, 10)));
-            Assert.Equal(4, tc.CalcTanCircRFF(2, crossing).Count);
-
-            ClsFigList parallel = new ClsFigList();
-            parallel.Add(new ClsLine(P(0, 0), P(10, 0)));
-            parallel.Add(new ClsLine(P(0, 10), P(10, 10)));
-            Assert.Empty(tc.CalcTanCircRFF(2, parallel));
-        }
-
-        [Fact]
-        public void AnglesBetweenNearlyParallelAndOppositeDirections()
-        {
-            // Straight down is 1.5 pi, a hair to the right of it just above -0.5 pi: nearly parallel.
-            ClsLine a = new ClsLine(P(0, 0), P(0, -10));
-            ClsLine b = new ClsLine(P(0, 0), P(0.01, -10));
-            Assert.Equal(0.001, a.Angle(b), 4);
-            Assert.Equal(0.001, b.Angle(Math.PI * 1.5), 4);
-
-            ClsXYZ v = new ClsXYZ(3, 0, 0);
-            Assert.Equal(Math.PI, v.GetAngle(new ClsXYZ(-2, 0, 0)), 6);
-            Assert.Equal(3, v.x, 6);
         }
 
         [Fact]

@@ -9,7 +9,8 @@ using Xunit;
 
 namespace TalvaTia.Tests
 {
-    // Figure lists, trimming, hatching and gears.
+    // Figure lists, trimming, hatching, gears, text angles through save and load, tangent circles and
+    // angles between lines.
     public partial class GeometryTests
     {
         [Fact]
@@ -92,6 +93,55 @@ namespace TalvaTia.Tests
                 foreach (ClsXYZ q in ends) if (p.Distance2D(q) < 1e-6) meet++;
                 Assert.True(meet >= 2, "open end at " + p.toString());
             }
+        }
+
+        [Fact]
+        public void RotatedTextsKeepTheirAngleThroughTextSaveAndLoad()
+        {
+            ClsText2 t2 = new ClsText2();
+            t2.Set(P(10, 20), "AB", 30, 6);
+            ClsText t1 = new ClsText();
+            t1.Sp.Set(P(5, 5));
+            t1.str = "CD";
+            t1.Angle = 45;
+            ClsFigList fl = new ClsFigList();
+            fl.Add(t2);
+            fl.Add(t1);
+            ArrayList lines = new ArrayList { "0", "texts" };
+            lines.AddRange(fl.Save());
+            ClsFigList back = new ClsFigList();
+            back.Load(0, lines);
+            Assert.Equal(30, Assert.IsType<ClsText2>(back[0]).Angle, 6);
+            Assert.Equal(45, Assert.IsType<ClsText>(back[1]).Angle, 6);
+        }
+
+        [Fact]
+        public void CirclesOfARadiusTouchCrossingLinesButNotParallelOnes()
+        {
+            ClsTangentCircle tc = new ClsTangentCircle();
+            ClsFigList crossing = new ClsFigList();
+            crossing.Add(new ClsLine(P(0, 0), P(10, 0)));
+            crossing.Add(new ClsLine(P(0, 0), P(0, 10)));
+            Assert.Equal(4, tc.CalcTanCircRFF(2, crossing).Count);
+
+            ClsFigList parallel = new ClsFigList();
+            parallel.Add(new ClsLine(P(0, 0), P(10, 0)));
+            parallel.Add(new ClsLine(P(0, 10), P(10, 10)));
+            Assert.Empty(tc.CalcTanCircRFF(2, parallel));
+        }
+
+        [Fact]
+        public void AnglesBetweenNearlyParallelAndOppositeDirections()
+        {
+            // Straight down is 1.5 pi, a hair to the right of it just above -0.5 pi: nearly parallel.
+            ClsLine a = new ClsLine(P(0, 0), P(0, -10));
+            ClsLine b = new ClsLine(P(0, 0), P(0.01, -10));
+            Assert.Equal(0.001, a.Angle(b), 4);
+            Assert.Equal(0.001, b.Angle(Math.PI * 1.5), 4);
+
+            ClsXYZ v = new ClsXYZ(3, 0, 0);
+            Assert.Equal(Math.PI, v.GetAngle(new ClsXYZ(-2, 0, 0)), 6);
+            Assert.Equal(3, v.x, 6);
         }
     }
 }
