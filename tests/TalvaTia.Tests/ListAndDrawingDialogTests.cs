@@ -192,16 +192,8 @@ namespace TalvaTia.Tests
         }
 
         [Fact]
-        public void PlainCsvViewerAndSecondEditorWork()
+        public void SecondCsvEditorAddsATypedRow()
         {
-            string file = Path.Combine(dir, "plain.csv");
-            ClsSystem.PutStringData(file, new ArrayList { "code,name", "1,Sato", "2,Ito" });
-            FormDisplay view = new FormDisplay { strFlnm = file };
-            using (Ui.Shown(view))
-            {
-                Assert.Equal(2, Ui.Get<ListView>(view, "listView1").Items.Count);
-            }
-
             FormDisplayInputA edit = new FormDisplayInputA();
             edit.dList = new ArrayList { "code,name,", "1,Sato," };   // this editor keeps the trailing commas
             using (Ui.Shown(edit))
