@@ -511,6 +511,7 @@ Public Class ContentDesigner
 						Me.Command = New SubContentY2MoveCommand(Me, e.Location)
 						e.Handled = True
 					End Using
+					Return
 				ElseIf Me.GetX1Y1GripRect(region).Contains(e.MouseEventArgs.Location) Then
 					Using Designer.Controller.UpdateBlock
 						Me.Command = New SubContentX1Y1MoveCommand(Me, e.Location)
