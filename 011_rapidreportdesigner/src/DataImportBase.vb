@@ -82,11 +82,11 @@ Public MustInherit Class DataImportBase
                 Case EStep.CANCEL
                     Exit Do
                 Case EStep.START
-                    Dim fm As New FmDataImportStart(Me) : fm.ShowDialog()
+                    Dim fm As New FmDataImportStart(Me) : fm.ShowDialog() : fm.Dispose()
                 Case EStep.DB_QUERY
-                    Dim fm As New FmDataImportDB(Me) : fm.ShowDialog()
+                    Dim fm As New FmDataImportDB(Me) : fm.ShowDialog() : fm.Dispose()
                 Case EStep.DB_FETCH
-                    Dim fm As New FmDataImportDBFetch(Me) : fm.ShowDialog()
+                    Dim fm As New FmDataImportDBFetch(Me) : fm.ShowDialog() : fm.Dispose()
             End Select
         Loop
     End Sub
