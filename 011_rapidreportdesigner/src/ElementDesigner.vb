@@ -577,6 +577,7 @@ Public Class ElementDesigner
                 trans.Modifies.Add(Me.GetModify("exp", frmEditExpWithMock.Result.Exp))
                 Me.Commit(trans)
             End If
+            frmEditExpWithMock.Dispose()
             frmEditExpWithMock = Nothing
         End Using
     End Sub
@@ -590,6 +591,7 @@ Public Class ElementDesigner
             If frmEditExp.Result IsNot Nothing Then
                 Me.Commit(Me.GetModify("exp", frmEditExp.Result.Exp))
             End If
+            frmEditExp.Dispose()
             frmEditExp = Nothing
         End Using
     End Sub
@@ -602,6 +604,7 @@ Public Class ElementDesigner
             If frmEditText.Result IsNot Nothing Then
                 Me.Commit(Me.GetModify("text", frmEditText.Result.Text))
             End If
+            frmEditText.Dispose()
             frmEditText = Nothing
         End Using
     End Sub
@@ -622,6 +625,7 @@ Public Class ElementDesigner
             If frmEditComment.Result IsNot Nothing Then
                 Me.Commit(Me.GetModify("comment", frmEditComment.Result.Comment))
             End If
+            frmEditComment.Dispose()
             frmEditComment = Nothing
         End Using
     End Sub
@@ -636,6 +640,7 @@ Public Class ElementDesigner
                 trans.Modifies.Add(Me.GetModify("halign", frmEditAlign.Result.HAlign))
                 Me.Commit(trans)
             End If
+            frmEditAlign.Dispose()
         End Using
     End Sub
 
@@ -666,6 +671,7 @@ Public Class ElementDesigner
             d.Filter = "JPEGファイル(*.jpeg)|*.jpeg"
         Else
             MessageBox.Show("画像の形式が不正です")
+            d.Dispose()
             Return
         End If
         d.InitialDirectory = controller.Env.ImageDirectory
@@ -680,6 +686,7 @@ Public Class ElementDesigner
                 MessageBox.Show(d.FileName & "の保存に失敗しました", "確認")
             End Try
         End If
+        d.Dispose()
         d = Nothing
     End Sub
 
