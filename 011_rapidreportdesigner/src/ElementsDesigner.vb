@@ -92,7 +92,7 @@ Public Class ElementsDesigner
 							Case Report.EScaleUnit.Inch
 								gap = 0.5!
 							Case Report.EScaleUnit.Pixcel
-								gap = 0.01!
+								gap = 1.0!
 						End Select
 						'移動量
 						Select Case e.KeyCode
