@@ -18,6 +18,7 @@ Public Class FmBackground
             ' accepts 0 to 999.9 and throws outside that range. Setting Value here raises
             ' ValueChanged, which writes the same value back.
             Me.NumScale.Value = Me.Controller.Env.BackgroundSetting.Scale * 100
+            Me.SldAlpha.Value = CInt(Math.Round(Me.Controller.Env.BackgroundSetting.Alpha * 10))
 
 
             Me.NumX.Enabled = True
@@ -49,6 +50,7 @@ Public Class FmBackground
                 End Try
             End If
         End Using
+        dialog.Dispose()
         dialog = Nothing
     End Sub
 
