@@ -65,21 +65,29 @@ Public Class FmConStringOdbc
         Try
             ' OpenSubKey returns Nothing when the key is absent, so the exception is swallowed and
             ' this hive adds no names. Subkeys without a Driver value are skipped.
-            For Each name As String In Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\ODBC\ODBC.INI").GetSubKeyNames()
-                If Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\ODBC\ODBC.INI\" & name).GetValue("Driver") IsNot Nothing Then
-                    dsns.Add(name)
-                End If
-            Next name
+            Using key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\ODBC\ODBC.INI")
+                For Each name As String In key.GetSubKeyNames()
+                    Using subKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\ODBC\ODBC.INI\" & name)
+                        If subKey.GetValue("Driver") IsNot Nothing Then
+                            dsns.Add(name)
+                        End If
+                    End Using
+                Next name
+            End Using
         Catch ex As Exception
         End Try
         Try
             ' Machine entries follow user entries; a name in both appears twice, and IndexOf below
             ' selects the user one.
-            For Each name As String In Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\ODBC\ODBC.INI").GetSubKeyNames()
-                If Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\ODBC\ODBC.INI\" & name).GetValue("Driver") IsNot Nothing Then
-                    dsns.Add(name)
-                End If
-            Next name
+            Using key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\ODBC\ODBC.INI")
+                For Each name As String In key.GetSubKeyNames()
+                    Using subKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\ODBC\ODBC.INI\" & name)
+                        If subKey.GetValue("Driver") IsNot Nothing Then
+                            dsns.Add(name)
+                        End If
+                    End Using
+                Next name
+            End Using
         Catch ex As Exception
         End Try
         CmbDsn.Text = Nothing
