@@ -88,6 +88,7 @@ Partial Class FmConfirmSave
         Me.Controls.Add(Me.BtnNo)
         Me.Controls.Add(Me.BtnYes)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
+        Me.KeyPreview = True
         Me.Name = "FmConfirmSave"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "確認"
