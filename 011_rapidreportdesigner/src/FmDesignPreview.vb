@@ -346,8 +346,9 @@ Partial Public Class FmDesignPreview
         sfd.InitialDirectory = Controller.Env.ExportDirectory
         If sfd.ShowDialog = DialogResult.OK Then
             Try
-                Dim ig As Drawing.Image = PrintPreview.Printer.GetImage(PrintPreview.PageCount - 1)
-                ig.Save(sfd.FileName)
+                Using ig As Drawing.Image = PrintPreview.Printer.GetImage(PrintPreview.PageCount - 1)
+                    ig.Save(sfd.FileName)
+                End Using
                 Controller.Env.ExportDirectory = Path.GetDirectoryName(sfd.FileName)
                 MessageBox.Show(sfd.FileName & "を保存しました", "確認")
             Catch ex As Exception
