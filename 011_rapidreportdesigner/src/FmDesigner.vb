@@ -702,6 +702,7 @@ Public Class FmDesigner
                 Using Me.Controller.DialogBlock()
                     MessageBox.Show(Me.Controller.Env.ReportFilePath & "の保存に失敗しました", "確認")
                 End Using
+                Return False
             Finally
 
                 UpdateStatus()
@@ -776,6 +777,7 @@ Public Class FmDesigner
                 If TypeOf (ex) Is DirectoryNotFoundException Then
                     Return SavePreviewDataAs()
                 End If
+                Return False
             End Try
             Return True
         ElseIf Not Me.Controller.Env.ReportFilePath Is Nothing Then
