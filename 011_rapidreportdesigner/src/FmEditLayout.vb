@@ -44,10 +44,10 @@ Public Class FmEditLayout
     Private Sub TxtX_Validating(ByVal sender As Object, _
                                 ByVal e As System.ComponentModel.CancelEventArgs) Handles TxtX.Validating
 
-        ' A non-numeric or negative value is replaced by the region's current Left.
+        ' A non-numeric or negative value is replaced by the region's current visual left edge.
         If Not IsNumeric(TxtX.Text) OrElse _
            CType(TxtX.Text, Single) < 0 Then
-            TxtX.Text = ElementDesigner.GetRegion().Left
+            TxtX.Text = Math.Min(ElementDesigner.GetRegion().Left, ElementDesigner.GetRegion().Right)
         End If
 
     End Sub
@@ -57,7 +57,7 @@ Public Class FmEditLayout
 
         If Not IsNumeric(TxtY.Text) OrElse _
            CType(TxtY.Text, Single) < 0 Then
-            TxtY.Text = ElementDesigner.GetRegion().Top
+            TxtY.Text = Math.Min(ElementDesigner.GetRegion().Top, ElementDesigner.GetRegion().Bottom)
         End If
 
     End Sub
