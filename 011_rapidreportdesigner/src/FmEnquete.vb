@@ -47,6 +47,7 @@ Public Class FmEnquete
             End Using
 
             Dim res As System.Net.WebResponse = req.GetResponse()
+            res.Close()
             ' The answered flag is set only after GetResponse returns; an error status throws and
             ' leaves the flag unset.
             Me.Controller.Env.Enquete = True
