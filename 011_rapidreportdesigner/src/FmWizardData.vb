@@ -80,6 +80,7 @@ Public Class FmWizardData
             Me.TblData.Initialize(data)
             Me.TblData.RaiseDataUpdated()
         End If
+        fm.Dispose()
     End Sub
 
     Private _addRecordSpecCount As Boolean = False
@@ -109,6 +110,7 @@ Public Class FmWizardData
             If f.Result IsNot Nothing AndAlso f.Result.Count > 0 Then
                 Me.TblData.AddRecord(f.Result.Count)
             End If
+            f.Dispose()
             _addRecordSpecCount = False
         Else
             '１件追加
