@@ -184,6 +184,13 @@ Public Class FmWizardSelect
                         record.Fields("caption").Value = _
                             select_hash("caption")
 
+                        If select_hash.ContainsKey("format") Then
+                            record.Fields("format").Value = select_hash("format")
+                        End If
+                        If select_hash.ContainsKey("align") Then
+                            record.Fields("align").Value = select_hash("align")
+                        End If
+
 
                         If select_hash("show") Then
                             ' A saved "show" is still capped by the current maximum. If the layout
@@ -427,14 +434,15 @@ Public Class FmWizardSelect
 
 
             Next
-            _ShowColsCount(show_count, max_cols_count)
 
             ' Unchecking is never refused. Only a check that pushes the count past the maximum is
             ' cancelled.
             If field.Value AndAlso show_count > max_cols_count Then
                 MessageBox.Show("表示できるのは" & max_cols_count & "列までです。")
                 e.Cancel = True
+                show_count -= 1
             End If
+            _ShowColsCount(show_count, max_cols_count)
 
         End If
 
