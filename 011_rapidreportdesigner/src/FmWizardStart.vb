@@ -3,6 +3,8 @@ Public Class FmWizardStart
 
     Public Wizard As Wizard
 
+    Private _recentMenu As ContextMenuStrip
+
     ''' <summary>
     ''' Wizard stays Nothing here; every handler uses it, so only the other constructor gives a
     ''' working dialog.
@@ -79,22 +81,27 @@ Public Class FmWizardStart
 
 
     Private Sub BtnRecent_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnRecent.Click
-        Dim menu As New ContextMenuStrip()
+        If Not _recentMenu Is Nothing Then _recentMenu.Dispose()
+        _recentMenu = New ContextMenuStrip()
 
         For Each path As String In Me.Wizard.Controller.Env.RecentFiles
             Dim item As New RecentFileMenu(path, 64)
             AddHandler item.Click, AddressOf RecentFileMenu_Click
 
-            menu.Items.Add(item)
+            _recentMenu.Items.Add(item)
         Next
 
-        menu.Show(BtnRecent, New Point(-8, 0))
+        _recentMenu.Show(BtnRecent, New Point(-8, 0))
     End Sub
 
     Private Sub BtnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnClose.Click
         Call _StoreSetting()
 
         Me.Close()
+    End Sub
+
+    Private Sub FmWizardStart_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        If Not _recentMenu Is Nothing Then _recentMenu.Dispose()
     End Sub
 
     Private Sub _LoadSetting()
