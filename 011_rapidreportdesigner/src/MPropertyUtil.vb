@@ -212,6 +212,7 @@ Module MPropertyUtil
                 g.DrawLine(p, 4, 0, 4, 9)
                 g.DrawLine(p, 0, 4, 9, 4)
             End Using
+            g.Dispose()
         End If
         Return _addButtonImage
     End Function
@@ -227,6 +228,7 @@ Module MPropertyUtil
                 g.DrawLine(p, 0, 0, 9, 9)
                 g.DrawLine(p, 0, 9, 9, 0)
             End Using
+            g.Dispose()
         End If
         Return _deleteButtonImage
     End Function
@@ -241,6 +243,7 @@ Module MPropertyUtil
             Using p As New Pen(Color.FromArgb(255, 192, 96, 80), 3)
                 g.DrawLine(p, 0, 4, 9, 4)
             End Using
+            g.Dispose()
         End If
         Return _disableButtonImage
     End Function
