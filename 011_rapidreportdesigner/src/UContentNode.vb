@@ -311,12 +311,13 @@ Public Class UContentNode
     End Sub
 
     Public Sub AddCrosstab()
-        Dim fmAddCrosstab As New FmAddCrosstab(Me.GetComponentTree().Controller, Me.ContentDesign)
-        fmAddCrosstab.ShowDialog()
-        ' A commit happens only when the dialog leaves a Result; otherwise nothing changes.
-        If (fmAddCrosstab.Result IsNot Nothing) Then
-            Me.GetComponentTree.Commit(New ModifyContentAddGroup(Me.ContentDesign, CrosstabUtil.CreateDesc(fmAddCrosstab.Result)))
-        End If
+        Using fmAddCrosstab As New FmAddCrosstab(Me.GetComponentTree().Controller, Me.ContentDesign)
+            fmAddCrosstab.ShowDialog()
+            ' A commit happens only when the dialog leaves a Result; otherwise nothing changes.
+            If (fmAddCrosstab.Result IsNot Nothing) Then
+                Me.GetComponentTree.Commit(New ModifyContentAddGroup(Me.ContentDesign, CrosstabUtil.CreateDesc(fmAddCrosstab.Result)))
+            End If
+        End Using
     End Sub
 
     Public Sub InsertGroup()
