@@ -156,11 +156,12 @@ Public Class UDataTable
     ''' the current row, then keyboard focus returns to the grid after the dialog.
     ''' </summary>
     Public Sub SelectCol()
-        Dim fm As New FmSelectCol(DataCols, Me.FocusField.Key)
-        fm.ShowDialog()
-        If fm.Result IsNot Nothing Then
-            Me.FocusField.Record.Fields.Item(fm.Result).Focus()
-        End If
+        Using fm As New FmSelectCol(DataCols, Me.FocusField.Key)
+            fm.ShowDialog()
+            If fm.Result IsNot Nothing Then
+                Me.FocusField.Record.Fields.Item(fm.Result).Focus()
+            End If
+        End Using
         Me.Focus()
     End Sub
 
