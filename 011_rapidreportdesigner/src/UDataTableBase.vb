@@ -114,10 +114,16 @@ Public Class UDataTableBase
         RaiseDataUpdated()
     End Sub
 
+    Private lastMenu As ContextMenuStrip
+
     Private Sub UDataTableBase_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
         If e.Button = Windows.Forms.MouseButtons.Right Then
-            ' A new strip is built on every right-click. Adding the shared item fields moves them
-            ' from the previous strip.
+            ' A new strip is built on every right-click. The shared items are taken out of the
+            ' previous strip first (Mono leaves them in it), so disposing it does not dispose them.
+            If lastMenu IsNot Nothing Then
+                lastMenu.Items.Clear()
+                lastMenu.Dispose()
+            End If
             Dim menu As New ContextMenuStrip
 
             menu.Items.Add(ItmCut)
@@ -134,6 +140,7 @@ Public Class UDataTableBase
             CreateMenu(menu)
 
 
+            lastMenu = menu
             menu.Show(Cursor.Position)
         End If
     End Sub
