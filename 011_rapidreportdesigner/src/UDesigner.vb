@@ -801,19 +801,27 @@ Public Class UDesigner
 
 	Public Function ToPixelX(v As Decimal) As Integer Implements IPrintPreviewZoom.ToPixelX
 		' Uses the control's current DPI, and the result is rounded to whole pixels.
-		Return v * CreateGraphics().DpiX / 72
+		Using g As Graphics = CreateGraphics()
+			Return v * g.DpiX / 72
+		End Using
 	End Function
 
 	Public Function ToPointX(v As Integer) As Decimal Implements IPrintPreviewZoom.ToPointX
-		Return (72 * v) / CreateGraphics().DpiX
+		Using g As Graphics = CreateGraphics()
+			Return (72 * v) / g.DpiX
+		End Using
 	End Function
 
 	Public Function ToPixelY(v As Decimal) As Integer Implements IPrintPreviewZoom.ToPixelY
-		Return v * CreateGraphics().DpiY / 72
+		Using g As Graphics = CreateGraphics()
+			Return v * g.DpiY / 72
+		End Using
 	End Function
 
 	Public Function ToPointY(v As Integer) As Decimal Implements IPrintPreviewZoom.ToPointY
-		Return (72 * v) / CreateGraphics().DpiY
+		Using g As Graphics = CreateGraphics()
+			Return (72 * v) / g.DpiY
+		End Using
 	End Function
 
 	Public Function GetEdgeWidth() As Single
