@@ -57,6 +57,8 @@ Public Class UHMeasure : Inherits Control
             ' centred over its tick.
             g.DrawString(i, f, Drawing.Brushes.Black, New Drawing.RectangleF(dx - 50, 0, 100, Me.Height), sf)
         Next
+        f.Dispose()
+        sf.Dispose()
         Dim c As Integer = 0
         Do
             ' Positions come from the counter rather than a running sum. In the inch ruler this
@@ -87,6 +89,8 @@ Public Class UHMeasure : Inherits Control
             Dim dx As Single = Designer.ToDisplayX2(i)
             g.DrawString(i, f, Drawing.Brushes.Black, New Drawing.RectangleF(dx - 50, 0, 100, Me.Height), sf)
         Next
+        f.Dispose()
+        sf.Dispose()
         Dim c As Integer = 0
         Do
             Dim x As Single = c * 5.0F
@@ -113,6 +117,8 @@ Public Class UHMeasure : Inherits Control
             Dim dx As Single = Designer.ToDisplayX2(i)
             g.DrawString(i, f, Drawing.Brushes.Black, New Drawing.RectangleF(dx - 50, 0, 100, Me.Height), sf)
         Next
+        f.Dispose()
+        sf.Dispose()
         Dim c As Integer = 0
         Do
             Dim x As Single = c * 0.1F
