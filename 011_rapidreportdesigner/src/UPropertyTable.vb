@@ -25,6 +25,8 @@ Public Class UPropertyTable : Inherits UInputTable
     Public WithEvents ItmCopy As New ToolStripMenuItem("コピー")
     Public WithEvents ItmPaste As New ToolStripMenuItem("貼り付け")
 
+    Private _contextMenu As ContextMenuStrip = Nothing
+
     Public Sub New()
 
         DefaultGridSize.Row = 20
@@ -410,13 +412,18 @@ Public Class UPropertyTable : Inherits UInputTable
 
     Private Sub UDataTableBase_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
         If e.Button = Windows.Forms.MouseButtons.Right Then
-            ' A new strip is made on each click. Adding the shared items to it moves them out of
-            ' the previous strip.
+            ' A new strip is made on each click. The shared items are taken out of the previous
+            ' strip first (Mono leaves them in it), so disposing it does not dispose them.
+            If _contextMenu IsNot Nothing Then
+                _contextMenu.Items.Clear()
+                _contextMenu.Dispose()
+            End If
             Dim m As ContextMenuStrip = New ContextMenuStrip
             ' メニュー項目の作成
             m.Items.Add(Me.ItmCut)
             m.Items.Add(Me.ItmCopy)
             m.Items.Add(Me.ItmPaste)
+            _contextMenu = m
 
             m.Show(Cursor.Position)
         End If
