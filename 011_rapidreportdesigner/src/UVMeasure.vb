@@ -59,6 +59,8 @@ Public Class UVMeasure : Inherits Control
             ' vertically on its tick.
             g.DrawString(i, f, Drawing.Brushes.Black, New Drawing.RectangleF(0, dy - 50, Me.Width - 8, 100), sf)
         Next
+        f.Dispose()
+        sf.Dispose()
         Dim c As Integer = 0
         Do
             Dim y As Single = c * 10.0F
@@ -86,6 +88,8 @@ Public Class UVMeasure : Inherits Control
             Dim dy As Single = Designer.ToDisplayY2(i)
             g.DrawString(i, f, Drawing.Brushes.Black, New Drawing.RectangleF(0, dy - 50, Me.Width - 8, 100), sf)
         Next
+        f.Dispose()
+        sf.Dispose()
         Dim c As Integer = 0
         Do
             Dim y As Single = c * 5.0F
@@ -112,6 +116,8 @@ Public Class UVMeasure : Inherits Control
             Dim dy As Single = Designer.ToDisplayY2(i)
             g.DrawString(i, f, Drawing.Brushes.Black, New Drawing.RectangleF(0, dy - 50, Me.Width - 8, 100), sf)
         Next
+        f.Dispose()
+        sf.Dispose()
         Dim c As Integer = 0
         Do
             ' Positions come from the counter so that 0.1-inch steps do not drift. For example, c
