@@ -83,7 +83,7 @@ Public Class UndoBuffer
 
     Public Function ReturnToTourEnabled() As Boolean
         Return Me.TourBuff IsNot Nothing AndAlso
-               Me.TourHeadIndex < Me.TourBuff.Count - 1
+               Me.TourHeadIndex < Me.TourBuff.Count
     End Function
 
     ''' <summary>
