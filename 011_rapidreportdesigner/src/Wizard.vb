@@ -899,11 +899,11 @@ Public Class Wizard
 				Case "date"
 					xlsFmt = "yyyy/MM/dd"
 				Case "time"
-					xlsFmt = "yyyy/MM/dd hh:mm:ss"
+					xlsFmt = "yyyy/MM/dd HH:mm:ss"
 				Case "datek"
 					xlsFmt = "yyyy年MM月dd日"
 				Case "timek"
-					xlsFmt = "yyyy年MM月dd日 hh時mm分ss秒"
+					xlsFmt = "yyyy年MM月dd日 HH時mm分ss秒"
 			End Select
 
 			If xlsFmt IsNot Nothing Then
