@@ -177,21 +177,21 @@ Public Class GroupProperties
     End Function
 
     Private Function groupIdDuplicated(ByVal id As String, ByVal groupDesign As jp.co.systembase.report.component.GroupDesign) As Boolean
-        If id.Equals(groupDesign.Id) Then
+        If Not Me.GroupDesign Is groupDesign AndAlso id.Equals(groupDesign.Id) Then
             Return True
         End If
 
-        ' Recursion skips Me.GroupDesign in both content and sub-content designs. Keeping the
-        ' group's current id is therefore not a duplicate when the group is below the root.
+        ' Only the id of Me.GroupDesign itself is skipped; the groups below it are still searched.
+        ' Keeping the group's current id is therefore not a duplicate.
         For Each contentDesign As ContentDesign In groupDesign.ContentDesigns
-            If contentDesign.GroupDesign IsNot Nothing AndAlso Not Me.GroupDesign Is contentDesign.GroupDesign _
+            If contentDesign.GroupDesign IsNot Nothing _
                            AndAlso groupIdDuplicated(id, contentDesign.GroupDesign) Then
                 Return True
             End If
 
             If contentDesign.SubContentDesigns IsNot Nothing Then
                 For Each subContentDesign As ContentDesign In contentDesign.SubContentDesigns
-                    If subContentDesign.GroupDesign IsNot Nothing AndAlso Not Me.GroupDesign Is subContentDesign.GroupDesign _
+                    If subContentDesign.GroupDesign IsNot Nothing _
                                    AndAlso groupIdDuplicated(id, subContentDesign.GroupDesign) Then
                         Return True
                     End If
