@@ -193,4 +193,18 @@ Public Class DesignerJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub SaveThatCannotWriteTheReportReportsFailureSoTheCloseStops()
+        Using f As New DesignerFixture()
+            Dim file As String = Path.Combine(f.Dir, "a.rrpt")
+            f.Controller.SaveAs(file)
+            f.DismissMessageBoxes()
+            ' Another holder keeps the file without sharing, so the save's write throws; a True here
+            ' would let the save prompt go on to close the window and lose the changes.
+            Using New FileStream(file, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+                Assert.False(f.Form.SaveReport())
+            End Using
+        End Using
+    End Sub
+
 End Class
