@@ -207,4 +207,32 @@ Public Class DesignerJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub EscapeOnTheDesignDataSavePromptStopsTheClose()
+        Using f As New DesignerFixture()
+            f.Controller.Env.PreviewDataModified = True
+            Dim escaped As Boolean = False
+            Dim t As New Timer() With {.Interval = 300}
+            AddHandler t.Tick, Sub()
+                                   For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                       If TypeOf frm Is FmConfirmSave AndAlso Not escaped Then
+                                           escaped = True
+                                           ' Escape reaches a button of the prompt as the window system delivers a key (SendKeys
+                                           ' needs a window manager, which xvfb-run has not).
+                                           Dim btn As Button = CType(frm, FmConfirmSave).BtnYes
+                                           GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(btn, {Message.Create(btn.Handle, &H100, New IntPtr(Keys.Escape), IntPtr.Zero)})
+                                       ElseIf Not TypeOf frm Is FmDesigner Then
+                                           ' A prompt that Escape left open, and what a close shows after it.
+                                           frm.Close()
+                                       End If
+                                   Next
+                               End Sub
+            t.Start()
+            f.Form.Close()
+            t.Stop()
+            Assert.True(escaped)
+            Assert.False(f.Form.IsDisposed)
+        End Using
+    End Sub
+
 End Class
