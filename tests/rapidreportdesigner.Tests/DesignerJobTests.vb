@@ -190,6 +190,16 @@ Public Class DesignerJobTests
             Assert.Equal(3, f.Design.GroupDesign.ContentDesigns.Count)
             f.Controller.ReturnToSavePoint()
             Assert.Single(f.Design.GroupDesign.ContentDesigns)
+
+            ' One step back from the end and an edit there: "return to tour" puts the last step back.
+            f.Controller.RedoAll()
+            f.Controller.Undo()
+            f.Controller.ComponentTree.GetReportNode().GetGroupNode().RemoveContent(1)
+            Assert.Single(f.Design.GroupDesign.ContentDesigns)
+            Assert.True(f.Form.MnReturnToTour.Enabled)
+            f.Form.MnReturnToTour.PerformClick()
+            f.Controller.Redo()
+            Assert.Equal(3, f.Design.GroupDesign.ContentDesigns.Count)
         End Using
     End Sub
 
