@@ -220,4 +220,36 @@ Public Class DesignerToolTests
         End Using
     End Sub
 
+    ''' <summary>Types a value into the property table's field as a user does: F2, the text, Enter.</summary>
+    Private Shared Sub TypeIntoProperty(ByVal f As DesignerFixture, ByVal key As String, ByVal text As String)
+        Dim table As UPropertyTable = f.Controller.PropertyTable
+        table.FocusField = table.Properties.PropertyFieldMap(key)
+        Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        GetType(Control).GetMethod("OnKeyDown", flags).Invoke(table, {New KeyEventArgs(Keys.F2)})
+        Dim box As Control = table.Editor.Control
+        box.Text = text
+        GetType(TextBox).GetMethod("ProcessDialogKey", flags).Invoke(box, {Keys.Enter})
+    End Sub
+
+    <Fact>
+    Public Sub GroupIdMayNotBeTheIdOfAGroupInsideIt()
+        Using f As New DesignerFixture()
+            Dim root As UGroupNode = f.Controller.ComponentTree.GetReportNode().GetGroupNode()
+            root.GetContentNode(0).AddGroup()
+            root.GetContentNode(0).GetGroupNode().GetContentNode(0).AddGroup()
+            Dim outer As GroupDesign = f.Design.GroupDesign.ContentDesigns(0).GroupDesign
+            f.Controller.SelectGroup(outer.ContentDesigns(0).GroupDesign)
+            TypeIntoProperty(f, "id", "inner")
+            f.Controller.SelectGroup(outer)
+            TypeIntoProperty(f, "id", "outer")
+            TypeIntoProperty(f, "id", "outer")
+            Assert.Equal("outer", f.Design.GroupDesign.ContentDesigns(0).GroupDesign.Id)
+
+            ' The duplicate message is closed, and the typed id is refused.
+            f.DismissMessageBoxes()
+            TypeIntoProperty(f, "id", "inner")
+            Assert.Equal("outer", f.Design.GroupDesign.ContentDesigns(0).GroupDesign.Id)
+        End Using
+    End Sub
+
 End Class
