@@ -252,4 +252,29 @@ Public Class DesignerToolTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub LayoutDialogPutsABadXOrYBackToTheShownEdgeOfAReversedLine()
+        Using f As New DesignerFixture()
+            Dim content As ContentDesign = f.Design.GroupDesign.ContentDesigns(0)
+            Dim line As New Hashtable From {{"type", "line"}, {"layout", New Hashtable From {{"x1", 375}, {"y1", 120}, {"x2", 315}, {"y2", 80}}}}
+            f.Controller.Commit(New ModifyContent(content, New Modify("elements", New ArrayList From {line})))
+            f.Controller.SelectElement(f.Design.GroupDesign.ContentDesigns(0), f.Design.GroupDesign.ContentDesigns(0).Desc("elements")(0))
+            Dim cd As ContentDesigner = CType(f.Controller.Designer.ComponentDesigner, ContentDesigner)
+            Dim dlg As New FmEditLayout(CType(cd.ElementDesigner, ElementDesigner))
+            dlg.Show()
+            ' A negative x and a word for y, each left by moving on to the next box.
+            dlg.TxtX.Focus()
+            dlg.TxtX.Text = "-5"
+            dlg.TxtY.Focus()
+            dlg.TxtY.Text = "abc"
+            dlg.TxtWidth.Focus()
+            Application.DoEvents()
+            Assert.Equal("315", dlg.TxtX.Text)
+            Assert.Equal("80", dlg.TxtY.Text)
+            dlg.BtnOK.PerformClick()
+            Dim layout As Hashtable = f.Design.GroupDesign.ContentDesigns(0).Desc("elements")(0)("layout")
+            Assert.Equal({375D, 120D, 315D, 80D}, {CDec(layout("x1")), CDec(layout("y1")), CDec(layout("x2")), CDec(layout("y2"))})
+        End Using
+    End Sub
+
 End Class
