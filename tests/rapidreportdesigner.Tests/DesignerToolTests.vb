@@ -182,6 +182,27 @@ Public Class DesignerToolTests
     End Sub
 
     <Fact>
+    Public Sub WizardTimeFormatPrintsTheAfternoonHour()
+        Using f As New DesignerFixture()
+            Dim w As New Wizard(f.Controller)
+            w.Data = PreviewDataUtil.DataRefact(Nothing, Nothing)
+            w.Data("data")("[root]") = New Hashtable From {
+                {"cols", New ArrayList From {"日時"}},
+                {"data", New ArrayList From {New ArrayList From {"2020/01/02 15:04:05"}}}}
+            w.TemplateType = Wizard.ETemplateType.MULTI
+            w.UpdateLayout()
+            w.SelectSetting = New Hashtable From {
+                {"日時", New Hashtable From {{"show", True}, {"caption", ""}, {"format", "time"}, {"align", "left"}}}}
+            w.CreateColsSetting()
+            w.CreateColsType()
+            w.ExecMulti()
+            ' The field of the column carries the .NET format that the report's default formatter applies.
+            Dim field As Hashtable = f.Design.AllElementDescs().Single(Function(e) CStr(e("exp")) = ".日時")
+            Assert.Equal("2020/01/02 15:04:05", New DateTime(2020, 1, 2, 15, 4, 5).ToString(CStr(field("formatter")("format"))))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ScaleUnitConversionAndPropertyExportAndAMadeUpKeyIsRefused()
         Using f As New DesignerFixture()
             f.Design.GroupDesign.ContentDesigns(0).Desc("elements") = New ArrayList From {
