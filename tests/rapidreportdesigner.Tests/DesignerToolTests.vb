@@ -203,6 +203,30 @@ Public Class DesignerToolTests
     End Sub
 
     <Fact>
+    Public Sub WizardColumnStepKeepsTheFormatAndAlignSavedOnBack()
+        Using f As New DesignerFixture()
+            Dim w As New Wizard(f.Controller)
+            w.Data = SampleData()
+            w.TemplateType = Wizard.ETemplateType.MULTI
+            w.UpdateLayout()
+            w.CreateColsType()
+            ' What Back saved from the column step; coming back to it and pressing Create keeps it.
+            w.SelectSetting = New Hashtable From {
+                {"名前", New Hashtable From {{"show", True}, {"caption", ""}, {"format", "none"}, {"align", "center"}}},
+                {"点", New Hashtable From {{"show", True}, {"caption", ""}, {"format", "comma"}, {"align", "left"}, {"sum", False}}}}
+            Using fm As New FmWizardSelect(w)
+                fm.Show()
+                Application.DoEvents()
+                fm.BtnExecute.PerformClick()
+            End Using
+            Assert.Equal(Wizard.EStep.EXECUTE, w.Step)
+            Assert.Equal("center", w.ColsSetting(0)("align"))
+            Assert.Equal("comma", w.ColsSetting(1)("format"))
+            Assert.Equal("left", w.ColsSetting(1)("align"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ScaleUnitConversionAndPropertyExportAndAMadeUpKeyIsRefused()
         Using f As New DesignerFixture()
             f.Design.GroupDesign.ContentDesigns(0).Desc("elements") = New ArrayList From {
