@@ -227,6 +227,21 @@ Public Class DesignerToolTests
     End Sub
 
     <Fact>
+    Public Sub BackgroundDialogShowsTheStoredOpacityWhenReopened()
+        Using f As New DesignerFixture()
+            ' A loaded background image, as the dialog's file button leaves it.
+            f.Controller.Env.BackgroundImage = New Bitmap(20, 20)
+            f.Controller.OpenFmBackground()
+            f.Controller.FmBackground.SldAlpha.Value = 2
+            Assert.Equal(0.2, f.Controller.Env.BackgroundSetting.Alpha, 3)
+            f.Controller.FmBackground.BtnClose.PerformClick()
+            f.Controller.OpenFmBackground()
+            Assert.Equal(2, f.Controller.FmBackground.SldAlpha.Value)
+            f.Controller.FmBackground.Close()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ScaleUnitConversionAndPropertyExportAndAMadeUpKeyIsRefused()
         Using f As New DesignerFixture()
             f.Design.GroupDesign.ContentDesigns(0).Desc("elements") = New ArrayList From {
