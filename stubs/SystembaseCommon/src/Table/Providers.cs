@@ -242,8 +242,10 @@ namespace systembase.table
         public override bool Activate(UTable.CField field)
         {
             if (!field.Editable()) return true;
-            field.Value = !IsChecked(field.Value);
-            field.Validate();
+            object old = field.Value;
+            field.Value = !IsChecked(old);
+            // A cancelled validation refuses the click: the box keeps its old state.
+            if (!field.Validate()) field.Value = old;
             return true;
         }
 
