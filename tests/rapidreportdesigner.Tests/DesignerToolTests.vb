@@ -227,6 +227,28 @@ Public Class DesignerToolTests
     End Sub
 
     <Fact>
+    Public Sub WizardColumnStepRefusesACheckPastTheMaximum()
+        Using f As New DesignerFixture()
+            Dim w As New Wizard(f.Controller)
+            w.Data = SampleData()
+            w.TemplateType = Wizard.ETemplateType.MULTI
+            w.UpdateLayout()
+            w.CreateColsType()
+            w.MultiLayout.MaxCols = 1
+            Using fm As New FmWizardSelect(w)
+                fm.Show()
+                Application.DoEvents()
+                f.DismissMessageBoxes()
+                ' A click on the second column's box, one past the maximum: refused with a message.
+                Dim show As systembase.table.UTable.CField = fm.TblCols.Content.Records(1).Fields("show")
+                show.Desc.Provider.Activate(show)
+                Assert.False(CBool(show.Value))
+                Assert.Contains("残り 0 列", fm.LblColsCount.Text)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub BackgroundDialogShowsTheStoredOpacityWhenReopened()
         Using f As New DesignerFixture()
             ' A loaded background image, as the dialog's file button leaves it.
