@@ -203,31 +203,7 @@ Public Class DesignerToolTests
     End Sub
 
     <Fact>
-    Public Sub WizardColumnStepKeepsTheFormatAndAlignSavedOnBack()
-        Using f As New DesignerFixture()
-            Dim w As New Wizard(f.Controller)
-            w.Data = SampleData()
-            w.TemplateType = Wizard.ETemplateType.MULTI
-            w.UpdateLayout()
-            w.CreateColsType()
-            ' What Back saved from the column step; coming back to it and pressing Create keeps it.
-            w.SelectSetting = New Hashtable From {
-                {"名前", New Hashtable From {{"show", True}, {"caption", ""}, {"format", "none"}, {"align", "center"}}},
-                {"点", New Hashtable From {{"show", True}, {"caption", ""}, {"format", "comma"}, {"align", "left"}, {"sum", False}}}}
-            Using fm As New FmWizardSelect(w)
-                fm.Show()
-                Application.DoEvents()
-                fm.BtnExecute.PerformClick()
-            End Using
-            Assert.Equal(Wizard.EStep.EXECUTE, w.Step)
-            Assert.Equal("center", w.ColsSetting(0)("align"))
-            Assert.Equal("comma", w.ColsSetting(1)("format"))
-            Assert.Equal("left", w.ColsSetting(1)("align"))
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub WizardColumnStepRefusesACheckPastTheMaximum()
+    Public Sub WizardColumnStepKeepsTheSavedFormatAndAlignAndRefusesACheckPastTheMaximum()
         Using f As New DesignerFixture()
             Dim w As New Wizard(f.Controller)
             w.Data = SampleData()
@@ -235,6 +211,10 @@ Public Class DesignerToolTests
             w.UpdateLayout()
             w.CreateColsType()
             w.MultiLayout.MaxCols = 1
+            ' What Back saved from the column step; coming back to it and pressing Create keeps it.
+            w.SelectSetting = New Hashtable From {
+                {"名前", New Hashtable From {{"show", True}, {"caption", ""}, {"format", "none"}, {"align", "center"}}},
+                {"点", New Hashtable From {{"show", False}, {"caption", ""}, {"format", "comma"}, {"align", "left"}, {"sum", False}}}}
             Using fm As New FmWizardSelect(w)
                 fm.Show()
                 Application.DoEvents()
@@ -244,7 +224,12 @@ Public Class DesignerToolTests
                 show.Desc.Provider.Activate(show)
                 Assert.False(CBool(show.Value))
                 Assert.Contains("残り 0 列", fm.LblColsCount.Text)
+                fm.BtnExecute.PerformClick()
             End Using
+            Assert.Equal(Wizard.EStep.EXECUTE, w.Step)
+            Assert.Equal("center", Assert.Single(w.ColsSetting)("align"))
+            Assert.Equal("comma", w.SelectSetting("点")("format"))
+            Assert.Equal("left", w.SelectSetting("点")("align"))
         End Using
     End Sub
 
