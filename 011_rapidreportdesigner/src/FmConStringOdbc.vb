@@ -67,7 +67,7 @@ Public Class FmConStringOdbc
             ' this hive adds no names. Subkeys without a Driver value are skipped.
             Using key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\ODBC\ODBC.INI")
                 For Each name As String In key.GetSubKeyNames()
-                    Using subKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\ODBC\ODBC.INI\" & name)
+                    Using subKey As Microsoft.Win32.RegistryKey = key.OpenSubKey(name)
                         If subKey.GetValue("Driver") IsNot Nothing Then
                             dsns.Add(name)
                         End If
@@ -81,7 +81,7 @@ Public Class FmConStringOdbc
             ' selects the user one.
             Using key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\ODBC\ODBC.INI")
                 For Each name As String In key.GetSubKeyNames()
-                    Using subKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\ODBC\ODBC.INI\" & name)
+                    Using subKey As Microsoft.Win32.RegistryKey = key.OpenSubKey(name)
                         If subKey.GetValue("Driver") IsNot Nothing Then
                             dsns.Add(name)
                         End If
