@@ -100,10 +100,6 @@ Public Class FmWizardStart
         Me.Close()
     End Sub
 
-    Private Sub FmWizardStart_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
-        If Not _recentMenu Is Nothing Then _recentMenu.Dispose()
-    End Sub
-
     Private Sub _LoadSetting()
         ChkSkipWizard.Checked = Me.Wizard.Controller.Env.DesignerSetting.SkipWizard
     End Sub
