@@ -36,10 +36,17 @@ namespace TalvaTia.Tests
             ClsArc arc = Assert.IsType<ClsArc>(poly[2]);
             Assert.Equal(Lines(poly)[0].Em.FigColor, arc.Em.FigColor);
             Assert.Equal(ClsFigType.Arc, arc.Em.FigType);
-            ClsFigList heavy = Read("  0", "POLYLINE", "  8", "0", " 66", "1", " 10", "0", " 20", "0",
+            string[] heavyPolyline = { "  0", "POLYLINE", "  8", "0", " 66", "1", " 10", "0", " 20", "0",
                 "  0", "VERTEX", "  8", "0", " 62", "1", " 10", "0", " 20", "0", " 42", "1",
-                "  0", "VERTEX", "  8", "0", " 62", "1", " 10", "10", " 20", "0", "  0", "SEQEND");
+                "  0", "VERTEX", "  8", "0", " 62", "1", " 10", "10", " 20", "0", "  0", "SEQEND" };
+            ClsFigList heavy = Read(heavyPolyline);
             Assert.Equal(6, Assert.IsType<ClsArc>(heavy[0]).Em.FigColor);
+            // The same polyline in a dimension's block keeps its bulge arc when the dimension is drawn.
+            ClsFigList dimension = Read(new[] { "  0", "BLOCK", "  2", "*D1" }.Concat(heavyPolyline)
+                .Concat(new[] { "  0", "ENDBLK", "  0", "DIMENSION", "  8", "0", "  2", "*D1" }).ToArray());
+            ClsArc dimArc = Assert.IsType<ClsArc>(Assert.Single(Assert.IsType<ClsFigList>(dimension[1])));
+            Assert.Equal(5, dimArc.rr, 6);
+            Assert.Equal(6, dimArc.Em.FigColor);
 
             // A rectangle SOLID: corners 1, 2, 4, 3 go round its outline, so no edge is a diagonal.
             ClsFigList solid = Read("  0", "SOLID", "  8", "0", " 10", "0", " 20", "0", " 11", "10", " 21", "0",

@@ -89,7 +89,7 @@ namespace TalvaTia.DXF
                 if (Obj.GetType().ToString() == "TalvaTia.DXF.ClsDxfVertex")
                 {
                     ClsDxfVertex Vtx = (ClsDxfVertex)Obj;
-                    VertexArray.Add(Vtx.Sp);
+                    VertexArray.Add(new ClsDxfVertex(Vtx));
                 }
                 else if (Obj.GetType().ToString() == "TalvaTia.Fig.ClsXYZ")
                 {
