@@ -64,6 +64,29 @@ namespace TalvaTia.Tests
         }
 
         [Fact]
+        public void DxfArcsReadAtADrawingScaleKeepTheirAngles()
+        {
+            ArrayList lines = new ArrayList { "  0", "SECTION", "  2", "ENTITIES",
+                "  0", "ARC", "  8", "0", " 10", "10", " 20", "0", " 40", "5", " 50", "0", " 51", "90",
+                "  0", "ARC", "  8", "0", " 10", "10", " 20", "0", " 40", "5", " 50", "0", " 51", "90", "210", "0", "220", "0", "230", "-1",
+                "  0", "ENDSEC", "  0", "EOF" };
+            ClsFigList figs = new ClsDXF { Scale = 2 }.GetDxfData(1, 0, lines);
+            ClsArc arc = Assert.IsType<ClsArc>(figs[0]);
+            Assert.Equal(20, arc.Cp.x, 6);
+            Assert.Equal(10, arc.rr, 6);
+            Assert.Equal(30, arc.Sp.x, 6);
+            Assert.Equal(0, arc.Sp.y, 6);
+            Assert.Equal(20, arc.Ep.x, 6);
+            Assert.Equal(10, arc.Ep.y, 6);
+            // Seen from below (extrusion z -1) the arc is mirrored in x.
+            ClsArc mirrored = Assert.IsType<ClsArc>(figs[1]);
+            Assert.Equal(-20, mirrored.Cp.x, 6);
+            Assert.Equal(-20, mirrored.Sp.x, 6);
+            Assert.Equal(10, mirrored.Sp.y, 6);
+            Assert.Equal(-30, mirrored.Ep.x, 6);
+        }
+
+        [Fact]
         public void IgesPointAndSplineReadTheirCoordinates()
         {
             ClsFigList figs = Analyze(

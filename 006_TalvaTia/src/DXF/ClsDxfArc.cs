@@ -68,8 +68,8 @@ namespace TalvaTia.DXF
             }
             // SET DATA
             if (tf > 0) {
-                // Scale multiplies every value, including angles, so a Scale other than 1 also
-                // changes the start and end angles.
+                // Scale multiplies every length; the angles and the extrusion direction are read
+                // unscaled.
                 double val = ClsValue.StrToDouble(str) * Scale;
                 switch (no) {
                 case 10: Cp.x = val; break;     // Center Point X
@@ -78,11 +78,11 @@ namespace TalvaTia.DXF
                 case 40: rr = val; break;      // Radius
                 // Degrees to radians, e.g. 90 becomes pi/2; the end point is fixed now, so a later
                 // radius or centre does not move it.
-                case 50: Sp = SetAngle(val * Math.PI / 180); break; // Start Angle
-                case 51: Ep = SetAngle(val * Math.PI / 180); break; // End Angle
-                case 210: pp.x = val; break;        // Extend data x
-                case 220: pp.y = val; break;
-                case 230: pp.z = val; break;
+                case 50: Sp = SetAngle(ClsValue.StrToDouble(str) * Math.PI / 180); break; // Start Angle
+                case 51: Ep = SetAngle(ClsValue.StrToDouble(str) * Math.PI / 180); break; // End Angle
+                case 210: pp.x = ClsValue.StrToDouble(str); break;        // Extend data x
+                case 220: pp.y = ClsValue.StrToDouble(str); break;
+                case 230: pp.z = ClsValue.StrToDouble(str); break;
                 }
             }
         }
