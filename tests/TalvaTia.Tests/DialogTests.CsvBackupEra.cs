@@ -55,6 +55,25 @@ namespace TalvaTia.Tests
         }
 
         [Fact]
+        public void ColumnFileLoadsEveryFieldAndSavesTheSameLines()
+        {
+            string file = Path.Combine(dir, "columns.txt");
+            ArrayList saved = new ArrayList { "640,300,", "code,4,60,40,Right,Off,1,", "name,12,150,100,Left,Hiragana,0," };
+            ClsSystem.PutStringData(file, saved);
+            ClsLvcDataList columns = new ClsLvcDataList();
+            columns.Load(file);
+            Assert.Equal(640, columns.Width);
+            Assert.Equal(2, columns.Count);
+            ClsLvcData name = (ClsLvcData)columns[1];
+            Assert.Equal("name", name.strTitle);
+            Assert.Equal(150, name.Width);
+            Assert.Equal("Hiragana", name.ImeMode);
+            Assert.Equal("  12", ((ClsLvcData)columns[0]).GetStrPadLeft(12));
+            columns.Save(file);
+            Assert.Equal(saved.ToArray(), ClsSystem.GetStringData(0, file).ToArray());
+        }
+
+        [Fact]
         public void CsvEditorsInsertAboveAndDeleteOnlyTheHighlightedRow()
         {
             // The row is highlighted, a new one inserted above it, and the delete takes the highlighted row, not the new one.

@@ -49,7 +49,7 @@ namespace TalvaTia.CSV
                 else
                 {
                     ClsLvcData obj = new ClsLvcData();
-                    obj.Set(str);
+                    obj.SetData(str);
                     this.Add(obj);
                 }
                 ct++;
