@@ -131,6 +131,16 @@ namespace TalvaTia.Tests
         }
 
         [Fact]
+        public void PointWithLengthReadsWithOrWithoutTheLength()
+        {
+            ClsXYZL p = new ClsXYZL();
+            p.Set("(1,2,3),4");
+            Assert.Equal(4, p.l);
+            p.Set("5,6,7");
+            Assert.Equal(new[] { 5.0, 6.0, 7.0, 0.0 }, new[] { p.x, p.y, p.z, p.l });
+        }
+
+        [Fact]
         public void ToolRowsAndLeadChecks()
         {
             TalvaTia.JALMEVEL.ClsSetToolList tools = new TalvaTia.JALMEVEL.ClsSetToolList();

@@ -85,15 +85,14 @@ namespace TalvaTia.Fig
                     i2++;
             }
 
-            // At least two commas are needed, but four fields are read. A string with exactly 2
-            // commas passes this check and then throws on strd[3].
+            // At least two commas are needed. A point without a fourth field gets length 0.
             if (i2 > 1)
             {
                 string[] strd = str.Split(',');
                 x = ClsValue.StrToDouble(strd[0]);
                 y = ClsValue.StrToDouble(strd[1]);
                 z = ClsValue.StrToDouble(strd[2]);
-                l = ClsValue.StrToDouble(strd[3]);
+                l = i2 > 2 ? ClsValue.StrToDouble(strd[3]) : 0.0;
             }
         }
         public void Set(double xx, double yy, double zz, double ll)
