@@ -1,5 +1,6 @@
 using System;
 using System.Collections;
+using TalvaTia.ClsNC;
 using TalvaTia.Fig;
 using TalvaTia.FigList;
 using TalvaTia.NCANA;
@@ -44,6 +45,16 @@ namespace TalvaTia.Tests
                 "( Lay00, Col00, R3.000)", "G00X10.Y10.", "M98P1001L1", "G00X30.Y10.", "M98P1001L1",
                 "( Lay00, Col00, R5.000)", "G00X50.Y10.", "M98P1002L1",
                 "( Lay01, Col00, R3.000)", "G00X70.Y10.", "M98P1003L1" }, nc.ToArray());
+        }
+
+        [Fact]
+        public void NcLineWithoutWordsKeepsItsOwnText()
+        {
+            ClsNcStateStr line = new ClsNcStateStr();
+            line.AnalizeNcStr("G01X10.Y5.F100");
+            Assert.Equal("G01X20.F100", line.SetNc("X20."));
+            line.AnalizeNcStr("M30");
+            Assert.Equal("X20.M30", line.SetNc("X20."));
         }
 
         static ClsArc Circle(double x, double y, double r, int layer)

@@ -70,6 +70,7 @@ namespace TalvaTia.ClsNC
         public void AnalizeNcStr(string str)
         {
             strNc = str;
+            strEt = str;
             // Words are taken in this fixed order and each is removed from the working text, so a
             // second G word can be found next. Replace removes every identical occurrence, not
             // just the first.
@@ -83,8 +84,7 @@ namespace TalvaTia.ClsNC
             strJd = SrchStrNumber(str, 'J'); if (strJd.Length > 0) { strEt = str.Replace(strJd, ""); str = strEt; }
             strKd = SrchStrNumber(str, 'K'); if (strKd.Length > 0) { strEt = str.Replace(strKd, ""); str = strEt; }
             strUd = SrchStrNumber(str, 'U'); if (strUd.Length > 0) { strEt = str.Replace(strUd, ""); str = strEt; }
-            // strEt is only updated when a word is found, so for a line with no words it keeps its
-            // earlier value.
+            // strEt starts as the whole line, so a line with no words keeps all of it there.
             strVd = SrchStrNumber(str, 'V'); if (strVd.Length > 0) { strEt = str.Replace(strVd, ""); str = strEt; }
         }
 
