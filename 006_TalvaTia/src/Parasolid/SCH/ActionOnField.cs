@@ -83,21 +83,20 @@ namespace TalvaTia.Parasolid.SCH
     }
 
     /// <summary>
-    /// Every group type constant here has the value 1, so these codes cannot tell group types
-    /// apart.
+    /// Group type codes, 1 to 10.
     /// </summary>
     public class GroupType
     {
         public const int SCH_instance_fe = 1;
-        public const int SCH_face_fe = 1;
-        public const int SCH_loop_fe = 1;
-        public const int SCH_edge_fe = 1;
-        public const int SCH_vertex_fe = 1;
-        public const int SCH_surface_fe = 1;
-        public const int SCH_curve_fe = 1;
-        public const int SCH_point_fe = 1;
-        public const int SCH_mixed_fe = 1;
-        public const int SCH_region_fe = 1;
+        public const int SCH_face_fe = 2;
+        public const int SCH_loop_fe = 3;
+        public const int SCH_edge_fe = 4;
+        public const int SCH_vertex_fe = 5;
+        public const int SCH_surface_fe = 6;
+        public const int SCH_curve_fe = 7;
+        public const int SCH_point_fe = 8;
+        public const int SCH_mixed_fe = 9;
+        public const int SCH_region_fe = 10;
     }
 
     public class InstanceType
