@@ -47,6 +47,11 @@ namespace TalvaTia.Tests
             ClsArc dimArc = Assert.IsType<ClsArc>(Assert.Single(Assert.IsType<ClsFigList>(dimension[1])));
             Assert.Equal(5, dimArc.rr, 6);
             Assert.Equal(6, dimArc.Em.FigColor);
+            // An open 3D POLYLINE (flag 8) keeps its two sides and gets no closing one.
+            ClsFigList open = Read("  0", "POLYLINE", "  8", "0", " 66", "1", " 70", "8",
+                "  0", "VERTEX", "  8", "0", " 10", "0", " 20", "0", "  0", "VERTEX", "  8", "0", " 10", "100", " 20", "0",
+                "  0", "VERTEX", "  8", "0", " 10", "100", " 20", "50", "  0", "SEQEND");
+            Assert.Equal(2, Lines(open).Length);
 
             // A rectangle SOLID: corners 1, 2, 4, 3 go round its outline, so no edge is a diagonal.
             ClsFigList solid = Read("  0", "SOLID", "  8", "0", " 10", "0", " 20", "0", " 11", "10", " 21", "0",

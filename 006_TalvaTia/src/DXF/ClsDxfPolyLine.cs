@@ -120,9 +120,9 @@ namespace TalvaTia.DXF
                 eVer = (ClsDxfVertex)VertexArray[iCnt + 1];
                 Al.AddList(VertexSub(sVer, eVer));
             }
-            // Any positive flag adds a closing segment from the last vertex back to the first. It
-            // uses the last vertex's fk. With an empty VertexArray, the index 0 access throws.
-            if (vs > 0)
+            // The closed flag (bit 1) adds a closing segment from the last vertex back to the first.
+            // It uses the last vertex's fk. With an empty VertexArray, the index 0 access throws.
+            if ((vs & 1) == 1)
             {
                 iCnt = VertexArray.Count - 1;
                 ClsDxfVertex sVer = new ClsDxfVertex();
@@ -253,7 +253,7 @@ namespace TalvaTia.DXF
                         ew = Val;
                         break;
                     case 70:
-                        // Flag value is truncated to an integer. Only its sign matters to Add.
+                        // Flag value is truncated to an integer. Only its closed bit matters to Add.
                         vs = (int)Val;
                         break;
                 }
