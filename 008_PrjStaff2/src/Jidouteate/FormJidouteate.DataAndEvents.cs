@@ -381,15 +381,11 @@ namespace PrjStaff2.Jidouteate
 				}
 			}
 
-			if (dataTable.GetChanges() == null)
-			{
-				flag=true;
-			}
-			else
+			if (dataTable.GetChanges() != null)
 			{
 				System.Data.DataView dataView = new System.Data.DataView(dataTable);
 				dataView.RowFilter = "Year = " + Year.ToString();
-				flag = ClsJidouteateDB.DB_Proc(DBName.児童手当, dataView.ToTable());
+				flag = ClsJidouteateDB.DB_Proc(DBName.児童手当, dataView.ToTable()) && flag;
 			}
 
 			if (flag)
