@@ -81,7 +81,8 @@ namespace PrjStaff2.Tests
         public void StaffLedger_NewStaff_IsSavedWithTheNamesOfItsMasters_AndTheAddressFromThePostCode()
         {
             TestDB.Seed();
-            TestDB.Execute("INSERT INTO Post_Address (PostNo, Todouhuken, Sityouson, Tyoumei) VALUES ('1000001', '東京都', '千代田区', '千代田')");
+            TestDB.Execute("INSERT INTO Post_Address (PostNo, Todouhuken, Sityouson, Tyoumei) VALUES ('1000001', '東京都', '千代田区', '千代田'), ('5300001', '大阪府', '大阪市北区', '梅田')");
+            int cities = 0, addresses = 0;
             var (messages, _) = TestDB.OnForm(new FormSyokuinDaityou(), f =>
             {
                 TestDB.Click(f, "Cmd_New");
@@ -92,8 +93,16 @@ namespace PrjStaff2.Tests
                 TestDB.Control<ComboBox>(f, "cmb_KyoukaID").SelectedValue = 2L;
                 TestDB.Click(f, "Cmd_Post");
                 TestDB.Click(f, "Cmd_Enter");
-            }, f => f.DialogResult = DialogResult.OK);
+            }, f =>
+            {
+                // The lookup opens on the first prefecture: only its cities and addresses are listed.
+                cities = TestDB.Control<DataGridView>(f, "dataGridViewEx2").Rows.Count;
+                addresses = TestDB.Control<DataGridView>(f, "dataGridViewEx3").Rows.Count;
+                f.DialogResult = DialogResult.OK;
+            });
 
+            Assert.Equal(1, cities);
+            Assert.Equal(1, addresses);
             Assert.Contains("登録しました", messages.Single());
             DataRow row = TestDB.Query("SELECT * FROM SyokuinDaityou WHERE SyokuinID = '900004'").Rows[0];
             Assert.Equal("鈴木 三郎", row["SyokuinName"]);

@@ -36,6 +36,12 @@ namespace PrjStaff2.SyokuinDaityou
                 new EventHandler(BindingSource_PositionChanged);
             bindingSource2.PositionChanged +=
                 new EventHandler(BindingSource2_PositionChanged);
+            // Run once for the first prefecture and city, which no move has selected yet.
+            if (bindingSource.Count > 0)
+            {
+                BindingSource_PositionChanged(bindingSource, EventArgs.Empty);
+                BindingSource2_PositionChanged(bindingSource2, EventArgs.Empty);
+            }
             dataGridViewEx3.CellDoubleClick += (s, ev) => { if (ev.RowIndex >= 0) DialogResult = DialogResult.OK; };
         }
 
