@@ -50,6 +50,11 @@ namespace PrjStaff2.Tests
 
             Assert.True(ClsDB.DB_Check());
             Assert.Single(ClsDB.Get_DB_Fields(DBName.職員台帳), f => f == "SchoolType");
+
+            // A file that is not a database is refused too.
+            string text = Path.Combine(Path.GetDirectoryName(StaticDB.DBPathName), "note.db");
+            File.WriteAllText(text, "not a database, just some text that is long enough to be read as a header");
+            Assert.False(ClsDB.DB_Check(text));
         }
 
         [Fact]
