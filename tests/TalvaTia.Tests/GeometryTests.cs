@@ -158,5 +158,25 @@ namespace TalvaTia.Tests
                 Assert.Equal(Color.White.ToArgb(), bmp.GetPixel(60, 150).ToArgb());
             }
         }
+
+        [Fact]
+        public void CheckWhichFigDrawsTheFiguresOnceAndReturns()
+        {
+            Bitmap bmp = new Bitmap(200, 200);
+            Graphics g = Graphics.FromImage(bmp);
+            ClsSetData csd = new ClsSetData();
+            csd.Dp = P(10, 150);
+            g.Clear(Color.White);
+            int rc = 0;
+            System.Threading.Thread run = new System.Threading.Thread(() => rc = Plate().CheckWhichFig(g, csd, new ClsLayer())) { IsBackground = true };
+            run.Start();
+            bool returned = run.Join(10000);
+            if (!returned) run.Abort();
+            Assert.True(returned, "CheckWhichFig did not return");
+            g.Dispose();
+            Assert.Equal(-1, rc);
+            Assert.Equal(ClsColor.DefColor[2].ToArgb(), bmp.GetPixel(60, 150).ToArgb());
+            bmp.Dispose();
+        }
     }
 }

@@ -154,13 +154,13 @@ namespace TalvaTia.FigList {
         }
 
 		/// <summary>
-		/// rc is never set inside the loop, so this method draws lines and arcs repeatedly and does
-		/// not return on its own.
+		/// Draws every line and arc once in colour 2, width 5. No point is given, so no figure is
+		/// picked and -1 is returned.
 		/// </summary>
 		public int CheckWhichFig(Graphics Gp, TalvaTia.SET.ClsSetData cp, TalvaTia.SET.ClsLayer CLayer) {
             int ll = this.Count;
             int rc = -1;
-            while (rc == -1) {
+            if (rc == -1) {
                 for (int ic = 0; ic < ll; ic++) {
                     object obj = new object();
                     obj = this[ic];
