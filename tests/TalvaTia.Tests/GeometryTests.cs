@@ -1,6 +1,8 @@
 using System;
 using System.Collections;
 using System.Drawing;
+using System.IO;
+using TalvaTia.Dim;
 using TalvaTia.Fig;
 using TalvaTia.FigList;
 using TalvaTia.SET;
@@ -132,6 +134,32 @@ namespace TalvaTia.Tests
             Assert.Equal(5, back.Count);
             Assert.IsType<ClsArc>(back[2]);
             Assert.Equal(25, ((ClsArc)back[2]).rr, 6);
+        }
+
+        [Fact]
+        public void AngularDimensionKeepsItsArcThroughBinarySaveAndLoad()
+        {
+            ClsDimension ang = new ClsDimension();
+            ang.Em.FigType = ClsFigType.eDimAng;
+            ang.Cp.Set(P(0, 0));
+            ang.Sp.Set(P(10, 0));
+            ang.Ep.Set(P(0, 10));
+            ang.Op.Set(P(7, 7));
+            ang.Set();
+            ClsFigList figs = new ClsFigList();
+            figs.Add(ang);
+            MemoryStream ms = new MemoryStream();
+            figs.Save(0, new BinaryWriter(ms));
+            ms.Position = 0;
+            ClsFigList back = new ClsFigList();
+            Assert.Equal(0, back.Load(1, new BinaryReader(ms)));
+            ClsDimension d = Assert.IsType<ClsDimension>(back[0]);
+            Assert.Equal("90.000", d.St);
+            Assert.Equal(Math.Sqrt(98), d.DArc.rr, 6);
+            Assert.Equal(0, d.DArc.Cp.Distance3D(P(0, 0)), 6);
+            // The extension lines stay on the measured lines, the x and the y axis.
+            Assert.Equal(0, Math.Abs(d.LineS.Sp.y) + Math.Abs(d.LineS.Ep.y), 6);
+            Assert.Equal(0, Math.Abs(d.LineE.Sp.x) + Math.Abs(d.LineE.Ep.x), 6);
         }
 
         [Fact]

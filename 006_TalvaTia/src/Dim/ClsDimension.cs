@@ -1084,9 +1084,9 @@ namespace TalvaTia.Dim
 
         /// <summary>
         /// Returns 0 on success and −1 on a truncated or unreadable stream, after showing a message
-        /// box. If sw is 0, Em is assumed to have been read already by the caller. Lines stored for
-        /// types 530, 540 and 545 are rebuilt directly, since the general Set gives linear-type
-        /// geometry.
+        /// box. If sw is 0, Em is assumed to have been read already by the caller. The general Set
+        /// gives linear-type geometry, so type 520 is laid out again about Cp as Load(string) does,
+        /// and lines stored for types 530, 540 and 545 are rebuilt directly.
         /// </summary>
         public int Load(int sw, BinaryReader obj)
         {
@@ -1111,6 +1111,7 @@ namespace TalvaTia.Dim
                 if (Em.FigType == 520)
                 {
                     Cp.Load(obj);
+                    SetAng(Cp, Sp, Ep, Op);
                 }
                 if (Em.FigType == 530)
                 {
