@@ -163,6 +163,24 @@ namespace TalvaTia.Tests
         }
 
         [Fact]
+        public void LinkWalkStopsAtTheElementWhoseFarEndReachesTheStart()
+        {
+            // From (50,0) the first element ends on the start (0,0); the element past it stays in the list.
+            ClsFigList lines = new ClsFigList();
+            lines.Add(new ClsLine(P(50, 0), P(0, 0)));
+            lines.Add(new ClsLine(P(0, 0), P(0, 20)));
+            ClsFigList walked = lines.GetLinkFigList(P(0, 0), P(50, 0));
+            Assert.Single(walked);
+            Assert.IsType<ClsLine>(Assert.Single(lines));
+
+            ClsFigList arcs = new ClsFigList();
+            arcs.Add(new ClsArc(P(25, 0), 25, P(50, 0), P(0, 0)));
+            arcs.Add(new ClsLine(P(0, 0), P(0, 20)));
+            Assert.Single(arcs.GetLinkFigList(P(0, 0), P(50, 0)));
+            Assert.IsType<ClsLine>(Assert.Single(arcs));
+        }
+
+        [Fact]
         public void DrawPaintsTheVisibleLayersOnly()
         {
             using (Bitmap bmp = new Bitmap(200, 200))

@@ -667,7 +667,7 @@ namespace TalvaTia.FigList
 							Tp = dd_L.Sp;
 							// The element is already in OutList, so the element that closes at ps
 							// is kept before the loop stops.
-							if (dd_L.Ep.Distance3D(ps) < ClsCrossPoints.EPSS)
+							if (dd_L.Sp.Distance3D(ps) < ClsCrossPoints.EPSS)
 							{
 								break;
 							}
@@ -675,7 +675,7 @@ namespace TalvaTia.FigList
 						if (ss == 1)
 						{
 							Tp = dd_L.Ep;
-							if (dd_L.Sp.Distance3D(ps) < ClsCrossPoints.EPSS)
+							if (dd_L.Ep.Distance3D(ps) < ClsCrossPoints.EPSS)
 							{
 								break;
 							}
@@ -693,7 +693,7 @@ namespace TalvaTia.FigList
 						if (ss == 2)
 						{
 							Tp = dd_A.Sp;
-							if (dd_A.Ep.Distance3D(ps) < ClsCrossPoints.EPSS)
+							if (dd_A.Sp.Distance3D(ps) < ClsCrossPoints.EPSS)
 							{
 								break;
 							}
@@ -701,7 +701,7 @@ namespace TalvaTia.FigList
 						if (ss == 1)
 						{
 							Tp = dd_A.Ep;
-							if (dd_A.Sp.Distance3D(ps) < ClsCrossPoints.EPSS)
+							if (dd_A.Ep.Distance3D(ps) < ClsCrossPoints.EPSS)
 							{
 								break;
 							}
