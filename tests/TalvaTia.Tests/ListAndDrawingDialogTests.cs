@@ -66,6 +66,18 @@ namespace TalvaTia.Tests
                 sets.Items[1].Selected = true;
                 Application.DoEvents();
                 Assert.Equal("load", Ui.Get<TextBox>(f, "tbAName").Text);
+                // Delete acts on the row picked in its own list, and the next pick after it works.
+                Ui.Click(f, "CmdDEL_Click");
+                Assert.Equal("temp", ((ListViewItem)Assert.Single(sets.Items)).SubItems[1].Text);
+                sets.Items[0].Selected = true;
+                Application.DoEvents();
+                points.Items[1].Selected = true;
+                Application.DoEvents();
+                Ui.Click(f, "CmdDELb_Click");
+                Assert.Equal("20.5", ((ListViewItem)Assert.Single(points.Items)).SubItems[2].Text);
+                points.Items[0].Selected = true;
+                Application.DoEvents();
+                Assert.Equal("20.5", Ui.Get<TextBox>(f, "tbBY").Text);
             }
         }
 

@@ -622,6 +622,7 @@ namespace TalvaTia.Data
             else
             {
                 listView2.Items.RemoveAt(SelNoA);
+                SelNoA = -1;
                 RenumListView2();
             }
         }
@@ -717,6 +718,7 @@ namespace TalvaTia.Data
             else
             {
                 listView1.Items.RemoveAt(SelNoB);
+                SelNoB = -1;
                 RenumListView1();
             }
         }
@@ -886,14 +888,14 @@ namespace TalvaTia.Data
                 ListViewItem item = listView2.Items[selectedNo];
                 listView2.Items[selectedNo].BackColor = Color.Pink;
 
-                if (SelNoB == -1)
+                if (SelNoA == -1)
                 {
                 }
                 else
                 {
                     listView2.Items[SelNoA].BackColor = Color.White;
                 }
-                SelNoB = selectedNo;
+                SelNoA = selectedNo;
                 SetTextBoxB(item);
             }
         }
@@ -945,16 +947,16 @@ namespace TalvaTia.Data
                 ListViewItem item = listView1.Items[selectedNo];
                 listView1.Items[selectedNo].BackColor = Color.Pink;
 
-                if (SelNoA == -1)
+                if (SelNoB == -1)
                 {
                 }
                 else
                 {
                     // Turns the earlier row back to white before the new index is kept, so only
                     // one row stays pink.
-                    listView1.Items[SelNoA].BackColor = Color.White;
+                    listView1.Items[SelNoB].BackColor = Color.White;
                 }
-                SelNoA = selectedNo;
+                SelNoB = selectedNo;
                 SetTextBoxA(item);
             }
         }
