@@ -82,6 +82,43 @@ namespace TalvaTia.Tests
         }
 
         [Fact]
+        public void XyListsInsertAndEditFromTheirOwnBoxes()
+        {
+            string file = Path.Combine(dir, "xy.txt");
+            File.WriteAllLines(file, new[] { "temp,0,20.5,1,21", "load,0,5" });
+            TalvaTia.Data.FormDisplayB f = new TalvaTia.Data.FormDisplayB { strFlnm = file };
+            using (Ui.Shown(f))
+            {
+                ListView sets = Ui.Get<ListView>(f, "listView2");
+                ListView points = Ui.Get<ListView>(f, "listView1");
+                sets.Items[0].Selected = true;
+                Application.DoEvents();
+                Ui.Get<TextBox>(f, "tbAName").Text = "press";
+                Ui.Click(f, "CmdINS_Click");
+                Ui.Get<TextBox>(f, "tbANo").Text = "3";
+                Ui.Get<TextBox>(f, "tbAName").Text = "speed";
+                Ui.Click(f, "CmdEDIT_Click");
+                Assert.Equal(new[] { "press", "temp", "speed" }, new[] { sets.Items[0].SubItems[1].Text, sets.Items[1].SubItems[1].Text, sets.Items[2].SubItems[1].Text });
+
+                points.Items[1].Selected = true;
+                Application.DoEvents();
+                Ui.Get<TextBox>(f, "tbBX").Text = "0.5";
+                Ui.Get<TextBox>(f, "tbBY").Text = "20.8";
+                Ui.Click(f, "CmdINSb_Click");
+                Ui.Get<TextBox>(f, "tbBNo").Text = "3";
+                Ui.Get<TextBox>(f, "tbBX").Text = "2";
+                Ui.Get<TextBox>(f, "tbBY").Text = "22";
+                Ui.Click(f, "CmdEDITb_Click");
+                Assert.Equal(new[] { "0,20.5", "0.5,20.8", "2,22" }, new[] { Xy(points.Items[0]), Xy(points.Items[1]), Xy(points.Items[2]) });
+            }
+        }
+
+        static string Xy(ListViewItem item)
+        {
+            return item.SubItems[1].Text + "," + item.SubItems[2].Text;
+        }
+
+        [Fact]
         public void TwoLevelListKeepsItsEntriesAndSubEntries()
         {
             FormDataBase02 f = new FormDataBase02 { strFlnm = "db02.txt", strPath = dir };

@@ -636,7 +636,7 @@ namespace TalvaTia.Data
             else
             {
                 int xNo = ClsValue.StrToInt(tbANo.Text);
-                ListViewItem item = GetTextBoxA(xNo);
+                ListViewItem item = GetTextBoxB(xNo);
                 // Inserts in front of the selected row and pushes it down, then renumbers.
                 listView2.Items.Insert(SelNoA, item);
                 RenumListView2();
@@ -663,7 +663,7 @@ namespace TalvaTia.Data
             if (SelNoA > -1)
             {
                 int no = ClsValue.StrToInt(tbANo.Text);
-                ListViewItem litem = GetTextBoxA(no);
+                ListViewItem litem = GetTextBoxB(no);
                 no--;
                 listView2.Items[no] = litem;
                 NextSelA();
@@ -731,7 +731,7 @@ namespace TalvaTia.Data
             else
             {
                 int xNo = ClsValue.StrToInt(tbBNo.Text);
-                ListViewItem item = GetTextBoxB(xNo);
+                ListViewItem item = GetTextBoxA(xNo);
                 listView1.Items.Insert(SelNoB, item);
                 RenumListView1();
             }
@@ -753,7 +753,7 @@ namespace TalvaTia.Data
             if (SelNoB > -1)
             {
                 int no = ClsValue.StrToInt(tbBNo.Text);
-                ListViewItem litem = GetTextBoxB(no);
+                ListViewItem litem = GetTextBoxA(no);
                 no--;
                 listView1.Items[no] = litem;
                 NextSelB();
