@@ -163,6 +163,33 @@ namespace TalvaTia.Tests
         }
 
         [Fact]
+        public void AngularDimensionCopiedAndMovedKeepsItsCentreThroughSaveAndLoad()
+        {
+            ClsDimension ang = new ClsDimension();
+            ang.Em.FigType = ClsFigType.eDimAng;
+            ang.Cp.Set(P(5, 5));
+            ang.Sp.Set(P(15, 5));
+            ang.Ep.Set(P(5, 15));
+            ang.Op.Set(P(12, 12));
+            ang.Set();
+            ClsFigList figs = new ClsFigList();
+            figs.Add(ang);
+            ClsFigList copy = new ClsFigList();
+            copy.Set(figs);
+            ClsFigList moved = new ClsFigList();
+            moved.Add(((ClsDimension)copy[0]).Move(P(10, 0)));
+            MemoryStream ms = new MemoryStream();
+            moved.Save(0, new BinaryWriter(ms));
+            ms.Position = 0;
+            ClsFigList back = new ClsFigList();
+            Assert.Equal(0, back.Load(1, new BinaryReader(ms)));
+            ClsDimension d = (ClsDimension)back[0];
+            Assert.Equal(0, d.DArc.Cp.Distance3D(P(15, 5)), 6);
+            Assert.Equal(Math.Sqrt(98), d.DArc.rr, 6);
+            Assert.Equal("90.000", d.St);
+        }
+
+        [Fact]
         public void LinkWalkStopsAtTheElementWhoseFarEndReachesTheStart()
         {
             // From (50,0) the first element ends on the start (0,0); the element past it stays in the list.

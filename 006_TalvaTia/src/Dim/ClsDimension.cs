@@ -122,6 +122,7 @@ namespace TalvaTia.Dim
         {
             Em.Set(Dat.Em);
             CSetDim.Set(Dat.CSetDim);
+            Cp.Set(Dat.Cp);
             Sp.Set(Dat.Sp);
             Ep.Set(Dat.Ep);
             Op.Set(Dat.Op);
@@ -1146,12 +1147,13 @@ namespace TalvaTia.Dim
 
 
         /// <summary>
-        /// Returns a transformed copy and leaves this figure unchanged. Cp is not transformed.
+        /// Returns a transformed copy and leaves this figure unchanged.
         /// </summary>
         public ClsDimension Affine(ClsAffine Affine)
         {
             ClsDimension lst = new ClsDimension();
             lst.Set(this);
+            lst.Cp = Affine.Cvt(Cp);
             lst.Sp = Affine.Cvt(Sp);
             lst.Ep = Affine.Cvt(Ep);
             lst.Op = Affine.Cvt(Op);
