@@ -36,10 +36,12 @@ Public Class CImageButtonFieldProvider
                     Using stream As New System.IO.FileStream(_dialog.FileName, System.IO.FileMode.Open)
                         Dim bin(stream.Length - 1) As Byte
                         stream.Read(bin, 0, stream.Length)
-                        ' The field keeps the picture as Base64 text, and the decoded Bitmap is
-                        ' committed separately under the same key.
+                        ' The field keeps the picture as Base64 text, and the decoded image is
+                        ' committed separately under the same key. It is decoded first, so a file
+                        ' that is not an image leaves the field as it was.
+                        Dim img As Image = Image.FromStream(New System.IO.MemoryStream(bin, 0, bin.Length))
                         DirectCast(field.Record.Fields(Me.imageFieldKey), systembase.common.CInputField).Value = Convert.ToBase64String(bin)
-                        properties.CommitImage(Me.imageFieldKey, New Bitmap(New System.IO.MemoryStream(bin, 0, bin.Length)))
+                        properties.CommitImage(Me.imageFieldKey, img)
                     End Using
                     'なにもかちゃん完了したら、ディレクトリを更新する
                     properties.PropertyTable.Controller.Env.ImageDirectory = System.IO.Path.GetDirectoryName(_dialog.FileName)

@@ -320,6 +320,66 @@ Public Class DesignerToolTests
     End Sub
 
     <Fact>
+    Public Sub ImageButtonRefusesAnEmptyFileAndKeepsThePicture()
+        Using f As New DesignerFixture()
+            Dim ms As New MemoryStream()
+            Using bmp As New Bitmap(40, 30)
+                bmp.Save(ms, Imaging.ImageFormat.Png)
+            End Using
+            Dim picture As String = Convert.ToBase64String(ms.ToArray())
+            Dim empty As String = Path.Combine(f.Dir, "empty.png")
+            File.WriteAllBytes(empty, New Byte() {})
+            f.Controller.Load(New Hashtable From {{"group", New Hashtable From {{"contents", New ArrayList From {New Hashtable From {{"elements", New ArrayList From {
+                New Hashtable From {{"type", "image"}, {"image", picture}, {"layout", New Hashtable From {{"x1", 10}, {"y1", 10}, {"x2", 50}, {"y2", 40}}}}}}}}}}}}, Nothing)
+            f.Controller.SelectElement(f.Design.GroupDesign.ContentDesigns(0), f.Design.GroupDesign.ContentDesigns(0).Desc("elements")(0))
+            Dim table As UPropertyTable = f.Controller.PropertyTable
+            Dim btn As systembase.table.UTable.CField = Nothing
+            Dim find As Action(Of systembase.table.UTable.CContent) = Nothing
+            find = Sub(c)
+                       For Each r In c.Records
+                           If r.Fields.ContainsKey("_btn_image") Then btn = r.Fields("_btn_image")
+                           If r.Child IsNot Nothing Then find(r.Child)
+                       Next
+                   End Sub
+            find(table.Content)
+
+            ' The button (Space) opens the file dialog, a form under Mono, which is given the file; the
+            ' message that may follow is closed.
+            f.DismissMessageBoxes()
+            Dim pick As Action(Of String) = Sub(file)
+                                                Dim t As New Timer() With {.Interval = 300}
+                                                AddHandler t.Tick, Sub()
+                                                                       For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                                                           If frm.GetType().Name = "DialogForm" Then
+                                                                               t.Stop()
+                                                                               Dim all As New List(Of Control)
+                                                                               Dim walk As Action(Of Control) = Nothing
+                                                                               walk = Sub(ctl)
+                                                                                          all.Add(ctl)
+                                                                                          For Each ch As Control In ctl.Controls
+                                                                                              walk(ch)
+                                                                                          Next
+                                                                                      End Sub
+                                                                               walk(frm)
+                                                                               all.OfType(Of ComboBox).First(Function(cb) cb.DropDownStyle = ComboBoxStyle.DropDown).Text = file
+                                                                               CType(frm.AcceptButton, Button).PerformClick()
+                                                                           End If
+                                                                       Next
+                                                                   End Sub
+                                                t.Start()
+                                                table.FocusField = btn
+                                                GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(table, {New KeyEventArgs(Keys.Space)})
+                                                t.Stop()
+                                            End Sub
+            pick(empty)
+            ' The record and the design keep the picture that was there.
+            Assert.Equal(picture, btn.Record.Fields("image").Value)
+            Assert.Equal(picture, f.Design.GroupDesign.ContentDesigns(0).Desc("elements")(0)("image"))
+            Assert.Equal(40, f.Design.GetImage(f.Design.GroupDesign.ContentDesigns(0).Desc("elements")(0), "image").Width)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub LayoutDialogPutsABadXOrYBackToTheShownEdgeOfAReversedLine()
         Using f As New DesignerFixture()
             Dim content As ContentDesign = f.Design.GroupDesign.ContentDesigns(0)
