@@ -33,7 +33,7 @@ Public Class CImageButtonFieldProvider
                 Try
                     ' The whole file is read into memory. An empty file gives a zero-length array,
                     ' which fails as an image and reaches the Catch.
-                    Using stream As New System.IO.FileStream(_dialog.FileName, System.IO.FileMode.Open)
+                    Using stream As New System.IO.FileStream(_dialog.FileName, System.IO.FileMode.Open, System.IO.FileAccess.Read)
                         Dim bin(stream.Length - 1) As Byte
                         stream.Read(bin, 0, stream.Length)
                         ' The field keeps the picture as Base64 text, and the decoded image is

@@ -320,7 +320,7 @@ Public Class DesignerToolTests
     End Sub
 
     <Fact>
-    Public Sub ImageButtonRefusesAnEmptyFileAndKeepsThePicture()
+    Public Sub ImageButtonRefusesAnEmptyFileAndKeepsThePictureAndReadsOneOpenedForReading()
         Using f As New DesignerFixture()
             Dim ms As New MemoryStream()
             Using bmp As New Bitmap(40, 30)
@@ -329,6 +329,10 @@ Public Class DesignerToolTests
             Dim picture As String = Convert.ToBase64String(ms.ToArray())
             Dim empty As String = Path.Combine(f.Dir, "empty.png")
             File.WriteAllBytes(empty, New Byte() {})
+            Dim other As String = Path.Combine(f.Dir, "other.png")
+            Using bmp As New Bitmap(60, 30)
+                bmp.Save(other, Imaging.ImageFormat.Png)
+            End Using
             f.Controller.Load(New Hashtable From {{"group", New Hashtable From {{"contents", New ArrayList From {New Hashtable From {{"elements", New ArrayList From {
                 New Hashtable From {{"type", "image"}, {"image", picture}, {"layout", New Hashtable From {{"x1", 10}, {"y1", 10}, {"x2", 50}, {"y2", 40}}}}}}}}}}}}, Nothing)
             f.Controller.SelectElement(f.Design.GroupDesign.ContentDesigns(0), f.Design.GroupDesign.ContentDesigns(0).Desc("elements")(0))
@@ -376,6 +380,13 @@ Public Class DesignerToolTests
             Assert.Equal(picture, btn.Record.Fields("image").Value)
             Assert.Equal(picture, f.Design.GroupDesign.ContentDesigns(0).Desc("elements")(0)("image"))
             Assert.Equal(40, f.Design.GetImage(f.Design.GroupDesign.ContentDesigns(0).Desc("elements")(0), "image").Width)
+
+            ' A picture that another program holds open for reading is read all the same.
+            Using New FileStream(other, FileMode.Open, FileAccess.Read, FileShare.Read)
+                pick(other)
+            End Using
+            Assert.Equal(Convert.ToBase64String(File.ReadAllBytes(other)), f.Design.GroupDesign.ContentDesigns(0).Desc("elements")(0)("image"))
+            Assert.Equal(60, f.Design.GetImage(f.Design.GroupDesign.ContentDesigns(0).Desc("elements")(0), "image").Width)
         End Using
     End Sub
 
