@@ -19,16 +19,16 @@ public class DataGridViewMaskedTextBoxCell : DataGridViewTextBoxCell {
     // nothing is set.
     if (maskedTextBox != null) {
       string v = initialFormattedValue as string;
-      // A null or non-string formatted value becomes an empty string, so the masked box never
-      // receives null text.
-      maskedTextBox.Text = (v != null ? v : "");
       //マスク文字列設定
       var myColumn = OwningColumn as DataGridViewMaskedTextBoxColumn;
       if (myColumn != null) {
         // Mask is assigned on every activation because the grid reuses one editing control. Each
-        // edit must pick up this column's mask.
+        // edit must pick up this column's mask, and before the text, which is applied under it.
         maskedTextBox.Mask = myColumn.Mask;
       }
+      // A null or non-string formatted value becomes an empty string, so the masked box never
+      // receives null text.
+      maskedTextBox.Text = (v != null ? v : "");
     }
   }
 
