@@ -2,6 +2,7 @@ using System;
 using System.Data;
 using System.Linq;
 using System.Windows.Forms;
+using PrjDoc.DB;
 using PrjDoc.DataMaster;
 using PrjDoc.Forms;
 using Xunit;
@@ -113,6 +114,21 @@ namespace PrjDoc.Tests
                 form.Close();
             });
             Assert.Equal(new[] { "3|1|校長", "3|2|教頭" }, Rows("SELECT * FROM 定型文 ORDER BY ID2"));
+        }
+
+        [Fact]
+        public void TheTableCheckLeavesEachMasterTableThatHasTheProgramsColumnsAsItIs()
+        {
+            Ui.NewDB();
+            foreach (DBName master in new[] { DBName.発信人, DBName.受信人, DBName.場所, DBName.開催地, DBName.配布先,
+                DBName.大分類, DBName.中分類, DBName.小分類, DBName.保存年, DBName.定型文 })
+            {
+                string table = ClsDB.Get_DBName(master);
+                // Two rows, the first deleted again: a table that is rebuilt numbers the one left 1.
+                Ui.Sql($"INSERT INTO {table} DEFAULT VALUES", $"INSERT INTO {table} DEFAULT VALUES", $"DELETE FROM {table} WHERE rowid = 1");
+                ClsDB.TableCheckAsync(master).Wait();
+                Assert.Equal(new[] { table + " 2" }, Rows($"SELECT '{table} ' || rowid FROM {table}"));
+            }
         }
 
         [Fact]

@@ -84,25 +84,25 @@ namespace PrjDoc.DB
 			switch (dBName)
 			{
 				case DBName.発信人:
-					return new string[] { "コード", "発信人" };
+					return new string[] { "ID", "Name" };
 				case DBName.受信人:
-					return new string[] { "コード", "受信人" };
+					return new string[] { "ID", "Name" };
 				case DBName.場所:
-					return new string[] { "コード", "場所" };
+					return new string[] { "ID", "Name" };
 				case DBName.開催地:
-					return new string[] { "コード", "開催地" };
+					return new string[] { "ID", "Name" };
 				case DBName.配布先:
-					return new string[] { "コード", "配布先" };
+					return new string[] { "ID", "Name" };
 				case DBName.大分類:
-					return new string[] { "コード", "大分類名" };
+					return new string[] { "ID", "Name" };
 				case DBName.中分類:
-					return new string[] { "大分類コード", "コード", "中分類名" };
+					return new string[] { "ID", "ID2", "Name" };
 				case DBName.小分類:
-					return new string[] { "大分類コード", "中分類コード", "小分類コード", "分類名", "簿番", "簿冊名", "保管期間", "保管庫番号", "備　考", "係　名" };
+					return new string[] { "ID", "ID2", "ID3", "大分類", "中分類", "簿番", "Name", "簿冊名", "保存期間", "保管庫番号", "備考", "係名" };
 				case DBName.保存年:
-					return new string[] { "コード", "保存年" };
+					return new string[] { "ID", "Name" };
 				case DBName.定型文:
-					return new string[] { "定型区分コード", "コード", "定型文" };
+					return new string[] { "ID", "ID2", "定型文" };
 				default: return null;
 			}
 		}
