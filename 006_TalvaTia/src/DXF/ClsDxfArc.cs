@@ -70,7 +70,8 @@ namespace TalvaTia.DXF
             if (tf > 0) {
                 // Scale multiplies every length; the angles and the extrusion direction are read
                 // unscaled.
-                double val = ClsValue.StrToDouble(str) * Scale;
+                double dat = ClsValue.StrToDouble(str);
+                double val = dat * Scale;
                 switch (no) {
                 case 10: Cp.x = val; break;     // Center Point X
                 case 20: Cp.y = val; break;     // Center Point Y
@@ -78,11 +79,11 @@ namespace TalvaTia.DXF
                 case 40: rr = val; break;      // Radius
                 // Degrees to radians, e.g. 90 becomes pi/2; the end point is fixed now, so a later
                 // radius or centre does not move it.
-                case 50: Sp = SetAngle(ClsValue.StrToDouble(str) * Math.PI / 180); break; // Start Angle
-                case 51: Ep = SetAngle(ClsValue.StrToDouble(str) * Math.PI / 180); break; // End Angle
-                case 210: pp.x = ClsValue.StrToDouble(str); break;        // Extend data x
-                case 220: pp.y = ClsValue.StrToDouble(str); break;
-                case 230: pp.z = ClsValue.StrToDouble(str); break;
+                case 50: Sp = SetAngle(dat * Math.PI / 180); break; // Start Angle
+                case 51: Ep = SetAngle(dat * Math.PI / 180); break; // End Angle
+                case 210: pp.x = dat; break;        // Extend data x
+                case 220: pp.y = dat; break;
+                case 230: pp.z = dat; break;
                 }
             }
         }
