@@ -137,56 +137,49 @@ namespace TalvaTia.Tests
         }
 
         [Fact]
-        public void AngularDimensionKeepsItsArcThroughBinarySaveAndLoad()
+        public void AngularDimensionKeepsItsArcAndCentreThroughBinarySaveAndLoadAlsoWhenCopiedAndMoved()
         {
-            ClsDimension ang = new ClsDimension();
-            ang.Em.FigType = ClsFigType.eDimAng;
-            ang.Cp.Set(P(0, 0));
-            ang.Sp.Set(P(10, 0));
-            ang.Ep.Set(P(0, 10));
-            ang.Op.Set(P(7, 7));
-            ang.Set();
-            ClsFigList figs = new ClsFigList();
-            figs.Add(ang);
-            MemoryStream ms = new MemoryStream();
-            figs.Save(0, new BinaryWriter(ms));
-            ms.Position = 0;
-            ClsFigList back = new ClsFigList();
-            Assert.Equal(0, back.Load(1, new BinaryReader(ms)));
-            ClsDimension d = Assert.IsType<ClsDimension>(back[0]);
+            ClsDimension d = Assert.IsType<ClsDimension>(BinaryRoundTrip(AngularDimension(0, 0))[0]);
             Assert.Equal("90.000", d.St);
             Assert.Equal(Math.Sqrt(98), d.DArc.rr, 6);
             Assert.Equal(0, d.DArc.Cp.Distance3D(P(0, 0)), 6);
             // The extension lines stay on the measured lines, the x and the y axis.
             Assert.Equal(0, Math.Abs(d.LineS.Sp.y) + Math.Abs(d.LineS.Ep.y), 6);
             Assert.Equal(0, Math.Abs(d.LineE.Sp.x) + Math.Abs(d.LineE.Ep.x), 6);
-        }
 
-        [Fact]
-        public void AngularDimensionCopiedAndMovedKeepsItsCentreThroughSaveAndLoad()
-        {
-            ClsDimension ang = new ClsDimension();
-            ang.Em.FigType = ClsFigType.eDimAng;
-            ang.Cp.Set(P(5, 5));
-            ang.Sp.Set(P(15, 5));
-            ang.Ep.Set(P(5, 15));
-            ang.Op.Set(P(12, 12));
-            ang.Set();
-            ClsFigList figs = new ClsFigList();
-            figs.Add(ang);
             ClsFigList copy = new ClsFigList();
-            copy.Set(figs);
+            copy.Set(AngularDimension(5, 5));
             ClsFigList moved = new ClsFigList();
             moved.Add(((ClsDimension)copy[0]).Move(P(10, 0)));
-            MemoryStream ms = new MemoryStream();
-            moved.Save(0, new BinaryWriter(ms));
-            ms.Position = 0;
-            ClsFigList back = new ClsFigList();
-            Assert.Equal(0, back.Load(1, new BinaryReader(ms)));
-            ClsDimension d = (ClsDimension)back[0];
+            d = (ClsDimension)BinaryRoundTrip(moved)[0];
             Assert.Equal(0, d.DArc.Cp.Distance3D(P(15, 5)), 6);
             Assert.Equal(Math.Sqrt(98), d.DArc.rr, 6);
             Assert.Equal("90.000", d.St);
+        }
+
+        /// <summary>A list holding a right-angle dimension about (x, y), its legs 10 long.</summary>
+        static ClsFigList AngularDimension(double x, double y)
+        {
+            ClsDimension ang = new ClsDimension();
+            ang.Em.FigType = ClsFigType.eDimAng;
+            ang.Cp.Set(P(x, y));
+            ang.Sp.Set(P(x + 10, y));
+            ang.Ep.Set(P(x, y + 10));
+            ang.Op.Set(P(x + 7, y + 7));
+            ang.Set();
+            ClsFigList figs = new ClsFigList();
+            figs.Add(ang);
+            return figs;
+        }
+
+        static ClsFigList BinaryRoundTrip(ClsFigList figs)
+        {
+            MemoryStream ms = new MemoryStream();
+            figs.Save(0, new BinaryWriter(ms));
+            ms.Position = 0;
+            ClsFigList back = new ClsFigList();
+            Assert.Equal(0, back.Load(1, new BinaryReader(ms)));
+            return back;
         }
 
         [Fact]

@@ -53,9 +53,7 @@ namespace TalvaTia.Tests
         [Fact]
         public void XyDataSetsAreListedWithTheFirstSetsPoints()
         {
-            string file = Path.Combine(dir, "xy.txt");
-            File.WriteAllLines(file, new[] { "temp,0,20.5,1,21", "load,0,5" });
-            TalvaTia.Data.FormDisplayB f = new TalvaTia.Data.FormDisplayB { strFlnm = file };
+            TalvaTia.Data.FormDisplayB f = XyForm();
             using (Ui.Shown(f))
             {
                 ListView sets = Ui.Get<ListView>(f, "listView2");
@@ -84,9 +82,7 @@ namespace TalvaTia.Tests
         [Fact]
         public void XyListsInsertAndEditFromTheirOwnBoxes()
         {
-            string file = Path.Combine(dir, "xy.txt");
-            File.WriteAllLines(file, new[] { "temp,0,20.5,1,21", "load,0,5" });
-            TalvaTia.Data.FormDisplayB f = new TalvaTia.Data.FormDisplayB { strFlnm = file };
+            TalvaTia.Data.FormDisplayB f = XyForm();
             using (Ui.Shown(f))
             {
                 ListView sets = Ui.Get<ListView>(f, "listView2");
@@ -111,6 +107,14 @@ namespace TalvaTia.Tests
                 Ui.Click(f, "CmdEDITb_Click");
                 Assert.Equal(new[] { "0,20.5", "0.5,20.8", "2,22" }, new[] { Xy(points.Items[0]), Xy(points.Items[1]), Xy(points.Items[2]) });
             }
+        }
+
+        /// <summary>The form on a file of two data sets, temp with two points and load with one.</summary>
+        TalvaTia.Data.FormDisplayB XyForm()
+        {
+            string file = Path.Combine(dir, "xy.txt");
+            File.WriteAllLines(file, new[] { "temp,0,20.5,1,21", "load,0,5" });
+            return new TalvaTia.Data.FormDisplayB { strFlnm = file };
         }
 
         static string Xy(ListViewItem item)
