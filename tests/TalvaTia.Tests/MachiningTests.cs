@@ -57,6 +57,15 @@ namespace TalvaTia.Tests
             Assert.Equal("X20.M30", line.SetNc("X20."));
         }
 
+        [Fact]
+        public void NcLineKeepsALaterGWordThatBeginsWithTheFirst()
+        {
+            ClsNcStateStr line = new ClsNcStateStr();
+            line.AnalizeNcStr("G1G17X10.");
+            Assert.Equal("G17", line.strGB);
+            Assert.Equal("G1G17X20.", line.SetNc("X20."));
+        }
+
         static ClsArc Circle(double x, double y, double r, int layer)
         {
             ClsArc a = new ClsArc(new ClsXYZ(x, y, 0), r);

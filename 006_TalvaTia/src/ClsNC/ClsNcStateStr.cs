@@ -72,11 +72,12 @@ namespace TalvaTia.ClsNC
             strNc = str;
             strEt = str;
             // Words are taken in this fixed order and each is removed from the working text, so a
-            // second G word can be found next. Replace removes every identical occurrence, not
-            // just the first.
-            strGA = SrchStrNumber(str, 'G'); if (strGA.Length > 0) { strEt = str.Replace(strGA, ""); str = strEt; }
-            strGB = SrchStrNumber(str, 'G'); if (strGB.Length > 0) { strEt = str.Replace(strGB, ""); str = strEt; }
-            strGC = SrchStrNumber(str, 'G'); if (strGC.Length > 0) { strEt = str.Replace(strGC, ""); str = strEt; }
+            // second G word can be found next. A G word is cut at its own place, so a later G word
+            // that begins with it (G1, then G17) stays whole; Replace removes every identical
+            // occurrence of the other words.
+            strGA = SrchStrNumber(str, 'G'); if (strGA.Length > 0) { strEt = str.Remove(ChkStrInChar(str, 'G'), strGA.Length); str = strEt; }
+            strGB = SrchStrNumber(str, 'G'); if (strGB.Length > 0) { strEt = str.Remove(ChkStrInChar(str, 'G'), strGB.Length); str = strEt; }
+            strGC = SrchStrNumber(str, 'G'); if (strGC.Length > 0) { strEt = str.Remove(ChkStrInChar(str, 'G'), strGC.Length); str = strEt; }
             strXd = SrchStrNumber(str, 'X'); if (strXd.Length > 0) { strEt = str.Replace(strXd, ""); str = strEt; }
             strYd = SrchStrNumber(str, 'Y'); if (strYd.Length > 0) { strEt = str.Replace(strYd, ""); str = strEt; }
             strZd = SrchStrNumber(str, 'Z'); if (strZd.Length > 0) { strEt = str.Replace(strZd, ""); str = strEt; }
