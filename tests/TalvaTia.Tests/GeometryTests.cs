@@ -201,6 +201,14 @@ namespace TalvaTia.Tests
         }
 
         [Fact]
+        public void NearestPointChainLeavesThePointsAlone()
+        {
+            ClsXYZList pts = new ClsXYZList { P(0, 0), P(10, 0), P(30, 0) };
+            pts.MakeLineListB();
+            Assert.Equal(0, ((ClsXYZ)pts[0]).x, 6);
+        }
+
+        [Fact]
         public void DrawPaintsTheVisibleLayersOnly()
         {
             using (Bitmap bmp = new Bitmap(200, 200))

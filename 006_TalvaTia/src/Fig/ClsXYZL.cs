@@ -432,10 +432,10 @@ namespace TalvaTia.Fig
             sList.Set(this);
             int no = 0;
             // Indexes element 0 with no check, so an empty list throws here.
-            ClsXYZ pos1 = (ClsXYZ)sList[no];
+            ClsXYZ pos1 = new ClsXYZ((ClsXYZ)sList[no]);
             // Greedy chain: drop the current point, then walk to the nearest remaining one. pos1
-            // is the list's own first element and is overwritten by Set, so the stored point moves
-            // along with the walk.
+            // is a copy of the first point, so Set moves it along the walk and the list's own
+            // points stay as they were.
             do
             {
                 sList.RemoveAt(no);
