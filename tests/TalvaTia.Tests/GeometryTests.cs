@@ -201,11 +201,15 @@ namespace TalvaTia.Tests
         }
 
         [Fact]
-        public void NearestPointChainLeavesThePointsAlone()
+        public void NearestPointChainJoinsEveryPointAndLeavesThePointsAlone()
         {
             ClsXYZList pts = new ClsXYZList { P(0, 0), P(10, 0), P(30, 0) };
-            pts.MakeLineListB();
+            ClsLineList chain = pts.MakeLineListB();
+            Assert.Equal(2, chain.Count);
+            Assert.Equal(30, ((ClsLine)chain[1]).Ep.x, 6);
             Assert.Equal(0, ((ClsXYZ)pts[0]).x, 6);
+            ClsLine only = (ClsLine)Assert.Single(new ClsXYZList { P(0, 0), P(10, 0) }.MakeLineListB());
+            Assert.Equal(10, only.Sp.Distance3D(only.Ep), 6);
         }
 
         [Fact]

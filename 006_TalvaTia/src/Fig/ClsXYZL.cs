@@ -449,12 +449,12 @@ namespace TalvaTia.Fig
                 pos1.Set(pos2);
 
             } while (sList.Count > 2);
-            // The loop exits once two or fewer points are left. That makes the tail case depend on
-            // the count: with one point left it gets its closing segment, and with two left no
-            // further segment is added.
-            if (sList.Count == 1)
+            // The loop exits once two or fewer points are left, the current one among them. With
+            // two left the other one is the last point and gets its segment; with one left the
+            // current point was the last.
+            if (sList.Count == 2)
             {
-                ClsXYZ pos2 = (ClsXYZ)sList[0];
+                ClsXYZ pos2 = (ClsXYZ)sList[1 - no];
                 ClsLine Lin = new ClsLine(pos1, pos2);
                 rstList.Add(Lin);
             }
