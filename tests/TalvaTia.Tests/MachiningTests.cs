@@ -66,6 +66,22 @@ namespace TalvaTia.Tests
             Assert.Equal("G1G17X20.", line.SetNc("X20."));
         }
 
+        [Fact]
+        public void EachDepthOffsetsTheOriginalContour()
+        {
+            ClsPocket outline = new ClsPocket();
+            outline.SetData(new ArrayList { "ST,(0,0,0)", "G01,(100,0,0)", "G01,(100,100,0)", "G01,(0,100,0)", "G01,(0,0,0)" });
+            ClsXYZList depths = new ClsXYZList { new ClsXYZ(20, 0, -1), new ClsXYZ(20, 0, -2) };
+            ClsPocketList byDepth = new ClsPocketList().MakePocList(0, outline, depths, 10, 1, 1);
+            Assert.Equal(2, byDepth.Count);
+            foreach (ClsPocketList rings in byDepth)
+            {
+                ClsPocket first = (ClsPocket)rings[0];
+                first.GetAreaMaxMin();
+                Assert.Equal(20, first.AreaMaxMin.Min.x, 6);
+            }
+        }
+
         static ClsArc Circle(double x, double y, double r, int layer)
         {
             ClsArc a = new ClsArc(new ClsXYZ(x, y, 0), r);

@@ -266,10 +266,11 @@ namespace TalvaTia.Pocket
 
                 ClsPocketList list22 = new ClsPocketList();
 
-                // Because MakePocList overwrites its source contour, cPoc is reshaped by each
-                // point in turn. The next point's first offset therefore starts from the last
-                // contour of the previous depth, not the original contour.
-                list22 = list22.MakePocList(cPoc, (x - ll), 1, Offset);
+                // MakePocList overwrites its source contour, so it is handed a copy and every
+                // point's first offset starts from the original contour.
+                ClsPocket cPoc1 = new ClsPocket();
+                cPoc1.AddList(cPoc);
+                list22 = list22.MakePocList(cPoc1, (x - ll), 1, Offset);
 
                 // A point whose first offset is rejected adds nothing, so the result can have
                 // fewer entries than pList.
