@@ -213,6 +213,21 @@ namespace TalvaTia.Tests
         }
 
         [Fact]
+        public void PointListSavesEveryPointAndLoadsThemBack()
+        {
+            string file = Path.GetTempFileName();
+            try
+            {
+                new ClsXYZList { P(1, 2), P(3, 4) }.DataSave(file);
+                ClsXYZList back = new ClsXYZList();
+                back.DataLoad(file);
+                Assert.Equal(2, back.Count);
+                Assert.Equal(3, ((ClsXYZ)back[1]).x, 6);
+            }
+            finally { File.Delete(file); }
+        }
+
+        [Fact]
         public void DrawPaintsTheVisibleLayersOnly()
         {
             using (Bitmap bmp = new Bitmap(200, 200))

@@ -872,11 +872,8 @@ namespace TalvaTia.Fig
         #endregion
         public void DataSave(string strFlnm)
         {
-            foreach (ClsXYZ obj in this)
-            {
-                string str = obj.ToString();
-                ClsSystem.PutStringData(strFlnm, str);
-            }
+            ArrayList pList = SaveTxt();
+            ClsSystem.PutStringData(strFlnm, pList);
         }
         public void DataLoad(string strFlnm)
         {
