@@ -114,6 +114,25 @@ namespace FeeEldeniaToDotNetConvert.Tests
             }
         }
 
+        /// <summary>The school master line has the eleven fields of its header: each lands in its own column.</summary>
+        [Fact]
+        public void SchoolMasterFieldsKeepTheirColumns()
+        {
+            string csv = Path.Combine(folder, "kihon.csv");
+            File.WriteAllText(csv, "学校名,学校略称,校長氏名,学校番号,課程,郵便番号,住所,電話番号,FAX番号,E-Mail,ドライブ名\r\n"
+                + "緑ヶ丘高等学校,緑高,山田 一郎,12345,全日制,100-0001,千代田区1-1,03-1111-2222,03-1111-3333,info@example.jp,D\r\n", Encoding.GetEncoding(932));
+            var param = new ClsParameter { CsvPathAndFileName = csv, TableName = "kihon", TableNameAlias = "基本設定" };
+            ClsKekka kekka;
+            using (var timer = new Timer { Interval = 100, Enabled = true })
+            {
+                // An error box, had the line failed, is answered OK.
+                timer.Tick += (s, e) => Application.OpenForms.Cast<Form>().Where(f => f.Modal).ToList().ForEach(f => f.DialogResult = DialogResult.OK);
+                kekka = new ConvertFactory().CreateInstance(param).EldeniaToDotNetConvert();
+            }
+            Assert.Equal("成功", kekka.StrKekka);
+            Assert.Equal("12345|全日制|info@example.jp|D", Exec(ClsStaticDB.StaticKihonDB, "select schoolno || '|' || course || '|' || email || '|' || drive from kihon"));
+        }
+
         /// <summary>ConvKihon, cancelled at its first row, keeps that row and reports the cancel.</summary>
         private class CancelledKihon : ConvKihon
         {

@@ -27,8 +27,8 @@ namespace FeeEldeniaToDotNetConvert.Convert
         }
 
         /// <summary>
-        /// Reads line[0] through line[11], so a line needs at least twelve fields or an
-        /// IndexOutOfRangeException is thrown, while CreateColumn lists only eleven headers.
+        /// Reads line[0] through line[10], the eleven fields that CreateColumn lists, in order.
+        /// The export has no founder name, so pursername is not written.
         /// </summary>
         protected override string CreateSQL(string[] line, int index = 0)
         {
@@ -37,9 +37,6 @@ namespace FeeEldeniaToDotNetConvert.Convert
             builder.Append(" schoolname ");
             builder.Append(" ,abbreviation ");
             builder.Append(" ,headmastername ");
-            // Twelve target columns against eleven names in CreateColumn: pursername takes
-            // line[3], so every value from line[3] on sits one column later than the header order.
-            builder.Append(" ,pursername ");
             builder.Append(" ,schoolno ");
             builder.Append(" ,course ");
             builder.Append(" ,postno ");
@@ -60,7 +57,6 @@ namespace FeeEldeniaToDotNetConvert.Convert
             builder.Append("," + ClsDbSql.SqlEescape(line[8]));
             builder.Append("," + ClsDbSql.SqlEescape(line[9]));
             builder.Append("," + ClsDbSql.SqlEescape(line[10]));
-            builder.Append("," + ClsDbSql.SqlEescape(line[11]));
             builder.Append(")");
             return builder.ToString();
         }
