@@ -59,6 +59,17 @@ namespace StudentEldeniaToDotNetConvert.Tests
             }
         }
 
+        /// <summary>A study-abroad record with the 41 fields of its column list goes in, each field in its column.</summary>
+        [Fact]
+        public void StudyAbroadRecordGoesIn()
+        {
+            Db.New();
+            var param = new ClsParameter { CsvPathAndFileName = Db.Csv("ryugaku.csv", "41:0=6001;7=留学 花子;39=2025/03/31;40=2024"), TableName = "Ryugaku", TableNameAlias = "留学" };
+            ClsKekka kekka = new ConvRyugaku(param).EldeniaToDotNetConvert();
+            Assert.Equal("成功", kekka.StrKekka);
+            Assert.Equal("6001|留学 花子|2025/03/31|2024", Db.Scalar("select SeitoCode || '|' || Name || '|' || RyugakuEdYMD || '|' || UketukeNendo from Ryugaku"));
+        }
+
         [Fact]
         public void FailedRowIsLoggedAndTheOthersKept()
         {

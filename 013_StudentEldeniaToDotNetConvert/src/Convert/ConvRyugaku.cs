@@ -68,7 +68,7 @@ namespace StudentEldeniaToDotNetConvert.Convert
 
         /// <summary>
         /// Field i goes to the i-th column with nothing reordered or derived. The record must have
-        /// at least 42 fields.
+        /// at least 41 fields.
         /// </summary>
         protected override string CreateSQL(string[] line,int index =0)
         {
@@ -159,7 +159,6 @@ namespace StudentEldeniaToDotNetConvert.Convert
             build.Append("," + ClsDbSql.SqlEescape(line[38]));
             build.Append("," + ClsDbSql.SqlEescape(line[39]));
             build.Append("," + ClsDbSql.SqlEescape(line[40]));
-            build.Append("," + ClsDbSql.SqlEescape(line[41]));
             build.Append(")");
 
             return build.ToString();
