@@ -89,6 +89,16 @@ namespace TalvaTia.Tests
             Assert.Equal(-20, mirrored.Sp.x, 6);
             Assert.Equal(10, mirrored.Sp.y, 6);
             Assert.Equal(-30, mirrored.Ep.x, 6);
+            // Converted twice, as a block drawn twice is, the entity gives the same mirrored arc.
+            ClsDxfArc entity = new ClsDxfArc();
+            foreach (string[] g in new[] { new[] { "10", "10" }, new[] { "40", "5" }, new[] { "50", "0" }, new[] { "51", "90" }, new[] { "230", "-1" } })
+                entity.DxfSet(int.Parse(g[0]), g[1], 1);
+            ClsArc first = entity.GetArc();
+            ClsArc second = entity.GetArc();
+            Assert.Equal(-10, first.Cp.x, 6);
+            Assert.Equal(-10, second.Cp.x, 6);
+            Assert.Equal(-10, second.Sp.x, 6);
+            Assert.Equal(-15, second.Ep.x, 6);
         }
 
         [Fact]

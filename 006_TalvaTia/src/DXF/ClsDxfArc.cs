@@ -102,8 +102,8 @@ namespace TalvaTia.DXF
         {
             if (rr > 0) {
                 ClsArc p = new ClsArc();
-                // The result shares these point objects with this arc, so the mirror below also
-                // changes this arc's own Cp, Sp and Ep.
+                // The result shares these point objects with this arc; the mirror below gives it
+                // mirrored copies instead, so this arc's own Cp, Sp and Ep stay as read.
                 p.Em = this.Em;
                 p.Cp = this.Cp;
                 p.Sp = this.Sp;
@@ -112,14 +112,14 @@ namespace TalvaTia.DXF
                 // A z extrusion of -1 flips x about zero; start and end swap so the arc keeps its
                 // direction, e.g. Cp.x 2 and Sp.x 5 become -2 and -5.
                 if (pp.z == -1) {  // mirror
+                    p.Cp = new ClsXYZ(Cp);
+                    p.Sp = new ClsXYZ(Ep);
+                    p.Ep = new ClsXYZ(Sp);
                     double w = Sp.x - Cp.x;
-                    Sp.x = -Cp.x - w;
+                    p.Ep.x = -Cp.x - w;
                     w = Ep.x - Cp.x;
-                    Ep.x = -Cp.x - w;
-                    Cp.x = -Cp.x;
-                    p.Cp = Cp;
-                    p.Sp = Ep;
-                    p.Ep = Sp;
+                    p.Sp.x = -Cp.x - w;
+                    p.Cp.x = -Cp.x;
                 } // end of mirror
                 return p;
             } else {
