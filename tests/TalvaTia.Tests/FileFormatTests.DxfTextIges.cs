@@ -99,6 +99,12 @@ namespace TalvaTia.Tests
             Assert.Equal(-10, second.Cp.x, 6);
             Assert.Equal(-10, second.Sp.x, 6);
             Assert.Equal(-15, second.Ep.x, 6);
+            // The same arc in a dimension's block is mirrored when the dimension is drawn.
+            ClsFigList dimension = Read("  0", "BLOCK", "  2", "*D1", "  0", "ARC", "  8", "0", " 10", "10", " 20", "0",
+                " 40", "5", " 50", "0", " 51", "90", "230", "-1", "  0", "ENDBLK", "  0", "DIMENSION", "  8", "0", "  2", "*D1");
+            ClsArc dimArc = Assert.IsType<ClsArc>(Assert.Single(Assert.IsType<ClsFigList>(dimension[1])));
+            Assert.Equal(-10, dimArc.Cp.x, 6);
+            Assert.Equal(-15, dimArc.Ep.x, 6);
         }
 
         [Fact]

@@ -47,6 +47,7 @@ namespace TalvaTia.DXF
             Sp.Set(obj.Sp);
             Ep.Set(obj.Ep);
             rr = obj.rr;
+            pp.Set(obj.pp);
         }
 
         // Set Dxf Data
