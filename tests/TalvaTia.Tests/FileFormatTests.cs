@@ -139,6 +139,26 @@ namespace TalvaTia.Tests
         }
 
         [Fact]
+        public void LabelsWithACommaComeBackWholeThroughTextSaveAndLoad()
+        {
+            ClsText2 t2 = new ClsText2();
+            t2.Set(new ClsXYZ(10, 20, 0), "A,B", 30, 6);
+            t2.mh = 7;
+            ClsText t1 = new ClsText();
+            t1.str = "C, D";
+            ArrayList lines = new ArrayList { "0", "texts" };
+            lines.AddRange(new ClsFigList { t2, t1 }.Save());
+            ClsFigList back = new ClsFigList();
+            back.Load(0, lines);
+            ClsText2 b2 = Assert.IsType<ClsText2>(back[0]);
+            Assert.Equal("A,B", b2.str);
+            Assert.Equal(30, b2.Angle, 6);
+            Assert.Equal(7, b2.mh, 6);
+            Assert.Equal(4, b2.mw, 6);
+            Assert.Equal("C, D", Assert.IsType<ClsText>(back[1]).str);
+        }
+
+        [Fact]
         public void ParasolidRecordsAreSplitByTheirNodeTypes()
         {
             TalvaTia.Parasolid.Parasolid ps = new TalvaTia.Parasolid.Parasolid();

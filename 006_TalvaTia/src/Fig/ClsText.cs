@@ -246,13 +246,15 @@ namespace TalvaTia.Fig{
             }
         }
         /// <summary>
-        /// Expects the comma-separated record from Save: text in field 8, font and format inside
-        /// the first and second bracket groups; Angle is taken from the last field.
+        /// Expects the comma-separated record from Save: text from field 8 up to the font, font and
+        /// format inside the first and second bracket groups; Angle is taken from the last field.
         /// </summary>
         public ClsText Load(string str) {
             Em.Load(str);
             Sp.Load(0, str);
-            this.str = ClsValue.GetStrCommaPos(str, 8);
+            // The text runs from after the point's bracket to the font's, so it may hold commas.
+            int ts = str.IndexOf("),") + 2;
+            this.str = str.Substring(ts, str.IndexOf(",[", ts) - ts);
             Ft = GetFont(ClsValue.GetKagiKakkoData(0, str));
             Df = GetStringFormat(ClsValue.GetKagiKakkoData(1, str));
             string[] flds = str.Split(',');
@@ -264,8 +266,7 @@ namespace TalvaTia.Fig{
             string str = "";
             str = Em.Save() + ",";
             str = str + Sp.Save() + ",";
-            // A comma inside the text shifts every later field when the record is split by commas
-            // on load.
+            // A comma inside the text adds fields, so Load takes the text up to the font's bracket.
             str = str + this.str.ToString() + ",";
             str = str + Ft.ToString() + ",";
             str = str + Df.ToString() + ",";

@@ -281,8 +281,11 @@ namespace TalvaTia.Fig
             Sp.Load(0, str);
 
             // Field indexes follow Save. Font.ToString adds four commas and StringFormat.ToString
-            // adds one, which puts mh, mw and Sm at 17, 18 and 19.
-            this.str = ClsValue.GetStrCommaPos(str, 8);
+            // adds one, which puts mh, mw and Sm at 17, 18 and 19. The text runs from after the
+            // point's bracket to the font's, and is then cut out so its commas shift no field.
+            int ts = str.IndexOf("),") + 2;
+            this.str = str.Substring(ts, str.IndexOf(",[", ts) - ts);
+            str = str.Remove(ts, this.str.Length);
 
             // The font and format texts contain commas, so they are taken by GetKagiKakkoData
             // rather than by comma position.
