@@ -99,12 +99,19 @@ namespace TalvaTia.Tests
             Assert.Equal(-10, second.Cp.x, 6);
             Assert.Equal(-10, second.Sp.x, 6);
             Assert.Equal(-15, second.Ep.x, 6);
-            // The same arc in a dimension's block is mirrored when the dimension is drawn.
-            ClsFigList dimension = Read("  0", "BLOCK", "  2", "*D1", "  0", "ARC", "  8", "0", " 10", "10", " 20", "0",
-                " 40", "5", " 50", "0", " 51", "90", "230", "-1", "  0", "ENDBLK", "  0", "DIMENSION", "  8", "0", "  2", "*D1");
+            // The same arc in a dimension's block is mirrored when the dimension is drawn; in a block
+            // inserted at x 100 it is mirrored in that block, then moved.
+            string[] block = { "  0", "BLOCK", "  2", "B1", "  0", "ARC", "  8", "0", " 10", "10", " 20", "0",
+                " 40", "5", " 50", "0", " 51", "90", "230", "-1", "  0", "ENDBLK" };
+            ClsFigList dimension = Read(block.Concat(new[] { "  0", "DIMENSION", "  8", "0", "  2", "B1" }).ToArray());
             ClsArc dimArc = Assert.IsType<ClsArc>(Assert.Single(Assert.IsType<ClsFigList>(dimension[1])));
             Assert.Equal(-10, dimArc.Cp.x, 6);
             Assert.Equal(-15, dimArc.Ep.x, 6);
+            ClsFigList inserted = Read(block.Concat(new[] { "  0", "BLOCK", "  2", "*D1", "  0", "INSERT", "  8", "0", "  2", "B1",
+                " 10", "100", " 20", "0", "  0", "ENDBLK", "  0", "DIMENSION", "  8", "0", "  2", "*D1" }).ToArray());
+            ClsArc insArc = Assert.IsType<ClsArc>(Assert.Single(inserted.OfType<ClsFigList>().Single()));
+            Assert.Equal(90, insArc.Cp.x, 6);
+            Assert.Equal(85, insArc.Ep.x, 6);
         }
 
         [Fact]

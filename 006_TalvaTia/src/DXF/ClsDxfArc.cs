@@ -12,7 +12,8 @@ namespace TalvaTia.DXF
     public class ClsDxfArc : ClsFig
     {
         /// <summary>
-        /// Holds the extrusion direction from codes 210 to 230; only its z is read, in GetArc.
+        /// Holds the extrusion direction from codes 210 to 230; only its z is read, in GetArc and
+        /// Affine.
         /// </summary>
         private ClsXYZ pp = new ClsXYZ();
 
@@ -132,6 +133,14 @@ namespace TalvaTia.DXF
         // Affine
         public void Affine(ClsAffine dat)
         {
+            // A mirrored arc (extrusion z -1) is mirrored in its block first, then moved with it.
+            if (pp.z == -1 && rr > 0) {
+                ClsArc m = GetArc();
+                Cp = m.Cp;
+                Sp = m.Sp;
+                Ep = m.Ep;
+                pp.z = 1;
+            }
             Sp = Sp.Affine(dat);
             Ep = Ep.Affine(dat);
             Cp = Cp.Affine(dat);
