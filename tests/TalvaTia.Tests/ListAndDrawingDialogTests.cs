@@ -296,6 +296,15 @@ namespace TalvaTia.Tests
                 Ui.Shown(host);
                 rows.SetData(new ArrayList { "steel,Kg", "", "wood,Ton" });
                 Assert.Equal(new object[] { "steel,Kg,", "wood,Ton," }, rows.GetData().ToArray());
+                // Rows past the control's height go on 20 apart below the others, also when it is scrolled.
+                ArrayList many = new ArrayList();
+                for (int i = 0; i < 20; i++) many.Add("r" + i + ",Kg");
+                rows.SetData(many);
+                Assert.Equal(20, ((Control)rows.TbCList[19]).Top - ((Control)rows.TbCList[18]).Top);
+                rows.AutoScrollPosition = new System.Drawing.Point(0, 100);
+                many.Add("r20,Kg");
+                rows.SetData(many);
+                Assert.Equal(20, ((Control)rows.TbCList[20]).Top - ((Control)rows.TbCList[19]).Top);
             }
         }
 

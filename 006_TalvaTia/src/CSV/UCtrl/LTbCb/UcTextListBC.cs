@@ -82,10 +82,9 @@ namespace TalvaTia.CSV.UCtrl.LTbCb
             // Set runs before Controls.Add, so TbB is filled when the row's Load runs Init.
             Ucltb.Set(TbCbList, CombList);
             Controls.Add(Ucltb);
-            // Rows are 20 apart, e.g. row 4 sits at y = 83, and y is capped at this control's
-            // height.
-            int wk = 3 + ii * gHeig;
-            if (wk > Size.Height) wk = Size.Height;  // こんな事態になってはいかん
+            // Rows are 20 apart from the top of the scrolled content, e.g. row 4 sits at y = 83,
+            // and rows past this control's height are reached by scrolling.
+            int wk = 3 + ii * gHeig + AutoScrollPosition.Y;
             Ucltb.Location =
                 new Point(3, wk);
             Ucltb.Name = "TbC";
