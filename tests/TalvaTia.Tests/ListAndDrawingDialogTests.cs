@@ -294,6 +294,9 @@ namespace TalvaTia.Tests
                 rows.Init();
                 host.Controls.Add(rows);
                 Ui.Shown(host);
+                // Text typed into the box shown in the first row's first column is what GetData reads.
+                ((Control)rows.TbCList[0]).GetChildAtPoint(new System.Drawing.Point(60, 8)).Text = "iron";
+                Assert.StartsWith("iron,", (string)Assert.Single(rows.GetData()));
                 rows.SetData(new ArrayList { "steel,Kg", "", "wood,Ton" });
                 Assert.Equal(new object[] { "steel,Kg,", "wood,Ton," }, rows.GetData().ToArray());
                 // Rows past the control's height go on 20 apart below the others, also when it is scrolled.

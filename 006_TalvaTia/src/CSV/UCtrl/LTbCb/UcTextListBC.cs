@@ -70,7 +70,9 @@ namespace TalvaTia.CSV.UCtrl.LTbCb
             int mll = TbCList.Count;     // 行数
             for (int ii = 0; ii < mll; ii++)
             {
-                DataAdd(ii);
+                // Rows that Init or SetData already placed are skipped: placing one again would
+                // give it fresh cells behind the shown ones, and GetData would read those.
+                if (!Controls.Contains((UcLTbCbList)TbCList[ii])) DataAdd(ii);
             }
         }
         // ============================================================
