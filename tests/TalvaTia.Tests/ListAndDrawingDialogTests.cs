@@ -177,6 +177,13 @@ namespace TalvaTia.Tests
             FormDimensionEdit f = new FormDimensionEdit { Dat = dim, vecFig = figs };
             using (Ui.Shown(f))
             {
+                // An empty box is refused with a message, OK's result is taken back and nothing changes.
+                Ui.Get<TextBox>(f, "textBoxVal").Text = "";
+                Ui.Answer(DialogResult.OK);
+                Ui.Get<Button>(f, "CmdOK").PerformClick();
+                Assert.False(f.IsDisposed);
+                Assert.Equal(DialogResult.None, f.DialogResult);
+                Assert.Equal(50, dim.LineM.Length(), 6);
                 Ui.Get<TextBox>(f, "textBoxVal").Text = "60";
                 Ui.Click(f, "CmdOK_Click");
             }

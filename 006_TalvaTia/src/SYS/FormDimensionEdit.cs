@@ -120,9 +120,15 @@ namespace TalvaTia.SYS
         private void CmdOK_Click(object sender, System.EventArgs e)
         {
             String sSt = textBoxVal.Text;
-            // Parsed first, so non-numeric text throws FormatException before Dat or any figure
-            // changes.
-            double dSt = double.Parse(sSt);
+            // Parsed first, so non-numeric or empty text is refused with a message before Dat or
+            // any figure changes, and OK's DialogResult is taken back.
+            double dSt;
+            if (!double.TryParse(sSt, out dSt))
+            {
+                MessageBox.Show("数値を入力してください", "Check");
+                DialogResult = DialogResult.None;
+                return;
+            }
             Dat.St = dSt.ToString();
             // newL is the change in length and must be read before LineM moves. Typing 60 for a 50
             // line gives 10, and a smaller value gives a negative shift.
