@@ -129,7 +129,7 @@ Public Class ModifyGroupAscend
 
     Public Overrides Function ToDesc() As Hashtable
         Dim desc As Hashtable = New Hashtable
-        desc.Add("t", "gac")
+        desc.Add("t", "ga")
         ' Only the source index path is saved. Everything else is derived again on Commit.
         desc.Add("g", Me.FromGroupPicker.Indexes)
         Return desc

@@ -200,6 +200,20 @@ Public Class DesignerJobTests
             f.Form.MnReturnToTour.PerformClick()
             f.Controller.Redo()
             Assert.Equal(3, f.Design.GroupDesign.ContentDesigns.Count)
+
+            ' A group moved up one level is replayed as that move.
+            f.Controller.NewReport()
+            Dim root As Func(Of UGroupNode) = Function() f.Controller.ComponentTree.GetReportNode().GetGroupNode()
+            root().GetContentNode(0).AddGroup()
+            root().GetContentNode(0).GetGroupNode().AddContent()
+            root().GetContentNode(0).GetGroupNode().Ascend()
+            Assert.Equal(2, f.Design.GroupDesign.ContentDesigns.Count)
+            Dim ascended As String = Canon(f.Design.Desc("group"))
+            f.Controller.SaveTour(file)
+            f.Controller.NewReport()
+            f.Controller.LoadTour(systembase.common.Json.MJson.MakeHash(file), file)
+            f.Controller.RedoAll()
+            Assert.Equal(ascended, Canon(f.Design.Desc("group")))
         End Using
     End Sub
 
