@@ -170,8 +170,9 @@ Public Class FmDataImportDBFetch
     ' レコード数上限 数値入力チェック
     '-----------------------------
     Private Sub TxtMaxRecordCount_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtMaxRecordCount.Validated
-        ' Runs only after focus leaves the box; invalid text reverts to the last accepted value.
-        If IsNumeric(TxtMaxRecordCount.Text) = False Then
+        ' Runs only after focus leaves the box; text that is not numeric, or whose number does not
+        ' fit an Integer (e.g. "9e9"), reverts to the last accepted value.
+        If IsNumeric(TxtMaxRecordCount.Text) = False OrElse Math.Abs(CDbl(TxtMaxRecordCount.Text)) > Integer.MaxValue Then
             TxtMaxRecordCount.Text = _MaxRecordCount
             Exit Sub
         End If

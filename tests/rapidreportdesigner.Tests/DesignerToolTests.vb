@@ -149,6 +149,11 @@ Public Class DesignerToolTests
             import.DbSetting.UpdateSchemaTable()
             Dim fm As New FmDataImportDBFetch(import)
             fm.Show()
+            ' A record limit past the Integer range is put back to the last one when the box is left.
+            fm.TxtMaxRecordCount.Select()
+            fm.TxtMaxRecordCount.Text = "9e9"
+            fm.BtnExecute.Select()
+            Assert.Equal("200", fm.TxtMaxRecordCount.Text)
             Dim messages As List(Of String) = f.DismissMessageBoxes()
             fm.BtnExecute.PerformClick()
             Assert.True(import.Stored IsNot Nothing, String.Join(" | ", messages))
