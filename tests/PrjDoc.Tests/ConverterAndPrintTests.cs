@@ -63,6 +63,29 @@ namespace PrjDoc.Tests
         }
 
         [Fact]
+        public void MigrationThatCannotInsertTheDocumentsSaysSo_AndKeepsTheDocumentsThatWereThere()
+        {
+            string old = Path.Combine(Path.GetTempPath(), "old-" + Guid.NewGuid().ToString("N") + ".db");
+            System.Data.SQLite.SQLiteConnection.CreateFile(old);
+            ClsDB.ExecuteNonQuery(new[]
+            {
+                "CREATE TABLE DbunshoD (nendo INTEGER, bango INTEGER, title TEXT)",
+                "INSERT INTO DbunshoD VALUES (2020, 5, '研修の案内'), (2020, NULL, '番号のない文書')",
+            }.Concat(new[] { "MbnruiA", "Haifusaki", "Hozonnen", "Mhsn100", "Mjsn100", "Myyb100", "Myyt100" }.Select(t => $"CREATE TABLE {t} (cd INTEGER, name TEXT)")).ToList(), old);
+            Ui.NewDB();
+            Ui.Sql("INSERT INTO 文書 (年度, 文書番号, 題名) VALUES (2024, 1, '前の文書')");
+            Ui.Run(() =>
+            {
+                var form = new FormConverter();
+                form.Show();
+                Ui.Get<TextBox>(form, "tbBaseFile").Text = old;
+                Ui.Answer(() => Ui.Call(form, "FormConverter_KeyDown", form, new KeyEventArgs(Keys.F5)), "文書 のコピーに失敗しました");
+                form.Close();
+            });
+            Assert.Equal(new[] { "2024|1|前の文書" }, Rows("SELECT 年度, 文書番号, 題名 FROM 文書"));
+        }
+
+        [Fact]
         public void PrintByRecipientShowsTheChosenRecipientsDocumentsInThePreview()
         {
             Ui.NewDB();

@@ -225,9 +225,11 @@ namespace PrjDoc.Forms
                             Sort = "Nendo, bango"
                         }.ToTable();
                     }
-                    _ = ClsDB.ExecuteNonQuery("DELETE FROM 文書", tbNewFile.Text);
                     DataCopy();
-                    _ = DB_Proc(tbNewFile.Text, Table.Value.Item1, DataTableB);
+                    if (!DB_Proc(tbNewFile.Text, Table.Value.Item1, DataTableB))
+                    {
+                        throw new Exception(Table.Value.Item1 + " のコピーに失敗しました。");
+                    }
                 }
                 else if (Table.Value.Item1 == "分類")
                 {
@@ -247,8 +249,10 @@ namespace PrjDoc.Forms
                             DataTableB.Rows.Add(rw);
                         }
                     }
-                    _ = ClsDB.ExecuteNonQuery("DELETE FROM " + Table.Value.Item1, tbNewFile.Text);
-                    _ = DB_Proc(tbNewFile.Text, Table.Value.Item1, DataTableB);
+                    if (!DB_Proc(tbNewFile.Text, Table.Value.Item1, DataTableB))
+                    {
+                        throw new Exception(Table.Value.Item1 + " のコピーに失敗しました。");
+                    }
                 }
             }
         }
@@ -400,12 +404,6 @@ namespace PrjDoc.Forms
         /// </summary>
         private void DataCopy2()
         {
-            // 既存テーブルをクリア
-            ClsDB.ExecuteNonQuery(new List<string>() {
-                "DELETE FROM 大分類;",
-                "DELETE FROM 中分類;",
-                "DELETE FROM 小分類;"
-            }, tbNewFile.Text);
             // データテーブルの準備
             DataTable Dai = ClsDB.ExecuteQuery("SELECT * FROM 大分類 Limit 0", null);
             DataTable Chu = ClsDB.ExecuteQuery("SELECT * FROM 中分類 Limit 0", null);
@@ -457,9 +455,13 @@ namespace PrjDoc.Forms
                 rw["係名"] = dataRow["kakari"];
                 Sho.Rows.Add(rw);
             }
-            _ = DB_Proc(tbNewFile.Text, "大分類", Dai);
-            _ = DB_Proc(tbNewFile.Text, "中分類", Chu);
-            _ = DB_Proc(tbNewFile.Text, "小分類", Sho);
+            bool Copied = DB_Proc(tbNewFile.Text, "大分類", Dai);
+            Copied &= DB_Proc(tbNewFile.Text, "中分類", Chu);
+            Copied &= DB_Proc(tbNewFile.Text, "小分類", Sho);
+            if (!Copied)
+            {
+                throw new Exception("分類 のコピーに失敗しました。");
+            }
         }
 
         public static bool DB_Proc(string FileName, string TableName, DataTable dataTable)
@@ -478,6 +480,11 @@ namespace PrjDoc.Forms
 
                 using (var Op = cn.BeginTransaction())
                 {
+                    // 既存データは登録と同じトランザクションで削除し、登録に失敗すれば残す
+                    using (SQLiteCommand cm = new(cn) { CommandText = "DELETE FROM " + TableName })
+                    {
+                        _ = cm.ExecuteNonQuery();
+                    }
                     Deleted = DB_Delete(TableName, cn, dataTable);
                     Updated = DB_Update(TableName, cn, dataTable);
                     Inserted = DB_Insert(TableName, cn, dataTable);
