@@ -71,6 +71,9 @@ namespace PrjStaff2.SyokuinDaityou
 
             // Single quotes are doubled to keep the filter literal valid.
             bindingSource2.Filter = "Todouhuken = '" + drView["Todouhuken"].ToString().Replace("'", "''") + "'";
+            // A city list that keeps its position under the new filter raises no PositionChanged
+            // (.NET), so the address list is filtered for the new prefecture's city here.
+            BindingSource2_PositionChanged(bindingSource2, EventArgs.Empty);
         }
 
         private void Dgv_Ini()
