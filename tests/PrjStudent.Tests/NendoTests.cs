@@ -41,6 +41,33 @@ namespace PrjStudent.Tests
         }
 
         [Fact]
+        public void YearEndRefreshCsv_WhoseHeaderNamesAColumnTwice_IsRefusedWithAMessage()
+        {
+            string dir = TestDB.Create();
+            string csv = Path.Combine(dir, "seito.csv");
+            File.WriteAllLines(csv, new[] { "生徒コード,氏名,備考,備考", "0001,山田 太郎,転入,一組" }, Encoding.GetEncoding("Shift_JIS"));
+            DataTable schema;
+            using (var cn = new SQLiteConnection(ClsDB.sb_Ini(DBName.生徒台帳)))
+            {
+                cn.Open();
+                schema = ClsNendoKoushinDB.DB_Schema(cn, DBName.生徒台帳);
+            }
+            using (var form = new PrjStudent.Csv.csv_read(schema))
+            {
+                form.Show();
+                var (messages, _) = TestDB.Drive(() => TestDB.Click(form, "button1"), dialog =>
+                {
+                    var all = dialog.Controls.Cast<Control>().SelectMany(c => new[] { c }.Concat(c.Controls.Cast<Control>()));
+                    all.OfType<ComboBox>().First(c => c.DropDownStyle == ComboBoxStyle.DropDown).Text = csv;
+                    all.OfType<Button>().First(b => b.Text == "Open").PerformClick();
+                });
+
+                Assert.Equal("エラー", messages.First());
+                Assert.Empty(((DataGridView)form.Controls.Find("dataGridView2", true)[0]).Rows);
+            }
+        }
+
+        [Fact]
         public void CsvExport_WritesTheGraduatesInShiftJis_QuotingAFieldThatHoldsAComma()
         {
             string dir = TestDB.Create();

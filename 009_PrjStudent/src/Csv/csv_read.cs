@@ -302,7 +302,8 @@ namespace PrjStudent.Csv
 		/// <summary>
 		/// Builds the CSV column list and the columns of _dataTable together, so the _list2 ID
 		/// equals the _dataTable column ordinal. Header texts become column names unchanged, so
-		/// DataColumnCollection.Add rejects a header that repeats an earlier name.
+		/// DataColumnCollection.Add rejects a header that repeats an earlier name, and
+		/// TextFieldParser_ver refuses the file with a message.
 		/// </summary>
 		private void list2_update(string[] data)
 		{
@@ -464,6 +465,14 @@ namespace PrjStudent.Csv
 					_list2.AcceptChanges();
 					_list2_bak.AcceptChanges();
 
+					return;
+				}
+				catch (DuplicateNameException de)
+				{
+					// A header row that names a column twice: no column list is kept.
+					MessageBox.Show(de.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error);
+					_list2.Rows.Clear();
+					_list2.AcceptChanges();
 					return;
 				}
 
