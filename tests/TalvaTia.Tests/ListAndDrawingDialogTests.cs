@@ -179,8 +179,9 @@ namespace TalvaTia.Tests
             {
                 // An empty box is refused with a message, OK's result is taken back and nothing changes.
                 Ui.Get<TextBox>(f, "textBoxVal").Text = "";
+                f.DialogResult = DialogResult.OK;   // as the OK button sets it before its Click runs
                 Ui.Answer(DialogResult.OK);
-                Ui.Get<Button>(f, "CmdOK").PerformClick();
+                Ui.Click(f, "CmdOK_Click");
                 Assert.False(f.IsDisposed);
                 Assert.Equal(DialogResult.None, f.DialogResult);
                 Assert.Equal(50, dim.LineM.Length(), 6);

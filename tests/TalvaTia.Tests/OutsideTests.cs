@@ -75,7 +75,7 @@ namespace TalvaTia.Tests
                         else w.WriteLine("250 ok");
                     }
                 }
-            });
+            }) { IsBackground = true };
             t.Start();
             try
             {
