@@ -266,6 +266,14 @@ namespace TalvaTia.Tests
             }
             Assert.Equal(3, edit.dList.Count);
             Assert.Equal("2,Ito,", edit.dList[2]);
+
+            // Boxes of columns 10 to 14 and 15 on sit side by side on a second and third row.
+            FormDisplayInputA wide = new FormDisplayInputA { dList = new ArrayList { "a,b,c,d,e,f,g,h,i,j,k,l,m,n,o,p,", "1,2,3,4,5,6,7,8,9,10,11,12,13,14,15,16," } };
+            using (Ui.Shown(wide))
+            {
+                string[] boxes = { "tb11", "tb12", "tb13", "tb14", "tb15", "tb16", "tb17" };
+                Assert.Equal(new[] { 22, 82, 142, 202, 262, 22, 82 }, Array.ConvertAll(boxes, b => Ui.Get<TextBox>(wide, b).Left));
+            }
         }
 
         [Fact]

@@ -656,6 +656,8 @@ namespace TalvaTia.CSV {
 			SetPosButton();
 			Point iPoint = new Point(tb01.Location.X,tb01.Location.Y);
 			int limOfWidth = 0;
+			int lim100 = 0;	/* limOfWidth at column 10, where the second row starts */
+			int lim200 = 0;	/* limOfWidth at column 15, where the third row starts */
 			// All boxes are hidden first, so that only the columns of this table get a box shown.
 			TextBoxVisbleOff();
 			for(int i=0; i<x; i++) {
@@ -677,10 +679,12 @@ namespace TalvaTia.CSV {
 					// narrower than the column. Example: widths 60 and 100 put the first box at
 					// x=2 with width 56, and the second at x=62 with width 96.
 					Point op = new Point(limOfWidth + 2,iPoint.Y);
-					// Columns 10 to 14 are placed at tb11's current location and columns 15 to 19
-					// at tb16's, not at the running offset. limOfWidth still grows for them.
-					Point op100 = tb11.Location;
-					Point op200 = tb16.Location;
+					// Columns 10 to 14 go on a second row from tb11's place and columns 15 to 19 on
+					// a third row from tb16's, each box right of the one before by its column width.
+					if(i == 10) lim100 = limOfWidth;
+					if(i == 15) lim200 = limOfWidth;
+					Point op100 = new Point(tb11.Location.X + limOfWidth - lim100,tb11.Location.Y);
+					Point op200 = new Point(tb16.Location.X + limOfWidth - lim200,tb16.Location.Y);
 					// SwTC 0 shows a text box and any other value shows a combo box. Combo boxes
 					// are placed only for columns 1 to 5, so any other column with a nonzero SwTC
 					// gets no visible control.
