@@ -91,10 +91,12 @@ namespace TalvaTia.Tests
                 Application.DoEvents();
                 Ui.Get<TextBox>(f, "tbAName").Text = "press";
                 Ui.Click(f, "CmdINS_Click");
-                Ui.Get<TextBox>(f, "tbANo").Text = "3";
+                Ui.Click(f, "CmdDEL_Click");   // takes the picked temp, not the new row above it
+                sets.Items[1].Selected = true;
+                Application.DoEvents();
                 Ui.Get<TextBox>(f, "tbAName").Text = "speed";
                 Ui.Click(f, "CmdEDIT_Click");
-                Assert.Equal(new[] { "press", "temp", "speed" }, new[] { sets.Items[0].SubItems[1].Text, sets.Items[1].SubItems[1].Text, sets.Items[2].SubItems[1].Text });
+                Assert.Equal(new[] { "press", "speed" }, new[] { sets.Items[0].SubItems[1].Text, sets.Items[1].SubItems[1].Text });
 
                 points.Items[1].Selected = true;
                 Application.DoEvents();

@@ -637,8 +637,10 @@ namespace TalvaTia.Data
             {
                 int xNo = ClsValue.StrToInt(tbANo.Text);
                 ListViewItem item = GetTextBoxB(xNo);
-                // Inserts in front of the selected row and pushes it down, then renumbers.
+                // Inserts in front of the selected row and pushes it down, with its index, then
+                // renumbers.
                 listView2.Items.Insert(SelNoA, item);
+                SelNoA++;
                 RenumListView2();
             }
         }
@@ -733,6 +735,7 @@ namespace TalvaTia.Data
                 int xNo = ClsValue.StrToInt(tbBNo.Text);
                 ListViewItem item = GetTextBoxA(xNo);
                 listView1.Items.Insert(SelNoB, item);
+                SelNoB++;
                 RenumListView1();
             }
         }
