@@ -155,6 +155,8 @@ namespace TalvaTia.Tests
             Assert.Equal(0, d.DArc.Cp.Distance3D(P(15, 5)), 6);
             Assert.Equal(Math.Sqrt(98), d.DArc.rr, 6);
             Assert.Equal("90.000", d.St);
+            // A window round the arc, its extension lines and its text catches it.
+            Assert.Equal(1, ((ClsDimension)AngularDimension(50, 50)[0]).chkInArea(P(40, 40), P(100, 100)));
         }
 
         /// <summary>A list holding a right-angle dimension about (x, y), its legs 10 long.</summary>

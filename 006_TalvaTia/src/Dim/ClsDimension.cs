@@ -81,7 +81,7 @@ namespace TalvaTia.Dim
                 {
                     if (LineS.chkInArea(sp, ep) > 0)
                     {
-                        if (LineM.chkInArea(sp, ep) > 0)
+                        if (LineE.chkInArea(sp, ep) > 0)
                         {
                             if (DArc.chkInArea(sp, ep) > 0)
                             {
