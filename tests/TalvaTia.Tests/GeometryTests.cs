@@ -159,6 +159,35 @@ namespace TalvaTia.Tests
             Assert.Equal(1, ((ClsDimension)AngularDimension(50, 50)[0]).chkInArea(P(40, 40), P(100, 100)));
         }
 
+        [Fact]
+        public void RadiusAndDiameterDimensionsKeepTheirLineAndTextThroughLoadAndPlot()
+        {
+            ClsFigList figs = new ClsFigList();
+            figs.Add(new ClsDimension());
+            figs.Add(new ClsDimension());
+            ((ClsDimension)figs[0]).SetR(P(-6, 8), P(0, 0), P(-60, 80));
+            ((ClsDimension)figs[1]).SetD(P(-6, 8), P(0, 0), P(-60, 80));
+            ArrayList lines = new ArrayList { "0", "dims" };
+            lines.AddRange(figs.Save());
+            ClsFigList back = new ClsFigList();
+            back.Load(0, lines);
+            back.AddRange(BinaryRoundTrip(figs));
+            back.AddRange(figs);
+            foreach (ClsDimension d in back)
+            {
+                // The line runs from the point on the circle out to the text, which reads along it.
+                Assert.Equal(0, d.LineM.Sp.Distance3D(P(-6, 8)), 6);
+                Assert.Equal(0, d.LineM.Ep.Distance3D(P(-60, 80)), 6);
+                Assert.Equal(0, d.strSp.Sp.Distance3D(P(-60, 80)), 6);
+                Assert.Equal(Math.Atan2(-72, 54) + 2 * Math.PI, d.Th, 3);
+                // Plotting draws the line and both arrow strokes from the point on the circle and changes nothing.
+                string hp = string.Join("", d.Hpgl2(1, P(0, 0)).ToArray());
+                Assert.Equal(3, hp.Split(new[] { "PU-6.000,8.000," }, StringSplitOptions.None).Length - 1);
+                Assert.Equal(0, d.strSp.Sp.Distance3D(P(-60, 80)), 6);
+                Assert.Equal(Math.Atan2(-72, 54) + 2 * Math.PI, d.Th, 3);
+            }
+        }
+
         /// <summary>A list holding a right-angle dimension about (x, y), its legs 10 long.</summary>
         static ClsFigList AngularDimension(double x, double y)
         {

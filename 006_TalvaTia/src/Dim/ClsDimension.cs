@@ -949,8 +949,9 @@ namespace TalvaTia.Dim
             return ClsValue.StrToDouble(Ss);
         }
         /// <summary>
-        /// Text load. The linear layout is always run first and is then redone for the angular and
-        /// coordinate types. St is loaded from the file, so Set keeps it and does not remeasure.
+        /// Text load. The linear layout is run first and is then redone for the angular and
+        /// coordinate types. A radius or diameter dimension is laid out as SetR and SetD left it
+        /// instead. St is loaded from the file, so Set keeps it and does not remeasure.
         /// </summary>
         public ClsDimension Load(string str)
         {
@@ -964,7 +965,8 @@ namespace TalvaTia.Dim
             Ku = GetStrKousaUp(0, str);
             Kd = GetStrKousaLow(0, str);
             Th = GetTh(0, str);
-            Set(Sp, Ep, Op, Th);
+            if (Em.FigType != 540 && Em.FigType != 545)
+                Set(Sp, Ep, Op, Th);
             if (Em.FigType == 520)
             {
                 Cp.Load(3, str);
@@ -979,6 +981,11 @@ namespace TalvaTia.Dim
                 Kd = GetStrKousaLow(1, str);
                 Th = GetTh(1, str);
                 Set(Sp, Ep, Op, Th);
+            }
+            else if (Em.FigType == 540 || Em.FigType == 545)
+            {
+                LineM.Set(Sp, Ep);
+                strSp.Set(Op, St, (Th * 180) / Math.PI, 6);
             }
             return this;
         }
@@ -1087,7 +1094,8 @@ namespace TalvaTia.Dim
         /// Returns 0 on success and −1 on a truncated or unreadable stream, after showing a message
         /// box. If sw is 0, Em is assumed to have been read already by the caller. The general Set
         /// gives linear-type geometry, so type 520 is laid out again about Cp as Load(string) does,
-        /// and lines stored for types 530, 540 and 545 are rebuilt directly.
+        /// and lines stored for type 530 are rebuilt directly. Types 540 and 545 skip that Set and
+        /// get their line and text back as SetR and SetD left them.
         /// </summary>
         public int Load(int sw, BinaryReader obj)
         {
@@ -1105,7 +1113,8 @@ namespace TalvaTia.Dim
                 Ku = obj.ReadString();
                 Kd = obj.ReadString();
                 Th = obj.ReadDouble();
-                Set(Sp, Ep, Op, Th);
+                if (Em.FigType != 540 && Em.FigType != 545)
+                    Set(Sp, Ep, Op, Th);
                 strSp.mh = CSetDim.mojiH;
                 strSp.mw = CSetDim.mojiW;
                 strSp.str = St;
@@ -1122,10 +1131,12 @@ namespace TalvaTia.Dim
                 if (Em.FigType == 540)
                 {
                     LineM.Set(Sp, Ep);
+                    strSp.Set(Op, St, (Th * 180) / Math.PI, 6);
                 }
                 if (Em.FigType == 545)
                 {
                     LineM.Set(Sp, Ep);
+                    strSp.Set(Op, St, (Th * 180) / Math.PI, 6);
                 }
 
 
@@ -1305,6 +1316,10 @@ namespace TalvaTia.Dim
             {
                 lst = PosHpgl2(Scl, Org);
             }
+            else if (Em.FigType == 540 || Em.FigType == 545)
+            {
+                lst = RHpgl2(Scl, Org);
+            }
 
             else
             {
@@ -1363,6 +1378,30 @@ namespace TalvaTia.Dim
             if ((CSetDim.CYaMaru.SwYa & 1) > 0)
             {
                 ClsFigList lst1 = GetYaSt(Scl);
+                ClsHpgl2 hp1 = new ClsHpgl2();
+                ArrayList lst2 = hp1.DrawHpgl2ColWidth(lst1, Scl, Org);
+                foreach (string s6 in lst2)
+                {
+                    lst.Add(s6);
+                }
+            }
+            string s5 = strSp.Hpgl2(Scl, Org);
+            lst.Add(s5);
+            return lst;
+        }
+
+        /// <summary>
+        /// Radius and diameter types, plotted as DrawR draws them: the line, the start arrow at
+        /// the point on the circle, and the text.
+        /// </summary>
+        public ArrayList RHpgl2(double Scl, ClsXYZ Org)
+        {
+            ArrayList lst = new ArrayList();
+            string ss = LineM.Hpgl2(Scl, Org);
+            lst.Add(ss);
+            if ((CSetDim.CYaMaru.SwYa & 1) > 0)
+            {
+                ClsFigList lst1 = GetRYaSt(Scl);
                 ClsHpgl2 hp1 = new ClsHpgl2();
                 ArrayList lst2 = hp1.DrawHpgl2ColWidth(lst1, Scl, Org);
                 foreach (string s6 in lst2)
