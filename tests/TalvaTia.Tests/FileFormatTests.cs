@@ -52,6 +52,24 @@ namespace TalvaTia.Tests
         }
 
         [Fact]
+        public void DimensionsWriteTheirOwnPartsToDxf()
+        {
+            // The angle: its arc, two extension lines, two arrows of two strokes and the text.
+            ArrayList dxf = ((TalvaTia.Dim.ClsDimension)GeometryTests.AngularDimension(0, 0)[0]).DxfOut(0);
+            Assert.Equal(new[] { 1, 6, 1 }, new[] { "ARC", "LINE", "TEXT" }.Select(e => dxf.Cast<string>().Count(s => s == e)));
+            // The radius: its line and the arrow's two strokes, all from the point on the circle (10, 0).
+            TalvaTia.Dim.ClsDimension r = new TalvaTia.Dim.ClsDimension();
+            r.SetR(new ClsXYZ(10, 0, 0), new ClsXYZ(0, 0, 0), new ClsXYZ(20, 0, 0));
+            dxf = r.DxfOut(0);
+            Assert.Equal(3, dxf.Cast<string>().Count(s => s == "LINE"));
+            Assert.Equal(3, Enumerable.Range(0, dxf.Count - 3).Count(i => (string)dxf[i] == " 10" && (string)dxf[i + 1] == "10" && (string)dxf[i + 3] == "0"));
+            // The coordinate: its leader and shelf, as drawn, with no arrow.
+            TalvaTia.Dim.ClsDimension c = new TalvaTia.Dim.ClsDimension();
+            c.SetPos(new ClsXYZ(10, 0, 0), new ClsXYZ(20, 10, 0), 0);
+            Assert.Equal(2, c.DxfOut(0).Cast<string>().Count(s => s == "LINE"));
+        }
+
+        [Fact]
         public void DxfEntityListConvertsToFigures()
         {
             ClsDxfList entities = new ClsDXF().GetDxfData2(1, 0, SavedDxf());

@@ -189,7 +189,7 @@ namespace TalvaTia.Tests
         }
 
         /// <summary>A list holding a right-angle dimension about (x, y), its legs 10 long.</summary>
-        static ClsFigList AngularDimension(double x, double y)
+        internal static ClsFigList AngularDimension(double x, double y)
         {
             ClsDimension ang = new ClsDimension();
             ang.Em.FigType = ClsFigType.eDimAng;

@@ -1222,18 +1222,22 @@ namespace TalvaTia.Dim
 
             ArrayList lst = new ArrayList();
             ArrayList lst1;
+            // Each type writes what Draw draws of it: the angular type its arc for LineM, the
+            // coordinate type no LineE, and the radius and diameter types LineM alone.
+            bool ang = Em.FigType == 520;
+            bool rad = Em.FigType == 540 || Em.FigType == 545;
 
-            lst1 = LineS.DxfOut();
+            lst1 = rad ? new ArrayList() : LineS.DxfOut();
             foreach (string ss in lst1)
             {
                 lst.Add(ss);
             }
-            lst1 = LineE.DxfOut();
+            lst1 = rad || Em.FigType == 530 ? new ArrayList() : LineE.DxfOut();
             foreach (string ss in lst1)
             {
                 lst.Add(ss);
             }
-            lst1 = LineM.DxfOut();
+            lst1 = ang ? DArc.DxfOut() : LineM.DxfOut();
             foreach (string ss in lst1)
             {
                 lst.Add(ss);
@@ -1241,16 +1245,17 @@ namespace TalvaTia.Dim
             // Arrows are built at scale 1, so they come out at the same model size as on screen.
             if ((CSetDim.CYaMaru.SwYa & 1) > 0)
             {
-                ClsFigList lst2 = GetYaSt(1);
+                ClsFigList lst2 = ang ? GetYa(CSetDim.CYaMaru.YaMaru, 1, DArc.Sp.aTan3(DArc.Cp) - Math.PI / 2, DArc.Sp)
+                    : rad ? GetRYaSt(1) : GetYaSt(1);
                 lst1 = lst2.DxfSave(slideP);
                 foreach (string s in lst1)
                 {
                     lst.Add(s);
                 }
             }
-            if ((CSetDim.CYaMaru.SwYa & 2) > 0)
+            if ((CSetDim.CYaMaru.SwYa & 2) > 0 && !rad && Em.FigType != 530)
             {
-                ClsFigList lst2 = GetYaEd(1);
+                ClsFigList lst2 = ang ? GetYa(CSetDim.CYaMaru.YaMaru, 1, DArc.Ep.aTan3(DArc.Cp) + Math.PI / 2, DArc.Ep) : GetYaEd(1);
                 lst1 = lst2.DxfSave(slideP);
                 foreach (string s in lst1)
                 {
