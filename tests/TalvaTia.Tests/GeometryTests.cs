@@ -188,6 +188,16 @@ namespace TalvaTia.Tests
             }
         }
 
+        [Fact]
+        public void ArcMadeFromAnArcLeavesThatArcAsItWas()
+        {
+            ClsArc arc = new ClsArc(P(0, 0), 10, P(10, 0), P(0, 10));
+            ClsArc made = arc.Arc(P(5, 5), 2, P(7, 5), P(5, 7));
+            Assert.Equal(0, made.Cp.Distance3D(P(5, 5)) + made.Ep.Distance3D(P(5, 7)), 6);
+            Assert.Equal(0, arc.Cp.Distance3D(P(0, 0)) + arc.Sp.Distance3D(P(10, 0)) + arc.Ep.Distance3D(P(0, 10)), 6);
+            Assert.Equal(10, arc.rr, 6);
+        }
+
         /// <summary>A list holding a right-angle dimension about (x, y), its legs 10 long.</summary>
         internal static ClsFigList AngularDimension(double x, double y)
         {

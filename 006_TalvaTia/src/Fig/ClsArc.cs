@@ -237,7 +237,8 @@ namespace TalvaTia.Fig {
         }
 
         public ClsArc Arc( ClsXYZ cp, double rr, ClsXYZ sp, ClsXYZ ep ) {
-            ClsArc outObj = new ClsArc( this );
+            ClsArc outObj = new ClsArc();
+            outObj.Set( this );
             outObj.Set( cp, rr, sp, ep );
             return outObj;
         }
