@@ -128,6 +128,9 @@ namespace TalvaTia.Tests
             sort.Start();
             Assert.True(sort.Join(5000), "sorting never ends");
             Assert.Equal(new[] { 0.0, 10, 20, 30 }, sorted.GetXyzList().ToArray().Select(p => ((ClsXYZ)p).x));
+            ArrayList lines = segments.ConvertLines();
+            Assert.Equal(3, lines.Count);
+            Assert.Equal(30, Assert.IsType<ClsLine>(lines[1]).Ep.x, 6);
         }
 
         [Fact]

@@ -254,9 +254,9 @@ namespace TalvaTia.SolidWorks {
             ClsObjectList oList = new ClsObjectList();
             foreach(Object o in this) {
                 // Matches on the full type-name string, so only entries whose runtime type has
-                // exactly this name are converted.
-                if(o.GetType().ToString() == "TalvaTia.SolidWorks.ClsObjectList") {
-                    ClsObjectList pp = (ClsObjectList)o;
+                // exactly this name (the ClsXYZList segments that Set and Divide add) are converted.
+                if(o.GetType().ToString() == "TalvaTia.Fig.ClsXYZList") {
+                    ClsXYZList pp = (ClsXYZList)o;
                     ClsXYZ sp = (ClsXYZ)pp[0];
                     ClsXYZ ep = (ClsXYZ)pp[1];
                     ClsLine line = new ClsLine(sp,ep);
