@@ -183,12 +183,13 @@ namespace TalvaTia.Tests
         public void ParasolidRecordsAreSplitByTheirNodeTypes()
         {
             TalvaTia.Parasolid.Parasolid ps = new TalvaTia.Parasolid.Parasolid();
-            // A line (type 30) with its 14 fields, then a knot set (type 128) of 3 values.
-            ps.DivideStringBySpace("30 5 1 0 0 0 0 0 - 1 2 3 0 0 1 128 3 9 0 0.5 1");
+            // A line (type 30) with its 14 fields, 4 reals (type 83), then a knot set (type 128) of 3 values.
+            ps.DivideStringBySpace("30 5 1 0 0 0 0 0 - 1 2 3 0 0 1 83 4 7 0.5 1.5 2.5 3.5 128 3 9 0 0.5 1");
             ps.DataListDivideSpace();
             ArrayList records = ps.AnalizeB();
             Assert.Equal("30,LINE,5,1,0,0,0,0,0,-,1,2,3,0,0,1", records[0]);
-            Assert.Equal("128,KNOT_SET,3,9,0,0.5,1", records[1]);
+            Assert.Equal("83,REAL_VALUES,4,7,0.5,1.5,2.5,3.5", records[1]);
+            Assert.Equal("128,KNOT_SET,3,9,0,0.5,1", records[2]);
 
             TalvaTia.Parasolid.DataList data = new TalvaTia.Parasolid.DataList();
             data.Load(records);
@@ -196,7 +197,8 @@ namespace TalvaTia.Tests
             Assert.Equal('-', line.Sense);
             Assert.Equal(3, line.pVec.z, 6);
             Assert.Equal(1, line.dVec.z, 6);
-            Assert.Equal(3, ((ArrayList)data[1]).Count);
+            Assert.Equal(4, ((ArrayList)data[1]).Count);
+            Assert.Equal(3, ((ArrayList)data[2]).Count);
         }
 
         [Fact]

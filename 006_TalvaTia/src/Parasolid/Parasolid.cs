@@ -469,10 +469,8 @@ namespace TalvaTia.Parasolid
                     }
                     if (nd.NodeName.Equals("REAL_VALUES"))
                     {
-                        first--;
-                        // The count derived from the first field is overwritten; REAL_VALUES
-                        // always consumes exactly two extra tokens.
-                        first = 2;
+                        // The first field is the count of values; the index came second, so
+                        // all the values follow, as for KNOT_SET.
                         for (int k = 0; k < first; ++k)
                         {
                             string strD = (string)SeptList[i = i + 1];
