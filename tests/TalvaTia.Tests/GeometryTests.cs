@@ -224,7 +224,7 @@ namespace TalvaTia.Tests
         }
 
         [Fact]
-        public void LinkWalkStopsAtTheElementWhoseFarEndReachesTheStart()
+        public void LinkWalkStopsAtTheElementWhoseFarEndReachesTheStartAndMove2FollowsNestedGroups()
         {
             // From (50,0) the first element ends on the start (0,0); the element past it stays in the list.
             ClsFigList lines = new ClsFigList();
@@ -239,6 +239,12 @@ namespace TalvaTia.Tests
             arcs.Add(new ClsLine(P(0, 0), P(0, 20)));
             Assert.Single(arcs.GetLinkFigList(P(0, 0), P(50, 0)));
             Assert.IsType<ClsLine>(Assert.Single(arcs));
+
+            // Move2 goes on into a nested group and returns its moved copies too.
+            ClsFigList outline = new ClsFigList { new ClsLine(P(0, 0), P(10, 0)), new ClsFigList { new ClsLine(P(10, 0), P(10, 10)) } };
+            ClsFigList moved = outline.Move2(P(-5, -5), P(0, 0), P(5, 0));
+            Assert.Equal(2, moved.Count);
+            Assert.Equal(15, ((ClsLine)moved[1]).Ep.x, 6);
         }
 
         [Fact]

@@ -743,8 +743,8 @@ namespace TalvaTia.FigList {
                 else if (value.GetType().ToString() == ClsFigType.strClsFigList) {
                     ClsFigList fc = (ClsFigList)value;
                     // The nested group shares ps and pe with this call, so a walk inside it can
-                    // move pe forward for the figures that follow here.
-                    fc.Move2(ps, pe, mv);
+                    // move pe forward for the figures that follow here. Its moved copies join ff.
+                    ff.AddList(fc.Move2(ps, pe, mv));
                 }
             }
             return ff;
