@@ -25,7 +25,7 @@ namespace StudentEldeniaToDotNetConvert.Tests
         [InlineData("PTA", "1,本町,0", "select Place from PTA where Code=1", "本町")]
         [InlineData("Class", "1,2,1,担任 一,副担任 一", "select Tannin from Class where Gakunen='1' and Class='2'", "担任 一")]
         [InlineData("Syussinko", "1,第一中学校", "select Name from Syussinko where Code=1", "第一中学校")]
-        [InlineData("Gakka", "1,普通科,0", "select Name from Gakka where Code=1", "普通科")]
+        [InlineData("Gakka", "1,普通科,9", "select Name || Flag from Gakka where Code=1", "普通科9")]
         [InlineData("Sotugyo", "20:0=2001;2=2023/03/01;9=卒業 一郎;12=2004/06/01", "select SotugyoNendoSeireki from Sotugyo where SeitoCode='2001'", "2022")]
         [InlineData("TentaiDaicyo", "18:0=3001;5=転出 三郎;8=2008/05/01;15=2024/09/30;16=6", "select TentaiNendoSeireki || BirthdaySeireki from TentaiDaicyo where SeitoCode='3001'", "20242008/05/01")]
         [InlineData("TennyuTensyutu", "19:0=6;1=1;3=2024/08/01;4=4001;15=2024/09/01", "select SeirekiIdo from TennyuTensyutu where SeitoCode='4001'", "2024/09/01")]

@@ -7,8 +7,7 @@ using System.Text;
 namespace StudentEldeniaToDotNetConvert.Convert
 {
     /// <summary>
-    /// Converts department records. Flag is written from index as a quoted string, not from the
-    /// record's own Flag field.
+    /// Converts department records. The code is numeric and the name and flag are copied as text.
     /// </summary>
     public class ConvGakka : AbstractConvert
     {
@@ -36,7 +35,7 @@ namespace StudentEldeniaToDotNetConvert.Convert
             build.Append("    )Values( ");
             build.Append(ClsCommon.StrToInt(line[0]));
             build.Append("," + ClsDbSql.SqlEescape(line[1]));
-            build.Append("," + ClsDbSql.SqlEescape(index.ToString()));
+            build.Append("," + ClsDbSql.SqlEescape(line[2]));
             build.Append(")");
 
             return build.ToString();
