@@ -92,6 +92,11 @@ namespace RenvaRel.Tests
             Assert.True(copy.Set(kokoro.GetCSV()));
             Assert.Equal("こころ", copy.書名);
             Assert.Equal("岩波書店", copy.出版社);
+
+            // A holding record of BookTable.csv whose quoted remark holds a comma.
+            ClsDataTableB held = new ClsDataTableB();
+            held.Set("2024/04/01,1,山田書店,913,913,ナ,1,913ナ,700,図書費,書庫,0,0,2024/04/01,,0,,0,2024/04/01,0,0,0,7,0,,,,,,,,1,\"寄贈,記念\"");
+            Assert.Equal("寄贈,記念", held.備考);
         }
     }
 }

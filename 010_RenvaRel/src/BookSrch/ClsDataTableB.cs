@@ -52,9 +52,8 @@ namespace RenvaRel.BookSrch
         /// <returns></returns>
         public void Set(string str)
         {
-            // A plain comma split: quoted fields with commas inside break the column order. Needs
-            // 33 fields.
-            string[] strs = str.Split(',');
+            // A quoted field keeps its commas and loses its quotes. Needs 33 fields.
+            string[] strs = new CSV.ClsCSV().GetCsvNonQuaut(str);
             受入日 = DateTime.Parse(strs[0]);
             登録番号 = (float)double.Parse(strs[1]);
             受入先 = strs[2];
