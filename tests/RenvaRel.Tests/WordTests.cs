@@ -36,7 +36,7 @@ namespace RenvaRel.Tests
             string template = Template();
             ClsStudentList list = new ClsStudentList();
             list.Add(new ClsStudent { strHyodai = "卒業記念品のお知らせ", strClass = "3年1組", strUketor = "山田太郎", strHonbun = "記念品をお届けします。", strDate = "2024/03/01", strSchool = "県立高校", strSasdas = "校長", strSatusu = "1" });
-            list.Add(new ClsStudent { strHyodai = "卒業記念品のお知らせ", strClass = "3年2組", strUketor = "佐藤花子", strHonbun = "記念品をお届けします。", strDate = "平成16年1月2日", strSchool = "県立高校", strSasdas = "卒業記念品実行委員会委員長代理補佐役員会", strSatusu = "2" });
+            list.Add(new ClsStudent { strHyodai = "卒業記念品のお知らせ", strClass = "3年2組", strUketor = "佐藤花子", strHonbun = "記念品を3月1日,2日にお届けします。", strDate = "平成16年1月2日", strSchool = "県立高校", strSasdas = "卒業記念品実行委員会委員長代理補佐役員会", strSatusu = "2" });
             string csv = Path.Combine(dir, "students.csv");
             list.Save(csv);
             ClsStudentList loaded = new ClsStudentList();
@@ -44,6 +44,9 @@ namespace RenvaRel.Tests
             // The header line that Save writes comes back as the first item.
             Assert.Equal(3, loaded.Count);
             Assert.Equal("表題", ((ClsStudent)loaded[0]).strHyodai);
+            // A body holding a comma comes back whole, and the fields after it stay in place.
+            Assert.Equal("記念品を3月1日,2日にお届けします。", ((ClsStudent)loaded[2]).strHonbun);
+            Assert.Equal("平成16年1月2日", ((ClsStudent)loaded[2]).strDate);
 
             ClsWord word = new ClsWord();
             foreach (ClsStudent s in loaded.Cast<ClsStudent>().Skip(1))

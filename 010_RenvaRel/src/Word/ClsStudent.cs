@@ -12,9 +12,10 @@ namespace RenvaRel.Word
         public string strSchool     = "";       // 学校名等
         public string strSasdas		= "";	    // 差出人名
         public string strSatusu		= "";		// 冊数
+        CSV.ClsCSV cCSV = new CSV.ClsCSV();
         public void Set(string str)
         {
-			string[] strList = str.Split(',');
+			string[] strList = cCSV.GetCsvNonQuaut(str);
 			// Field 0 is skipped; GetData always writes a blank there. At least 9 fields are
 			// needed.
 			strHyodai = strList[ 1 ];
@@ -28,16 +29,16 @@ namespace RenvaRel.Word
         }
 		public string GetData()
         {
-			// Text holding a comma shifts the fields when read back by Set.
+			// Text holding a comma is quoted, so Set reads it back as one field.
 			string strStr = " ,";				// ﾌｧｲﾙから読み込んだときはここがいつも空白
-			strStr += strHyodai   + ",";
-			strStr += strClass    + ",";
-			strStr += strUketor   + ",";
-			strStr += strHonbun   + ",";
-			strStr += strDate     + ",";
-			strStr += strSchool   + ",";
-			strStr += strSasdas   + ",";
-			strStr += strSatusu   + ",";
+			strStr += cCSV.GetStr(strHyodai) + ",";
+			strStr += cCSV.GetStr(strClass) + ",";
+			strStr += cCSV.GetStr(strUketor) + ",";
+			strStr += cCSV.GetStr(strHonbun) + ",";
+			strStr += cCSV.GetStr(strDate) + ",";
+			strStr += cCSV.GetStr(strSchool) + ",";
+			strStr += cCSV.GetStr(strSasdas) + ",";
+			strStr += cCSV.GetStr(strSatusu) + ",";
 			return strStr;
         }
     }
