@@ -45,6 +45,12 @@ namespace TalvaTia.Tests
                 "( Lay00, Col00, R3.000)", "G00X10.Y10.", "M98P1001L1", "G00X30.Y10.", "M98P1001L1",
                 "( Lay00, Col00, R5.000)", "G00X50.Y10.", "M98P1002L1",
                 "( Lay01, Col00, R3.000)", "G00X70.Y10.", "M98P1003L1" }, nc.ToArray());
+            ClsFigList many = new ClsFigList();
+            for (int r = 1; r <= 21; r++) many.Add(Circle(r, 0, r, 0));
+            ClsNcAnaOut ana21 = new ClsNcAnaOut();
+            ana21.Set(many);
+            ana21.DataCheck();
+            Assert.Equal("M98P1021L1", ana21.GetPosList(false, 1)[62]);
         }
 
         [Fact]

@@ -102,9 +102,9 @@ namespace TalvaTia.NCANA {
 										lstr.Add(str);
 										if(Sw > 0) {
 											// Each group that outputs positions uses the next
-											// sub-call. Only 20 exist, so a 21st group with Sw
-											// above 0 goes out of range.
-											str = (string)anaSub.strSubList[sn];
+											// sub-call. Past the 20 of the default list the
+											// numbers go on from M98P1021L1.
+											str = sn < anaSub.strSubList.Count ? (string)anaSub.strSubList[sn] : "M98P" + (1001 + sn).ToString("0000") + "L1";
 											lstr.Add(str);
 										}
 									}
