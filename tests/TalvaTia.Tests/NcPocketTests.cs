@@ -17,6 +17,10 @@ namespace TalvaTia.Tests
             v.Set("#12", 7);
             Assert.Equal("X5 Y7", v.StrCvt(v.StrCvt("X#1 Y#12")));
             Assert.Equal("5", v.StrCvt("#1"));
+            foreach (string line in new[] { "#2=[#1+2]*3", "#3=[1+2]*[3+4]" })
+                v.StrCvtEqual(line, v.EqualCheck(line));
+            Assert.Equal(21, v.val[2]);
+            Assert.Equal(21, v.val[3]);
             Assert.Equal(3, new ClsNcStr().GetSubLNo("M98P100L3Q45."));
             ClsNcTaper tp = new ClsNcTaper { SwTaperCode = 2 };
             Assert.Equal("G52T1.5", tp.TaperOut(1.5));

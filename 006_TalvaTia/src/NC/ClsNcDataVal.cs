@@ -88,9 +88,9 @@ namespace TalvaTia.NC
         /// <returns></returns>
         public ArrayList GetStrList(string str)
         {
-            // Splits text into number tokens and operator tokens. Letters and the brackets '[' ']'
-            // are dropped without splitting, so "ABS" disappears and "[1+10]" gives "1", "+",
-            // "10".
+            // Splits text into number tokens and operator tokens. Letters are dropped without
+            // splitting, so "ABS" disappears; brackets are tokens of their own, so "[1+10]" gives
+            // "[", "1", "+", "10", "]".
             int ChrLen = str.Length;
             ArrayList strList = new ArrayList();
             string strW = "";
@@ -152,6 +152,12 @@ namespace TalvaTia.NC
                 {
                     if (strW.Length > 0) strList.Add(strW);
                     strList.Add(")");
+                    strW = "";
+                }
+                if (str[i] == '[' || str[i] == ']')
+                {
+                    if (strW.Length > 0) strList.Add(strW);
+                    strList.Add(str[i].ToString());
                     strW = "";
                 }
             }
@@ -292,9 +298,10 @@ namespace TalvaTia.NC
             ArrayList ccc = GetStrList(str2);
             str2 = Convert(ccc);
             ClsMathFormula mv = new ClsMathFormula();
-            // Brackets are worked out first by Calc, then CalcNonKakko handles the rest, so #1 =
-            // 31.3.
+            // Calc works out one bracket group a call, innermost first, so it runs until nothing
+            // changes; then CalcNonKakko handles the rest, so #1 = 31.3 and "[1+2]*[3+4]" gives 21.
             string str3 = mv.Calc(str2);
+            for (string prev = str2; str3 != prev; ) { prev = str3; str3 = mv.Calc(str3); }
             str3 = mv.CalcNonKakko(str3);
 
             double val = 0;
