@@ -132,6 +132,22 @@ namespace PrjDoc.Tests
         }
 
         [Fact]
+        public void TheTableCheckKeepsAnOldTableWhoseRowsDoNotFitTheNewLayout()
+        {
+            Ui.NewDB();
+            // An old layout (one column more) whose code A does not fit the new INTEGER ID.
+            Ui.Sql("DROP TABLE 発信人", "CREATE TABLE 発信人 (ID TEXT, Name TEXT, 備考 TEXT)",
+                   "INSERT INTO 発信人 VALUES ('1', '教育委員会', NULL)", "INSERT INTO 発信人 VALUES ('A', '校長会', NULL)");
+            Assert.ThrowsAny<Exception>(() => ClsDB.TableCheckAsync(DBName.発信人).Wait());
+            Assert.Equal(new[] { "1|教育委員会|", "A|校長会|" }, Rows("SELECT * FROM 発信人 ORDER BY rowid"));
+
+            Ui.Sql("UPDATE 発信人 SET ID = '2' WHERE ID = 'A'");
+            ClsDB.TableCheckAsync(DBName.発信人).Wait();
+            Assert.Equal(new[] { "1|教育委員会", "2|校長会" }, Rows("SELECT * FROM 発信人 ORDER BY rowid"));
+            Assert.Empty(Rows("SELECT name FROM sqlite_master WHERE name LIKE '%_old'"));
+        }
+
+        [Fact]
         public void SimpleMasterSavesItsRowsAndRefusesADuplicateNumber()
         {
             Ui.NewDB();

@@ -135,27 +135,41 @@ namespace PrjDoc.DB
 			}
 
 			DataTable OldDataTable = await SelectDBAsync(dBName);
-			await Execute_SQLAsync(dBName, @"DROP TABLE [" + DBName_Str[(int)dBName] + "]");
+			// 旧テーブルは新テーブルへの登録が済むまで残し、失敗すれば元に戻す
+			string Name = "[" + DBName_Str[(int)dBName] + "]", OldName = "[" + DBName_Str[(int)dBName] + "_old]";
+			await Execute_SQLAsync(dBName, @"ALTER TABLE " + Name + " RENAME TO " + OldName);
 
 			AddTable(StaticDB.DBPathName!, dBName);
-			DataTable NewDataTable = await SelectDB_SchemaAsync(dBName);
-			foreach (DataRow row in OldDataTable.Rows)
+			bool Copied = false;
+			try
 			{
-				DataRow newrow = NewDataTable.NewRow();
-				foreach (DataColumn c in NewDataTable.Columns)
+				DataTable NewDataTable = await SelectDB_SchemaAsync(dBName);
+				foreach (DataRow row in OldDataTable.Rows)
 				{
-					if (OldDataTable.Columns.Contains(c.ColumnName))
+					DataRow newrow = NewDataTable.NewRow();
+					foreach (DataColumn c in NewDataTable.Columns)
 					{
-						newrow[c.ColumnName] = row[c.ColumnName];
+						if (OldDataTable.Columns.Contains(c.ColumnName))
+						{
+							newrow[c.ColumnName] = row[c.ColumnName];
+						}
+						else
+						{
+							newrow[c.ColumnName] = DBNull.Value;
+						}
 					}
-					else
-					{
-						newrow[c.ColumnName] = DBNull.Value;
-					}
+					NewDataTable.Rows.Add(newrow);
 				}
-				NewDataTable.Rows.Add(newrow);
+				Copied = await DB_ProcAsync(dBName, NewDataTable);
 			}
-			await DB_ProcAsync(dBName, NewDataTable);
+			finally
+			{
+				await Execute_SQLAsync(dBName, Copied ? "DROP TABLE " + OldName : "DROP TABLE " + Name + "; ALTER TABLE " + OldName + " RENAME TO " + Name);
+			}
+			if (!Copied)
+			{
+				throw new Exception(DBName_Str[(int)dBName] + " の修正に失敗しました。");
+			}
 			return;
 		}
 
