@@ -148,6 +148,45 @@ namespace PrjDoc.Tests
         }
 
         [Fact]
+        public void ARowWhoseKeyIsChangedIsUpdatedAndACodeTypedAtOnceOverwritesNoOtherRow()
+        {
+            Ui.NewDB();
+            Ui.Sql("INSERT INTO 発信人 VALUES (1, 'A')", "INSERT INTO 発信人 VALUES (2, 'B')",
+                   "INSERT INTO 小分類 VALUES ('1', '1', '1', '総務', '庶務', 1, '文書', '文書綴', '5', '10', NULL, '総務係')",
+                   "INSERT INTO 小分類 VALUES ('1', '1', '2', '総務', '庶務', 2, '任用', '任用綴', '5', '10', NULL, '総務係')");
+            DataTable table = ClsDB.SelectDBAsync(DBName.発信人, null, "ID").Result;
+            table.Rows[0]["ID"] = 3;   // the key column of an existing row
+            Assert.True(ClsDB.DB_ProcAsync(DBName.発信人, table).Result);
+            Assert.Equal(new[] { "2|B", "3|A" }, Rows("SELECT * FROM 発信人 ORDER BY ID"));
+
+            Ui.Run(() =>
+            {
+                var master = new FormMaster(DBName.発信人);
+                master.Show();
+                var grid = Ui.Get<DataGridView>(master, "dataGridViewEx1");
+                Ui.WaitFor(() => grid.Visible);
+                // Typed at once, a code goes into the current cell of the first row shown (2 B, rowid 2).
+                Ui.Type(grid, "1");
+                grid.CurrentCell = grid["Name", 0];
+                Ui.Type(grid, "B2");
+                Ui.Answer(() => Ui.Call(master, "FormSyokuinDaityou_KeyDown", master, new KeyEventArgs(Keys.F5)), "登録しました");
+                master.Close();
+
+                var form = new Form分類();
+                form.Show();
+                grid = Ui.Get<DataGridView>(form, "dataGridView1");
+                Ui.WaitFor(() => Ui.Get<BindingSource>(form, "BindingSource").DataSource != null);
+                Ui.Type(grid, "2");
+                grid.CurrentCell = grid["Name", 0];
+                Ui.Type(grid, "文書2");
+                Ui.Answer(() => Ui.Call(form, "Form分類_KeyDown", form, new KeyEventArgs(Keys.F5)), "登録しました");
+                form.Close();
+            });
+            Assert.Equal(new[] { "3|A", "1|B2" }, Rows("SELECT * FROM 発信人 ORDER BY rowid"));
+            Assert.Equal(new[] { "2|文書2", "1|任用" }, Rows("SELECT ID, Name FROM 小分類 ORDER BY rowid"));
+        }
+
+        [Fact]
         public void SimpleMasterSavesItsRowsAndRefusesADuplicateNumber()
         {
             Ui.NewDB();

@@ -791,7 +791,8 @@ namespace PrjDoc.DB
 				foreach (DataRowView drView in nView)
 				{
 					SQLiteCommand cmd = new SQLiteCommand(cn) { CommandText = @"UPDATE " + dataTable.TableName + @" SET " + Get_Values(drView.Row, true, DB_Fields) + " WHERE " + ID + " = @id" };
-					cmd.Parameters.AddWithValue("@id", drView[0]);
+					// 行はキーを変える前の値で探す
+					cmd.Parameters.AddWithValue("@id", drView.Row[0, DataRowVersion.Original]);
 					using (cmd)
 					{
 						try

@@ -328,6 +328,9 @@ namespace PrjDoc.DataMaster
                         break;
                 }
             }
+            // Mono leaves the current cell, already being edited, on the hidden rowid, where a key typed at once would
+            // change the row's key; the first shown cell is made current, as on Windows.
+            dataGridViewEx1.CurrentCell = dataGridViewEx1[1, 0];   // cell 0 is the hidden rowid
         }
 
         /// <summary>

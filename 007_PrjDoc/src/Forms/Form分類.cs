@@ -371,6 +371,9 @@ namespace PrjDoc.Forms
                     return;
                 }
             }
+            // Mono leaves the current cell on the hidden rowid, where a key typed at once would change the row's key;
+            // the first shown cell is made current, as on Windows.
+            dgv.CurrentCell = dgv["ID", 0];
         }
 
         private async void Cmd_Enter_Click(object sender, EventArgs e)
