@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Data;
 using System.Linq;
 using System.Windows.Forms;
@@ -184,6 +185,15 @@ namespace PrjDoc.Tests
             });
             Assert.Equal(new[] { "3|A", "1|B2" }, Rows("SELECT * FROM 発信人 ORDER BY rowid"));
             Assert.Equal(new[] { "2|文書2", "1|任用" }, Rows("SELECT ID, Name FROM 小分類 ORDER BY rowid"));
+        }
+
+        [Fact]
+        public void ClsDBReadsAListOfQueriesEachIntoATableOfItsName()
+        {
+            Ui.NewDB();
+            Ui.Sql("INSERT INTO 発信人 VALUES (1, 'A')");
+            var tables = ClsDB.ExecuteQuery(new List<(string, string)> { ("SELECT * FROM 発信人", "発信人"), ("SELECT * FROM 受信人", "受信人") });
+            Assert.Equal(new[] { "発信人 1", "受信人 0" }, tables.Select(t => t.TableName + " " + t.Rows.Count).ToArray());
         }
 
         [Fact]

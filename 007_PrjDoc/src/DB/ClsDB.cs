@@ -268,7 +268,7 @@ namespace PrjDoc.DB
 			List<DataTable> dataTables = new List<DataTable>();
 			using (SQLiteConnection cn = new SQLiteConnection(GetConnectionString(FileName)))
 			{
-				using (SQLiteCommand cmd = new SQLiteCommand())
+				using (SQLiteCommand cmd = new SQLiteCommand(cn))
 				{
 					using (SQLiteDataAdapter adapter = new SQLiteDataAdapter(null, cn))
 					{
