@@ -1323,7 +1323,11 @@ namespace TalvaTia.Dim
             }
             else if (Em.FigType == 540 || Em.FigType == 545)
             {
-                lst = RHpgl2(Scl, Org);
+                // Radius and diameter, as DrawR draws them: the line, the arrow at the circle, the text.
+                lst = new ArrayList { LineM.Hpgl2(Scl, Org) };
+                if ((CSetDim.CYaMaru.SwYa & 1) > 0)
+                    lst.AddRange(new ClsHpgl2().DrawHpgl2ColWidth(GetRYaSt(Scl), Scl, Org));
+                lst.Add(strSp.Hpgl2(Scl, Org));
             }
 
             else
@@ -1383,30 +1387,6 @@ namespace TalvaTia.Dim
             if ((CSetDim.CYaMaru.SwYa & 1) > 0)
             {
                 ClsFigList lst1 = GetYaSt(Scl);
-                ClsHpgl2 hp1 = new ClsHpgl2();
-                ArrayList lst2 = hp1.DrawHpgl2ColWidth(lst1, Scl, Org);
-                foreach (string s6 in lst2)
-                {
-                    lst.Add(s6);
-                }
-            }
-            string s5 = strSp.Hpgl2(Scl, Org);
-            lst.Add(s5);
-            return lst;
-        }
-
-        /// <summary>
-        /// Radius and diameter types, plotted as DrawR draws them: the line, the start arrow at
-        /// the point on the circle, and the text.
-        /// </summary>
-        public ArrayList RHpgl2(double Scl, ClsXYZ Org)
-        {
-            ArrayList lst = new ArrayList();
-            string ss = LineM.Hpgl2(Scl, Org);
-            lst.Add(ss);
-            if ((CSetDim.CYaMaru.SwYa & 1) > 0)
-            {
-                ClsFigList lst1 = GetRYaSt(Scl);
                 ClsHpgl2 hp1 = new ClsHpgl2();
                 ArrayList lst2 = hp1.DrawHpgl2ColWidth(lst1, Scl, Org);
                 foreach (string s6 in lst2)
